@@ -1,0 +1,24 @@
+using System;
+using System.Runtime.InteropServices;
+
+namespace DalveRix
+{
+    static class Module1
+    {
+        public static bool AuthenticationOK;
+        public static int SecurityOn;
+
+        /// <summary>
+        /// Win32 call that returns a pseudo-handle for the calling thread, valid only on that
+        /// thread.
+        /// </summary>
+        [DllImport("kernel32.dll")]
+        public static extern IntPtr GetCurrentThread();
+
+        /// <summary>
+        /// Returns nonzero on success; the return value is not checked by callers shown here.
+        /// </summary>
+        [DllImport("kernel32.dll")]
+        public static extern int SetThreadPriority(IntPtr Thread, int Priority);
+    }
+}

@@ -1,0 +1,2 @@
+Namespace IxlaLio
+End Namespace

@@ -1,0 +1,79 @@
+Option Strict On
+Option Explicit On
+
+
+Namespace My
+    
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Editors.SettingsDesigner.SettingsSingleFileGenerator", "10.0.0.0"),  _
+     Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+    Partial Friend NotInheritable Class MySettings
+        Inherits Global.System.Configuration.ApplicationSettingsBase
+        
+        Private Shared defaultInstance As MySettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New MySettings()),MySettings)
+        
+        Public Shared ReadOnly Property [Default]() As MySettings
+            Get
+                Return defaultInstance
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://www.pollhost.example/webpadhost.asmx")>  _
+        Public ReadOnly Property SyraTix_RWWHostService_WebPadHost() As String
+            Get
+                Return CType(Me("SyraTix_RWWHostService_WebPadHost"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://apidemo.fenraria.com:8080/ws/ws/tests.cfc")>  _
+        Public ReadOnly Property SyraTix_PMGradeWS_testResultsAddEditService() As String
+            Get
+                Return CType(Me("SyraTix_PMGradeWS_testResultsAddEditService"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://standards-server.example/standardsdownload.asmx")>  _
+        Public ReadOnly Property SyraTix_WSStandards_StandardsDownload() As String
+            Get
+                Return CType(Me("SyraTix_WSStandards_StandardsDownload"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://status-server.example/webstatus.asmx")>  _
+        Public ReadOnly Property SyraTix_RPMonitor_WebStatus() As String
+            Get
+                Return CType(Me("SyraTix_RPMonitor_WebStatus"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://updates.vendor.example/ttupdates/requestupdate.asmx")>  _
+        Public ReadOnly Property SyraTix_TPUpdater_RequestUpdate() As String
+            Get
+                Return CType(Me("SyraTix_TPUpdater_RequestUpdate"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://updates.vendor.example/ttupdates/requestupdate.asmx")>  _
+        Public ReadOnly Property SyraTix_IxlaLio_RequestUpdate() As String
+            Get
+                Return CType(Me("SyraTix_IxlaLio_RequestUpdate"),String)
+            End Get
+        End Property
+    End Class
+End Namespace

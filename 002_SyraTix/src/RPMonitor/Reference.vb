@@ -1,0 +1,2 @@
+Namespace RPMonitor
+End Namespace

@@ -1,0 +1,2 @@
+Namespace RWWHostService
+End Namespace

@@ -1,0 +1,51 @@
+Imports Microsoft.Office.Interop
+Imports Microsoft.Office.Core
+Public Class TPPromptExplosion
+    Inherits TPPrompts
+
+#Region "Properties"
+    Public Overrides ReadOnly Property PromptType() As TPPromptType
+        Get
+            Return TPPromptType.Explosion
+        End Get
+    End Property
+#End Region
+
+#Region "Methods"
+    Public Overrides Sub AddObject(ByVal oQuestion As Lorvonia.TTSessionLibrary.TTQuestion, ByRef oSlide As PowerPoint.Slide, ByVal iTPSlideType As ITPSlide.TPSlideType)
+        ' MUST RUN BEFORE THE NEW SHAPE IS NAMED TPPROMPT, OR THE NEW SHAPE WOULD BE DELETED TOO.
+        MyBase.AddObject(oQuestion, oSlide, iTPSlideType)
+        Dim oPromptShape As PowerPoint.Shape = oSlide.Shapes.AddShape( _
+            MsoAutoShapeType.msoShapeExplosion1, -1000, -1000, 325, 75)
+
+        oPromptShape.Name = "TPPrompt"
+        oPromptShape.Tags.Add("Type", PromptType)
+        oPromptShape.Fill.Transparency = 0.5
+        oPromptShape.Line.Weight = 2
+
+        ' FIRST PLACEMENT, 10 POINTS UP. THE SHAPE IS PLACED AGAIN AFTER THE TEXT IS SET.
+        oPromptShape.Top = Common.PPApp.ActivePresentation.PageSetup.SlideHeight - oPromptShape.Height - 10
+        oPromptShape.Left = (Common.PPApp.ActivePresentation.PageSetup.SlideWidth / 2) - (oPromptShape.Width / 2)
+        ' ROTATION IS IN DEGREES, SO THIS GIVES A SLIGHT CLOCKWISE TILT.
+        oPromptShape.Rotation = 3
+        oPromptShape.TextFrame.TextRange.Text = ControlModule.g_oSettings.PromptMessage
+        oPromptShape.TextFrame.TextRange.Font.Name = "Comic Sans MS"
+        oPromptShape.TextFrame.TextRange.Font.Size = 24
+        oPromptShape.TextFrame.TextRange.Font.Bold = True
+        oPromptShape.TextFrame.TextRange.Font.Color.SchemeColor = 2
+        oPromptShape.TextFrame.TextRange.ParagraphFormat.Bullet.Type = 0
+        oPromptShape.TextFrame.AutoSize = 0
+        oPromptShape.TextFrame.TextRange.Paragraphs(1, 1).ParagraphFormat.Alignment = 2
+
+        oPromptShape.TextFrame.VerticalAnchor = Microsoft.Office.Core.MsoVerticalAnchor.msoAnchorMiddle
+        oPromptShape.TextFrame.HorizontalAnchor = Microsoft.Office.Core.MsoHorizontalAnchor.msoAnchorCenter
+        ' THIS LATER PLACEMENT OVERRIDES THE ONE ABOVE AND SETS THE SHAPE 8 POINTS FROM THE
+        ' BOTTOM. E.G. ON A 720 X 540 SLIDE: LEFT 197.5, TOP 457.
+        oPromptShape.Top = Common.PPApp.ActivePresentation.PageSetup.SlideHeight - oPromptShape.Height - 8
+        oPromptShape.Left = (Common.PPApp.ActivePresentation.PageSetup.SlideWidth / 2) - (oPromptShape.Width / 2)
+    End Sub
+    Public Overrides Sub FormatObject(ByRef oSlide As PowerPoint.Slide, ByVal iTPSlideType As ITPSlide.TPSlideType)
+        MyBase.FormatObject(oSlide, iTPSlideType)
+    End Sub
+#End Region
+End Class

@@ -1,0 +1,158 @@
+Imports System.Runtime.InteropServices
+Imports System.Runtime.InteropServices.Marshal
+Module Centering
+
+    ''' <summary>
+    ''' Field order matches the Win32 RECT, which GetWindowRect fills in place.
+    ''' </summary>
+    Public Structure RECT
+        Dim Left As Int32
+        Dim Top As Int32
+        Dim Right As Int32
+        Dim Bottom As Int32
+    End Structure
+
+    Public Structure WINDOWINFO
+        Dim cbSize As Int32
+        Dim rcWindow As RECT
+        Dim rcClient As RECT
+        Dim dwStyle As Int32
+        Dim dwExStyle As Int32
+        Dim dwWindowStatus As UInt32
+        Dim cxWindowBorders As UInt32
+        Dim cyWindowBorders As UInt32
+        Dim atomWindowType As UInt16
+        Dim wCreatorVersion As Int16
+    End Structure
+
+    Public Delegate Function CenteringHookDelegate(ByVal lMsg As Int64, ByVal wParam As Int64, ByVal lParam As Int64) As Int64
+
+    Public Const GWL_HINSTANCE = (-6)
+    Public Const SWP_NOSIZE = &H1
+    Public Const SWP_NOZORDER = &H4
+    Public Const SWP_NOACTIVATE = &H10
+
+    Public Const HCBT_ACTIVATE = 5
+    Public Const WH_CBT = 5
+    Public hHook As Int64
+
+    <MarshalAs(UnmanagedType.FunctionPtr)> Private callback As CenteringHookDelegate
+
+    Public Declare Function UnhookWindowsHookEx Lib "user32" (ByVal hHook As Int64) As Int64
+
+    Public Declare Function GetWindowLong Lib "user32" Alias "GetWindowLongA" (ByVal hwnd As Int64, ByVal nIndex As Int64) As Int64
+
+    Public Declare Function GetCurrentThreadId Lib "kernel32" () As Int64
+
+    Public Declare Function SetWindowsHookEx Lib "user32" Alias "SetWindowsHookExA" (ByVal idHook As Int64, ByVal lpfn As CenteringHookDelegate, ByVal hmod As Int64, ByVal dwThreadId As Int64) As Int64
+
+    Public Declare Function SetWindowPos Lib "user32" (ByVal hwnd As Int64, ByVal hWndInsertAfter As Int64, ByVal x As Int64, ByVal y As Int64, ByVal cx As Int64, ByVal cy As Int64, ByVal wFlags As Int64) As Int64
+
+    Public Declare Function GetWindowRect Lib "user32" (ByVal hwnd As IntPtr, ByRef lpRect As RECT) As Integer
+
+
+#Region "Find location to anchor dialogs relative to powerpoint"
+    Public PowerPointWindow As New DialogPosition
+    ''' <summary>
+    ''' Picks the monitor that PowerPoint's main window is on, so dialogs open next to the slide
+    ''' show. If no PowerPoint process is found, the primary screen is used.
+    ''' </summary>
+    Public Function GetPowerPointScreen() As Screen
+
+        Dim apps() As Process = Process.GetProcessesByName("POWERPNT")
+
+        'first try to see PowerPoint is running and then
+        'based on the main window figure out the screen
+        If (Not apps Is Nothing) AndAlso (apps.Count > 0) Then
+            ' Only the first POWERPNT process is considered when several are running.
+            Dim hndl As IntPtr = apps(0).MainWindowHandle
+            Dim r As New RECT()
+            GetWindowRect(hndl, r)
+            Dim rect As Rectangle = New Rectangle(r.Left, r.Top, r.Right - r.Left, r.Bottom - r.Top)
+
+            ' Screen.FromRectangle returns the screen that holds the largest part of the window.
+            Return Screen.FromRectangle(rect)
+        End If
+
+        'incase it does not work then get the screen based on primary screen
+        Return Screen.FromRectangle(Screen.PrimaryScreen.WorkingArea)
+    End Function
+#End Region
+
+    ''' <summary>
+    ''' CBT hook callback. HCBT_ACTIVATE arrives just before a window is activated, and wParam then
+    ''' holds that window's handle.
+    ''' </summary>
+    Public Function CenteringHandler(ByVal lMsg As Int64, ByVal wParam As Int64, ByVal lParam As Int64) As Int64
+        If (lMsg = HCBT_ACTIVATE) Then
+            Dim i_X As Int64 'horizontal position 
+            Dim i_Y As Int64 'vertical position 
+
+            Dim oFRect As RECT
+            Dim oPowerpoint As Screen = Screen.PrimaryScreen
+
+            Dim bRetVal As Integer = GetWindowRect(wParam, oFRect) 'get dialog rectangle
+
+            ' Centers the dialog on the primary screen's bounds. For a 1920x1080 screen at 0,0 and
+            ' a 400x300 dialog, the result is (760, 390).
+            i_X = oPowerpoint.Bounds.Left + (oPowerpoint.Bounds.Width / 2) - ((oFRect.Right - oFRect.Left) / 2)
+            i_Y = oPowerpoint.Bounds.Top + (oPowerpoint.Bounds.Height / 2) - ((oFRect.Bottom - oFRect.Top) / 2)
+
+            ' These flags keep the dialog's size, z-order and activation state, so the window is
+            ' only moved.
+            SetWindowPos(wParam, 0, i_X, i_Y, 0, 0, SWP_NOZORDER + SWP_NOSIZE + SWP_NOACTIVATE)
+
+            ' The hook removes itself after the first activation, so only the next dialog to open
+            ' is centered.
+            UnhookWindowsHookEx(hHook)
+        End If
+        CenteringHandler = 0
+    End Function
+
+    Public Sub CenterToPowerPoint(ByVal oForm As System.Windows.Forms.Form)
+        ' Location is only honoured when StartPosition is Manual.
+        oForm.StartPosition = FormStartPosition.Manual
+
+        Dim ppWindow As Screen = GetPowerPointScreen()
+        ' iXs holds the top coordinate and iYs the left one. For a 1920x1080 screen starting at
+        ' left 1920 and a 600x400 form, the form goes to (2580, 270).
+        Dim iXs As Integer = ((ppWindow.Bounds.Height - oForm.Height) / 2) + ppWindow.Bounds.Top
+        Dim iYs As Integer = ((ppWindow.Bounds.Width - oForm.Width) / 2) + ppWindow.Bounds.Left
+
+        oForm.Location = New System.Drawing.Point(iYs, iXs)
+
+    End Sub
+
+    ''' <summary>
+    ''' Removes the hook when no dialog was activated after HookWindowPosition.
+    ''' </summary>
+    Sub UnhookWindowPosition()
+        UnhookWindowsHookEx(hHook)
+    End Sub
+
+    ''' <summary>
+    ''' Call this before showing the dialog. The hook is limited to the current thread, and its
+    ''' handle is stored in hHook so that CenteringHandler can unhook itself.
+    ''' </summary>
+    Sub HookWindowPosition(ByVal oParent As System.Windows.Forms.Form)
+        'Set up the windows hook
+        Dim lHmod, lThreadID As Int64
+
+        lHmod = GetWindowLong(oParent.Handle, GWL_HINSTANCE)
+        lThreadID = GetCurrentThreadId()
+
+        Dim CenteringHook As CenteringHookDelegate = AddressOf Centering.CenteringHandler
+        hHook = SetWindowsHookEx(WH_CBT, CenteringHook, lHmod, lThreadID)
+    End Sub
+End Module
+
+Public Class DialogPosition
+    Implements IWin32Window
+
+    Public ReadOnly Property Handle() As IntPtr Implements IWin32Window.Handle
+        Get
+            Return System.Diagnostics.Process.GetProcessById(6048).MainWindowHandle
+        End Get
+    End Property
+
+End Class
