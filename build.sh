@@ -1,0 +1,17 @@
+#!/usr/bin/env bash
+# Builds every project of DraleZa.sln, then runs every test project of it (under tests/) with xunit's console runner under Mono
+# (windows under Xvfb). Exits non-zero on any failure.
+set -euo pipefail
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+dotnet build DraleZa.sln -nologo -v minimal -clp:ErrorsOnly
+packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
+runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+fail=0
+for proj in $(dotnet sln DraleZa.sln list | tr '\\' / | grep '^tests/'); do
+  name=$(basename "${proj%.*}")
+  if [ -n "${TT_BUILD_DIR:-}" ]; then out="$TT_BUILD_DIR/bin/$name/Debug/net48"; else out="$(dirname "$proj")/bin/Debug/net48"; fi
+  echo "== $name"
+  (cd "$out" && timeout 1200 xvfb-run -a mono "$runner" "$name.dll" -noshadow -noappdomain) || fail=1
+done
+exit $fail
