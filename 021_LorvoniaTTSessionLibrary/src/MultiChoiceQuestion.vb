@@ -296,6 +296,10 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
         Return oAnswer
     End Function
 
+    Public Function AddAnswer(ByVal sAnswer As String) As TTAnswer
+        Return AddAnswer(sAnswer, eValueType.NoValue)
+    End Function
+
     Public Function AddAnswer(ByVal sAnswer As String, ByVal valueType As eValueType) As TTAnswer
         ' At most ten answers are kept, and an eleventh call returns Nothing, so callers must
         ' check. Each version that contains this question receives the same answer object.
@@ -758,6 +762,35 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
         Return Response.dPoints
 
 
+    End Function
+
+    ''' <summary>
+    ''' Scores a one-key response the way InternalScore scores several: the chosen answer's points
+    ''' and value type, or under all-or-nothing the question's fixed Correct or Incorrect value (0
+    ''' for an answer with no value). A key that names no answer scores 0 with no value.
+    ''' </summary>
+    Private Function ScoreSingle(ByVal Response As TTResponse) As Double
+        Dim oAnswer As TTAnswer = Nothing
+        If Response.Response IsNot Nothing AndAlso Response.Response.Length > 0 AndAlso Char.IsDigit(Response.Response(0)) Then
+            oAnswer = AnswerLookup(Asc(Response.Response(0)) - 48)
+        End If
+
+        Dim State As eValueType = If(oAnswer Is Nothing, eValueType.NoValue, oAnswer.ValueType)
+        If AllOrNothingScoring Then
+            Select Case State
+                Case eValueType.Correct
+                    Response.dPoints = ScoringInfo.Correct
+                Case eValueType.Incorrect
+                    Response.dPoints = ScoringInfo.Incorrect
+                Case Else
+                    Response.dPoints = 0
+            End Select
+        Else
+            Response.dPoints = If(oAnswer Is Nothing, 0, oAnswer.Points)
+        End If
+
+        Response.State = State
+        Return Response.dPoints
     End Function
 
     Private Function GetSingleResults() As TTResults

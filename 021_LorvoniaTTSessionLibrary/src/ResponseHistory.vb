@@ -46,7 +46,7 @@ Public Class ResponseHistory
         _ResponseHistory.Add(New ResponseEntry(Response, TimeStamp))
 
     End Sub
-    Public ReadOnly Property e() As IEnumerable(Of ResponseEntry)
+    Public ReadOnly Property Entries() As IEnumerable(Of ResponseEntry)
         Get
             Return _ResponseHistory
         End Get

@@ -111,12 +111,13 @@ Partial Public Class TTVersionedMultiChoiceQuestion
 
     ''' <summary>
     ''' The base question stores the response converted to base order, so results can be merged
-    ''' across versions. The unconverted keypresses are kept on the response.
+    ''' across versions; this version records it too. The unconverted keypresses are kept on the
+    ''' response.
     ''' </summary>
     Public Overrides Function AddResponse(DeviceID As String, Response As String, TimeStamp As Date) As TTResponse
         Dim sConvertedAnswer = ConvertAnswer(Response)
 
-        Dim oResponse As TTResponse = oBase.AddResponse(DeviceID, sConvertedAnswer, TimeStamp)
+        Dim oResponse As TTResponse = MyBase.AddResponse(DeviceID, sConvertedAnswer, TimeStamp)
         If Not IsNothing(oResponse) Then
             oResponse._RawResponse = Response
         End If
@@ -306,6 +307,12 @@ Partial Public Class TTVersionedMultiChoiceQuestion
     Public Function HasCorrectAnswer(Optional AnswerNumber As Integer = -1) As Boolean
         Return oMCBase.HasCorrectAnswer(-1)
     End Function
+
+    Public Overrides ReadOnly Property IsGraded As Boolean Implements ITTMultiChoiceQuestion.IsGraded
+        Get
+            Return oMCBase.IsGraded
+        End Get
+    End Property
 
     Public ReadOnly Property HasAdvancedPoints As Boolean Implements ITTMultiChoiceQuestion.HasAdvancedPoints
         Get
@@ -752,14 +759,14 @@ Public Class TTVersionedQuestion
     End Property
 
 
-    Public ReadOnly Property Base As TTQuestion
+    Public ReadOnly Property Base As TTQuestion Implements ITTQuestion.Base
         Get
             Return oBase
         End Get
     End Property
 
 
-    Public ReadOnly Property Parent As ITTQuestionList
+    Public ReadOnly Property Parent As ITTQuestionList Implements ITTQuestion.Parent
         Get
             Return oVersion
         End Get

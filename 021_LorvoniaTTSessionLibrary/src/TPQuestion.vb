@@ -24,7 +24,7 @@ Public Interface ITTQuestion
     Function GetQuestionHTML(Optional ByVal ShowCorrectAnswer As Boolean = True) As String
     Function TotalCorrect() As Integer
     Function PercentCorrect() As Double
-    Function GetResults() As TTResults
+    Overloads Function GetResults() As TTResults
     ''' <summary>
     ''' This overload takes an explicit participant collection. The parameterless form takes
     ''' none.
@@ -32,6 +32,8 @@ Public Interface ITTQuestion
     Overloads Function GetResults(ByVal oList As ICollection(Of TTParticipant)) As TTResults
     Sub Remove()
     Sub Score()
+    ReadOnly Property Parent() As ITTQuestionList
+    ReadOnly Property Base() As TTQuestion
 
 End Interface
 

@@ -28,6 +28,8 @@ Public Interface ITTQuestionList
     ReadOnly Property QuestionCount(ByVal questionType As eQuestionType) As Integer
     ReadOnly Property HasResponses() As Boolean
     ReadOnly Property ParticipantCount() As Integer
+    ReadOnly Property Participant(ByVal Index As Integer) As TTParticipant
+    ReadOnly Property Participant(ByVal DeviceID As String) As TTParticipant
     ReadOnly Property ActiveParticipants() As IEnumerable(Of TTParticipant)
     ReadOnly Property ActiveParticipantsCount() As Integer
     ReadOnly Property AverageScore() As Double
@@ -77,6 +79,8 @@ Public Enum eQuestionType
     Matching = 6
     Numeric = 7
     PriorityRanking = 9
+    WordCloud = 10
+    SoftwareControl = 11
 End Enum
 
 Public Enum eBulletStyle
@@ -155,6 +159,31 @@ Public Enum TTStandardHeaders
     InitialPoints
     UserData
     DeviceID
+End Enum
+
+''' <summary>
+''' How a leaderboard shows a participant; the values are those of the slide tag.
+''' </summary>
+Public Enum eParticipantDisplay
+    LastFirst = 1
+    UserID = 2
+    Device = 3
+End Enum
+
+''' <summary>
+''' Response keys of a true/false question, whose answers are True then False.
+''' </summary>
+Public Enum eMultiChoiceAnswer
+    [True] = 1
+    [False] = 2
+End Enum
+
+''' <summary>
+''' Leaderboard scores over the whole session; 2 (the ScoreCalculation message value) is the
+''' current question's score.
+''' </summary>
+Public Enum TTResultScoreCalculation
+    Cumulative = 1
 End Enum
 
 

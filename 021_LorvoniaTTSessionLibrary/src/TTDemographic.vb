@@ -144,12 +144,12 @@ Public Class TTDemographic
             ' Builds one group per header choice and matches participants by exact value in that
             ' column. A participant whose value is not one of the choices lands in no group.
             For i = 0 To _Header.ChoiceCount - 1
-                oNames.Add(_Header.Item(i))
+                oNames.Add(_Header.Choice(i))
                 oList = New List(Of TTParticipant)
                 oList.Clear()
                 oParticipants.Add(oList)
                 For j = 0 To _ParentList.Count - 1
-                    If (_ParentList.Item(j).Header(_Header.Name) = _Header.Item(i)) Then
+                    If (_ParentList.Item(j).Header(_Header.Name) = _Header.Choice(i)) Then
                         oList.Add(_ParentList.Item(j))
                     End If
                 Next

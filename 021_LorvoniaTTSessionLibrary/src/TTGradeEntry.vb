@@ -224,15 +224,16 @@ Public Class TTGradeEntry
 
     ''' <summary>
     ''' Expects the reader on a gradeentry start tag and leaves it past the end tag. An empty
-    ''' element is skipped without reading its participantid. The ID bypasses its setter, so
-    ''' oIDLookup is not updated, but the device goes through its setter and updates oDeviceLookup.
+    ''' element (a participant with no device and no override) holds only its participantid. The
+    ''' ID bypasses its setter, so oIDLookup is not updated, but the device goes through its setter
+    ''' and updates oDeviceLookup.
     ''' </summary>
     Public Sub Load(ByVal srData As XmlReader)
+        _ParticipantID = srData.GetAttribute("participantid")
         If srData.IsEmptyElement Then
             srData.Read()
             Exit Sub
         End If
-        _ParticipantID = srData.GetAttribute("participantid")
         srData.Read()
         Do While srData.NodeType <> XmlNodeType.EndElement OrElse srData.Name <> "gradeentry"
             Select Case srData.Name

@@ -81,12 +81,18 @@ Public Class TTParticipantList
         End Get
     End Property
 
-    Default Public ReadOnly Property Headers(ByVal Index As Integer) As TTParticipantHeader
+    Public ReadOnly Property Headers(ByVal Index As Integer) As TTParticipantHeader
         Get
             If Index >= 0 And Index < oHeaders.Count Then
                 Return Me.oHeaders(Index)
             End If
             Return Nothing
+        End Get
+    End Property
+
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As TTParticipantHeader
+        Get
+            Return Headers(Index)
         End Get
     End Property
 
@@ -291,6 +297,7 @@ Public Class TTParticipantList
         ' bAutoList.
         If srData.IsEmptyElement Then
             srData.Read()
+            PublicMethods.RestoreCultureInfo()
             Return False
         End If
         ' GUID is reset before reading the children, so a file with no guid node loads as
@@ -583,6 +590,7 @@ Public Class TTParticipantList
             ' dates, headers or participants are saved.
             ConditionalNode(xWriter, "anonymous", Me.bAnonymousList)
             xWriter.WriteEndElement()
+            PublicMethods.RestoreCultureInfo()
             Return
         Else 'Introduce GUIDS for future online browsing capabilities.
             'We do not write a GUID on an auto list or an anonymous list

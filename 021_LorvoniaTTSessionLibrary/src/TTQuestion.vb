@@ -432,7 +432,7 @@ Public MustInherit Class TTQuestion
         End Set
     End Property
 
-    Friend ReadOnly Property Base() As TTQuestion
+    Friend ReadOnly Property Base() As TTQuestion Implements ITTQuestion.Base
         Get
             Return Me
         End Get

@@ -130,6 +130,28 @@ Partial Public Class TTQuestionGroup
         srData.Read()
     End Sub
 
+    ''' <summary>
+    ''' Reads one child element written by Save and leaves the reader past it.
+    ''' </summary>
+    Protected Sub LoadChild(ByVal srData As XmlReader)
+        Select Case srData.Name
+            Case "guid"
+                ID = New Guid(ReadXMLString(srData))
+            Case "name"
+                Name = XMLUnEscape(ReadXMLString(srData))
+            Case "message"
+                Message = XMLUnEscape(ReadXMLString(srData))
+            Case "contentfile"
+                ContentFile = XMLUnEscape(ReadXMLString(srData))
+            Case "files"
+                LoadFiles(srData)
+            Case "questions"
+                LoadQuestions(srData)
+            Case Else
+                DestroyUnknownNode(srData)
+        End Select
+    End Sub
+
     Protected Sub SaveChildren(ByRef xWriter As System.Xml.XmlWriter, Optional ByVal bQuestionList As Boolean = False)
         SimpleNode(xWriter, "guid", ShowGUID(_ID))
         SimpleNode(xWriter, "name", Name)

@@ -321,6 +321,37 @@ Partial Public Class TTRankingItem
         Return (Me.Name & vbTab & CStr(Me.X) & vbTab & CStr(Me.Y) & vbTab & CStr(Me.Z))
     End Function
 
+    ''' <summary>
+    ''' Reads one item element as Save writes it, the coordinates with the current culture, and
+    ''' leaves the reader past it. A missing coordinate keeps its default.
+    ''' </summary>
+    Friend Shared Function Create(ByVal srData As Xml.XmlReader) As TTRankingItem
+        Dim oItem As New TTRankingItem("")
+        If srData.GetAttribute("x") IsNot Nothing Then oItem.X = CDbl(srData.GetAttribute("x"))
+        If srData.GetAttribute("y") IsNot Nothing Then oItem.Y = CDbl(srData.GetAttribute("y"))
+        If srData.GetAttribute("z") IsNot Nothing Then oItem.Z = CDbl(srData.GetAttribute("z"))
+
+        If srData.IsEmptyElement Then
+            srData.Read()
+            Return oItem
+        End If
+        srData.Read()
+        EatWhiteSpace(srData)
+        Do Until srData.NodeType = Xml.XmlNodeType.EndElement
+            Select Case srData.Name
+                Case "name"
+                    oItem.Name = ReadXMLString(srData)
+                Case "guid"
+                    oItem.ID = New Guid(ReadXMLString(srData))
+                Case Else
+                    DestroyUnknownNode(srData)
+            End Select
+            EatWhiteSpace(srData)
+        Loop
+        srData.Read()
+        Return oItem
+    End Function
+
     Friend Shared Sub Save(ByVal xWriter As Xml.XmlWriter, ByVal oList As List(Of TTRankingItem))
         xWriter.WriteStartElement("items")
         For Each Item As TTRankingItem In oList

@@ -183,7 +183,16 @@ Public Class TTResponder
     ''' <summary>
     ''' Responses are keyed by string and the Integer key is converted, so 5 looks up "5".
     ''' </summary>
-    Default Public ReadOnly Property Responses(ByVal Key As Integer) As TTResponse
+    Public ReadOnly Property Responses(ByVal Key As Integer) As TTResponse
+        Get
+            Return Item(CStr(Key))
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Looks up the response by question key. Returns Nothing when there is none.
+    ''' </summary>
+    Default Public ReadOnly Property Item(ByVal Key As String) As TTResponse
         Get
             If oResponses.ContainsKey(Key) Then Return oResponses(Key)
             Return Nothing

@@ -152,7 +152,7 @@ Public Class TTResults
         Return vReturn
     End Function
 
-    Public ReadOnly Property Result(ByVal Index As Integer) As TTResult
+    Default Public ReadOnly Property Result(ByVal Index As Integer) As TTResult
         Get
             Return oResults(Index)
         End Get

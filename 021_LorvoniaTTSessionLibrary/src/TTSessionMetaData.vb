@@ -698,6 +698,111 @@ Partial Public Class TTSessionMetaData
         PublicMethods.RestoreCultureInfo()
     End Sub
 
+    ''' <summary>
+    ''' Reads what Save writes, under the same culture, into this object. Expects the reader on
+    ''' the sessionmetadata start tag and leaves it past the end tag.
+    ''' </summary>
+    Public Sub Load(ByVal srData As XmlReader)
+        PublicMethods.SetCultureInfo()
+        Try
+            oTags.Clear()
+            _QuestionListSource.Clear()
+            oGradeEntries.Clear()
+            oIDLookup.Clear()
+            oDeviceLookup.Clear()
+            _IsOverriden = False
+
+            Dim s As String = srData.GetAttribute("ismanual")
+            If s <> "" Then _IsManual = CBool(s)
+            s = srData.GetAttribute("guid")
+            If s <> "" Then _RepositoryGUID = New Guid(s)
+            s = srData.GetAttribute("questionlistguid")
+            If s <> "" Then _QuestionListGUID = New Guid(s)
+            s = srData.GetAttribute("datecreated")
+            If s <> "" Then _DateCreated = CDate(s)
+            s = srData.GetAttribute("excluded")
+            _IsExcluded = (s <> "" AndAlso CBool(s))
+
+            If srData.IsEmptyElement Then
+                srData.Read()
+                Exit Sub
+            End If
+            srData.Read()
+            EatWhiteSpace(srData)
+            Do Until srData.NodeType = XmlNodeType.EndElement
+                Select Case srData.Name
+                    Case "name"
+                        _Name = ReadXMLString(srData)
+                    Case "description"
+                        _Description = ReadXMLString(srData)
+                    Case "readonly"
+                        _IsReadOnly = ReadXMLBoolean(srData)
+                    Case "sessiontype"
+                        _SessionType = CType(ReadXMLInteger(srData), TTSessionType)
+                    Case "lmssource"
+                        _LMSSource = ReadXMLString(srData)
+                    Case "questionlistsource", "tags", "scoring", "gradeentries"
+                        LoadList(srData)
+                    Case Else
+                        DestroyUnknownNode(srData)
+                End Select
+                EatWhiteSpace(srData)
+            Loop
+            srData.Read()
+            MakeClean()
+        Finally
+            PublicMethods.RestoreCultureInfo()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Reads the children of one of the lists Save writes.
+    ''' </summary>
+    Private Sub LoadList(ByVal srData As XmlReader)
+        Dim sList As String = srData.Name
+        If srData.IsEmptyElement Then
+            srData.Read()
+            Exit Sub
+        End If
+        srData.Read()
+        EatWhiteSpace(srData)
+        Do Until srData.NodeType = XmlNodeType.EndElement
+            If srData.NodeType <> XmlNodeType.Element Then
+                DestroyUnknownNode(srData)
+            ElseIf sList = "questionlistsource" Then
+                Dim sKey As String = srData.Name
+                _QuestionListSource(sKey) = ReadXMLString(srData)
+            ElseIf sList = "tags" AndAlso srData.Name = "tags" Then
+                oTags.Add(ReadXMLString(srData))
+            ElseIf sList = "gradeentries" AndAlso srData.Name = "gradeentry" Then
+                Dim oGE As New TTGradeEntry(Me)
+                oGE.Load(srData)
+                oGradeEntries.Add(oGE)
+                If oGE.ParticipantID <> "" AndAlso Not oIDLookup.ContainsKey(oGE.ParticipantID) Then oIDLookup.Add(oGE.ParticipantID, oGE)
+            ElseIf sList = "scoring" Then
+                Select Case srData.Name
+                    Case "questioncount"
+                        _QuestionCount = ReadXMLInteger(srData)
+                    Case "attendancepoints"
+                        _AttendancePoints = ReadXMLDouble(srData)
+                    Case "attendancethreshold"
+                        _AttendanceThreshold = ReadXMLDouble(srData)
+                    Case "calculatedmaxpoints"
+                        _PerformancePoints = ReadXMLDouble(srData)
+                    Case "overriddenmaxpoints"
+                        _IsOverriden = True
+                        dOverridenPoints = ReadXMLDouble(srData)
+                    Case Else
+                        DestroyUnknownNode(srData)
+                End Select
+            Else
+                DestroyUnknownNode(srData)
+            End If
+            EatWhiteSpace(srData)
+        Loop
+        srData.Read()
+    End Sub
+
     Public Function LoadFile(ByVal sData As Stream) As Boolean
 
         Dim xReader As XmlReader = XmlReader.Create(sData)

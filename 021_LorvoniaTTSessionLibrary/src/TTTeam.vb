@@ -32,13 +32,19 @@ Public Class TTTeam
         End Get
     End Property
 
-    Default Public ReadOnly Property Participants(ByVal Index As Integer) As TTParticipant
+    Public ReadOnly Property Participants(ByVal Index As Integer) As TTParticipant
         Get
             If Index < oParticipants.Count Then
                 Return oParticipants(Index)
             Else
                 Return Nothing
             End If
+        End Get
+    End Property
+
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As TTParticipant
+        Get
+            Return Participants(Index)
         End Get
     End Property
 

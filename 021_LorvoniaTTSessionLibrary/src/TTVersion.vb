@@ -135,13 +135,13 @@ Public Class TTVersion
         End Get
     End Property
 
-    Private ReadOnly Property Participant(Index As Integer) As TTParticipant
+    Private ReadOnly Property Participant(Index As Integer) As TTParticipant Implements ITTQuestionList.Participant
         Get
             ' An out-of-range index returns Nothing rather than throwing.
             Return If(Index >= 0 AndAlso Index < oResponders.Count, oResponders(Index).Participant, Nothing)
         End Get
     End Property
-    Private ReadOnly Property Participant(DeviceID As String) As TTParticipant
+    Private ReadOnly Property Participant(DeviceID As String) As TTParticipant Implements ITTQuestionList.Participant
         Get
             Dim oResult As TTParticipant = _Session.Participants(DeviceID)
             If IsNothing(oResult) Then Return Nothing
@@ -232,10 +232,25 @@ Public Class TTVersion
         End Get
     End Property
 
-    Default Public ReadOnly Property Questions(Index As Integer) As TTVersionedQuestion
+    Public ReadOnly Property Questions(Index As Integer) As TTVersionedQuestion
         Get
             ' An out-of-range index returns Nothing rather than throwing.
             Return If(Index >= 0 AndAlso Index < oQuestions.Count, oQuestions(Index), Nothing)
+        End Get
+    End Property
+
+    Default Public ReadOnly Property Item(Index As Integer) As TTVersionedQuestion
+        Get
+            Return Questions(Index)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The first question whose Key matches, or Nothing.
+    ''' </summary>
+    Default Public ReadOnly Property Item(Key As String) As TTVersionedQuestion
+        Get
+            Return CType(GenericQuestion(Key), TTVersionedQuestion)
         End Get
     End Property
 
