@@ -6,6 +6,7 @@ using System.Collections.Generic;
 using System.Threading;
 using Microsoft.VisualC;
 using System.Runtime.InteropServices;
+using DalveRix;
 
 public partial class HIDReceiver : IHIDReceiver, IDisposable
 {
@@ -39,8 +40,8 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         MainThread.Abort();
         Thread.Sleep(100);
         Module1.CloseHandle(LocalHIDWriteHandle);
-        LocalHIDWriteHandle = -1;
-        LocalHIDReadHandle = -1;
+        LocalHIDWriteHandle = (void*)-1;
+        LocalHIDReadHandle = (void*)-1;
     }
 
     [return : MarshalAs(UnmanagedType.U1)] 
@@ -1427,15 +1428,15 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
 
     #region IDisposable Support
     
-    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool Disposing)
+    protected virtual unsafe void Dispose([MarshalAs(UnmanagedType.U1)] bool Disposing)
     {
         if (Disposing)
         {
             MainThread.Abort();
             Thread.Sleep(100);
             Module1.CloseHandle(LocalHIDWriteHandle);
-            LocalHIDWriteHandle = -1;
-            LocalHIDReadHandle = -1;
+            LocalHIDWriteHandle = (void*)-1;
+            LocalHIDReadHandle = (void*)-1;
         }
     }
 

@@ -241,6 +241,12 @@ public class IHIDReceiver
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
+    public virtual bool SetRFChannel(string Channel)
+    {
+        return false;
+    }
+
+    [return: MarshalAs(UnmanagedType.U1)]
     public virtual bool EnterDataMode()
     {
         return false;

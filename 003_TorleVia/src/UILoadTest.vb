@@ -66,7 +66,7 @@ Public Class UILoadTest
         Dim oParticipant As TTParticipant
         Dim oResponderBuff As TTResponder
         Dim sDeviceID As String = PublicMethods.LTrimZeros(e_DeviceID)
-        Dim userIDinput As DalveRix.HIDDevice.UserIDInput = DalveRix.HIDDevice.UserIDInput.eneid
+        Dim userIDinput As DalveRix.HIDDevice.UserIDInput = DalveRix.HIDDevice.UserIDInput.Alpha
 
         m_oSession.MakeDirty()
 
@@ -74,9 +74,9 @@ Public Class UILoadTest
 
         If Not oParticipant Is Nothing Then
             If IsNumeric(oParticipant.Userinfo) Then
-                userIDinput = DalveRix.HIDDevice.UserIDInput.ncs
+                userIDinput = DalveRix.HIDDevice.UserIDInput.Numeric
             Else
-                userIDinput = DalveRix.HIDDevice.UserIDInput.eneid
+                userIDinput = DalveRix.HIDDevice.UserIDInput.Alpha
             End If
         End If
 

@@ -1,5 +1,6 @@
 using System;
 using System.Runtime.InteropServices;
+using HIDStandIn;
 
 namespace DalveRix
 {
@@ -20,5 +21,13 @@ namespace DalveRix
         /// </summary>
         [DllImport("kernel32.dll")]
         public static extern int SetThreadPriority(IntPtr Thread, int Priority);
+
+        /// <summary>
+        /// Closes a receiver's device handle; nonzero when it was open.
+        /// </summary>
+        public static unsafe int CloseHandle(void* Handle)
+        {
+            return HidBus.Close((IntPtr)Handle) ? 1 : 0;
+        }
     }
 }

@@ -21,7 +21,8 @@ namespace DalveRix
             }
             // 256 is outside the usual priority levels of SetThreadPriority, and the result is
             // ignored, so the call may leave priority unchanged.
-            Module1.SetThreadPriority(Module1.GetCurrentThread(), 256);
+            if (Environment.OSVersion.Platform == PlatformID.Win32NT)
+                Module1.SetThreadPriority(Module1.GetCurrentThread(), 256);
             // Reset first so a throw inside CheckHash leaves the device uninitialized rather than
             // keeping an earlier success.
             initialized = false;
