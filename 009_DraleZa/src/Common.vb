@@ -256,7 +256,7 @@ Module Common
         End If
         ' Clears any branch target left over from an earlier show.
         ControlModule.m_BranchSlide = 0
-        Dim oMessage As Lorvonia.TTNamedPipe.TTMessage = ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.PresentationStart)
+        Dim oMessage As Lorvonia.TTNamedPipe.TTMessage = ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.SlideShowStarted)
         oMessage.Value("Name") = Wn.Presentation.Name
         ControlModule.g_oPipeClient.SendMessage(oMessage)
     End Sub
@@ -279,7 +279,7 @@ Module Common
             TPSlides.g_oCurrentShowTPSlide = Nothing
         End If
         ControlModule.m_BranchSlide = 0
-        Dim oMessage As Lorvonia.TTNamedPipe.TTMessage = ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.PresentationEnd)
+        Dim oMessage As Lorvonia.TTNamedPipe.TTMessage = ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.SlideShowEnded)
         oMessage.Value("Name") = Pres.Name
         ControlModule.g_oPipeClient.SendMessage(oMessage)
     End Sub
@@ -316,7 +316,7 @@ Module Common
                 TPSlides.g_oCurrentShowTPSlide = TPSlides.LoadSlide(Wn.Presentation.Slides(Wn.View.Slide.SlideIndex), True)
 
                 If TPSlides.g_oCurrentShowTPSlide Is Nothing Then
-                    Dim oMessage As Lorvonia.TTNamedPipe.TTMessage = ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.SlideStartNormal)
+                    Dim oMessage As Lorvonia.TTNamedPipe.TTMessage = ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.NoninteractiveSlide)
                     oMessage.Value("SlideIndex") = Wn.View.Slide.SlideIndex
                     ControlModule.g_oPipeClient.SendMessage(oMessage)
                 Else
@@ -324,11 +324,11 @@ Module Common
                     ' SlideStartNormal. Only slides of its own types send SlideStartTP with type
                     ' and GUID.
                     If TPSlides.g_oCurrentShowTPSlide.IsPowerPointSlide Then
-                        Dim oMessage As Lorvonia.TTNamedPipe.TTMessage = ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.SlideStartNormal)
+                        Dim oMessage As Lorvonia.TTNamedPipe.TTMessage = ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.NoninteractiveSlide)
                         oMessage.Value("SlideIndex") = TPSlides.g_oCurrentShowTPSlide.PowerPointSlide.SlideIndex
                         ControlModule.g_oPipeClient.SendMessage(oMessage)
                     Else
-                        Dim oMessage As Lorvonia.TTNamedPipe.TTMessage = ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.SlideStartTP)
+                        Dim oMessage As Lorvonia.TTNamedPipe.TTMessage = ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.DraleZaSlide)
                         oMessage.Value("SlideIndex") = TPSlides.g_oCurrentShowTPSlide.PowerPointSlide.SlideIndex
                         oMessage.Value("SlideType") = TPSlides.g_oCurrentShowTPSlide.DisplaySlideType
                         oMessage.Value("TPSlideID") = PublicMethods.ShowGUID(TPSlides.g_oCurrentShowTPSlide.SlideGUID)
@@ -378,7 +378,7 @@ Module Common
     Private Sub PPApp_WindowActivate(ByVal Pres As PowerPoint.Presentation, ByVal Wn As PowerPoint.DocumentWindow)
         ' Only reported while a slide show window is open.
         If PPApp.SlideShowWindows.Count > 0 Then
-            Dim oMessage As Lorvonia.TTNamedPipe.TTMessage = ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.SlideShowWindowActivated)
+            Dim oMessage As Lorvonia.TTNamedPipe.TTMessage = ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.SlideShowActivate)
             ControlModule.g_oPipeClient.SendMessage(oMessage)
         End If
     End Sub

@@ -253,7 +253,7 @@ Public Class Connect
             End If
             Dim iMainWindowHwnd As Integer
             ' The closing message tells the server to stop and save the session.
-            Dim oMessage As TTMessage = g_oPipeClient.CreateMessage(NamedPipe.Messages.ClientMessages.LT_CLOSING)
+            Dim oMessage As TTMessage = g_oPipeClient.CreateMessage(NamedPipe.Messages.ClientMessages.ClosePowerPoint)
             If g_oSettings.IncludePPPresentation = True Then
                 ' Polled presentations are attached only when the setting asks for them.
                 oMessage.Value("Files") = PrepPolledPresentations()
@@ -924,9 +924,9 @@ Public Class Connect
         End If
         ' Sent on every change that gets this far, including when no session data exists.
         If selectedIndex = 0 Then
-            g_oPipeClient.SendMessage(g_oPipeClient.CreateMessage(NamedPipe.Messages.ClientMessages.LT_LIVE_POLLING))
+            g_oPipeClient.SendMessage(g_oPipeClient.CreateMessage(NamedPipe.Messages.ClientMessages.LivePolling))
         Else
-            g_oPipeClient.SendMessage(g_oPipeClient.CreateMessage(NamedPipe.Messages.ClientMessages.LT_SIMULATED_POLLING))
+            g_oPipeClient.SendMessage(g_oPipeClient.CreateMessage(NamedPipe.Messages.ClientMessages.SimulatedPolling))
         End If
 
     End Sub
@@ -948,7 +948,7 @@ Public Class Connect
 
     Public Sub controlRTR(ByVal control As Microsoft.Office.Core.IRibbonControl)
         Dim oMessage As TTMessage
-        oMessage = g_oPipeClient.CreateMessage(NamedPipe.Messages.ClientMessages.LT_REAL_TIME_RESPONSE)
+        oMessage = g_oPipeClient.CreateMessage(NamedPipe.Messages.ClientMessages.ShowRealTimeRegistration)
         frmTPActivity.ShowPhoenixForm(oMessage)
     End Sub
 
@@ -984,7 +984,7 @@ Public Class Connect
     End Function
 
     Public Sub controlParticipantMonitor(ByVal control As Microsoft.Office.Core.IRibbonControl)
-        Dim oMessage As TTMessage = g_oPipeClient.CreateMessage(NamedPipe.Messages.ClientMessages.LT_DISPLAY_CLIENTLIST_VIEW)
+        Dim oMessage As TTMessage = g_oPipeClient.CreateMessage(NamedPipe.Messages.ClientMessages.ShowParticipantMonitor)
         g_oPipeClient.SendMessage(oMessage)
     End Sub
 
@@ -1075,7 +1075,7 @@ Public Class Connect
 
         'Send to server.
         'Server will automatically check the list and request to save the list before changing.
-        Dim oMessage As TTMessage = g_oPipeClient.CreateMessage(NamedPipe.Messages.ClientMessages.LT_CHANGE_LIST)
+        Dim oMessage As TTMessage = g_oPipeClient.CreateMessage(NamedPipe.Messages.ClientMessages.ParticipantListChange)
         ' The id sent is the item's id, which is the entry from oPListFiles at that index.
         oMessage.Value("id") = selectedId
         Dim oReply As TTMessage = frmTPActivity.ShowPhoenixForm(oMessage)

@@ -243,7 +243,7 @@ Public Module ControlModule
     Public Sub FetchStartingContent()
         Dim oMsg As TTMessage
         Try
-            oMsg = g_oPipeClient.CreateMessage(Messages.ClientMessages.LoadContentFile)
+            oMsg = g_oPipeClient.CreateMessage(Messages.ClientMessages.StartingContent)
             oMsg = g_oPipeClient.GetData(oMsg, 2000)
             If Not oMsg Is Nothing Then
                 sContentFile = oMsg.Value("ContentFile")
@@ -259,7 +259,7 @@ Public Module ControlModule
     Public Sub FetchCourseInfo()
         Try
             Dim oMsg As TTMessage
-            oMsg = g_oPipeClient.CreateMessage(Messages.ClientMessages.GetParticipantLists)
+            oMsg = g_oPipeClient.CreateMessage(Messages.ClientMessages.LoadCourses)
             oMsg = g_oPipeClient.GetData(oMsg, 2000)
             UpdateCourses(oMsg)
         Catch ex As Exception
@@ -382,7 +382,7 @@ Public Module ControlModule
     End Function
 
     Public Sub SaveSession(Optional ByVal SaveAs As Boolean = False)
-        Dim oMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.PhoenixSessionSave)
+        Dim oMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.SaveSession)
         ' Same rule as in ResetSession: the files are attached only with the include-presentation
         ' setting.
         If g_oSettings.IncludePPPresentation Then
@@ -396,7 +396,7 @@ Public Module ControlModule
 
 
         oPolledPresentations.Clear()
-        Dim oMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.PhoenixSessionReset)
+        Dim oMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.ResetSession)
         ' The current files are sent only when the setting to include the presentation is on.
         If g_oSettings.IncludePPPresentation Then
             oMsg.Value("Files") = PrepPolledPresentations()
@@ -513,7 +513,7 @@ Public Module ControlModule
     ''' A missing reply within 2 s leaves the current settings unchanged.
     ''' </summary>
     Public Sub RequestSettings()
-        Dim oMsg As TTMessage = g_oPipeClient.GetData(g_oPipeClient.CreateMessage(Messages.ClientMessages.SettingGetAll), 2000)
+        Dim oMsg As TTMessage = g_oPipeClient.GetData(g_oPipeClient.CreateMessage(Messages.ClientMessages.RequestSettings), 2000)
         If Not oMsg Is Nothing Then
             g_oSettings.Load(oMsg.Value("Settings"))
         End If
@@ -525,7 +525,7 @@ Public Module ControlModule
     Public Sub CloseProgressForm()
         '' DONT NEED MESSAGES FOR CLOSE PROGRESS
         Dim oMsg As TTMessage
-        oMsg = g_oPipeClient.CreateMessage(Messages.ClientMessages.ProgressClose)
+        oMsg = g_oPipeClient.CreateMessage(Messages.ClientMessages.CloseProgressForm)
         oMsg = g_oPipeClient.GetData(oMsg, 2000)
     End Sub
 
@@ -539,7 +539,7 @@ Public Module ControlModule
             Select Case MsgID
                 ' After updating the session state, the response counter on the current polling
                 ' slide, if it has one, is redrawn with the new counts.
-                Case Messages.ServerMessages.SessionPollingStatusChanged
+                Case Messages.ServerMessages.StatusUpdate
                     ReadStatusMessage(oMsg)
                     If Not g_oCurrentShowTPSlide Is Nothing AndAlso g_oCurrentShowTPSlide.IsPollingSlide Then
                         Dim oTemp As New List(Of iTPSlideObject)
@@ -556,12 +556,12 @@ Public Module ControlModule
                     ProcessPresenterWareCommand(oMsg)
                 Case Messages.ServerMessages.PresenterWareRequest
                     ProcessPresenterWareRequest(oMsg)
-                Case Messages.ServerMessages.ProcessCommand
+                Case Messages.ServerMessages.PresenterCommand
                     ProcessPresenterCommand(oMsg)
                 Case Messages.ServerMessages.OpenContent
                 ' OpenContent has no action here. Content is opened through the timer path
                 ' instead.
-                Case Messages.ServerMessages.EndPolling
+                Case Messages.ServerMessages.PollingClosed
                     'This notification can fire whenever the session polling status changes so it is possible
                     '    the TPPollingSlide no longer exists or that our current slide is the wrong type
                     If Not g_oCurrentShowTPSlide Is Nothing AndAlso g_oCurrentShowTPSlide.IsPollingSlide Then
@@ -575,7 +575,7 @@ Public Module ControlModule
                             oSlide.EndPolling(False, False)
                         End If
                     End If
-                Case Messages.ServerMessages.Results
+                Case Messages.ServerMessages.DataSlicingResults
                     'This notification can fire whenever the session polling status changes so it is possible
                     '    the TPPollingSlide no longer exists or that our current slide is the wrong type
                     If Not g_oCurrentShowTPSlide Is Nothing AndAlso g_oCurrentShowTPSlide.IsPollingSlide Then
@@ -593,23 +593,23 @@ Public Module ControlModule
                     If Not g_oCurrentShowTPSlide Is Nothing AndAlso g_oCurrentShowTPSlide.IsPollingSlide Then
                         DirectCast(g_oCurrentShowTPSlide, TPPollingSlide).ShowResults(GetResults(oMsg.Value("Results")))
                     End If
-                Case Messages.ServerMessages.ChartPayload
+                Case Messages.ServerMessages.ToggleFlashChart
                     'This notification can fire whenever the session polling status changes so it is possible
                     '    the TPPollingSlide no longer exists or that our current slide is the wrong type
                     If Not g_oCurrentShowTPSlide Is Nothing AndAlso g_oCurrentShowTPSlide.IsPollingSlide Then
                         ToggleFusionChart(oMsg, DirectCast(g_oCurrentShowTPSlide, TPPollingSlide).NumberFormat)
                     End If
-                Case Messages.ServerMessages.SettingsUpdate
+                Case Messages.ServerMessages.Settings
                     'this is really only called when Options are changed
                     g_oSettings.Load(oMsg.Value("Settings"))
-                Case Messages.ServerMessages.SettingApplyAll
+                Case Messages.ServerMessages.ApplySetting
                     'this is really only called when Options are changed
                     SettingApplyAll(oMsg.Value("Setting"), oMsg.Value("Value"))
                     ' The reply reuses the request's ID so the server can pair them.
-                    Dim oTempMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.PresenterWareReply)
+                    Dim oTempMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.Done)
                     oTempMsg.ID = oMsg.ID
                     g_oPipeClient.SendMessage(oTempMsg)
-                Case Messages.ServerMessages.PhoenixFormAction
+                Case Messages.ServerMessages.Focus
                     Dim nHandle As Integer
                     nHandle = CInt(oMsg.Value("Handle"))
 
@@ -620,7 +620,7 @@ Public Module ControlModule
                     Else
                         SetForegroundWindow(CType(CInt(oMsg.Value("Handle")), IntPtr))
                     End If
-                Case Messages.ServerMessages.Results_Export
+                Case Messages.ServerMessages.FinalResults
                     If Not g_oCurrentShowTPSlide Is Nothing AndAlso g_oCurrentShowTPSlide.IsPollingSlide Then
                         Select Case g_oCurrentShowTPSlide.SlideType
                             Case ITPSlide.TPSlideType.M2MSlide
@@ -651,7 +651,7 @@ Public Module ControlModule
                                 End If
                         End Select
                     End If
-                Case Messages.ServerMessages.LeaderBoardDisplayWinners
+                Case Messages.ServerMessages.Winner
                     DisplayWinnerBoard = True
             End Select
         Catch ex As Exception
@@ -673,7 +673,7 @@ Public Module ControlModule
 
         ' The reply carries the request's ID so the server can match it to its request. It is sent
         ' for every command, including unknown ones and those that add nothing to it.
-        oReplyMsg = g_oPipeClient.CreateMessage(Messages.ClientMessages.PresenterWareReply)
+        oReplyMsg = g_oPipeClient.CreateMessage(Messages.ClientMessages.Done)
         oReplyMsg.ID = oMsg.ID
 
         Select Case UCase(oMsg.Value("Command"))
@@ -1176,7 +1176,7 @@ Public Module ControlModule
         ' The server can report that polling is active when no slide show is open. The add-in then
         ' asks it to end polling, so polling does not continue once the show has closed.
         If bIsPolling AndAlso PPApp.SlideShowWindows.Count = 0 Then
-            g_oPipeClient.SendMessage(g_oPipeClient.CreateMessage(Messages.ClientMessages.EndPolling))
+            g_oPipeClient.SendMessage(g_oPipeClient.CreateMessage(Messages.ClientMessages.ClosePolling))
         End If
     End Sub
 
@@ -1251,7 +1251,7 @@ Public Module ControlModule
         End If
 
         Dim oMsg As TTMessage
-        oMsg = g_oPipeClient.CreateMessage(Messages.ClientMessages.CreateNewSession1Screen)
+        oMsg = g_oPipeClient.CreateMessage(Messages.ClientMessages.CreateParticipantList)
 
 
         ' A null reply from the form leads UpdateCourses to schedule its one-second retry.
@@ -1359,7 +1359,7 @@ Public Module ControlModule
         If bHasBackupData Then
             bHasBackupData = False
             Try
-                ShowPhoenixForm(g_oPipeClient.CreateMessage(Messages.ClientMessages.PhoenixSessionOpen))
+                ShowPhoenixForm(g_oPipeClient.CreateMessage(Messages.ClientMessages.RecoverBackupData))
             Catch ex As Exception
 
             End Try

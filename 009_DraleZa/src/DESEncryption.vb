@@ -5,7 +5,7 @@ Imports System.Security.Cryptography
 Imports System.IO
 
 
-Friend Class DESEncryption
+Public Class DESEncryption
     Private m_des As New DESCryptoServiceProvider
     Private m_utf8 As New System.Text.UTF8Encoding
     Private m_key As Byte()

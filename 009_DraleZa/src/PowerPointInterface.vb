@@ -13,7 +13,7 @@ Module PowerPointInterface
 #Region "Menu Bar Selections"
 
     Public Sub ContinueSession()
-        Dim oRequest As TTMessage = g_oPipeClient.CreateMessage(ClientMessages.DISPLAY_PREPARED_PRESENTATION)
+        Dim oRequest As TTMessage = g_oPipeClient.CreateMessage(ClientMessages.ContinueSession)
         If g_oSettings.IncludePPPresentation Then oRequest.Value("Files") = PrepPolledPresentations()
 
         Dim oModPres As PowerPoint.Presentation
@@ -61,7 +61,7 @@ Module PowerPointInterface
     End Sub
 
     Public Sub DisplayResponseWare()
-        Dim oRequest As TTMessage = g_oPipeClient.CreateMessage(ClientMessages.CHECK_RESPONSEWARE_INSTALLED)
+        Dim oRequest As TTMessage = g_oPipeClient.CreateMessage(ClientMessages.ShowResponseWare)
         Dim oResponse As TTMessage = g_oPipeClient.GetData(oRequest, 2000)
         ' A handle of 0 leaves the window order unchanged.
         If CInt(oResponse.Value("Handle")) <> 0 Then
@@ -85,13 +85,13 @@ Module PowerPointInterface
 
 
     Public Sub DisplayLoadList()
-        Dim oRequest As TTMessage = g_oPipeClient.CreateMessage(ClientMessages.DISPLAY_LOAD_LIST)
+        Dim oRequest As TTMessage = g_oPipeClient.CreateMessage(ClientMessages.ParticipantListBrowse)
         Dim oResponse As TTMessage = frmTPActivity.ShowPhoenixForm(oRequest)
         UpdateCourses(oResponse)
     End Sub
 
     Public Sub DisplayEditList()
-        Dim oRequest As TTMessage = g_oPipeClient.CreateMessage(ClientMessages.DISPLAY_EDIT_LIST)
+        Dim oRequest As TTMessage = g_oPipeClient.CreateMessage(ClientMessages.EditCurrentParticipantList)
         Dim oResponse As TTMessage = frmTPActivity.ShowPhoenixForm(oRequest)
         UpdateCourses(oResponse)
     End Sub
@@ -123,7 +123,7 @@ Module PowerPointInterface
     End Sub
 
     Public Sub DisplayReceivers()
-        Dim oRequest As TTMessage = g_oPipeClient.CreateMessage(ClientMessages.DISPLAY_RECEIVERS)
+        Dim oRequest As TTMessage = g_oPipeClient.CreateMessage(ClientMessages.ShowReceivers)
         Dim oResponse As TTMessage = frmTPActivity.ShowPhoenixForm(oRequest)
 
         ' With no response, the current settings are kept.
@@ -135,7 +135,7 @@ Module PowerPointInterface
     Public Sub DisplaySettings()
         ' Settings can only change when no slide show window is open.
         If PPApp.SlideShowWindows.Count = 0 Then
-            Dim oRequest As TTMessage = g_oPipeClient.CreateMessage(ClientMessages.DISPLAY_SETTINGS)
+            Dim oRequest As TTMessage = g_oPipeClient.CreateMessage(ClientMessages.ShowSettings)
             Dim oResponse As TTMessage = frmTPActivity.ShowPhoenixForm(oRequest)
             If Not oResponse Is Nothing Then
                 g_oSettings.Load(oResponse.Value("Settings"))
@@ -147,7 +147,7 @@ Module PowerPointInterface
     End Sub
 
     Public Sub DisplayHelp()
-        Dim oRequest As TTMessage = g_oPipeClient.CreateMessage(ClientMessages.DISPLAY_FENTAZO_ASSISTANCE)
+        Dim oRequest As TTMessage = g_oPipeClient.CreateMessage(ClientMessages.ShowHelp)
         Dim oResponse As TTMessage = frmTPActivity.ShowPhoenixForm(oRequest)
     End Sub
 
@@ -159,7 +159,7 @@ Module PowerPointInterface
         Dim oSession As TTSession = BuildQuestionList()
         ' With no presentation open there is nothing to tag, so no request is sent.
         If oSession Is Nothing Then Exit Sub
-        oRequest = g_oPipeClient.CreateMessage(ClientMessages.DISPLAY_STANDARDS)
+        oRequest = g_oPipeClient.CreateMessage(ClientMessages.ShowStandards)
         oRequest.Value("Session") = CStr(oSession.GetXMLString())
 
         ' Show Standard Selection Form
@@ -216,7 +216,7 @@ Module PowerPointInterface
         Dim oRequest As TTMessage
         Dim oResponse As TTMessage
 
-        oRequest = g_oPipeClient.CreateMessage(ClientMessages.DISPLAY_REPORTS)
+        oRequest = g_oPipeClient.CreateMessage(ClientMessages.ShowReports)
         oResponse = frmTPActivity.ShowPhoenixForm(oRequest)
     End Sub
 

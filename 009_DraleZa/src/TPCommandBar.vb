@@ -927,7 +927,7 @@ Module TPCommandBar
         End If
 
         ' The chosen list ID is sent over the pipe, and the reply is passed to UpdateCourses.
-        oMsg = g_oPipeClient.CreateMessage(Messages.ClientMessages.CM_SET_PARTICIPANT_LIST)
+        oMsg = g_oPipeClient.CreateMessage(Messages.ClientMessages.ParticipantListChange)
         oMsg.Value("id") = strListID
         oResult = ShowPhoenixForm(oMsg)
         UpdateCourses(oResult)
@@ -977,7 +977,7 @@ Module TPCommandBar
 
     Private Sub btnRTR_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnRTR.Click
         ' The reply from the form call is not used.
-        Dim oMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.CM_REGISTER_DEVICES)
+        Dim oMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.ShowRealTimeRegistration)
         ShowPhoenixForm(oMsg)
     End Sub
 
@@ -985,7 +985,7 @@ Module TPCommandBar
         Dim oMsg As TTMessage
         ' This is sent straight over the pipe with no form and no reply read, unlike the RTR
         ' button.
-        oMsg = g_oPipeClient.CreateMessage(Messages.ClientMessages.CM_PARTICIPANT_MONITOR)
+        oMsg = g_oPipeClient.CreateMessage(Messages.ClientMessages.ShowParticipantMonitor)
         g_oPipeClient.SendMessage(oMsg)
     End Sub
 
@@ -1060,9 +1060,9 @@ Module TPCommandBar
         ' still resends the message, because prompting above only happens when the mode actually
         ' changes.
         If cboPollingSource.ListIndex = 1 Then
-            g_oPipeClient.SendMessage(g_oPipeClient.CreateMessage(Messages.ClientMessages.CM_LIVE_POLLING))
+            g_oPipeClient.SendMessage(g_oPipeClient.CreateMessage(Messages.ClientMessages.LivePolling))
         Else
-            g_oPipeClient.SendMessage(g_oPipeClient.CreateMessage(Messages.ClientMessages.CM_SIMULATED_POLLING))
+            g_oPipeClient.SendMessage(g_oPipeClient.CreateMessage(Messages.ClientMessages.SimulatedPolling))
         End If
 
     End Sub

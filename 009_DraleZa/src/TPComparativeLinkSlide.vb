@@ -119,7 +119,7 @@ Friend Class TPComparativeLinkSlide
 
     Private Function GetLiveData() As String
         ' package request
-        Dim oRequestMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.RequestDemographicComparisonData)
+        Dim oRequestMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.GetCompartiveResults)
         oRequestMsg.Value("PrimaryGUID") = PublicMethods.ShowGUID(_Primary)
         oRequestMsg.Value("SecondaryGUID") = PublicMethods.ShowGUID(_Secondary)
         ' The enum is sent as its integer value so the comparison data comes back in the form the

@@ -141,7 +141,7 @@ Friend Class TPDemographicSlide
     ''' sheet is left cleared.
     ''' </summary>
     Private Function GetLiveData() As String
-        Dim oRequest As TTNamedPipe.TTMessage = g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.GetDemographicData)
+        Dim oRequest As TTNamedPipe.TTMessage = g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.GetDemographicComparisonResults)
         If _Demo.SlideGUID = Guid.Empty Then
             oRequest.Value("DemoHeader") = _Demo.Name
         Else

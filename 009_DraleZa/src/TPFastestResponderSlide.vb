@@ -51,7 +51,7 @@ Public Class TPFastestResponderSlide
 	End Sub
 
 	Public Overrides Sub HandleSlideShowNextSlide()
-		Dim oMessage As TTMessage = controlModule.g_oPipeClient.CreateMessage(ClientMessages.cmd_GetFastest)
+		Dim oMessage As TTMessage = controlModule.g_oPipeClient.CreateMessage(ClientMessages.GetFastest)
 		Dim oResults As TTResults
 
 		' Requests up to kDataPoints responders, filtered by the CorrectOnly tag. Page is not

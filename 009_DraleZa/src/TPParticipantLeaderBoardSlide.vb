@@ -51,7 +51,7 @@ Public Class TPParticipantLeaderboardSlide
 		' Requests up to kDataPoints leaders, using the scoring and display choices stored in the
 		' slide tags. Page is not reset here, so a new fetch keeps the current page unless it is
 		' now past the end.
-		Dim oMessage As TTMessage = controlModule.g_oPipeClient.CreateMessage(ClientMessages.cmd_GetLeader)
+		Dim oMessage As TTMessage = controlModule.g_oPipeClient.CreateMessage(ClientMessages.GetParticipantLeaders)
 		Dim oResults As TTResults
 
 		oMessage.Value("Count") = kDataPoints

@@ -1989,7 +1989,7 @@ Public MustInherit Class TPPollingSlide
 
             'Add the question to the polling client
             If _Slide.Tags.Item("LiveCharting") = "True" Then
-                Dim MessageObject As TTNamedPipe.TTMessage = g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.UpdateLiveCharting)
+                Dim MessageObject As TTNamedPipe.TTMessage = g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.TurnOnLiveResults)
                 g_oPipeClient.SendMessage(MessageObject)
             End If
         End If
@@ -2005,7 +2005,7 @@ Public MustInherit Class TPPollingSlide
         If PowerPointVersion > 11 Then
             If PPApp.SlideShowWindows.Count = 0 Then
                 'slideshow has ended
-                g_oPipeClient.SendMessage(g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.SlideshowClosed))
+                g_oPipeClient.SendMessage(g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.SlideShowEnded))
                 If Not g_oTPRibbon Is Nothing Then
                     g_oTPRibbon.InvalidateControl("Reset")
                     g_oTPRibbon.InvalidateControl("PollingSource")
@@ -2107,7 +2107,7 @@ Public MustInherit Class TPPollingSlide
         oStream.Read(oByteArray, 0, oByteArray.Length)
         Dim sQuestion As String = System.Text.Encoding.UTF8.GetString(oByteArray)
 
-        Dim MessageObject As TTNamedPipe.TTMessage = g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.AddQuestionList)
+        Dim MessageObject As TTNamedPipe.TTMessage = g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.PollQuestion)
         MessageObject.Value("Question") = sQuestion
         MessageObject.Value("SlideIndex") = _Slide.SlideIndex
 
@@ -2145,7 +2145,7 @@ Public MustInherit Class TPPollingSlide
                     MessageObject = g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.ShowResponseGrid)
                     g_oPipeClient.SendMessage(MessageObject)
                 Case Is = TPGrids.TPGridType.ResponseTable
-                    MessageObject = g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.ClearGrid)
+                    MessageObject = g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.ShowResponseTable)
                     g_oPipeClient.SendMessage(MessageObject)
             End Select
         End If
@@ -2173,7 +2173,7 @@ Public MustInherit Class TPPollingSlide
         Dim oResults As TTResults = Nothing
 
         'Close the client polling
-        g_oPipeClient.SendMessage(g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.EndPoll))
+        g_oPipeClient.SendMessage(g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.ClosePolling))
 
         'Set Slide Polling Property
         Me.IsPolling = False
@@ -2190,7 +2190,7 @@ Public MustInherit Class TPPollingSlide
 
         'Get Results from Polling Software
         Dim MessageObject As TTNamedPipe.TTMessage
-        MessageObject = g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.GetResultsByQuestionID)
+        MessageObject = g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.GetResults)
         MessageObject.Value("QuestionID") = _Question.GUID.ToString
 
 

@@ -101,7 +101,7 @@ Public Class TPM2MSlide
         mem.Read(data, 0, data.Length)
         Dim sThis As String = System.Text.Encoding.UTF8.GetString(data)
         Dim oTTMessage As Lorvonia.TTNamedPipe.TTMessage
-        oTTMessage = g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.cmStartQuestion)
+        oTTMessage = g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.PollM2M)
         oTTMessage.Value("Question") = sThis
         g_oPipeClient.SendMessage(oTTMessage)
         mem.Close()

@@ -140,7 +140,7 @@ Friend Class TPRankingChartSlide
     ''' shape GetBlankData uses.
     ''' </summary>
     Private Function GetLiveData() As String
-        Dim oMsg As TTMessage = g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.GetRankingData)
+        Dim oMsg As TTMessage = g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.GetRankingResults)
         oMsg.Value("RankingData") = oData.SaveText
         oMsg = g_oPipeClient.GetData(oMsg, 2000)
         ' With no reply within 2000 ms this returns an empty string. ShowResults still clears the

@@ -163,7 +163,7 @@ Module TPShortcutKeys
 	Private Sub Funnel(ByVal sKey As String)
         Dim oMsg As Lorvonia.TTNamedPipe.TTMessage
 		
-        oMsg = ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.TP_FUNNEL_KEY)
+        oMsg = ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.FunnelKeyStroke)
 		oMsg.Value("Key") = sKey
 
         ControlModule.g_oPipeClient.SendMessage(oMsg)

@@ -291,7 +291,7 @@ Public Class TPRankingDataSlide
 
         Dim oMessage As Lorvonia.TTNamedPipe.TTMessage
 
-        oMessage = g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.StartPolling)
+        oMessage = g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.PollQuestion)
 
         oMessage.Value("Question") = sXML
         oMessage.Value("SlideIndex") = _Slide.SlideIndex
@@ -325,13 +325,13 @@ Public Class TPRankingDataSlide
             Dim eType As TPGrids.TPGridType = System.Enum.Parse(GetType(TPGrids.TPGridType), oShape.Tags.Item("Type"))
             Select Case eType
                 Case TPGrids.TPGridType.Student
-                    oMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.PptTPStudentGridLoaded)
+                    oMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.ShowResponseTable)
                     g_oPipeClient.SendMessage(oMessage)
                 Case TPGrids.TPGridType.Participation
-                    oMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.PptParticipationGridLoaded)
+                    oMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.ShowNonResponseGrid)
                     g_oPipeClient.SendMessage(oMessage)
                 Case TPGrids.TPGridType.Response
-                    oMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.PptResponseGridLoaded)
+                    oMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.ShowResponseGrid)
                     g_oPipeClient.SendMessage(oMessage)
             End Select
         End If

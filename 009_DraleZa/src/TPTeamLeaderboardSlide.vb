@@ -47,7 +47,7 @@ Public Class TPTeamLeaderboardSlide
     Public Overrides Sub HandleSlideShowNextSlide()
         ' Count sends kDataPoints, not the NumberToDisplay tag. The other two values are the
         ' slide's tags as stored, or "" when a tag was never set.
-        Dim oMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.CM_GetTeamLeaderBoard)
+        Dim oMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.GetTeamLeaderboard)
         oMsg.Value("Count") = kDataPoints
         oMsg.Value("ScoreCalculation") = _Slide.Tags.Item("ScoreCalculation")
         oMsg.Value("DisplayPointsLessThanOne") = _Slide.Tags.Item("DisplayPointsLessThanOne")

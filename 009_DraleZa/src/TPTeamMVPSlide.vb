@@ -29,7 +29,7 @@ Public Class TPTeamMVPSlide
 
 
     Public Overrides Sub HandleSlideShowNextSlide()
-        Dim oMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.CM_GetMVPLeaderBoard)
+        Dim oMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.GetTeamMVP)
         oMsg.Value("Count") = kDataPoints
         oMsg.Value("ScoreCalculation") = _Slide.Tags.Item("ScoreCalculation")
         oMsg.Value("DisplayPointsLessThanOne") = _Slide.Tags.Item("DisplayPointsLessThanOne")

@@ -126,7 +126,7 @@ Public Class TPTeamRacingBoard
 
         Dim oResults As TTSessionLibrary.TTResults
 
-        Message = g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.GetTeamResults)
+        Message = g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.GetTeamLeaderboard)
         Message.Value("Count") = kDataPoints
         ' This uses the calculation stored on this slide, whereas the winner slide always asks for
         ' cumulative scores.
@@ -391,7 +391,7 @@ Public Class TPTeamWinnerSlide
 
         Dim Message As TTNamedPipe.TTMessage
 
-        Message = ControlModule.g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.GetTeamResults)
+        Message = ControlModule.g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.GetTeamLeaderboard)
         Message.Value("Count") = kDataPoints
         Message.Value("ScoreCalculation") = TTSessionLibrary.TTResultScoreCalculation.Cumulative
         Message.Value("DisplayPointsLessThanOne") = "True"

@@ -267,7 +267,7 @@ Public Class TPWagerSlide
         sData = System.Text.Encoding.UTF8.GetString(oBytes)
 
 
-        oMessage = g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.OpenPoll)
+        oMessage = g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.PollWager)
         oMessage.Value("WagerType") = "Original"
         oMessage.Value("Question") = sData
         g_oPipeClient.SendMessage(oMessage)

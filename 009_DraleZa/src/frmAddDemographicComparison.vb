@@ -37,7 +37,7 @@ Friend Class frmAddDemographicComparison
 
         oDemos.Clear()
 
-        oMessage = g_oPipeClient.CreateMessage(ClientMessages.DemographicGroups)
+        oMessage = g_oPipeClient.CreateMessage(ClientMessages.GetDemographicGroups)
         oMessage = g_oPipeClient.GetData(oMessage, 2000)
 
         ' With no reply, only the groups taken from slides are listed.

@@ -104,14 +104,14 @@ Public Class frmTPActivity
         ' The helper is asked to come to the front whenever this thread's active window is the
         ' foreground one.
         If GetForegroundWindow() = GetActiveWindow() Then
-            ControlModule.g_oPipeClient.SendMessage(ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.Activate))
+            ControlModule.g_oPipeClient.SendMessage(ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.Focus))
         End If
     End Sub
 
     Private Sub frmTPActivity_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         Try
             ' Pipe errors here are ignored so activation never throws.
-            ControlModule.g_oPipeClient.SendMessage(ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.Activate))
+            ControlModule.g_oPipeClient.SendMessage(ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.Focus))
         Catch ex As Exception
 
         End Try

@@ -242,7 +242,7 @@ Module ControlModule
                 If oResults IsNot Nothing Then
 
                     Dim o As Lorvonia.TTNamedPipe.TTMessage = _
-                        g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eDataSlicing, 0)
+                        g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.DataSlicingResults, 0)
 
                     o.Value("Results") = oResults.Save()
                     g_oPipeServer.SendMessage(o)
@@ -796,7 +796,7 @@ Module ControlModule
 
             ' Send the polling closed message
             Dim oMsg As Lorvonia.TTNamedPipe.TTMessage
-            oMsg = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eEndPolling, 0)
+            oMsg = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.PollingClosed, 0)
             oMsg.Value("FromResponseCounter") = "TRUE"
             oMsg.Value("TPQuestionID") = ShowGUID(m_oSession.CurrentQuestion.GUID)
 
@@ -1032,7 +1032,7 @@ Module ControlModule
         Handles g_oPipeServer.Focus
         Dim iHandle As IntPtr = GetWindowHandle()
         Dim oMsg As Lorvonia.TTNamedPipe.TTMessage = _
-                g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eFocus, 0)
+                g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Focus, 0)
 
         oMsg.Value("Handle") = CStr(CType(iHandle, Integer))
         g_oPipeServer.SendMessage(oMsg)
@@ -1055,7 +1055,7 @@ Module ControlModule
     ''' </summary>
     Private Function BuildStatusMessage() As Lorvonia.TTNamedPipe.TTMessage
 
-        Dim oMsg As Lorvonia.TTNamedPipe.TTMessage = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eStatus, 0)
+        Dim oMsg As Lorvonia.TTNamedPipe.TTMessage = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.StatusUpdate, 0)
 
         oMsg.Value("usingsimulated") = CStr(ResponseDevices.UseSimulated)
 
@@ -1237,7 +1237,7 @@ Module ControlModule
         eFormat = CType(CInt(oMSg.Value("NumberFormat")), TTChart.ITTChartSettings.DataValueFormat)
 
         ' Setup the response message
-        Dim oRMsg As Lorvonia.TTNamedPipe.TTMessage = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eComparativeLinkData, oMSg.ID)
+        Dim oRMsg As Lorvonia.TTNamedPipe.TTMessage = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.FetchedComparativeLinkResults, oMSg.ID)
 
         oRMsg.Value("ComparisonData") = ""
 
@@ -1379,7 +1379,7 @@ Module ControlModule
 
 
         ' Setup the response message
-        Dim oRMsg As Lorvonia.TTNamedPipe.TTMessage = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eDemographicResults, oMsg.ID)
+        Dim oRMsg As Lorvonia.TTNamedPipe.TTMessage = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.FetchedDemographicComparisonResults, oMsg.ID)
 
         oRMsg.Value("DemographicData") = ""
 
@@ -1522,7 +1522,7 @@ Module ControlModule
                 m_iRepollIndex = m_iSlideIndex
         End Select
 
-        oMsg = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eSendCommand, 0)
+        oMsg = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.PresenterCommand, 0)
         oMsg.Value("Command") = sCommand
 
         g_oPipeServer.SendMessage(oMsg)
@@ -1541,7 +1541,7 @@ Module ControlModule
                 m_iRepollIndex = m_iSlideIndex
         End Select
 
-        oMsg = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.ePresenterWareCommand, 0)
+        oMsg = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.PresenterWareCommand, 0)
         oMsg.Value("Command") = sCommand
         If sData <> "" Then
             oMsg.Value("Data") = sData
@@ -1564,7 +1564,7 @@ Module ControlModule
         Dim oMsgIn As Lorvonia.TTNamedPipe.TTMessage
         Dim sResults As String = ""
 
-        oMsgOut = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.ePresenterWareRequest, 0)
+        oMsgOut = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.PresenterWareRequest, 0)
         oMsgOut.Value("Command") = sCommand
         If sData <> "" Then
             oMsgOut.Value("Data") = sData
@@ -1584,7 +1584,7 @@ Module ControlModule
     Public Sub SendFinalResults(ByVal oQuestion As TTQuestion)
 
         Dim oResultsMsg As Lorvonia.TTNamedPipe.TTMessage = _
-            g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eEndPollingResults, 0)
+            g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.FinalResults, 0)
 
         Dim oResults As TTResults
         Dim oM2M As M2MQuestion
@@ -1609,9 +1609,9 @@ Module ControlModule
                 If oQuestion.ShowResults Then
 
                     Select Case g_oSettings.TPResponseDivisor
-                        Case TTChart.ITTChartSettings.TTResponseDivisor.Participant
+                        Case TTChart.ITTChartSettings.TTResponseDivisor.Participants
                             g_oResponseSource.ShowResults(oResults, oResults.Participants)
-                        Case TTChart.ITTChartSettings.TTResponseDivisor.Response
+                        Case TTChart.ITTChartSettings.TTResponseDivisor.Responses
                             g_oResponseSource.ShowResults(oResults, oResults.Responses)
                         Case Else
                             g_oResponseSource.ShowResults(oResults, oResults.Responders)
@@ -1645,7 +1645,7 @@ Module ControlModule
         If oResults.Highest.Count >= g_oSettings.Threshhold Then
             m_bMetThreshold = True
             Dim oMsg As Lorvonia.TTNamedPipe.TTMessage
-            oMsg = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eWinningTeam, 0)
+            oMsg = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Winner, 0)
             oMsg.Value("Results") = oResults.Save
             g_oPipeServer.SendMessage(oMsg)
         End If
@@ -1665,7 +1665,7 @@ Module ControlModule
             Lorvonia.Repository.TTLog.LogMessage("TPShowbar.ControlModule.g_oPipeServer_ReceivedMessage", System.Enum.GetName(GetType(Lorvonia.TTNamedPipe.Messages.ClientMessages), MsgID))
             Select Case MsgID
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eEndPolling
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ClosePolling
                     ' Ignored when nothing is polling, so a repeated end request does not record
                     ' or send results twice. With no current question the add-in still receives an
                     ' eOK.
@@ -1675,13 +1675,13 @@ Module ControlModule
                         SendFinalResults(m_oSession.CurrentQuestion)
                     Else
                         Dim omsg2 As Lorvonia.TTNamedPipe.TTMessage = _
-                            g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, 0)
+                            g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, 0)
                         g_oPipeServer.SendMessage(omsg2)
                     End If
                     If TPShowBar.m_frmPMonitor IsNot Nothing AndAlso Not TPShowBar.m_frmPMonitor.IsDisposed Then
                         TPShowBar.m_frmPMonitor.UpdateGrids()
                     End If
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eStartSlidePolling
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.PollQuestion
 
                     ' The question XML is parsed into a throwaway list session of type -1000, and
                     ' only its first question is polled. The value PollQuestion returns, not the
@@ -1726,7 +1726,7 @@ Module ControlModule
                         End If
                     End If
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eStartM2MPolling
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.PollM2M
 
                     Dim oListSession As New TTSession(CType(-1000, TTSessionType))
                     Dim oqstrm As New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(oMsg.Value("Question")))
@@ -1741,7 +1741,7 @@ Module ControlModule
                     ResponseDevices.StartPolling()
                     ResponseGrids.ShowResponseGrid(m_oSession.CurrentQuestion.ResponseGrid)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eStartWagerPolling
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.PollWager
 
                     Dim oListSession As New TTSession(CType(-1000, TTSessionType))
                     Dim oqstrm As New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(oMsg.Value("Question")))
@@ -1758,12 +1758,12 @@ Module ControlModule
                     ResponseDevices.StartPolling(m_oActiveWager)
 
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eFastestResponders
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.GetResults
 
                     Dim oMSg2 As Lorvonia.TTNamedPipe.TTMessage
                     Dim lGUID As Guid
 
-                    oMSg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eQuestionResults, 0)
+                    oMSg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.FetchedResults, 0)
                     oMSg2.ID = oMsg.ID
 
                     lGUID = New Guid(oMsg.Value("QuestionID"))
@@ -1780,49 +1780,49 @@ Module ControlModule
                     End If
 
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eGetGroupAssignmentGroups
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.GetDemographicGroups
 
                     Dim oMSg2 As Lorvonia.TTNamedPipe.TTMessage
 
-                    oMSg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eGroupAssignmentGroups, 0)
+                    oMSg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.FetchedDemographicGroups, 0)
                     oMSg2.ID = oMsg.ID
 
                     oMSg2.Value("DemographicGroups") = BuildDemographicGroups()
 
                     g_oPipeServer.SendMessage(oMSg2)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eGetComparativeLinkData
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.GetCompartiveResults
 
                     g_oPipeServer.SendMessage(BuildComparativeLinkResults(oMsg))
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eGetRankingData
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.GetRankingResults
 
                     g_oPipeServer.SendMessage(RankingWizard.BuildRankingResults(oMsg))
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eGetComparativeDemographicData
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.GetDemographicComparisonResults
 
                     g_oPipeServer.SendMessage(BuildDemographicComparisonResults(oMsg))
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eStartLiveResults
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.TurnOnLiveResults
 
                     _LiveResults = True
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eShortcutKey
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.FunnelKeyStroke
 
                     TPShortcutKeys.m_oKeyStrokes.ProcessKey(oMsg.Value("Key"))
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eUseSimulated
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.SimulatedPolling
 
                     ResponseDevices.UseSimulated = True
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eUseRF
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.LivePolling
 
                     ResponseDevices.UseSimulated = False
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eGetFastestResponders
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.GetFastest
 
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
-                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eFastestRespondersResults, 0)
+                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.FetchedFastest, 0)
                     oMsg2.ID = oMsg.ID
 
                     ' With no polled question an empty TTResults is sent, so the reply always
@@ -1835,10 +1835,10 @@ Module ControlModule
 
                     g_oPipeServer.SendMessage(oMsg2)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eGetParticipantLeaderboard
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.GetParticipantLeaders
 
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
-                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eParticipantLeaderboardResults, 0)
+                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.FetchedParticipantLeaders, 0)
                     oMsg2.ID = oMsg.ID
                     ' ScoreCalculation "2" scores from the last polled question only, and
                     ' LastQuestion must then exist. Any other value scores the whole session.
@@ -1850,10 +1850,10 @@ Module ControlModule
 
                     g_oPipeServer.SendMessage(oMsg2)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eGetTeamLeaderboard
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.GetTeamLeaderboard
 
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
-                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eTeamLeaderboardResults, 0)
+                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.FetchedTeamLeaderboard, 0)
                     oMsg2.ID = oMsg.ID
                     ' Same ScoreCalculation rule as the participant leaderboard.
                     If oMsg.Value("ScoreCalculation") = "2" Then
@@ -1865,9 +1865,9 @@ Module ControlModule
                     g_oPipeServer.SendMessage(oMsg2)
 
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eGetTeamMVP
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.GetTeamMVP
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
-                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eTeamMVPResults, 0)
+                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.FetchedTeamMVP, 0)
                     oMsg2.ID = oMsg.ID
                     ' Same ScoreCalculation rule as the participant leaderboard.
                     If oMsg.Value("ScoreCalculation") = "2" Then
@@ -1878,11 +1878,11 @@ Module ControlModule
 
                     g_oPipeServer.SendMessage(oMsg2)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eFocus
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.Focus
                     WindowsAPI.SetForegroundWindow(m_ofrmMain.Handle)
 
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eSaveFilesAs
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.SaveSession
 
                     frmTPActivity.ShowForm()
 
@@ -1894,31 +1894,31 @@ Module ControlModule
                     SaveSession(CBool(oMsg.Value("SaveAs")))
 
                     ' The reply does not carry the result of SaveSession.
-                    g_oPipeServer.SendMessage(g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID))
+                    g_oPipeServer.SendMessage(g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID))
 
                     frmTPActivity.CloseForm()
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eResetFiles
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ResetSession
 
                     frmTPActivity.ShowForm()
 
                     m_oPresentations = Split(oMsg.Value("Files"), vbNewLine)
                     WindowsAPI.SetForegroundWindow(m_ofrmMain.Handle)
-                    Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     ' "True" only when the dirty check allowed the reset to go ahead.
                     oMsg2.Value("Reset") = CStr(ResetSession())
                     g_oPipeServer.SendMessage(oMsg2)
 
                     frmTPActivity.CloseForm()
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eResumeFiles
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ContinueSession
 
                     frmTPActivity.ShowForm()
 
                     m_oPresentations = Split(oMsg.Value("Files"), vbNewLine)
                     WindowsAPI.SetForegroundWindow(m_ofrmMain.Handle)
 
-                    Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     ' ContinueSession fills Files in this reply with the presentation paths it
                     ' moved. Files is "" when the user would not discard the current session.
                     ContinueSession(oMsg2)
@@ -1926,7 +1926,7 @@ Module ControlModule
 
                     frmTPActivity.CloseForm()
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eClosePresentation
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ClosePowerPoint
 
                     bInClosing = True
 
@@ -1936,45 +1936,45 @@ Module ControlModule
 
                     ' Just acknowledge the closed message
                     Dim oMSgAck As Lorvonia.TTNamedPipe.TTMessage
-                    oMSgAck = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    oMSgAck = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     ' The closing form's window handle is sent as a 32-bit integer.
                     oMSgAck.Value("Handle") = CStr(CType(frmClosingPowerPoint.InstanceHandle(), Integer))
                     g_oPipeServer.SendMessage(oMSgAck)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eGetBackupStatus
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.RecoverBackupData
 
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
 
                     Recovery.CheckForRecoveryData()
 
-                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     g_oPipeServer.SendMessage(oMsg2)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eRequestFiles
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.StartingContent
 
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
 
-                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     oMsg2.Value("ContentFile") = TPShowBar.sQuestionListFile
                     oMsg2.Value("HasBackupData") = CStr(Recovery.HasRecoveryData)
 
                     g_oPipeServer.SendMessage(oMsg2)
 
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eSetParticipantList
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ParticipantListChange
 
                     WindowsAPI.SetForegroundWindow(m_ofrmMain.Handle)
                     ChangeParticipantList(oMsg)
 
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
-                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
 
                     BuildCourseList(oMsg2)
 
                     g_oPipeServer.SendMessage(oMsg2)
 
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eBrowseParticipantList
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ParticipantListBrowse
 
                     frmTPActivity.ShowForm()
 
@@ -1986,32 +1986,32 @@ Module ControlModule
                     End If
 
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
-                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     BuildCourseList(oMsg2)
                     g_oPipeServer.SendMessage(oMsg2)
 
                     frmTPActivity.CloseForm()
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eGetParticipantList
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.LoadCourses
 
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
-                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.ePListResults, 0)
+                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.FetchedCourses, 0)
                     oMsg2.ID = oMsg.ID
                     BuildCourseList(oMsg2)
                     g_oPipeServer.SendMessage(oMsg2)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eResetParticipantList
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ResetParticipantList
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eGetSettings
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.RequestSettings
 
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
-                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     oMsg2.Value("Settings") = SettingsIO.Save()
                     g_oPipeServer.SendMessage(oMsg2)
 
                     TPShortcutKeys.Initialize()
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eSetTaskpaneContext
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.SendTaskPaneSetting
 
                     g_oSettings.TaskPaneLocation = oMsg.Value("TaskPaneLocation")
                     g_oSettings.QuestionOptionsExpanded = CBool(oMsg.Value("QuestionOptionsExpanded"))
@@ -2019,7 +2019,7 @@ Module ControlModule
                     g_oSettings.GroupingOptionsExpanded = CBool(oMsg.Value("GroupingOptionsExpanded"))
                     g_oSettings.PollingOptionsExpanded = CBool(oMsg.Value("PollingOptionsExpanded"))
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eRegister
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowRealTimeRegistration
 
                     ' Registration needs a real participant list with user information. Auto and
                     ' anonymous lists are refused with a message.
@@ -2044,10 +2044,10 @@ Module ControlModule
                     End If
 
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
-                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     g_oPipeServer.SendMessage(oMsg2)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eShowReports
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowReports
                     ' Only one reports dialog at a time. It is shown modally, and the reference is
                     ' cleared after it closes, so the next request builds a new form.
                     If IsNothing(TPShowBar.m_frmReports) OrElse TPShowBar.m_frmReports.IsDisposed Then
@@ -2063,11 +2063,11 @@ Module ControlModule
                     End If
 
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
-                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     g_oPipeServer.SendMessage(oMsg2)
 
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eShowStandards
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowStandards
                     ' The session from the message is loaded into a separate session object of
                     ' type -500 and returned as UpdatedSession. m_oSession is not used.
                     Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(CType(-500, TTSessionType))
@@ -2087,36 +2087,36 @@ Module ControlModule
                         TPShowBar.m_frmStandards = Nothing
                     End If
 
-                    Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     oMsg2.Value("UpdatedSession") = CStr(oSession.GetXMLString())
                     g_oPipeServer.SendMessage(oMSg2)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eShowResponseware
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowResponseWare
                     ResponseDevices.ShowResponseWare()
 
                     Dim omsg2 As Lorvonia.TTNamedPipe.TTMessage
-                    omsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    omsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     omsg2.Value("Handle") = CStr(CType(ResponseDevices.ResponseWareHandle, Integer))
                     g_oPipeServer.SendMessage(omsg2)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eShowHardwareSettings
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowReceivers
                     g_oSettings.DisplayHardwareSettings()
                     Dim omsg2 As Lorvonia.TTNamedPipe.TTMessage
-                    omsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    omsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     omsg2.Value("Settings") = SettingsIO.Save()
                     g_oPipeServer.SendMessage(omsg2)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eShowSettings
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowSettings
                     g_oSettings.DisplaySettings()
 
                     UpdateSettings()
 
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
-                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     oMsg2.Value("Settings") = SettingsIO.Save()
                     g_oPipeServer.SendMessage(oMsg2)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eSlideViewed
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.NoninteractiveSlide
 
                     ' Same order as the other slide events: any open poll is closed and recorded
                     ' before the slide IDs are cleared.
@@ -2137,7 +2137,7 @@ Module ControlModule
                         m_ofrmAnonymousQuestion.Close()
                     End If
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eMultiChoiceSlideViewed
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.DraleZaSlide
                     ' EndPolling must run before _CurrentSlideID is replaced below. That way a
                     ' poll still open on the previous slide is recorded under that slide's ID.
                     EndPolling()
@@ -2165,7 +2165,7 @@ Module ControlModule
                         m_ofrmAnonymousQuestion.Close()
                     End If
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eForeground
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.SlideShowActivate
                     If m_ofrmMain IsNot Nothing Then
                         If m_ofrmMain.Visible AndAlso g_oSettings.DisplayShowbar Then
                             m_ofrmMain.TopMost = True
@@ -2173,7 +2173,7 @@ Module ControlModule
                         End If
                     End If
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eSlideShowBegin
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.SlideShowStarted
                     m_oSession.AddEvent(oMsg.Value("Name") & " slideshow started", Now, Nothing)
 
                     m_ofrmMain.CanShow = True ' Allow the showbar to be displayed
@@ -2183,7 +2183,7 @@ Module ControlModule
                     m_iSlideIndex = 0
                     m_iRepollIndex = 0
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eSlideShowEnd
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.SlideShowEnded
 
                     ' Closing first records an open poll against the slide that was showing.
                     ' Clearing the IDs afterwards keeps later EndPolling calls from recording
@@ -2206,7 +2206,7 @@ Module ControlModule
                     m_oSession.AddEvent(oMsg.Value("Name") & " slideshow ended", Now, Nothing)
                     TPSlideType = eTPSlideType.PowerPointSlide
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eShowParticipantMonitor
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowParticipantMonitor
                     ' Works as a toggle: a second request closes the monitor.
                     If TPShowBar.m_frmPMonitor IsNot Nothing AndAlso Not TPShowBar.m_frmPMonitor.IsDisposed Then
                         TPShowBar.m_frmPMonitor.Close()
@@ -2215,16 +2215,16 @@ Module ControlModule
                         TPShowBar.m_frmPMonitor.Show()
                     End If
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eShowLiveResults
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowResponseGrid
                     ResponseGrids.ShowResponseGrid(TTQuestion.eResponseGrid.LiveResults)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eShowCountDown
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowNonResponseGrid
                     ResponseGrids.ShowResponseGrid(TTQuestion.eResponseGrid.CountDown)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eShowResponseOption
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowResponseTable
                     ResponseGrids.ShowResponseGrid(TTQuestion.eResponseGrid.ResponseOptions)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eCreateParticipantList
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.CreateParticipantList
                     Dim oParticipantEditor As New TTParticipantEditor.frmParticipantEditor
                     ' The editor calls HandleCourse to apply the saved list.
                     If oParticipantEditor.CreateParticipantList(AddressOf HandleCourse) Then
@@ -2232,11 +2232,11 @@ Module ControlModule
                     End If
 
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
-                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     BuildCourseList(oMsg2)
                     g_oPipeServer.SendMessage(oMSg2)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eEditParticipantList
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.EditCurrentParticipantList
                     ' oCourse stays Nothing when the list has no matching repository course. The
                     ' editor still opens with the list.
                     Dim oCourseInfo As Lorvonia.Repository.TTCourseInfo = Repository.FindCourse(m_oSession.ParticipantList.GUID)
@@ -2252,18 +2252,18 @@ Module ControlModule
                     End If
 
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
-                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     BuildCourseList(oMsg2)
                     g_oPipeServer.SendMessage(oMsg2)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eCancelLoad
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.CloseProgressForm
                     Dim frm As CYVIRO.frmProgress = CYVIRO.frmProgress.GetForm()
                     frm.StopProgress(1)
 
-                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.eEstimateSettings
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowHelp
                     SolveTor.frmHelp.DisplayHelp(SolveTor.frmHelp.eHelpType.eEstimates)
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
-                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                    oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     g_oPipeServer.SendMessage(oMsg2)
                 Case Else
                     WindowsAPI.SetForegroundWindow(m_ofrmMain.Handle)
@@ -2271,7 +2271,7 @@ Module ControlModule
                     If Not oMsg.ID = 0 Then
 
                         Dim oMsgReturn As Lorvonia.TTNamedPipe.TTMessage
-                        oMsgReturn = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                        oMsgReturn = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                         g_oPipeServer.SendMessage(oMsgReturn)
                     End If
             End Select
@@ -2280,7 +2280,7 @@ Module ControlModule
             If Not oMsg.ID = 0 Then
 
                 Dim oMsgReturn As Lorvonia.TTNamedPipe.TTMessage
-                oMsgReturn = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eOK, oMsg.ID)
+                oMsgReturn = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                 g_oPipeServer.SendMessage(oMsgReturn)
             End If
         End Try
@@ -2402,7 +2402,7 @@ Module ControlModule
                     bResponsesChanged = False
                     dResultSend = Now
                     Dim oMsg As Lorvonia.TTNamedPipe.TTMessage
-                    oMsg = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eResultsUpdate, 0)
+                    oMsg = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.LiveResults, 0)
                     oMsg.Value("Results") = m_oSession.CurrentQuestion.GetResults.Save
                     g_oPipeServer.SendMessage(oMsg)
                 End If
@@ -2436,7 +2436,7 @@ Module ControlModule
                     iLastPeriod = oM2M.HighestPeriod
 
                     Dim oMsg As Lorvonia.TTNamedPipe.TTMessage
-                    oMsg = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eM2MUpdate, 0)
+                    oMsg = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.M2MResults, 0)
                     FillM2MResultMessage(oMsg, oM2M)
 
                     g_oPipeServer.SendMessage(oMsg)
@@ -2495,7 +2495,7 @@ Module ControlModule
         Handles g_oSettings.ApplyAll
 
         Dim oMsg As Lorvonia.TTNamedPipe.TTMessage
-        oMsg = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.eApplySetting, 0)
+        oMsg = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.ApplySetting, 0)
         oMsg.Value("Setting") = Setting
         oMsg.Value("Value") = Value
 

@@ -22,7 +22,7 @@ Module RankingWizard
         oItems = ranking.GetResults(Nothing)
 
         ' The reply is created with the incoming message's ID.
-        Dim oReply As TTMessage = g_oPipeServer.CreateMessage(ServerMessages.RankingResults, oMSg.ID)
+        Dim oReply As TTMessage = g_oPipeServer.CreateMessage(ServerMessages.FetchedRankingResults, oMSg.ID)
         oReply.Value("Results") = TTRankingItem.SaveText(oItems)
         Return oReply
     End Function

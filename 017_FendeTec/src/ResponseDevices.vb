@@ -536,7 +536,7 @@ Friend Module ResponseDevices
         UseSimulated = False
         oValidDevices.Clear()
         m_oPresenterware = m_oResponseSource.PresenterWare
-        m_oPresenterware.PollingApp = TTPresenterWare.ePollingApp.Showbar
+        m_oPresenterware.PollingApp = TTPresenterWare.ePollingApp.TPADDIN
         m_oPresenterware.AcceptData = g_oSettings.EnableiPadPresenter
     End Sub
 

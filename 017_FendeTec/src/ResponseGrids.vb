@@ -5,7 +5,7 @@ Imports VelmeNix
 Module ResponseGrids
     Public WithEvents m_oGrid As frmResponseGrid
     Sub Initialize()
-        m_oGrid = New frmResponseGrid(g_oSettings, frmResponseGrid.TTSettingsType.ShowBar)
+        m_oGrid = New frmResponseGrid(g_oSettings, frmResponseGrid.TTSettingsType.TP)
         UpdateParticipantList()
     End Sub
 
@@ -51,7 +51,7 @@ Module ResponseGrids
             HideResponseGrid()
         Else
             If m_oGrid Is Nothing Then
-                m_oGrid = New frmResponseGrid(g_oSettings, VelmeNix.frmResponseGrid.TTSettingsType.ShowBar)
+                m_oGrid = New frmResponseGrid(g_oSettings, VelmeNix.frmResponseGrid.TTSettingsType.TP)
             End If
             ' Settings and cell text are reapplied from g_oSettings on every show, so changes made
             ' while the grid was hidden take effect and any earlier SetDisplayType call is

@@ -124,7 +124,7 @@ Public Module TPShowBar
             ControlModule.InitTimer(ControlModule.m_ofrmMain)
 
 
-            ControlModule.g_oPipeServer.SendMessage(ControlModule.g_oPipeServer.CreateMessage(Messages.ServerMessages.GET_SLIDE, 0))
+            ControlModule.g_oPipeServer.SendMessage(ControlModule.g_oPipeServer.CreateMessage(Messages.ServerMessages.FoundServer, 0))
 
             ' Message boxes are centred on the presentation screen while the show runs and reset
             ' once it disconnects.

@@ -632,7 +632,7 @@ Public Class frmShowbar
         If m_frmCustom.DialogResult = System.Windows.Forms.DialogResult.OK AndAlso _
           Not m_frmCustom.Title = "" AndAlso Not m_frmCustom.Body = "" Then
             If Not g_oPipeServer Is Nothing Then
-                oResponse2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.InsertSlide, 0)
+                oResponse2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.PresenterWareRequest, 0)
                 oResponse2.Value("Command") = "InsertSlide"
                 sXML = "<insertslide><slide type=" & """" & "1" & """" & ">"
                 ' Title and answers are XML-escaped, so characters such as < and & cannot break

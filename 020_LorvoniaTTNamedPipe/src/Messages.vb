@@ -14,6 +14,7 @@ Public Module Messages
         StatusUpdate = 10
         Settings = 11
         ApplySetting = 12
+        OpenContent = 13
 
         PresenterCommand = 50
         PresenterWareCommand = 51
@@ -77,6 +78,7 @@ Public Module Messages
         SlideShowStarted = 22
         SlideShowEnded = 23
         SlideShowActivate = 24
+        PresenterWareChart = 25
 
         ResetSession = 50
         ContinueSession = 51
@@ -87,6 +89,7 @@ Public Module Messages
         ParticipantListBrowse = 56
         CreateParticipantList = 57
         EditCurrentParticipantList = 58
+        ResetParticipantList = 59
 
         PollQuestion = 101
         ClosePolling = 102
