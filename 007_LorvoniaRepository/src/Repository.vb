@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 Imports System.Runtime.InteropServices
 Imports Microsoft.Win32
 
-Module Repository
+Public Module Repository
     Private Structure SHFILEOPSTRUCT
         Public hwnd As Integer
         Public wFunc As Integer
@@ -51,14 +51,14 @@ Module Repository
     Friend m_oRepositoryPresentationsPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\TTRepository\Presentations\"
     Friend m_oRepositoryWorkingQuestionListPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\TTRepository\WorkingQuestionList\"
     Friend m_oWorkingQuestionListImportPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\TTRepository\WorkingQuestionListImport\"
-    Friend m_oReportsTempDirectory As String = Environment.GetEnvironmentVariable("Temp") + "\Lorvonia Technologies\Reports\"
-    Friend m_oPrintingTempDirectory As String = Environment.GetEnvironmentVariable("Temp") + "\Lorvonia Technologies\Printing\"
+    Friend m_oReportsTempDirectory As String = System.IO.Path.GetTempPath() + "Lorvonia Technologies\Reports\"
+    Friend m_oPrintingTempDirectory As String = System.IO.Path.GetTempPath() + "Lorvonia Technologies\Printing\"
     Friend m_oSchemesDirectory As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) + "\DraleZa 5\Schemes\"
     ''' <summary>
     ''' This folder is next to the executing assembly. Unlike the other paths, it has no trailing
     ''' backslash.
     ''' </summary>
-    Friend m_oQuestionTipsDirectory As String = System.Reflection.Assembly.GetExecutingAssembly.Location.Substring(0, System.Reflection.Assembly.GetExecutingAssembly.Location.LastIndexOf("\")) + "\Resources\Question Tips"
+    Friend m_oQuestionTipsDirectory As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) + "\Resources\Question Tips"
     Friend oRepositoryFiles As New List(Of TTRepositoryFile)
     ''' <summary>
     ''' Keys are upper-cased paths. Records with an empty path are not in this lookup.
@@ -1264,7 +1264,7 @@ Module Repository
             oZip.UnlockComponent("YOUR_CHILKAT_ZIP_UNLOCK_CODE")
             oZip.OpenZip(sFile)
 
-            oSession = New TTSession(TTSessionType.Session)
+            oSession = New TTSession(TTSessionType.Unknown)
             ' Only the session XML is read, in memory. If that entry is absent, the returned
             ' session is empty, not Nothing.
             Dim oEntry As ZipEntry = oZip.FirstMatchingEntry("ttsession.xml")
@@ -1306,7 +1306,7 @@ Module Repository
             oZip.Extract(WorkingPath)
             oZip.CloseZip()
 
-            oSession = New TTSession(TTSessionType.Session)
+            oSession = New TTSession(TTSessionType.Unknown)
             oStream = New FileStream(WorkingPath + "TTSession.xml", FileMode.Open, FileAccess.Read)
             oSession.Load(oStream, Nothing)
             oStream.Close()

@@ -114,7 +114,7 @@ Public Class TTCourseInfo
         Get
             Dim iRet As Integer = 0
             For Each oSession As TTSessionInfo In oSessions
-                If oSession.SessionType = eSessionType.Manual Then
+                If oSession.SessionType = TTSessionType.Manual Then
                     iRet += 1
                 End If
             Next
@@ -254,6 +254,41 @@ Public Class TTCourseInfo
         ConditionalNode(xWriter, "description", _Description)
         SaveSessions(xWriter)
         xWriter.WriteEndElement()
+        RestoreCultureInfo()
+    End Sub
+
+    ' Used by Repository to load course information, the inverse of Save. The reader starts on the
+    ' course element and ends past its end tag.
+    Friend Sub Load(ByVal srData As XmlReader)
+        SetCultureInfo()
+        Dim s As String = srData.GetAttribute("guid")
+        If s <> "" Then _CourseID = New Guid(s)
+        s = srData.GetAttribute("datecreated")
+        If s <> "" Then _DateCreated = CDate(s)
+        s = srData.GetAttribute("datemodified")
+        If s <> "" Then _DateModified = CDate(s)
+        s = srData.GetAttribute("participantcount")
+        If s <> "" Then _ParticipantCount = CInt(s)
+        If srData.IsEmptyElement Then
+            srData.Read()
+        Else
+            srData.Read()
+            EatWhiteSpace(srData)
+            While Not (srData.NodeType = XmlNodeType.EndElement AndAlso srData.Name = "course")
+                Select Case srData.Name
+                    Case "name"
+                        _Name = ReadXMLString(srData)
+                    Case "description"
+                        _Description = ReadXMLString(srData)
+                    Case "columns"
+                        LoadSessions(srData)
+                    Case Else
+                        DestroyUnknownNode(srData)
+                End Select
+                EatWhiteSpace(srData)
+            End While
+            srData.Read()
+        End If
         RestoreCultureInfo()
     End Sub
 

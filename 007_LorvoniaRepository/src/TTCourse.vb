@@ -877,6 +877,8 @@ Public Class TTCourse
         DateModified = Now
         rfFile._DateModified = Now
 
+        ' The course file is written before the course list that refers to the new session.
+        SaveFile()
         SaveCourses()
         Call Repository.CreateActiveSet()
 
@@ -1804,7 +1806,7 @@ Public Class TTCourse
         For Each oMeta In oSessions
             If oMeta.IsDirty Then
                 oInfo = MyClass.Info.Session(oMeta.RepositoryGUID)
-                If oInfo.SessionType = SessionTypes.ManualImport Then
+                If oInfo.SessionType = TTSessionType.Manual Then
                     oInfo.Update(oMeta, True)
                     oMeta.MakeClean()
                 Else
@@ -1953,6 +1955,103 @@ Public Class TTCourse
 #Region "Loading"
 
     ''' <summary>
+    ''' Reads the course file that SaveFile writes (data folder, GUID.xml), under the same culture.
+    ''' A missing file leaves a new, empty course with this ID. The session metadata comes in the
+    ''' order it was saved, the same order as the course info's sessions.
+    ''' </summary>
+    Public Sub Load(ByVal ID As Guid)
+        _CourseID = ID
+        Dim sFile As String = Repository.m_oRepositoryDataDirectory & ShowGUID(_CourseID) & ".xml"
+        If Not File.Exists(sFile) Then Exit Sub
+        SetCultureInfo()
+        Dim oStream As FileStream = File.OpenRead(sFile)
+        Dim srData As XmlReader = XmlReader.Create(oStream)
+        Try
+            While Not srData.Name = "course"
+                If srData.NodeType = XmlNodeType.Element Then srData.ReadOuterXml() Else srData.Read()
+            End While
+            Dim s As String = srData.GetAttribute("datecreated")
+            If s <> "" Then _DateCreated = CDate(s)
+            s = srData.GetAttribute("datemodified")
+            If s <> "" Then _DateModified = CDate(s)
+            If srData.IsEmptyElement Then Exit Sub
+            srData.Read()
+            EatWhiteSpace(srData)
+            While Not (srData.NodeType = XmlNodeType.EndElement AndAlso srData.Name = "course")
+                Select Case srData.Name
+                    Case "name"
+                        _Name = ReadXMLString(srData)
+                    Case "description"
+                        _Description = ReadXMLString(srData)
+                    Case "lmsdescription"
+                        _LMSDescription = ReadXMLString(srData)
+                    Case "lmssource"
+                        _LMSSource = ReadXMLString(srData)
+                    Case "scoring", "performancescale", "columns"
+                        LoadList(srData)
+                    Case "masterlist"
+                        oMasterList.Load(srData, "masterlist")
+                    Case "removedlist"
+                        oRemovedList.Load(srData, "removedlist")
+                    Case Else
+                        DestroyUnknownNode(srData)
+                End Select
+                EatWhiteSpace(srData)
+            End While
+            ' The unassigned placeholders are not saved; they are rebuilt from the grade entries.
+            For Each oMeta As TTSessionMetaData In oSessions
+                UpdateUnassignedList(oMeta)
+            Next
+        Finally
+            srData.Close()
+            oStream.Close()
+            RestoreCultureInfo()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Reads the children of scoring, performancescale (which replaces the default ranges) or
+    ''' columns (one sessionmetadata each).
+    ''' </summary>
+    Private Sub LoadList(ByVal srData As XmlReader)
+        Dim sList As String = srData.Name
+        If sList = "performancescale" Then oRanges.Clear()
+        If srData.IsEmptyElement Then
+            srData.Read()
+            Exit Sub
+        End If
+        srData.Read()
+        EatWhiteSpace(srData)
+        While srData.NodeType <> XmlNodeType.EndElement
+            If srData.NodeType <> XmlNodeType.Element Then
+                DestroyUnknownNode(srData)
+            ElseIf sList = "performancescale" AndAlso srData.Name = "range" Then
+                LoadRange(srData)
+            ElseIf sList = "columns" AndAlso srData.Name = "sessionmetadata" Then
+                Dim oMeta As TTSessionMetaData
+                If srData.GetAttribute("ismanual") <> "" AndAlso CBool(srData.GetAttribute("ismanual")) Then oMeta = New TTManualMetadata Else oMeta = New TTSessionMetaData
+                oMeta.Load(srData)
+                oSessions.Add(oMeta)
+            ElseIf sList = "scoring" AndAlso srData.Name = "attendancepoints" Then
+                DefAttendancePoints = ReadXMLDouble(srData)
+            ElseIf sList = "scoring" AndAlso srData.Name = "attendancethreshold" Then
+                DefAttendanceThreshold = ReadXMLDouble(srData)
+            ElseIf sList = "scoring" AndAlso srData.Name = "calculatedmaxpoints" Then
+                _CalculatedMaxPoints = ReadXMLDouble(srData)
+            ElseIf sList = "scoring" AndAlso srData.Name = "overriddenmaxpoints" Then
+                bOverriden = True
+                _OverridenMaxPoints = ReadXMLDouble(srData)
+            ElseIf sList = "scoring" AndAlso srData.Name = "benchmark" Then
+                _Benchmark = ReadXMLDouble(srData)
+            Else
+                DestroyUnknownNode(srData)
+            End If
+            EatWhiteSpace(srData)
+        End While
+        srData.Read()
+    End Sub
+
+    ''' <summary>
     ''' Reads one range element. Unknown children are skipped, and a missing minimum or name
     ''' gives 0 or "". An empty range element adds nothing. Entries are appended after whatever
     ''' oRanges holds, and New has already filled it with the defaults.
@@ -2008,7 +2107,7 @@ Public Class TTCourse
 
     Public Sub RefreshSession(ByVal oMeta As TTSessionMetaData)
         If oMeta Is Nothing Then Exit Sub
-        If oMeta.SessionType = SessionTypes.ManualImport Then Exit Sub
+        If oMeta.SessionType = TTSessionType.Manual Then Exit Sub
         ' _CourseInfo must hold this session. Manual sessions have no file and are skipped.
         Dim oSession As TTSession = _CourseInfo.Session(oMeta.RepositoryGUID).Session
         If oSession Is Nothing Then Exit Sub
@@ -2060,7 +2159,7 @@ Public Class TTCourse
                 oMeta = oSess.Metadata
 
                 If oMeta Is Nothing Then
-                    If oSess.SessionType <> SessionTypes.ManualImport Then
+                    If oSess.SessionType <> TTSessionType.Manual Then
                         oSession = oSess.Session()
                         If Not IsNothing(oSession) Then
                             oMeta = oSession.MetaData()
@@ -2070,7 +2169,7 @@ Public Class TTCourse
                         End If
                     End If
                 Else
-                    If oSess.SessionType <> SessionTypes.ManualImport Then
+                    If oSess.SessionType <> TTSessionType.Manual Then
                         oSession = oSess.Session()
                         If Not IsNothing(oSession) Then
                             oMeta.Update(oSession)

@@ -326,6 +326,79 @@ Public Class TTSessionInfo
     End Sub
 
     ''' <summary>
+    ''' Reads what SaveSessionInfo writes, under the same culture. The reader starts on the session
+    ''' element and ends past its end tag.
+    ''' </summary>
+    Friend Sub Load(ByVal srData As XmlReader)
+        SetCultureInfo()
+        Dim s As String = srData.GetAttribute("guid")
+        If s <> "" Then _RepositoryGUID = New Guid(s)
+        s = srData.GetAttribute("datecreated")
+        If s <> "" Then _DateCreated = CDate(s)
+        If srData.IsEmptyElement Then
+            srData.Read()
+        Else
+            srData.Read()
+            EatWhiteSpace(srData)
+            While Not (srData.NodeType = XmlNodeType.EndElement AndAlso srData.Name = "session")
+                Select Case srData.Name
+                    Case "name"
+                        _Name = ReadXMLString(srData)
+                    Case "description"
+                        _Description = ReadXMLString(srData)
+                    Case "readonly"
+                        _IsReadOnly = ReadXMLBoolean(srData)
+                    Case "sessiontype"
+                        _SessionType = CType(ReadXMLInteger(srData), TTSessionType)
+                    Case "questionlistsource", "tags", "stats"
+                        LoadList(srData)
+                    Case Else
+                        DestroyUnknownNode(srData)
+                End Select
+                EatWhiteSpace(srData)
+            End While
+            srData.Read()
+        End If
+        RestoreCultureInfo()
+    End Sub
+
+    ''' <summary>
+    ''' Reads the children of questionlistsource (one element per key), tags or stats.
+    ''' </summary>
+    Private Sub LoadList(ByVal srData As XmlReader)
+        Dim sList As String = srData.Name
+        If srData.IsEmptyElement Then
+            srData.Read()
+            Exit Sub
+        End If
+        srData.Read()
+        EatWhiteSpace(srData)
+        While srData.NodeType <> XmlNodeType.EndElement
+            If srData.NodeType <> XmlNodeType.Element Then
+                DestroyUnknownNode(srData)
+            ElseIf sList = "questionlistsource" Then
+                Dim sKey As String = srData.Name
+                _QuestionListSource(sKey) = ReadXMLString(srData)
+            ElseIf sList = "tags" AndAlso srData.Name = "tag" Then
+                Dim sTag As String = ReadXMLString(srData)
+                If Not oTags.Contains(sTag) Then oTags.Add(sTag)
+            ElseIf sList = "stats" AndAlso srData.Name = "questioncount" Then
+                _QuestionCount = ReadXMLInteger(srData)
+            ElseIf sList = "stats" AndAlso srData.Name = "respondercount" Then
+                _ResponderCount = ReadXMLInteger(srData)
+            ElseIf sList = "stats" AndAlso srData.Name = "averagescore" Then
+                _AverageScore = ReadXMLDouble(srData)
+            ElseIf sList = "stats" AndAlso srData.Name = "maxpoints" Then
+                _MaxPoints = ReadXMLDouble(srData)
+            Else
+                DestroyUnknownNode(srData)
+            End If
+            EatWhiteSpace(srData)
+        End While
+        srData.Read()
+    End Sub
+
+    ''' <summary>
     ''' The new ID is ignored if another file entry already uses it. The old GUID must stay in
     ''' _RepositoryGUID until the file entry and the course metadata are rekeyed, so it is assigned
     ''' last.

@@ -432,9 +432,12 @@ Public Class TTKeystrokes
         Dim bAlt As Boolean = False
         Dim bShift As Boolean = False
 
-        bControl = GetAsyncKeyState(VK_CONTROL) <> 0
-        bAlt = GetAsyncKeyState(VK_MENU) <> 0
-        bShift = GetAsyncKeyState(&H10) <> 0
+        Try
+            bControl = GetAsyncKeyState(VK_CONTROL) <> 0
+            bAlt = GetAsyncKeyState(VK_MENU) <> 0
+            bShift = GetAsyncKeyState(&H10) <> 0
+        Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+        End Try
 
         Dim oKey As Keys = e.KeyCode
 
@@ -550,7 +553,12 @@ Public Class TTKeystrokes
         callback = New KeyboardHookDelegate(AddressOf KeyboardCallback)
         ' WH_KEYBOARD_LL (13) needs a module handle and a thread id of 0, which makes the hook
         ' global. Zero is returned on failure.
-        KeyboardHandle = SetWindowsHookEx(WH_KEYBOARD_LL, callback, Marshal.GetHINSTANCE(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)).ToInt32(), 0)
+        Try
+            KeyboardHandle = SetWindowsHookEx(WH_KEYBOARD_LL, callback, Marshal.GetHINSTANCE(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)).ToInt32(), 0)
+        Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+            ' No user32 here (Mono): no global hook, shortcuts still arrive through HandleKeyDown and ProcessKey.
+            Return
+        End Try
         CheckHooked()
 
     End Sub

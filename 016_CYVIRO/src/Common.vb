@@ -27,6 +27,12 @@ Public Module Common
     Public Enum DefaultImageColor
         White = 1
         Black = 2
+        Dark = Black
+        Gray = 3
+        ColorImage = 4
+        DarkStyle = 5
+        Image_Disabled_Color = 6
+        None = 7
     End Enum
 
     Public Enum MenuArrow

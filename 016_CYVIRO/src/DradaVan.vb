@@ -113,7 +113,7 @@ Public Class DradaVan
 
             ' The progress form is hidden while the message shows and is restored once it is
             ' dismissed.
-            TTBaseForms.frmProgress.HideProgress()
+            frmProgress.HideProgress()
 
             Dim oMessageBox As New DradaVan(Prompt, Buttons, Title, False, OKText)
             oMessageBox.ShowDialog(ParentForm)
@@ -125,7 +125,7 @@ Public Class DradaVan
 
             oMessageBox.Dispose()
 
-            TTBaseForms.frmProgress.RestoreProgress()
+            frmProgress.RestoreProgress()
 
             Return DialogResult
 
@@ -169,7 +169,8 @@ Public Class DradaVan
 
     Private Sub TPMsgBox_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
 
-        SetForegroundWindow(Me.Handle)
+        ' user32 exists only on Windows; elsewhere the activated dialog is already in front.
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then SetForegroundWindow(Me.Handle)
         ' btnConfirm is created for every style, so it is never null here.
         btnConfirm.Focus()
 
@@ -444,9 +445,10 @@ Public Class DradaVan
 
         End Select
 
-        ' Hiding a modal form ends ShowDialog without closing it, so the caller can still read
-        ' Result and SupressState before calling Dispose.
-        Me.Visible = False
+        ' Closing a modal form ends ShowDialog without disposing it, so the caller can still read
+        ' Result and SupressState before calling Dispose. (Under Mono a hidden modal form leaves
+        ' the other windows disabled, so it is closed rather than hidden.)
+        Me.Close()
 
     End Sub
 
@@ -454,7 +456,7 @@ Public Class DradaVan
 
         _Result = Nothing
         _Result = System.Windows.Forms.DialogResult.Cancel
-        Me.Visible = False
+        Me.Close()
 
     End Sub
 
@@ -462,7 +464,7 @@ Public Class DradaVan
 
         _Result = Nothing
         _Result = System.Windows.Forms.DialogResult.No
-        Me.Visible = False
+        Me.Close()
 
     End Sub
 
@@ -519,11 +521,8 @@ Public Class DradaVan
 
             End Select
 
-            ' A close with no choice made (title bar X or Alt+F4) is turned into a hide, with
-            ' the result that style implies: OkOnly gives OK, YesNo gives No, and all others
-            ' give Cancel. If Result is already set, the close goes ahead.
-            e.Cancel = True
-            Me.Visible = False
+            ' A close with no choice made (title bar X or Alt+F4) gives the result that style
+            ' implies: OkOnly gives OK, YesNo gives No, and all others give Cancel.
 
         End If
 

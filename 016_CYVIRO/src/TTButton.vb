@@ -761,6 +761,42 @@ Partial Public Class TTButton
 
     End Sub
 
+    ''' <summary>
+    ''' Draws the image at ImageAlign inside contentRect and leaves textRect as the part of
+    ''' contentRect beside the image, where DrawText then writes.
+    ''' </summary>
+    Private Sub DrawImage(ByVal g As Graphics)
+        Me.textRect = Me.contentRect
+        If Me.btnImage Is Nothing Then Exit Sub
+
+        Dim img As Image = Me.btnImage
+        Dim pt As Point
+        Select Case Me.ImageAlign
+            Case ContentAlignment.TopLeft, ContentAlignment.MiddleLeft, ContentAlignment.BottomLeft
+                pt.X = Me.contentRect.Left
+                Me.textRect = Rectangle.FromLTRB(pt.X + img.Width, Me.contentRect.Top, Me.contentRect.Right, Me.contentRect.Bottom)
+            Case ContentAlignment.TopRight, ContentAlignment.MiddleRight, ContentAlignment.BottomRight
+                pt.X = Me.contentRect.Right - img.Width
+                Me.textRect = Rectangle.FromLTRB(Me.contentRect.Left, Me.contentRect.Top, pt.X, Me.contentRect.Bottom)
+            Case Else
+                pt.X = (Me.Width - img.Width) \ 2
+        End Select
+        Select Case Me.ImageAlign
+            Case ContentAlignment.TopLeft, ContentAlignment.TopCenter, ContentAlignment.TopRight
+                pt.Y = Me.contentRect.Top
+            Case ContentAlignment.BottomLeft, ContentAlignment.BottomCenter, ContentAlignment.BottomRight
+                pt.Y = Me.contentRect.Bottom - img.Height
+            Case Else
+                pt.Y = (Me.Height - img.Height) \ 2
+        End Select
+
+        If Me.Enabled Then
+            g.DrawImage(img, New Rectangle(pt.X, pt.Y, img.Width, img.Height))
+        Else
+            ControlPaint.DrawImageDisabled(g, img, pt.X, pt.Y, Me.BackColor)
+        End If
+    End Sub
+
     Private Sub DrawText(ByVal g As Graphics)
         Dim textColor As Color
         If Me.UseTPStyle Then

@@ -199,6 +199,16 @@ Imports System.ComponentModel.Design
         oGraphics.FillPath(oBrush, oPath)
     End Sub
 
+    ''' <summary>
+    ''' A downward triangle, 7 px wide and 4 px high, in the 18 px kept right of the caption and
+    ''' centred on the label's height.
+    ''' </summary>
+    Private Function GetArrowCoords() As Point()
+        Dim x As Integer = Me.oLabel.Right - 12
+        Dim y As Integer = Me.oLabel.Top + Me.oLabel.Height \ 2 - 2
+        Return New Point() {New Point(x, y), New Point(x + 7, y), New Point(x + 3, y + 4)}
+    End Function
+
     Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim textRect As Size
         Dim nArrowWidth As Integer

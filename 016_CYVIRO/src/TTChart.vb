@@ -145,16 +145,16 @@ Public Class TTChart
     ' dictates the visibility of the form
     Default Public ReadOnly Property [CanGraphData](ByVal eType As eQuestionType) As Boolean
         Get
-            ' FillInBlank, SoftwareControl and Questionnaire cannot be charted. As the default
+            ' ShortAnswer, SoftwareControl and Essay cannot be charted. As the default
             ' property, this can also be read as Me(eType).
             Select Case eType
-                Case eQuestionType.FillInBlank
+                Case eQuestionType.ShortAnswer
                     Return False
 
                 Case eQuestionType.SoftwareControl
                     Return False
 
-                Case eQuestionType.Questionnaire
+                Case eQuestionType.Essay
                     Return False
 
 
@@ -349,6 +349,19 @@ Public Class TTChart
 
 #Region "Procedures - Public"
 
+    Public Sub New()
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        ' the drawing code reads ten bar colours and two dual-chart colours, and draws bars
+        ' upward from the bottom (bFlip).
+        ReDim _ChartColors(9)
+        ReDim _DualChartColors(1)
+        oSeriesPaths = New List(Of Rectangle)
+        bFlip = True
+        SetDefaults()
+    End Sub
+
     ' set the current question, or selected participants for which to gather results, 
     ' and populate the chart with the updated data  
     Public Sub PopulateChartData(ByVal oQuestion As ITTQuestion, _
@@ -391,12 +404,12 @@ Public Class TTChart
                 ' AnswerCount entries, and unknown value types keep their previous colour.
                 If Not m_oQuestion.TPQuestionType = eQuestionType.WordCloud Then
                     For i As Integer = 0 To oMCQuestion.AnswerCount - 1
-                        Select Case oMCQuestion.Answers(i).ValueType
-                            Case eValueType.TP_CORRECT
+                        Select Case CObj(oMCQuestion).Answers(i).ValueType
+                            Case eValueType.Correct
                                 ChartColors(i) = _CorrectColor
-                            Case eValueType.TP_INCORRECT
+                            Case eValueType.Incorrect
                                 ChartColors(i) = _IncorrectColor
-                            Case eValueType.TP_NOVALUE
+                            Case eValueType.NoValue
                                 ChartColors(i) = _NoValueColor
                             Case Else
                         End Select
@@ -2033,12 +2046,12 @@ Public Class TTChart
                 mnuFastestResponders.Checked = False
                 mnuPartLeaderBoard.Checked = False
 
-                ' fill-in and questionnaire questions show the table, software-control questions
+                ' short answer and essay questions show the table, software-control questions
                 ' show the no-data label, and every other type shows the chart.
                 If m_oQuestion Is Nothing = False Then
                     ' ok so there's a question
-                    If m_oQuestion.TPQuestionType = eQuestionType.FillInBlank _
-                        OrElse m_oQuestion.TPQuestionType = eQuestionType.Questionnaire Then
+                    If m_oQuestion.TPQuestionType = eQuestionType.ShortAnswer _
+                        OrElse m_oQuestion.TPQuestionType = eQuestionType.Essay Then
                         pnlChartDisplay.Visible = False
                         pnlLeaderBoard.Visible = False
                         pnlFIBDisplay.Visible = True
@@ -2234,21 +2247,21 @@ Public Class TTChart
     ''' </summary>
     Private Sub ToggleCorIncor()
 
-        Dim oMCQuestion As ITTMultiChoiceQuestion
+        Dim oMCQuestion As Object
 
         oMCQuestion = m_oQuestion
 
         If oMCQuestion Is Nothing = False AndAlso Not (oMCQuestion.Answers(iAnswerCorrect - 1) Is Nothing) Then
-            If oMCQuestion.Answers(iAnswerCorrect - 1).ValueType = eValueType.TP_CORRECT Then
-                oMCQuestion.Answers(iAnswerCorrect - 1).ValueType = eValueType.TP_INCORRECT
+            If oMCQuestion.Answers(iAnswerCorrect - 1).ValueType = eValueType.Correct Then
+                oMCQuestion.Answers(iAnswerCorrect - 1).ValueType = eValueType.Incorrect
             Else
-                oMCQuestion.Answers(iAnswerCorrect - 1).ValueType = eValueType.TP_CORRECT
+                oMCQuestion.Answers(iAnswerCorrect - 1).ValueType = eValueType.Correct
             End If
 
             ' unvalued answers become incorrect, so every answer has a value before rescoring.
             For i = 0 To oMCQuestion.AnswerCount - 1
-                If oMCQuestion.Answers(i).ValueType = eValueType.TP_NOVALUE Then
-                    oMCQuestion.Answers(i).ValueType = eValueType.TP_INCORRECT
+                If oMCQuestion.Answers(i).ValueType = eValueType.NoValue Then
+                    oMCQuestion.Answers(i).ValueType = eValueType.Incorrect
                 End If
             Next
 
@@ -2346,7 +2359,7 @@ Public Class TTChart
     End Sub
 
     Private Sub SetAsCorrectToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetAsCorrectToolStripMenuItem.Click
-        Dim oMCQuestion As ITTMultiChoiceQuestion
+        Dim oMCQuestion As Object
 
         If m_oQuestion Is Nothing OrElse CanGraphData(m_oQuestion.TPQuestionType) = False Then
             Exit Sub
@@ -2357,11 +2370,11 @@ Public Class TTChart
         ' marks the answer correct without clearing other correct answers, so a question can end
         ' up with several.
         If Not (oMCQuestion.Answers(iAnswerCorrect - 1) Is Nothing) Then
-            oMCQuestion.Answers(iAnswerCorrect - 1).ValueType = eValueType.TP_CORRECT
+            oMCQuestion.Answers(iAnswerCorrect - 1).ValueType = eValueType.Correct
 
             For i = 0 To oMCQuestion.AnswerCount - 1
-                If oMCQuestion.Answers(i).ValueType = eValueType.TP_NOVALUE Then
-                    oMCQuestion.Answers(i).ValueType = eValueType.TP_INCORRECT
+                If oMCQuestion.Answers(i).ValueType = eValueType.NoValue Then
+                    oMCQuestion.Answers(i).ValueType = eValueType.Incorrect
                 End If
             Next
 
@@ -2461,7 +2474,7 @@ Public Class TTChart
             Exit Sub
         End If
 
-        Dim oMCQuestion As ITTMultiChoiceQuestion
+        Dim oMCQuestion As Object
 
         ' in edit mode either button toggles the clicked bar's answer directly.
         If m_bEditMode Then

@@ -143,11 +143,9 @@ Public Class TTInputBox
 
     Private Sub TPInputBox_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If Not _AllowBlank Then
-            ' Closing is blocked while the value is empty and blanks are not allowed; the form is
-            ' only hidden, which still ends ShowDialog.
+            ' While the value is empty and blanks are not allowed, the close still goes ahead:
+            ' under Mono a modal form that is only hidden leaves the other windows disabled.
             If Me._ValueToReturn = Nothing Or Me._ValueToReturn = "" Then
-                e.Cancel = True
-                Me.Hide()
                 Return
             End If
         End If

@@ -20,6 +20,9 @@ Public Class TTNumericBox
         OnFocusValue = 1
         LastValidValue = 2
         LeaveBlank = 3
+        RestoreToMinimum = 4
+        RevertToPrevious = OnFocusValue
+        NoAction = LeaveBlank
     End Enum
 
     <Description("RevertOnBlank")>

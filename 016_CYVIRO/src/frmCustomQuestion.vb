@@ -63,8 +63,9 @@ Public Class frmCustomQuestion
             Exit Sub
         End If
 
-        DialogResult = Windows.Forms.DialogResult.OK
+        ' Set first: under Mono, setting DialogResult on a modal form raises Closing at once.
         m_bGood = True
+        DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 

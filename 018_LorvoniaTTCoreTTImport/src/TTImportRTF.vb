@@ -16,7 +16,7 @@ Public Class TTImportRTF
         oQuestion.TTProperty(kHTMLTEXT) = Replace(oData.QuestionHTML(I), "<img src=", "<img src=", , , vbTextCompare)
         oQuestion.TTProperty(kRTFFLAG) = "True"
         oQuestion.ScoringInfo.Correct = oData.QuestionPoints(I)
-        oQuestion.ScoringInfo.KeywordValueType = eValueType.Percent
+        oQuestion.ScoringInfo.KeywordValueType = eValueType.Correct
         oQuestion.Standards.Add(New TTStandard("", oData.QuestionStandard(I), ""))
         ' No image list means nothing to attach; an empty list attaches nothing as well.
         If oData.QuestionImages(I) Is Nothing Then
@@ -74,7 +74,7 @@ Public Class TTImportRTF
         Dim oQ As TTQuestion
         Dim j As Integer
 
-        Dim questions As New TTSession(TTSessionType.ExamViewImport)
+        Dim questions As New TTSession(TTSessionType.QuestionList)
         questions.WorkingDirectory = Repository.Repository.WorkingQuestionListPath
 
         ' Each question is handled in its own Try, so one bad question does not stop the rest.
@@ -83,7 +83,7 @@ Public Class TTImportRTF
                 ' Type names are compared upper-cased; an unknown type adds nothing.
                 Select Case UCase(oData.QuestionType(I))
                     Case "SINGLE"
-                        oQ = questions.AddQuestion(eQuestionType.MultipleChoice)
+                        oQ = questions.AddQuestion(eQuestionType.SingleResponse)
                         Dim o As MultiChoiceQuestion = CType(oQ, MultiChoiceQuestion)
                         LoadQuestion(oQ, oData, I)
 
@@ -95,9 +95,9 @@ Public Class TTImportRTF
                             o.AddAnswer("False")
                             Select Case UCase(oData.QuestionCorrectAnswer(I))
                                 Case "T"
-                                    o.Answers(0).ValueType = eValueType.Percent
+                                    o.Answers(0).ValueType = eValueType.Correct
                                 Case "F"
-                                    o.Answers(1).ValueType = eValueType.Percent
+                                    o.Answers(1).ValueType = eValueType.Correct
                             End Select
                         Else
                             For j = 0 To oData.AnswerCount(I) - 1
@@ -109,11 +109,11 @@ Public Class TTImportRTF
                             ' Letter to index: C is 67, minus 65 gives 2, the third answer. A
                             ' letter past the last answer throws and is caught below.
                             j = AscW(UCase(oData.QuestionCorrectAnswer(I))) - 65
-                            o.Answers(j).ValueType = eValueType.Percent
+                            o.Answers(j).ValueType = eValueType.Correct
                         End If
 
                     Case "MULTI"
-                        oQ = questions.AddQuestion(eQuestionType.MultipleChoice)
+                        oQ = questions.AddQuestion(eQuestionType.SingleResponse)
                         Dim o As MultiChoiceQuestion = CType(oQ, MultiChoiceQuestion)
                         LoadQuestion(oQ, oData, I)
 
@@ -131,7 +131,7 @@ Public Class TTImportRTF
                             ' Entries are trimmed, so "A, C" gives indexes 0 and 2; an empty
                             ' entry, as from a trailing comma, makes AscW throw.
                             j = AscW(Trim(as1)) - 65
-                            o.Answers(j).ValueType = eValueType.Percent
+                            o.Answers(j).ValueType = eValueType.Correct
                         Next
                         ' One response allowed per correct letter, e.g. "A, C" allows 2.
                         o.ResponseLimit = aAns.Length
@@ -146,12 +146,12 @@ Public Class TTImportRTF
                         LoadQuestion(oQ, oData, I)
 
                     Case "NUMERIC"
-                        oQ = questions.AddQuestion(eQuestionType.NumericResponse)
+                        oQ = questions.AddQuestion(eQuestionType.Numeric)
                         LoadQuestion(oQ, oData, I)
                         Dim o As NumericResponseQuestion = CType(oQ, NumericResponseQuestion)
-                        o.NumericValueType = NumericResponseValueType.SingleValue
+                        o.NumericValueType = NumericResponseValueType.CorrectOnly
                         ' CDbl throws on non-numeric text, which the per-question handler catches.
-                        o.ScoringInfo.Correct = CDbl(oData.QuestionCorrectAnswer(I))
+                        o.AcceptableValue = CDbl(oData.QuestionCorrectAnswer(I))
 
                 End Select
             Catch ex As Exception

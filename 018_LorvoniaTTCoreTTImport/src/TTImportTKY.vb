@@ -34,7 +34,7 @@ Public Class TTImportTKY
         If (oDoc.GetElementsByTagName("answerkey").Count <> 1) Then Return Nothing
         Dim oNode As XmlNode = oDoc.GetElementsByTagName("answerkey")(0)
         If (oNode.Name <> "answerkey") Then Return Nothing
-        oSession = New TTSession(TTSessionType.workbook)
+        oSession = New TTSession(TTSessionType.TorleVia)
         oSession.Description = GetAttrValue(oNode.Attributes("description"))
 
         ' These become the defaults for every question.
@@ -62,8 +62,8 @@ Public Class TTImportTKY
                 Select Case oQnode.Attributes("type").Value
                     Case "Q"
                         bIsSingle = True
-                        oQuestion = oSession.AddQuestion(eQuestionType.multichoice)
-                        oCounts.AddAccepted(eQuestionType.multichoice)
+                        oQuestion = oSession.AddQuestion(eQuestionType.SingleResponse)
+                        oCounts.AddAccepted(eQuestionType.SingleResponse)
                     Case "U"
                         oQuestion = oSession.AddQuestion(eQuestionType.multiresponse)
                         oCounts.AddAccepted(eQuestionType.multiresponse)
@@ -77,15 +77,15 @@ Public Class TTImportTKY
                         oQuestion = oSession.AddQuestion(eQuestionType.numeric)
                         oCounts.AddAccepted(eQuestionType.numeric)
                     Case "H"
-                        oQuestion = oSession.AddQuestion(eQuestionType.match)
-                        oCounts.AddAccepted(eQuestionType.match)
+                        oQuestion = oSession.AddQuestion(eQuestionType.Matching)
+                        oCounts.AddAccepted(eQuestionType.Matching)
                     Case "T"
-                        oQuestion = oSession.AddQuestion(eQuestionType.multichoice)
-                        oCounts.AddAccepted(eQuestionType.multichoice)
+                        oQuestion = oSession.AddQuestion(eQuestionType.SingleResponse)
+                        oCounts.AddAccepted(eQuestionType.SingleResponse)
                         bIsTrueFalse = True
                     Case Else
                         oQuestion = Nothing
-                        oCounts.AddSkipped(eQuestionType.invalid)
+                        oCounts.AddSkipped(eQuestionType.Unknown)
                 End Select
                 If (oQuestion IsNot Nothing) Then
                     ' Essay questions keep the default for showing results.
@@ -94,14 +94,14 @@ Public Class TTImportTKY
                     ' The text is set after loading, so any text applied while loading is
                     ' overwritten.
                     oQuestion.Text = "Version " & oVersion.Code & " Question " & CStr(iQuestion)
-                    If (oQuestion.BaseQuestionType = eQuestionType.multichoice) Then
+                    If (oQuestion.BaseQuestionType = eQuestionType.SingleResponse) Then
                         Dim oMC As MultiChoiceQuestion = CType(oQuestion, MultiChoiceQuestion)
                         If (oMC.TrueFalse) Then
                             ' When the key marks both True and False correct, neither stays
                             ' marked correct.
                             If (oMC.Answers(0).ValueType = eValueType.correct AndAlso oMC.Answers(1).ValueType = eValueType.correct) Then
-                                oMC.Answers(0).ValueType = eValueType.none
-                                oMC.Answers(1).ValueType = eValueType.none
+                                oMC.Answers(0).ValueType = eValueType.NoValue
+                                oMC.Answers(1).ValueType = eValueType.NoValue
                             End If
                         End If
                     End If
@@ -155,17 +155,17 @@ Public Class TTImportTKY
         Dim iAnswer As Integer
         Select Case LCase(oChild.Name)
             Case "answers"
-                If (oQuestion.BaseQuestionType = eQuestionType.multichoice) Then      'TRUE FALSE But maybe a scale?
+                If (oQuestion.BaseQuestionType = eQuestionType.SingleResponse) Then      'TRUE FALSE But maybe a scale?
                     Dim oMC As MultiChoiceQuestion = CType(oQuestion, MultiChoiceQuestion)
                     ' Answers are reset only when the key lists at least one item. An empty
                     ' answers element leaves every answer as it was added, which is incorrect.
                     ' Match answers default to incorrect, others to none.
                     If (oChild.ChildNodes.Count > 0) Then
                         For x = 0 To oMC.AnswerCount - 1
-                            If (oQuestion.TPQuestionType = eQuestionType.match) Then
+                            If (oQuestion.TPQuestionType = eQuestionType.Matching) Then
                                 oMC.Answers(x).ValueType = eValueType.incorrect
                             Else
-                                oMC.Answers(x).ValueType = eValueType.none
+                                oMC.Answers(x).ValueType = eValueType.NoValue
                             End If
                             oMC.Answers(x).UnsetPoints()
                         Next
@@ -175,15 +175,15 @@ Public Class TTImportTKY
                         iAnswer = -1
                         Dim sAnswer As String = UCase(oAnsItem.InnerText)
                         Select Case sAnswer
-                            Case "TRUE", "T" : iAnswer = 0 : oMC.BulletStyle = eBulletStyle.numeric
-                            Case "FALSE" : iAnswer = 1 : oMC.BulletStyle = eBulletStyle.numeric
+                            Case "TRUE", "T" : iAnswer = 0 : oMC.BulletStyle = eBulletStyle.Normal
+                            Case "FALSE" : iAnswer = 1 : oMC.BulletStyle = eBulletStyle.Normal
                             ' "F" is ambiguous: on a true/false question it means False (index
                             ' 1), otherwise it is the sixth letter (index 5).
                             Case "F"
                                 If (bIsTrueFalse = True) Then
-                                    iAnswer = 1 : oMC.BulletStyle = eBulletStyle.numeric
+                                    iAnswer = 1 : oMC.BulletStyle = eBulletStyle.Normal
                                 Else
-                                    iAnswer = 5 : oMC.BulletStyle = eBulletStyle.alpha
+                                    iAnswer = 5 : oMC.BulletStyle = eBulletStyle.UpperAlpha
                                 End If
                             Case Else
                                 If (sAnswer.Length = 1) Then
@@ -191,13 +191,13 @@ Public Class TTImportTKY
                                         ' Digit keys are 1-based with 0 as the tenth choice,
                                         ' so "1" gives index 0, "9" gives 8 and "0" gives 9.
                                         iAnswer = (CType(sAnswer, Integer) + 9) Mod 10
-                                        oMC.BulletStyle = eBulletStyle.numeric
+                                        oMC.BulletStyle = eBulletStyle.Normal
                                     Else
                                         ' The key text was upper-cased above, so "A" gives 0
                                         ' and "C" gives 2; any other single character yields
                                         ' an index that the range check below may drop.
                                         iAnswer = AscW(sAnswer(0)) - 65
-                                        oMC.BulletStyle = eBulletStyle.alpha
+                                        oMC.BulletStyle = eBulletStyle.UpperAlpha
                                     End If
                                 Else
                                     iAnswer = -1
@@ -206,7 +206,7 @@ Public Class TTImportTKY
                         ' Indices outside the added answers are ignored; for example "K" gives
                         ' 10, which is skipped when only 10 answers exist.
                         If (iAnswer >= 0 AndAlso iAnswer < oMC.AnswerCount) Then
-                            If (oMC.TPQuestionType = eQuestionType.match) Then
+                            If (oMC.TPQuestionType = eQuestionType.Matching) Then
                                 Dim oMQ As MatchingQuestion = CType(oQuestion, MatchingQuestion)
                                 ' The x-th key item sets match x. x advances for every item,
                                 ' including skipped ones, so match positions stay aligned with
@@ -227,7 +227,7 @@ Public Class TTImportTKY
                     ' incorrect.
                     If (oChild.ChildNodes.Count = 2) Then
                         oQuestion.ScoringInfo.KeywordValueType = eValueType.correct
-                        oNR.NumericValueType = NumericResponseValueType.range
+                        oNR.NumericValueType = NumericResponseValueType.RangeOnly
                         Dim oItem As XmlElement = CType(oChild.FirstChild, XmlElement)
                         oNR.MinimumValue = CDbl(oItem.InnerText)
                         oItem = CType(oItem.NextSibling, XmlElement)
@@ -236,7 +236,7 @@ Public Class TTImportTKY
                         ' give an exact value of 3.5.
                         If (oNR.MinimumValue = oNR.MaximumValue) Then
                             oNR.AcceptableValue = oNR.MinimumValue
-                            oNR.NumericValueType = NumericResponseValueType.exact
+                            oNR.NumericValueType = NumericResponseValueType.CorrectOnly
                         End If
                     Else
                         oQuestion.ScoringInfo.KeywordValueType = eValueType.incorrect
@@ -336,7 +336,7 @@ Public Class TTImportTKY
                                 sResp = Me.GetAnswerIndex(sResp)
                         End Select
                         oResponse = oQuestion.AddResponse(sID, sResp, ModifiedDate)
-                    ElseIf (oQuestion.BaseQuestionType = eQuestionType.multichoice) Then
+                    ElseIf (oQuestion.BaseQuestionType = eQuestionType.SingleResponse) Then
                         oResponse = oQuestion.AddResponse(sID, Me.GetAnswerIndex(oResp.InnerText), ModifiedDate)
                     Else
                         oResponse = oQuestion.AddResponse(sID, oResp.InnerText, ModifiedDate)
@@ -390,7 +390,7 @@ Public Class TTImportTKY
             oQT.AddAnswer("True", eValueType.incorrect)
             oQT.AddAnswer("False", eValueType.incorrect)
             oQT.TrueFalse = True
-        ElseIf (oNode.Attributes("maxresponse") Is Nothing AndAlso oQuestion.BaseQuestionType = eQuestionType.multichoice) Then
+        ElseIf (oNode.Attributes("maxresponse") Is Nothing AndAlso oQuestion.BaseQuestionType = eQuestionType.SingleResponse) Then
             'this is rare but has happened. If a maxresponse isn't defined we should add 10 possible answers
             'inline with TPExam.
             Dim oMC As MultiChoiceQuestion = CType(oQuestion, MultiChoiceQuestion)

@@ -47,7 +47,7 @@ Public Class TTImportTKZ
         If oSessionNode.Name <> "session" Then
             Return Nothing
         End If
-        oSession = New TTSession(TTSessionType.TS400)
+        oSession = New TTSession(TTSessionType.TorleVia)
 
         'handles if session is loaded by id
         Dim sSessionID As String = GetAttrValue(oSessionNode.Attributes("id"))
@@ -120,17 +120,17 @@ Public Class TTImportTKZ
                             Select Case sQType
                                 Case "Q"
                                     bIsSingle = True
-                                    oQuestion = oSession.AddQuestion(eQuestionType.MultiChoice)
-                                    oCounts.AddAccepted(eQuestionType.MultiChoice)
+                                    oQuestion = oSession.AddQuestion(eQuestionType.SingleResponse)
+                                    oCounts.AddAccepted(eQuestionType.SingleResponse)
                                 Case "U"
-                                    oQuestion = oSession.AddQuestion(eQuestionType.Clicker)
-                                    oCounts.AddAccepted(eQuestionType.Clicker)
+                                    oQuestion = oSession.AddQuestion(eQuestionType.MultiResponse)
+                                    oCounts.AddAccepted(eQuestionType.MultiResponse)
                                 Case "E"
                                     oQuestion = oSession.AddQuestion(eQuestionType.Essay)
                                     oCounts.AddAccepted(eQuestionType.Essay)
                                 Case "F"
-                                    oQuestion = oSession.AddQuestion(eQuestionType.FillInBlank)
-                                    oCounts.AddAccepted(eQuestionType.FillInBlank)
+                                    oQuestion = oSession.AddQuestion(eQuestionType.ShortAnswer)
+                                    oCounts.AddAccepted(eQuestionType.ShortAnswer)
                                 Case "N"
                                     oQuestion = oSession.AddQuestion(eQuestionType.Numeric)
                                     oCounts.AddAccepted(eQuestionType.Numeric)
@@ -138,8 +138,8 @@ Public Class TTImportTKZ
                                     oQuestion = oSession.AddQuestion(eQuestionType.Matching)
                                     oCounts.AddAccepted(eQuestionType.Matching)
                                 Case "T"
-                                    oQuestion = oSession.AddQuestion(eQuestionType.MultiChoice)
-                                    oCounts.AddAccepted(eQuestionType.MultiChoice)
+                                    oQuestion = oSession.AddQuestion(eQuestionType.SingleResponse)
+                                    oCounts.AddAccepted(eQuestionType.SingleResponse)
                                     bIsTrueFalse = True
                                 Case Else
                                     oQuestion = Nothing
@@ -150,7 +150,7 @@ Public Class TTImportTKZ
                                 If oQuestion.TPQuestionType <> eQuestionType.Essay Then oQuestion.ShowResults = True
                                 LoadQuestion(oChild)
                                 oQuestion.Text = "Version " & oVersion.Code & " Question " & iQuestion
-                                If oQuestion.BaseQuestionType = eQuestionType.MultiChoice Then
+                                If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                                     Dim oMC As MultiChoiceQuestion = CType(oQuestion, MultiChoiceQuestion)
                                     ' A true/false question with both answers marked correct has
                                     ' both set back to incorrect.
@@ -186,9 +186,9 @@ Public Class TTImportTKZ
                         If oSession.Responder(sPartID) IsNot Nothing Then
                             oSession.Responder(sPartID).DeviceTestIndex = CInt(oChild.InnerText)
                             If bProvisional Then
-                                oSession.Responder(sPartID).TestState = TTResponder.eTestState.InProcess
+                                oSession.Responder(sPartID).TestState = TTResponder.eTestState.Provisional
                             Else
-                                oSession.Responder(sPartID).TestState = TTResponder.eTestState.Complete
+                                oSession.Responder(sPartID).TestState = TTResponder.eTestState.Finalized
                             End If
                         End If
                     Next
@@ -256,16 +256,16 @@ Public Class TTImportTKZ
     Protected Sub LoadQuestionChild(ByVal oChild As XmlNode)
         Select Case LCase(oChild.Name)
             Case "answers"
-                If oQuestion.BaseQuestionType = eQuestionType.MultiChoice Then
+                If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                     Dim oMC As MultiChoiceQuestion = CType(oQuestion, MultiChoiceQuestion)
                     Dim iID As Integer
                     If oChild.ChildNodes.Count > 0 Then
                         ' Before the key is applied, every answer is reset: matching answers to
-                        ' Clicker, others to Incorrect, with points unset. This happens only when
+                        ' NoValue, others to Incorrect, with points unset. This happens only when
                         ' the key has entries.
                         For i As Integer = 0 To oMC.AnswerCount - 1
                             If oQuestion.TPQuestionType = eQuestionType.Matching Then
-                                oMC.Answers(i).ValueType = eValueType.Clicker
+                                oMC.Answers(i).ValueType = eValueType.NoValue
                             Else
                                 oMC.Answers(i).ValueType = eValueType.Incorrect
                             End If
@@ -284,17 +284,17 @@ Public Class TTImportTKZ
                             ' and otherwise means letter F, index 5.
                             Case "TRUE", "T"
                                 iIndex = 0
-                                oMC.BulletStyle = eBulletStyle.Numbers
+                                oMC.BulletStyle = eBulletStyle.Normal
                             Case "FALSE"
                                 iIndex = 1
-                                oMC.BulletStyle = eBulletStyle.Numbers
+                                oMC.BulletStyle = eBulletStyle.Normal
                             Case "F"
                                 If bIsTrueFalse Then
                                     iIndex = 1
-                                    oMC.BulletStyle = eBulletStyle.Numbers
+                                    oMC.BulletStyle = eBulletStyle.Normal
                                 Else
                                     iIndex = 5
-                                    oMC.BulletStyle = eBulletStyle.Letters
+                                    oMC.BulletStyle = eBulletStyle.UpperAlpha
                                 End If
                             Case Else
                                 If sVal.Length = 1 Then
@@ -302,12 +302,12 @@ Public Class TTImportTKZ
                                         ' Digit keys are 1-based with 0 as the tenth, so "1" gives
                                         ' index 0 and "0" gives index 9.
                                         iIndex = ((CInt(sVal) + 9) Mod 10)
-                                        oMC.BulletStyle = eBulletStyle.Numbers
+                                        oMC.BulletStyle = eBulletStyle.Normal
                                     Else
                                         ' Letter keys give a 0-based index, so "A" gives 0 and "C"
                                         ' gives 2.
                                         iIndex = AscW(sVal(0)) - AscW("A")
-                                        oMC.BulletStyle = eBulletStyle.Letters
+                                        oMC.BulletStyle = eBulletStyle.UpperAlpha
                                     End If
                                 Else
                                     ' Multi-character values get -1 and are skipped below.
@@ -334,7 +334,7 @@ Public Class TTImportTKZ
                     ' count means the question has no value.
                     If oChild.ChildNodes.Count = 2 Then
                         oQuestion.ScoringInfo.KeywordValueType = eValueType.Correct
-                        oNumResponse.NumericValueType = NumericResponseValueType.Range
+                        oNumResponse.NumericValueType = NumericResponseValueType.RangeOnly
 
                         Dim oElement As XmlElement = oChild.FirstChild
                         oNumResponse.MinimumValue = CDbl(oElement.InnerText)
@@ -345,20 +345,20 @@ Public Class TTImportTKZ
                         ' Equal bounds, such as 3 and 3, become a single acceptable value of 3.
                         If oNumResponse.MinimumValue = oNumResponse.MaximumValue Then
                             oNumResponse.AcceptableValue = oNumResponse.MinimumValue
-                            oNumResponse.NumericValueType = NumericResponseValueType.InvalueValue
+                            oNumResponse.NumericValueType = NumericResponseValueType.CorrectOnly
                         End If
                     Else
-                        oQuestion.ScoringInfo.KeywordValueType = eValueType.Clicker
-                        oNumResponse.NumericValueType = NumericResponseValueType.Clicker
+                        oQuestion.ScoringInfo.KeywordValueType = eValueType.NoValue
+                        oNumResponse.NumericValueType = NumericResponseValueType.None
                     End If
-                ElseIf oQuestion.TPQuestionType = eQuestionType.FillInBlank Then
+                ElseIf oQuestion.TPQuestionType = eQuestionType.ShortAnswer Then
                     Dim oFITBResponse As ShortAnswerQuestion = CType(oQuestion, ShortAnswerQuestion)
                     ' Any keyword child makes the question scored as correct. No children leaves
                     ' it without a value.
                     If oChild.ChildNodes.Count > 0 Then
                         oQuestion.ScoringInfo.KeywordValueType = eValueType.Correct
                     Else
-                        oQuestion.ScoringInfo.KeywordValueType = eValueType.Clicker
+                        oQuestion.ScoringInfo.KeywordValueType = eValueType.NoValue
                     End If
                     For Each oChild2 As XmlElement In oChild.ChildNodes
                         oFITBResponse.AddKeyword(oChild2.InnerText)
@@ -367,17 +367,17 @@ Public Class TTImportTKZ
             ' The value attribute decides how keyword matches score. "incorrect" is treated the
             ' same as "no value".
             Case "keywords"
-                If oQuestion.TPQuestionType = eQuestionType.Numeric OrElse oQuestion.TPQuestionType = eQuestionType.FillInBlank Then
+                If oQuestion.TPQuestionType = eQuestionType.Numeric OrElse oQuestion.TPQuestionType = eQuestionType.ShortAnswer Then
                     Dim v As String = oChild.Attributes("value").InnerText
                     Select Case v.ToLower
                         Case "no value", ""
-                            oQuestion.ScoringInfo.KeywordValueType = eValueType.Clicker
+                            oQuestion.ScoringInfo.KeywordValueType = eValueType.NoValue
                             oQuestion.ScoringInfo.KeywordValue = 0
                         Case "correct"
                             oQuestion.ScoringInfo.KeywordValueType = eValueType.Correct
                             oQuestion.ScoringInfo.KeywordValue = oQuestion.ScoringInfo.Correct
                         Case "incorrect"
-                            oQuestion.ScoringInfo.KeywordValueType = eValueType.Clicker
+                            oQuestion.ScoringInfo.KeywordValueType = eValueType.NoValue
                             oQuestion.ScoringInfo.KeywordValue = 0
                         Case Else
                             ' A number sets both the keyword value and the correct points, so
@@ -390,7 +390,7 @@ Public Class TTImportTKZ
                     ' The inner text is a semicolon list, for example "red;blue", and replaces any
                     ' keywords or answers already set.
                     If oChild.InnerText IsNot Nothing AndAlso oChild.InnerText <> "" Then
-                        If oQuestion.BaseQuestionType = eQuestionType.FillInBlank Then
+                        If oQuestion.BaseQuestionType = eQuestionType.ShortAnswer Then
                             Dim oFITBResponse As ShortAnswerQuestion = CType(oQuestion, ShortAnswerQuestion)
                             Dim keywords() As String = Split(oChild.InnerText, ";")
                             oFITBResponse.SetKeywords(keywords)
@@ -452,7 +452,7 @@ Public Class TTImportTKZ
 
                         ' Multiple-choice responses are converted from letters to digits. Other
                         ' types keep the raw text.
-                        If oQuestion.BaseQuestionType = eQuestionType.MultiChoice Then
+                        If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                             oRe = oQuestion.AddResponse(sID, GetAnswerIndex(orChild.InnerText), ModifiedDate)
                         Else
                             oRe = oQuestion.AddResponse(sID, orChild.InnerText, ModifiedDate)
@@ -518,7 +518,7 @@ Public Class TTImportTKZ
         Else
             ' Multiple-choice questions without maxresponse get 10 answers. The response limit
             ' becomes 10 unless the question is single-answer.
-            If oNode.Attributes("maxresponse") Is Nothing AndAlso oQuestion.BaseQuestionType = eQuestionType.MultiChoice Then
+            If oNode.Attributes("maxresponse") Is Nothing AndAlso oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
 
                 Dim oMC As MultiChoiceQuestion = CType(oQuestion, MultiChoiceQuestion)
                 For i As Integer = 1 To 10
@@ -555,7 +555,7 @@ Public Class TTImportTKZ
             If oPartList.LongName.EndsWith(".tpp") Then
                 oPartList.LongName = oPartList.LongName.Remove(oPartList.Name.LastIndexOf(".")) & ".tpl"
             End If
-            oPartList.Name = oPartList.Name.Substring(oPartList.Name.LastIndexOf("\") + 1)
+            oPartList.Name = oPartList.Name.Substring(oPartList.Name.LastIndexOfAny("\/".ToCharArray()) + 1)
             oPartList.Name = oPartList.Name.Remove(oPartList.Name.LastIndexOf("."))
         Catch ex As Exception
             oPartList.Name = ""

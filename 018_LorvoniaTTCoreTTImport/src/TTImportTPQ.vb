@@ -18,7 +18,7 @@ Public Class TTImportTPQ
         If oDoc.GetElementsByTagName("slides").Count <> 1 Then Return Nothing
         Dim oQList As XmlNode = oDoc.GetElementsByTagName("slides").Item(0)
         If oQList.Name <> "slides" Then Return Nothing
-        oSession = New TTSession(TTSessionType.TRF)
+        oSession = New TTSession(TTSessionType.QuestionList)
         For Each oNode As XmlNode In oQList.ChildNodes
             Select Case oNode.Name
                 Case "slide"
@@ -27,11 +27,11 @@ Public Class TTImportTPQ
                     ' response and essay. Any other code leaves oQuestion Nothing.
                     Select Case oNode.Attributes("type").Value
                         Case "Q" 'Multiple Choice
-                            oQuestion = oSession.AddQuestion(eQuestionType.MultipleChoice)
+                            oQuestion = oSession.AddQuestion(eQuestionType.SingleResponse)
                         Case "F" 'Short Answer
                             oQuestion = oSession.AddQuestion(eQuestionType.ShortAnswer)
                         Case "N" 'Numeric Response
-                            oQuestion = oSession.AddQuestion(eQuestionType.NumericResponse)
+                            oQuestion = oSession.AddQuestion(eQuestionType.Numeric)
                         Case "E" 'Essay
                             oQuestion = oSession.AddQuestion(eQuestionType.Essay)
                     End Select
@@ -41,7 +41,7 @@ Public Class TTImportTPQ
                     ' This must run after the question is loaded, because team and demo are
                     ' read there. For team or group assignment questions, any per-answer
                     ' points and correct or incorrect marks from the file are cleared.
-                    If oQuestion.BaseQuestionType = eQuestionType.MultipleChoice Then
+                    If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                         Dim oMC As MultiChoiceQuestion = oQuestion
                         If oMC.Team OrElse oMC.GroupAssignment Then
                             For Each oAnswer As TTAnswer In oMC.Answers
@@ -62,24 +62,24 @@ Public Class TTImportTPQ
         If oDoc.GetElementsByTagName("questions").Count <> 1 Then Return Nothing
         Dim oQList As XmlNode = oDoc.GetElementsByTagName("questions").Item(0)
         If oQList.Name <> "questions" Then Return Nothing
-        oSession = New TTSession(TTSessionType.TRF)
+        oSession = New TTSession(TTSessionType.QuestionList)
         For Each oNode As XmlNode In oQList.ChildNodes
             Select Case oNode.Name
                 Case "question"
                     oQuestion = Nothing
                     Select Case oNode.Attributes("type").Value
                         Case "Q" 'Multiple Choice
-                            oQuestion = oSession.AddQuestion(eQuestionType.MultipleChoice)
+                            oQuestion = oSession.AddQuestion(eQuestionType.SingleResponse)
                         Case "F" 'Short Answer
                             oQuestion = oSession.AddQuestion(eQuestionType.ShortAnswer)
                         Case "N" 'Numeric Response
-                            oQuestion = oSession.AddQuestion(eQuestionType.NumericResponse)
+                            oQuestion = oSession.AddQuestion(eQuestionType.Numeric)
                         Case "E" 'Essay
                             oQuestion = oSession.AddQuestion(eQuestionType.Essay)
                     End Select
                     If oQuestion.TPQuestionType <> eQuestionType.Essay Then oQuestion.ShowResults = True
                     LoadQuestionFromSession(oNode)
-                    If oQuestion.BaseQuestionType = eQuestionType.MultipleChoice Then
+                    If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                         Dim oMC As MultiChoiceQuestion = oQuestion
                         If oMC.Team OrElse oMC.GroupAssignment Then
                             For Each oAnswer As TTAnswer In oMC.Answers
@@ -125,12 +125,12 @@ Public Class TTImportTPQ
             Case "multiresponse"
                 ' The response limit and duplicate setting apply only to multiple choice.
                 ' These attributes are ignored for other types.
-                If oQuestion.BaseQuestionType = eQuestionType.MultipleChoice Then
+                If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                     Dim oQ As MultiChoiceQuestion = oQuestion
                     oQ.ResponseLimit = CInt(oAttr.Value)
                 End If
             Case "allowduplicates"
-                If oQuestion.BaseQuestionType = eQuestionType.MultipleChoice Then
+                If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                     Dim oQ As MultiChoiceQuestion = oQuestion
                     oQ.AllowDuplicates = ReadBoolean(oAttr.Value)
                 End If
@@ -169,7 +169,7 @@ Public Class TTImportTPQ
                     End Try
                 Next
             Case "answers"
-                If oQuestion.BaseQuestionType = eQuestionType.MultipleChoice Then
+                If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                     Dim oQ As MultiChoiceQuestion = oQuestion
                     ' Each child is cast to XmlElement and must carry a "value" attribute.
                     For Each oAns As XmlElement In oChild.ChildNodes
@@ -212,7 +212,7 @@ Public Class TTImportTPQ
                             oSA.ScoringInfo.Correct = iValue
                         End If
                     Next
-                ElseIf oQuestion.BaseQuestionType = eQuestionType.NumericResponse Then
+                ElseIf oQuestion.BaseQuestionType = eQuestionType.Numeric Then
                     Dim oNR As NumericResponseQuestion = oQuestion
                     ' bMin records an "acceptable" element and bMax records a "min" or "max"
                     ' element. The question's value type is built from these two flags.
@@ -243,16 +243,16 @@ Public Class TTImportTPQ
                             oNR.ScoringInfo.Correct = dCorrectValue
                         End If
                     Next
-                    ' acceptable only gives Acceptable, acceptable plus min or max gives
-                    ' AcceptableAndRange, min or max only gives Range, and neither gives All.
+                    ' acceptable only gives CorrectOnly, acceptable plus min or max gives
+                    ' CorrectAndRange, min or max only gives RangeOnly, and neither gives None.
                     If bMin And Not bMax Then
-                        oNR.NumericValueType = NumericResponseValueType.Acceptable
+                        oNR.NumericValueType = NumericResponseValueType.CorrectOnly
                     ElseIf bMin And bMax Then
-                        oNR.NumericValueType = NumericResponseValueType.AcceptableAndRange
+                        oNR.NumericValueType = NumericResponseValueType.CorrectAndRange
                     ElseIf bMax Then
-                        oNR.NumericValueType = NumericResponseValueType.Range
+                        oNR.NumericValueType = NumericResponseValueType.RangeOnly
                     Else
-                        oNR.NumericValueType = NumericResponseValueType.All
+                        oNR.NumericValueType = NumericResponseValueType.None
                     End If
                 End If
         End Select
@@ -296,12 +296,12 @@ Public Class TTImportTPQ
             Case "picture"
                 oQuestion.Picture = ReadBoolean(oAttr.Value)
             Case "multiresponse"
-                If oQuestion.BaseQuestionType = eQuestionType.MultipleChoice Then
+                If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                     Dim oQ As MultiChoiceQuestion = oQuestion
                     oQ.ResponseLimit = CInt(oAttr.Value)
                 End If
             Case "allowduplicates"
-                If oQuestion.BaseQuestionType = eQuestionType.MultipleChoice Then
+                If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                     Dim oQ As MultiChoiceQuestion = oQuestion
                     oQ.AllowDuplicates = ReadBoolean(oAttr.Value)
                 End If
@@ -363,7 +363,7 @@ Public Class TTImportTPQ
                     End Try
                 Next
             Case "answers"
-                If oQuestion.BaseQuestionType = eQuestionType.MultipleChoice Then
+                If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                     Dim oQ As MultiChoiceQuestion = oQuestion
                     For Each oAns As XmlElement In oChild.ChildNodes
                         ' Each answer is parsed on its own. A bad answer is skipped without
@@ -410,7 +410,7 @@ Public Class TTImportTPQ
                         Catch ex As Exception
                         End Try
                     Next
-                ElseIf oQuestion.BaseQuestionType = eQuestionType.NumericResponse Then
+                ElseIf oQuestion.BaseQuestionType = eQuestionType.Numeric Then
                     Dim oNR As NumericResponseQuestion = oQuestion
                     Dim bMin As Boolean = False
                     Dim bMax As Boolean = False
@@ -436,13 +436,13 @@ Public Class TTImportTPQ
                         End If
                     Next
                     If bMin And Not bMax Then
-                        oNR.NumericValueType = NumericResponseValueType.Acceptable
+                        oNR.NumericValueType = NumericResponseValueType.CorrectOnly
                     ElseIf bMin And bMax Then
-                        oNR.NumericValueType = NumericResponseValueType.AcceptableAndRange
+                        oNR.NumericValueType = NumericResponseValueType.CorrectAndRange
                     ElseIf bMax Then
-                        oNR.NumericValueType = NumericResponseValueType.Range
+                        oNR.NumericValueType = NumericResponseValueType.RangeOnly
                     Else
-                        oNR.NumericValueType = NumericResponseValueType.All
+                        oNR.NumericValueType = NumericResponseValueType.None
                     End If
                 End If
         End Select

@@ -50,7 +50,7 @@ Public Class TTImportTPZ
         End If
 
         ' creating new session
-        oSession = New TTSession(TTSessionType.UNKNOWN_NEW)
+        oSession = New TTSession(TTSessionType.Unknown)
         Dim sSessionID As String = Common.GetAttrValue(oSessNode.Attributes("id"))
         ' A missing or empty id gets a fresh Guid, while a malformed id throws.
         If sSessionID Is Nothing OrElse sSessionID = "" Then
@@ -118,17 +118,17 @@ Public Class TTImportTPZ
                                 Else
                                     ' Create new TTQuestion object and set visible, scored, and source
                                     If QuestionNodes.Attributes("multiresponse") Is Nothing OrElse QuestionNodes.Attributes("multiresponse").Value = 1 Then
-                                        oQuestion = oSession.AddQuestion(eQuestionType.MultipleChoiceSingle)
-                                        oCounts.AddAccepted(eQuestionType.MultipleChoiceSingle)
+                                        oQuestion = oSession.AddQuestion(eQuestionType.SingleResponse)
+                                        oCounts.AddAccepted(eQuestionType.SingleResponse)
                                     Else
-                                        oQuestion = oSession.AddQuestion(eQuestionType.MultipleChoiceMulti)
-                                        oCounts.AddAccepted(eQuestionType.MultipleChoiceMulti)
+                                        oQuestion = oSession.AddQuestion(eQuestionType.MultiResponse)
+                                        oCounts.AddAccepted(eQuestionType.MultiResponse)
                                     End If
                                 End If
 
                             Case "E" ' Survey question
-                                oQuestion = oSession.AddQuestion(eQuestionType.Survey)
-                                oCounts.AddAccepted(eQuestionType.Survey)
+                                oQuestion = oSession.AddQuestion(eQuestionType.Essay)
+                                oCounts.AddAccepted(eQuestionType.Essay)
 
                             Case "M" ' Moment to moment question
                                 oQuestion = oSession.AddQuestion(eQuestionType.M2M)
@@ -137,16 +137,16 @@ Public Class TTImportTPZ
                             Case "F"
                                 ' NumericResponse question
                                 If QuestionNodes.Attributes("numericresponse") IsNot Nothing AndAlso QuestionNodes.Attributes("numericresponse").Value IsNot Nothing AndAlso QuestionNodes.Attributes("numericresponse").Value = "True" Then
-                                    oQuestion = oSession.AddQuestion(eQuestionType.NumericResponse)
-                                    oCounts.AddAccepted(eQuestionType.NumericResponse)
+                                    oQuestion = oSession.AddQuestion(eQuestionType.Numeric)
+                                    oCounts.AddAccepted(eQuestionType.Numeric)
                                 Else
-                                    oQuestion = oSession.AddQuestion(eQuestionType.FillInTheBlank)
-                                    oCounts.AddAccepted(eQuestionType.FillInTheBlank)
+                                    oQuestion = oSession.AddQuestion(eQuestionType.ShortAnswer)
+                                    oCounts.AddAccepted(eQuestionType.ShortAnswer)
                                 End If
 
                             Case "H"
-                                oQuestion = oSession.AddQuestion(eQuestionType.TrueFalse)
-                                oCounts.AddAccepted(eQuestionType.TrueFalse)
+                                oQuestion = oSession.AddQuestion(eQuestionType.SingleResponse)
+                                oCounts.AddAccepted(eQuestionType.SingleResponse)
 
                             Case Else
                                 oQuestion = Nothing
@@ -167,11 +167,11 @@ Public Class TTImportTPZ
                             If oQuestion.Anonymous = True Then
                                 oQuestion.MakeAnonymous()
                             End If
-                            If oQuestion.TPQuestionType <> eQuestionType.Survey Then
+                            If oQuestion.TPQuestionType <> eQuestionType.Essay Then
                                 oQuestion.ShowResults = True
                             End If
                             ' Set Team and Demographics to false for multichoice
-                            If oQuestion.BaseQuestionType = eQuestionType.MultipleChoiceSingle Then
+                            If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                                 Dim MCQuestion As MultiChoiceQuestion = oQuestion
                                 If MCQuestion.Team OrElse MCQuestion.GroupAssignment Then
                                     ' unscore all the choices
@@ -225,7 +225,7 @@ Public Class TTImportTPZ
                 Dim oAnswer As TTAnswer
                 Dim oMCQuestion As MultiChoiceQuestion
                 Dim dValue As Double
-                If oQuestion.BaseQuestionType = eQuestionType.MultipleChoiceSingle Then
+                If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                     oMCQuestion = oQuestion
                     For Each oElement In oChild.ChildNodes
                         oMCQuestion.AddAnswer(oElement.GetElementsByTagName("text").Item(0).InnerText)
@@ -275,7 +275,7 @@ Public Class TTImportTPZ
                 End If
 
             Case "keywords"
-                If oQuestion.TPQuestionType = eQuestionType.NumericResponse OrElse oQuestion.TPQuestionType = eQuestionType.FillInTheBlank Then
+                If oQuestion.TPQuestionType = eQuestionType.Numeric OrElse oQuestion.TPQuestionType = eQuestionType.ShortAnswer Then
                     Dim sKeyArray() As String
                     Dim sKeyValue As String
                     Dim dKeyValue As Double
@@ -308,13 +308,13 @@ Public Class TTImportTPZ
                     End Select
                     'Set the keyword answers
                     If oChild.InnerText IsNot Nothing AndAlso oChild.InnerText <> "" Then
-                        If oQuestion.BaseQuestionType = eQuestionType.FillInTheBlank Then
+                        If oQuestion.BaseQuestionType = eQuestionType.ShortAnswer Then
                             oSAQuestion = oQuestion
                             ' Keywords are separated by semicolons, and empty entries are kept:
                             ' "a;;b" yields three entries.
                             sKeyArray = Split(oChild.InnerText, ";")
                             oSAQuestion.SetKeywords(sKeyArray)
-                        ElseIf oQuestion.BaseQuestionType = eQuestionType.NumericResponse Then
+                        ElseIf oQuestion.BaseQuestionType = eQuestionType.Numeric Then
                             oNRQuestion = oQuestion
                             sKeyArray = Split(oChild.InnerText, ";")
                             oNRQuestion.SetAnswers(sKeyArray)
@@ -418,7 +418,7 @@ Public Class TTImportTPZ
                         sID = oResponseChild.Attributes("id").Value
                         sResp = oResponseChild.InnerText ' the response
                         Dim oTTResponse As TTResponse
-                        If oQuestion.TPQuestionType = eQuestionType.MultipleChoiceMulti OrElse oQuestion.TPQuestionType = eQuestionType.PriorityRanking Then
+                        If oQuestion.TPQuestionType = eQuestionType.MultiResponse OrElse oQuestion.TPQuestionType = eQuestionType.PriorityRanking Then
                             ' Multi-response and priority-ranking responses are stored reversed,
                             ' so "ABC" is passed on as "CBA".
                             sResp = StrReverse(sResp)
@@ -522,24 +522,24 @@ Public Class TTImportTPZ
                 oQuestion.CountdownTimer = True
 
             Case "multiresponse"
-                If oQuestion.BaseQuestionType = eQuestionType.MultipleChoiceSingle Then
+                If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                     ' Allow for multiple responses (Weight is stored in the attribute)
                     oMCQuestion = oQuestion
                     oMCQuestion.ResponseLimit = CInt(oAttr.Value)
                 End If
 
             Case "zerobased"
-                If oQuestion.BaseQuestionType = eQuestionType.MultipleChoiceSingle Then
+                If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                     oMCQuestion = oQuestion
                     If Common.ReadBoolean(oAttr.Value) Then
-                        oMCQuestion.BulletStyle = eBulletStyle.NUMBERZEROBASED
+                        oMCQuestion.BulletStyle = eBulletStyle.Zero
                     Else
-                        oMCQuestion.BulletStyle = eBulletStyle.NUMBERONEBASED
+                        oMCQuestion.BulletStyle = eBulletStyle.Normal
                     End If
                 End If
 
             Case "allowduplicates"
-                If oQuestion.BaseQuestionType = eQuestionType.MultipleChoiceSingle Then
+                If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                     oMCQuestion = oQuestion
                     oMCQuestion.AllowDuplicates = Common.ReadBoolean(oAttr.Value)
                 End If
@@ -583,7 +583,7 @@ Public Class TTImportTPZ
             If oPartList.LongName.EndsWith(".tpp") Then
                 oPartList.LongName = oPartList.LongName.Remove(oPartList.Name.LastIndexOf(".")) & ".tpl"
             End If
-            oPartList.Name = oPartList.Name.Substring(oPartList.Name.LastIndexOf("\") + 1)
+            oPartList.Name = oPartList.Name.Substring(oPartList.Name.LastIndexOfAny("\/".ToCharArray()) + 1)
             oPartList.Name = oPartList.Name.Remove(oPartList.Name.LastIndexOf("."))
 
         Catch ex As Exception

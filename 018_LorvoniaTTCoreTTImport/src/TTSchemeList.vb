@@ -66,10 +66,9 @@ Public Class TTSchemeList
 #Region "Public Functions"
 
     Public Function LoadSchemes(Optional ByVal schemeLoadType As eSchemeLoadType = eSchemeLoadType.Both) As Boolean
-        ' Cuts the assembly path at its last backslash, e.g. C:\App\Tool.dll gives
-        ' C:\App\Resources\Schemes.
+        ' The assembly's folder, e.g. C:\App\Tool.dll gives C:\App\Resources\Schemes.
         Dim schemesDirectoryPath As String = _
-                                            System.Reflection.Assembly.GetExecutingAssembly().Location.Substring(0, System.Reflection.Assembly.GetExecutingAssembly().Location.LastIndexOf("\")) _
+                                            Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location) _
                                                + "\Resources\Schemes"
 
         Try

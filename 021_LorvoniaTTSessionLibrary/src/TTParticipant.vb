@@ -1035,6 +1035,13 @@ Public Class TTParticipant
         End Set
     End Property
 
+    ''' <summary>
+    ''' Sets the value of the header named Key, as the Header(Key) property does.
+    ''' </summary>
+    Public Sub SetHeader(ByVal Key As String, ByVal Value As String)
+        Header(Key) = Value
+    End Sub
+
     Public Property Header(ByVal Key As String) _
         As String
         Get
