@@ -12,6 +12,6 @@ for proj in $(dotnet sln DraleZa.sln list | tr '\\' / | grep '^tests/'); do
   name=$(basename "${proj%.*}")
   if [ -n "${TT_BUILD_DIR:-}" ]; then out="$TT_BUILD_DIR/bin/$name/Debug/net48"; else out="$(dirname "$proj")/bin/Debug/net48"; fi
   echo "== $name"
-  (cd "$out" && timeout 1200 xvfb-run -a mono "$runner" "$name.dll" -noshadow -noappdomain) || fail=1
+  (cd "$out" && timeout 1200 xvfb-run -a mono "$runner" "$name.dll" -noshadow -noappdomain -parallel none) || fail=1
 done
 exit $fail

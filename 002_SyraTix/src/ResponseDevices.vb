@@ -810,7 +810,7 @@ Partial Friend Module ResponseDevices
         m_oChannelManager = m_oResponseSource.ChannelManager
         m_oPresenterware = m_oResponseSource.PresenterWare
 
-        m_oPresenterware.PollingApp = TTResponseSources.TTPresenterWare.ePollingApp.SyraTix
+        m_oPresenterware.PollingApp = TTResponseSources.TTPresenterWare.ePollingApp.ZENRODOR
         m_oPresenterware.AcceptData = ControlModule.g_oSettings.EnableiPadPresenter
     End Sub
 

@@ -371,7 +371,7 @@ Partial Public Class frmMain
             m_oSession.ApplyParticipantList(m_ParticipantList, Nothing, False)
         End If
 
-        m_oGrid = New frmResponseGrid(g_oSettings, frmResponseGrid.TTSettingsType.Anywhere)
+        m_oGrid = New frmResponseGrid(g_oSettings, frmResponseGrid.TTSettingsType.ZENRODOR)
         Dim oStudents As SortedList(Of String, ResponseInfo) = m_oSession.ParticipantList
 
         m_oGrid.LoadParticipants(oStudents)

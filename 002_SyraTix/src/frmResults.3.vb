@@ -22,7 +22,7 @@ Partial Public Class frmResults
                 ' are filled from the top results further down.
                 If Not (m_oQuestion.TPQuestionType = eQuestionType.Word Or m_oQuestion.TPQuestionType = eQuestionType.Numeric) Then
 
-                    If (m_Settings.AWChartLabelFormat = ITTChartSettings.LabelFormat.Data) Then
+                    If (m_Settings.AWChartLabelFormat = ITTChartSettings.LabelFormat.Bullets) Then
                         ' With the Data label format, multiple choice, multiple response and
                         ' true/false bars are labelled by bullet position, one per result, instead
                         ' of by answer text.
@@ -104,13 +104,13 @@ Partial Public Class frmResults
             Me.Text = ReplaceSpecialChars(DisplayString(My.Resources.Main.ResultsFor, sTemp))
 
             Select Case m_Settings.AWChartValueFormat
-                Case ITTChartSettings.DataValueFormat.ResponseCount
+                Case ITTChartSettings.DataValueFormat.AbsCount
                     AbsoluteCountToolStripMenuItem.Checked = True
-                Case ITTChartSettings.DataValueFormat.Percent_NoPlaces
+                Case ITTChartSettings.DataValueFormat.Per0Dec
                     PercentageNoDecimalPlacesToolStripMenuItem.Checked = True
-                Case ITTChartSettings.DataValueFormat.Percent_OnePlace
+                Case ITTChartSettings.DataValueFormat.Per1Dec
                     PercentageOneDecimalPlaceToolStripMenuItem.Checked = True
-                Case ITTChartSettings.DataValueFormat.Percent_TwoPlaces
+                Case ITTChartSettings.DataValueFormat.Per2Dec
                     PercentageTwoDecimalPlacesToolStripMenuItem.Checked = True
 
             End Select
@@ -276,7 +276,7 @@ Partial Public Class frmResults
             Next
         Else
             Select Case m_Settings.AWChartValueFormat
-                Case TTChart.ITTChartSettings.DataValueFormat.ResponseCount
+                Case TTChart.ITTChartSettings.DataValueFormat.AbsCount
                     ' Labels are padded to the width of the largest count. For example, with a max
                     ' of 125, a count of 7 becomes "  7".
                     Dim intMaxValueLength As Integer = CInt(dElementMaxValue).ToString().Length
@@ -288,16 +288,16 @@ Partial Public Class frmResults
                     ' Any other format leaves padding and places at 0, so labels round to 0% or
                     ' 100%.
                     Select Case m_Settings.AWChartValueFormat
-                        Case TTChart.ITTChartSettings.DataValueFormat.Percent_NoPlaces
+                        Case TTChart.ITTChartSettings.DataValueFormat.Per0Dec
                             iSpacingRequired = 3  '100%
                             ' The fraction is rounded before it is multiplied by 100. For example,
                             ' 1/3 becomes 0.33 and then 33, and with three places it becomes 0.333
                             ' and then 33.3.
                             iNumOfDecimalPlaces = 2
-                        Case TTChart.ITTChartSettings.DataValueFormat.Percent_OnePlace
+                        Case TTChart.ITTChartSettings.DataValueFormat.Per1Dec
                             iSpacingRequired = 5  '100.0%
                             iNumOfDecimalPlaces = 3
-                        Case TTChart.ITTChartSettings.DataValueFormat.Percent_TwoPlaces
+                        Case TTChart.ITTChartSettings.DataValueFormat.Per2Dec
                             iSpacingRequired = 6  '100.00%
                             iNumOfDecimalPlaces = 4
                     End Select

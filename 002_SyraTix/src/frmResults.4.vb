@@ -83,7 +83,7 @@ Partial Public Class frmResults
         b3DChart = False
 
         ' Only eVBarChart selects the 3D drawing path.
-        If m_Settings.AWChartType = TTChart.ITTChartSettings.TTChartType.eVBarChart Then
+        If m_Settings.AWChartType = TTChart.ITTChartSettings.TTChartType.Chart3D Then
             b3DChart = True
         End If
 
@@ -404,13 +404,13 @@ Partial Public Class frmResults
         '################################################################################################################################
         'May need to alter with new settings object
         Select Case m_Settings.AWChartValueFormat
-            Case TTChart.ITTChartSettings.DataValueFormat.ePercentage
+            Case TTChart.ITTChartSettings.DataValueFormat.Per0Dec
                 szUnitSize = e.Graphics.MeasureString(sSpacer, oAWFont)
-            Case TTChart.ITTChartSettings.DataValueFormat.eNumber
+            Case TTChart.ITTChartSettings.DataValueFormat.AbsCount
                 szUnitSize = e.Graphics.MeasureString(sSpacer, oAWFont)
-            Case TTChart.ITTChartSettings.DataValueFormat.eDecimalPlace1
+            Case TTChart.ITTChartSettings.DataValueFormat.Per1Dec
                 szUnitSize = e.Graphics.MeasureString(sSpacer, oAWFont)
-            Case TTChart.ITTChartSettings.DataValueFormat.eDecimalPlace2
+            Case TTChart.ITTChartSettings.DataValueFormat.Per2Dec
                 szUnitSize = e.Graphics.MeasureString(sSpacer, oAWFont)
         End Select
         ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -425,22 +425,22 @@ Partial Public Class frmResults
         nPerspectiveHeight = ((nBarClusterWidth + xTranslationForAngle(nPerspectiveAngle, nPerspectiveWidth)) / 2) - (nLabelLength / 2)
 
         If b3DChart = True Then
-            If m_Settings.AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.ePercentage Then
+            If m_Settings.AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.Per0Dec Then
                 nPerspectiveHeight = nPerspectiveHeight - 5
             End If
         Else
-            If m_Settings.AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.ePercentage Then
+            If m_Settings.AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.Per0Dec Then
                 nPerspectiveHeight = nPerspectiveHeight - 10
             Else
-                If m_Settings.AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.eNumber Then
+                If m_Settings.AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.AbsCount Then
                     nPerspectiveHeight = nPerspectiveHeight - 15
                 Else
-                    If m_Settings.AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.eDecimalPlace1 Then
+                    If m_Settings.AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.Per1Dec Then
                         If Common.m_bRightToLeft = True Then
                             nPerspectiveHeight = nPerspectiveHeight - 10
                         End If
                     Else
-                        If m_Settings.AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.eDecimalPlace2 Then
+                        If m_Settings.AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.Per2Dec Then
                             nPerspectiveHeight = nPerspectiveHeight - 15
                         End If
                     End If
@@ -470,7 +470,7 @@ Partial Public Class frmResults
 
         'Begin Secondary performance questions usage of the Ratio
         If nAxis > 0 Then
-            If m_Settings.AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.ePercentage Then
+            If m_Settings.AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.Per0Dec Then
                 nNewRatio = nChartHeight / nAxis
                 nNewRatio2 = nChartHeight / nAxis
             Else

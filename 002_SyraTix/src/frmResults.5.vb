@@ -71,7 +71,7 @@ Partial Public Class frmResults
 
         ' The Bar chart type is the one drawn with a 3D depth face; every other type is drawn
         ' flat.
-        If m_Settings.AWChartType = ITTChartSettings.TTChartType.Bar Then bUse3DEffect = True
+        If m_Settings.AWChartType = ITTChartSettings.TTChartType.Chart3D Then bUse3DEffect = True
 
         Dim bDrawLabels As Boolean = True
         bDrawOutLine = True
@@ -98,7 +98,7 @@ Partial Public Class frmResults
             Next
         Else
             Select Case m_Settings.AWChartValueFormat
-                Case ITTChartSettings.DataValueFormat.RawData
+                Case ITTChartSettings.DataValueFormat.AbsCount
 
                     ' Each raw count is left-padded with spaces to the digit count of the largest,
                     ' so the values of one chart share a width. Example: a maximum of 120 turns 7
@@ -116,7 +116,7 @@ Partial Public Class frmResults
                         End If
                     Next
 
-                Case ITTChartSettings.DataValueFormat.IntegerValue
+                Case ITTChartSettings.DataValueFormat.Per0Dec
                     For I As Integer = 0 To m_oElements.Length - 1
                         If m_oDivisor = 0 Then
                             mElementCategories(I) = "  " & 0
@@ -136,7 +136,7 @@ Partial Public Class frmResults
                     Next
 
 
-                Case ITTChartSettings.DataValueFormat.OneDecimalPointPercentValue
+                Case ITTChartSettings.DataValueFormat.Per1Dec
 
                     For I As Integer = 0 To m_oElements.Length - 1
                         If m_oDivisor = 0 Then
@@ -161,7 +161,7 @@ Partial Public Class frmResults
                         mElementCategories(I) = mElementCategories(I) & "%"
                     Next
 
-                Case ITTChartSettings.DataValueFormat.TwoDecimalPointPercentValue
+                Case ITTChartSettings.DataValueFormat.Per2Dec
                     For I As Integer = 0 To m_oElements.Length - 1
                         If m_oDivisor = 0 Then
                             dPercent = 0
@@ -443,13 +443,13 @@ Partial Public Class frmResults
 
         ' Available height is no longer available for the max label height.
         Select Case m_Settings.AWChartValueFormat
-            Case ITTChartSettings.DataValueFormat.RawData
+            Case ITTChartSettings.DataValueFormat.AbsCount
                 oTempSize = e.Graphics.MeasureString(strLongestText, DataLabelsFont)
-            Case ITTChartSettings.DataValueFormat.IntegerValue
+            Case ITTChartSettings.DataValueFormat.Per0Dec
                 oTempSize = e.Graphics.MeasureString(strLongestText, DataLabelsFont)
-            Case ITTChartSettings.DataValueFormat.OneDecimalPointPercentValue
+            Case ITTChartSettings.DataValueFormat.Per1Dec
                 oTempSize = e.Graphics.MeasureString(strLongestText, DataLabelsFont)
-            Case ITTChartSettings.DataValueFormat.TwoDecimalPointPercentValue
+            Case ITTChartSettings.DataValueFormat.Per2Dec
                 oTempSize = e.Graphics.MeasureString(strLongestText, DataLabelsFont)
         End Select
         dWidth = oTempSize.Width
@@ -464,24 +464,24 @@ Partial Public Class frmResults
         If bUse3DEffect Then
             ' Make certain that the number appear centered in the bar.
             Select Case m_Settings.AWChartValueFormat
-                Case ITTChartSettings.DataValueFormat.RawData
+                Case ITTChartSettings.DataValueFormat.AbsCount
                     dStringTranslation = (dStringTranslation - 5)
-                Case ITTChartSettings.DataValueFormat.IntegerValue
-                Case ITTChartSettings.DataValueFormat.OneDecimalPointPercentValue
-                Case ITTChartSettings.DataValueFormat.TwoDecimalPointPercentValue
+                Case ITTChartSettings.DataValueFormat.Per0Dec
+                Case ITTChartSettings.DataValueFormat.Per1Dec
+                Case ITTChartSettings.DataValueFormat.Per2Dec
             End Select
         Else
             ' Make certain that the number appear centered in the bar.
             Select Case m_Settings.AWChartValueFormat
-                Case ITTChartSettings.DataValueFormat.RawData
+                Case ITTChartSettings.DataValueFormat.AbsCount
                     dStringTranslation = (dStringTranslation - 10)
-                Case ITTChartSettings.DataValueFormat.IntegerValue
+                Case ITTChartSettings.DataValueFormat.Per0Dec
                     dStringTranslation = (dStringTranslation - 15)
-                Case ITTChartSettings.DataValueFormat.OneDecimalPointPercentValue
+                Case ITTChartSettings.DataValueFormat.Per1Dec
                     If m_bRightToLeft Then
                         dStringTranslation = (dStringTranslation - 10)
                     End If
-                Case ITTChartSettings.DataValueFormat.TwoDecimalPointPercentValue
+                Case ITTChartSettings.DataValueFormat.Per2Dec
                     dStringTranslation = (dStringTranslation - 15)
             End Select
         End If

@@ -125,9 +125,9 @@ Public Class AnswerView
         If cQuestion.IsGraded Then
             ' In a graded question a new answer starts as incorrect. In an ungraded one it starts
             ' as neutral.
-            oAnswer = cQuestion.AddAnswer("", Lorvonia.TTSessionLibrary.eValueType.evtNegative)
+            oAnswer = cQuestion.AddAnswer("", Lorvonia.TTSessionLibrary.eValueType.Incorrect)
         Else
-            oAnswer = cQuestion.AddAnswer("", Lorvonia.TTSessionLibrary.eValueType.evtNeutral)
+            oAnswer = cQuestion.AddAnswer("", Lorvonia.TTSessionLibrary.eValueType.NoValue)
         End If
 
         If oAnswer Is Nothing Then Return False
@@ -192,29 +192,29 @@ Public Class AnswerView
         ' In a graded question a neutral answer turns every positive answer neutral. A positive
         ' answer turns every neutral one negative. A negative answer changes nothing, but the
         ' change is still reported.
-        If oAnswer.ValueType = Lorvonia.TTSessionLibrary.eValueType.evtNeutral Then
+        If oAnswer.ValueType = Lorvonia.TTSessionLibrary.eValueType.NoValue Then
             If _Question.IsGraded Then
                 Dim index As Integer
                 Dim oOtherAnswer As Lorvonia.TTSessionLibrary.TTAnswer
                 For index = 0 To _Question.AnswerCount - 1
                     oOtherAnswer = _Question.Answers(index)
-                    If oOtherAnswer.ValueType = Lorvonia.TTSessionLibrary.eValueType.evtPositive Then
-                        oOtherAnswer.ValueType = Lorvonia.TTSessionLibrary.eValueType.evtNeutral
+                    If oOtherAnswer.ValueType = Lorvonia.TTSessionLibrary.eValueType.Correct Then
+                        oOtherAnswer.ValueType = Lorvonia.TTSessionLibrary.eValueType.NoValue
                     End If
                 Next index
                 UpdateQuestion()
             End If
-        ElseIf oAnswer.ValueType = Lorvonia.TTSessionLibrary.eValueType.evtPositive Then
+        ElseIf oAnswer.ValueType = Lorvonia.TTSessionLibrary.eValueType.Correct Then
             Dim index As Integer
             Dim oOtherAnswer As Lorvonia.TTSessionLibrary.TTAnswer
             For index = 0 To _Question.AnswerCount - 1
                 oOtherAnswer = _Question.Answers(index)
-                If oOtherAnswer.ValueType = Lorvonia.TTSessionLibrary.eValueType.evtNeutral Then
-                    oOtherAnswer.ValueType = Lorvonia.TTSessionLibrary.eValueType.evtNegative
+                If oOtherAnswer.ValueType = Lorvonia.TTSessionLibrary.eValueType.NoValue Then
+                    oOtherAnswer.ValueType = Lorvonia.TTSessionLibrary.eValueType.Incorrect
                 End If
             Next index
             UpdateQuestion()
-        ElseIf oAnswer.ValueType = Lorvonia.TTSessionLibrary.eValueType.evtNegative Then
+        ElseIf oAnswer.ValueType = Lorvonia.TTSessionLibrary.eValueType.Incorrect Then
         End If
 
         RaiseEvent AnswersChanged(_Question)
@@ -420,7 +420,7 @@ Public Class AnswerView
 
     Public Sub ResetAnswers()
         For Each oItem As AnswerViewItem In oAnswerViewItems
-            If oItem.Answer.ValueType = Lorvonia.TTSessionLibrary.eValueType.evtPositive Then
+            If oItem.Answer.ValueType = Lorvonia.TTSessionLibrary.eValueType.Correct Then
                 oItem.cboAnsValue.SelectedIndex = 2
             End If
         Next

@@ -63,7 +63,7 @@ Partial Class AnswerViewItem
         '
         Me.txtPoints.AllowDecimal = True
         Me.txtPoints.AllowNoValue = True
-        Me.txtPoints.BlankAction = CYVIRO.TTNumericBox.RevertType.None
+        Me.txtPoints.BlankAction = CYVIRO.TTNumericBox.RevertType.LeaveBlank
         Me.txtPoints.Location = New System.Drawing.Point(422, 8)
         Me.txtPoints.Maximum = 10000
         Me.txtPoints.MaxLength = 8

@@ -216,9 +216,9 @@ Public Class AnswerViewItem
         Select Case oAnswer.Question.BulletStyle
             ' Every style except Numbers indexes a ten-entry table, so _Index must be 0 to 9 for
             ' those styles or the lookup throws.
-            Case eBulletStyle.Numbers
+            Case eBulletStyle.Zero
                 sBullet = _Index
-            Case eBulletStyle.None
+            Case eBulletStyle.Normal
                 sBullet = kBulletNormal(_Index)
             Case eBulletStyle.LowerRoman
                 sBullet = kBulletLowerRoman(_Index)

@@ -140,7 +140,7 @@ Public Class TTQuestionList : Inherits UserControl
         Clear()
         oQuestionList = oList
 
-        For iMarker = 1 To oQuestionList.QuestionCount
+        For iMarker = 1 To oQuestionList.Questions.Count
             oQuestion = CType(oQuestionList.Question(iMarker - 1), ITTQuestion)
             oItem = lstViewQuestions.Items.Add(iMarker & ".")
             oItem.Tag = oQuestion
@@ -160,7 +160,7 @@ Public Class TTQuestionList : Inherits UserControl
 
         Next
 
-        If oQuestionList.QuestionListType = TTSessionType.EvaluationSession Then
+        If oQuestionList.QuestionListType = ITTQuestionList.eQuestionListType.Session Then
             msAddTo.Visible = True
             mnuAddTo.Visible = True
 
@@ -177,7 +177,7 @@ Public Class TTQuestionList : Inherits UserControl
                 mnuAddTo.DropDown.Items.Add(oMenuItem)
                 AddHandler oMenuItem.Click, AddressOf mnuAddToClick
             Next
-        ElseIf oQuestionList.QuestionListType = TTSessionType.TestSession Then
+        ElseIf oQuestionList.QuestionListType = ITTQuestionList.eQuestionListType.Version Then
             msAddTo.Visible = False
             mnuAddTo.Visible = False
         End If
@@ -602,7 +602,7 @@ Public Class TTQuestionList : Inherits UserControl
     ''' This holds copied questions inside the control, not on the system clipboard. It survives
     ''' later Populate calls.
     ''' </summary>
-    Private oCopySession As New TTSession(TTSessionType.QuestionListSession)
+    Private oCopySession As New TTSession(TTSessionType.QuestionList)
 
     Private Sub CopyQuestions()
         Dim iMarker As Integer

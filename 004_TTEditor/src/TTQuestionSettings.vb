@@ -284,7 +284,7 @@ Public Class TTQuestionSettings
         Dim oMCQuestion As MultiChoiceQuestion
         For Each oQuestion As Lorvonia.TTSessionLibrary.ITTQuestion In oQuestions
             ' Questions that are not multiple choice are skipped and raise no DataChanged.
-            If oQuestion.Base.BaseQuestionType = eQuestionType.MultiChoice Then
+            If oQuestion.Base.BaseQuestionType = eQuestionType.SingleResponse Then
                 oMCQuestion = DirectCast(oQuestion.Base, MultiChoiceQuestion)
                 oMCQuestion.ResponseLimit = value
                 RaiseEvent DataChanged(oQuestion)
@@ -296,7 +296,7 @@ Public Class TTQuestionSettings
     Public Sub SetAllowDuplicates(ByVal value As Boolean)
         Dim oMCQuestion As MultiChoiceQuestion
         For Each oQuestion As Lorvonia.TTSessionLibrary.ITTQuestion In oQuestions
-            If oQuestion.Base.BaseQuestionType = eQuestionType.MultiChoice Then
+            If oQuestion.Base.BaseQuestionType = eQuestionType.SingleResponse Then
                 oMCQuestion = DirectCast(oQuestion.Base, MultiChoiceQuestion)
                 oMCQuestion.AllowDuplicates = value
                 RaiseEvent DataChanged(oQuestion)
@@ -369,8 +369,8 @@ Public Class TTQuestionSettings
             ' values as mixed.
             Dim oQuestion As TTQuestion = oQuestions(0).Base
             If oQuestion.BaseQuestionType = eQuestionType.ShortAnswer OrElse _
-              oQuestion.BaseQuestionType = eQuestionType.FillInBlank OrElse _
-              (oQuestion.BaseQuestionType = eQuestionType.MultiChoice _
+              oQuestion.BaseQuestionType = eQuestionType.ShortAnswer OrElse _
+              (oQuestion.BaseQuestionType = eQuestionType.SingleResponse _
               AndAlso oQuestion.TPQuestionType <> eQuestionType.PriorityRanking) Then
 
 
@@ -385,7 +385,7 @@ Public Class TTQuestionSettings
                 pnlExlude.BringToFront()
             End If
 
-            If oQuestion.BaseQuestionType = eQuestionType.MultiChoice Then
+            If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                 oMCQuestion = DirectCast(oQuestion, MultiChoiceQuestion)
 
                 pnlMultiChoice.Enabled = False
@@ -415,17 +415,17 @@ Public Class TTQuestionSettings
             For iIndex As Integer = 0 To oQuestions.Count - 1
 
                 If oQuestions(iIndex).TPQuestionType = eQuestionType.ShortAnswer Or _
-                  oQuestions(iIndex).TPQuestionType = eQuestionType.FillInBlank Then
+                  oQuestions(iIndex).TPQuestionType = eQuestionType.ShortAnswer Then
                     pnlShortAnswer.Visible = True
                     bHasShortAnswer = True
 
-                ElseIf Me.oQuestions(iIndex).TPQuestionType = eQuestionType.TrueFalse Then
+                ElseIf TypeOf Me.oQuestions(iIndex).Base Is MultiChoiceQuestion AndAlso DirectCast(Me.oQuestions(iIndex).Base, MultiChoiceQuestion).TrueFalse Then
                     bHasShortAnswer = True
                     bHasTF = True
                 End If
             Next
 
-            If oQuestion.TPQuestionType = eQuestionType.M2M OrElse oQuestion.TPQuestionType = eQuestionType.Poll2 Then
+            If oQuestion.TPQuestionType = eQuestionType.M2M OrElse oQuestion.TPQuestionType = eQuestionType.M2MLegacy Then
                 pnlM2M.Visible = True
 
                 pnlM2M.BringToFront()
@@ -434,7 +434,7 @@ Public Class TTQuestionSettings
                 pnlM2M.Enabled = False
             End If
 
-            If oQuestion.BaseQuestionType = eQuestionType.MultiChoice Then
+            If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
 
                 chkDemographic.Enabled = True
                 chkUseCAIndicator.Enabled = True
@@ -466,7 +466,7 @@ Public Class TTQuestionSettings
                 chkUseCAIndicator.Enabled = False
             End If
 
-            If oQuestion.TPQuestionType = eQuestionType.TrueFalse Then
+            If TypeOf oQuestion Is MultiChoiceQuestion AndAlso DirectCast(oQuestion, MultiChoiceQuestion).TrueFalse Then
                 lblCorrectValue.Enabled = False
                 lblIncorrectValue.Enabled = False
                 txtCorrectValue.Enabled = False
@@ -495,12 +495,12 @@ Public Class TTQuestionSettings
                 oQuestion = oQuestions(iIndex)
                 ' oMCQuestion keeps pointing at the last multiple-choice question seen, so the
                 ' checks below for a multiple-choice question compare against that question.
-                If oQuestion.BaseQuestionType = eQuestionType.MultiChoice Then oMCQuestion = DirectCast(oQuestion, MultiChoiceQuestion)
+                If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then oMCQuestion = DirectCast(oQuestion, MultiChoiceQuestion)
 
                 ' When the first question is not multiple choice, the first multiple-choice
                 ' question found later fills the multiple-choice controls instead.
                 If bHasMC = False Then
-                    If oQuestion.BaseQuestionType = eQuestionType.MultiChoice Then
+                    If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
 
                         chkDemographic.Enabled = True
                         chkUseCAIndicator.Enabled = True
@@ -530,7 +530,7 @@ Public Class TTQuestionSettings
                 End If
 
                 'Correct Settings
-                If oQuestion.TPQuestionType <> eQuestionType.TrueFalse Then
+                If Not (TypeOf oQuestion Is MultiChoiceQuestion AndAlso DirectCast(oQuestion, MultiChoiceQuestion).TrueFalse) Then
                     lblCorrectValue.Enabled = True
                     lblIncorrectValue.Enabled = True
                     txtCorrectValue.Enabled = True
@@ -559,7 +559,7 @@ Public Class TTQuestionSettings
                     End If
                 End If
 
-                If oQuestion.BaseQuestionType = eQuestionType.MultiChoice Then
+                If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                     If cmbNumResponses.SelectedIndex <> oMCQuestion.ResponseLimit - 1 Then
                         ' A blank selection marks differing response limits; the
                         ' SelectedIndexChanged handler ignores -1, so nothing is written until the
@@ -577,7 +577,7 @@ Public Class TTQuestionSettings
                 End If
 
                 'GroupAssignment
-                If oQuestion.BaseQuestionType = eQuestionType.MultiChoice Then
+                If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                     If oQuestion.Team = False Then
                         chkDemographic.Enabled = True
                         If chkDemographic.CheckState <> CheckState.Indeterminate Then
@@ -589,7 +589,7 @@ Public Class TTQuestionSettings
                 End If
 
                 'UseCorrectAnswerIndicator
-                If oQuestion.BaseQuestionType = eQuestionType.MultiChoice Then
+                If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
 
                     chkUseCAIndicator.Enabled = True
 
@@ -759,17 +759,17 @@ Public Class TTQuestionSettings
     Private Sub btnExclude_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExclude.Click
         ' Only the first selected question is changed. For multiple choice, every answer is set to
         ' Exclude and loses its points; other types mark their keyword scoring as Exclude.
-        If oQuestions(0).Base.BaseQuestionType = eQuestionType.MultiChoice Then
+        If oQuestions(0).Base.BaseQuestionType = eQuestionType.SingleResponse Then
             Dim oMulti As ITTMultiChoiceQuestion = DirectCast(oQuestions(0), ITTMultiChoiceQuestion)
             Dim oAnswer As TTAnswer
             For i As Integer = 0 To oMulti.AnswerCount - 1
                 oAnswer = oMulti.Answers(i)
-                oAnswer.ValueType = eValueType.Exclude
+                oAnswer.ValueType = eValueType.NoValue
                 oAnswer.UnsetPoints()
             Next
             RaiseEvent DataChanged(oMulti)
         Else
-            oQuestions(0).ScoringInfo.KeywordValueType = eValueType.Exclude
+            oQuestions(0).ScoringInfo.KeywordValueType = eValueType.NoValue
             RaiseEvent DataChanged(oQuestions(0))
 
         End If

@@ -138,7 +138,7 @@ Public Class TTQuestionViewer
         ' Single response, multi response and priority ranking all share the multiple choice base
         ' type and are refreshed together here.
         Select Case oQuestion.Base.BaseQuestionType
-            Case eQuestionType.MultipleChoice
+            Case eQuestionType.SingleResponse
                 RefreshMultiChoice()
             Case Else
                 Select Case oQuestion.TPQuestionType
@@ -148,7 +148,7 @@ Public Class TTQuestionViewer
                         ' question class, so it is swapped for its Base first.
                         oQuestion = oQuestion.Base
                         UpdateFIB()
-                    Case eQuestionType.NumericResponse
+                    Case eQuestionType.Numeric
                         lblQuestionType.Text = "Numeric Response"
                         oQuestion = oQuestion.Base
                         UpdateNumericResponse()
@@ -214,24 +214,24 @@ Public Class TTQuestionViewer
             Case eQuestionType.MultiResponse
                 lblQuestionType.Text = "Multi Response"
                 UpdateMultiChoice()
-            Case eQuestionType.PriorityRank
+            Case eQuestionType.PriorityRanking
                 lblQuestionType.Text = "Priority Ranking"
                 UpdateMultiChoice()
             Case eQuestionType.ShortAnswer
                 lblQuestionType.Text = "Short Answer"
                 oQuestion = oQuestion.Base
                 UpdateFIB()
-            Case eQuestionType.NumericResponse
+            Case eQuestionType.Numeric
                 lblQuestionType.Text = "Numeric Response"
                 oQuestion = oQuestion.Base
                 UpdateNumericResponse()
             Case eQuestionType.Matching
                 lblQuestionType.Text = "Matching"
                 UpdateUnsupported()
-            Case eQuestionType.MomentToMomentCustom
+            Case eQuestionType.M2M
                 lblQuestionType.Text = "Moment to Moment"
                 UpdateUnsupported()
-            Case eQuestionType.MomentToMomentLorvonia
+            Case eQuestionType.M2MLegacy
                 lblQuestionType.Text = "Moment to Moment (Legacy)"
                 UpdateUnsupported()
             Case eQuestionType.Essay
@@ -286,9 +286,9 @@ Public Class TTQuestionViewer
             ' The two resource strings match the combo items added in FillValueCombos. Selecting
             ' one raises SelectedIndexChanged, which writes the same value type back into
             ' ScoringInfo.
-            If oQuestion.ScoringInfo.KeywordValueType = eValueType.HasNoValue Then
+            If oQuestion.ScoringInfo.KeywordValueType = eValueType.NoValue Then
                 cboKeywordVal.Text = My.Resources.NoValueText
-            ElseIf oQuestion.ScoringInfo.KeywordValueType = eValueType.IsCorrect Then
+            ElseIf oQuestion.ScoringInfo.KeywordValueType = eValueType.Correct Then
                 cboKeywordVal.Text = My.Resources.CorrectText
             Else
                 cboKeywordVal.Text = oQuestion.ScoringInfo.KeywordValue
@@ -311,15 +311,15 @@ Public Class TTQuestionViewer
         Try
             ' A blank box means that part of the answer is off. The LostFocus handlers read Text =
             ' "" that way when they switch the value type.
-            If oNumRespQuestion.NumericValueType = NumericResponseValueType.Exact Then
+            If oNumRespQuestion.NumericValueType = NumericResponseValueType.CorrectOnly Then
                 txtAcceptableVal.Text = oNumRespQuestion.AcceptableValue
                 txtMinVal.Text = ""
                 txtMaxVal.Text = ""
-            ElseIf oNumRespQuestion.NumericValueType = NumericResponseValueType.Range Then
+            ElseIf oNumRespQuestion.NumericValueType = NumericResponseValueType.RangeOnly Then
                 txtAcceptableVal.Text = ""
                 txtMinVal.Text = oNumRespQuestion.MinimumValue
                 txtMaxVal.Text = oNumRespQuestion.MaximumValue
-            ElseIf oNumRespQuestion.NumericValueType = NumericResponseValueType.ExactAndRange Then
+            ElseIf oNumRespQuestion.NumericValueType = NumericResponseValueType.CorrectAndRange Then
                 txtAcceptableVal.Text = oNumRespQuestion.AcceptableValue
                 txtMinVal.Text = oNumRespQuestion.MinimumValue
                 txtMaxVal.Text = oNumRespQuestion.MaximumValue
@@ -329,10 +329,10 @@ Public Class TTQuestionViewer
                 txtMaxVal.Text = ""
             End If
 
-            If oNumRespQuestion.ScoringInfo.KeywordValueType = eValueType.HasNoValue Then
+            If oNumRespQuestion.ScoringInfo.KeywordValueType = eValueType.NoValue Then
                 cboNumRespAnsVal.SelectedItem = My.Resources.NoValueText
                 cboNumRespAnsVal.Text = My.Resources.NoValueText
-            ElseIf oNumRespQuestion.ScoringInfo.KeywordValueType = eValueType.IsCorrect Then
+            ElseIf oNumRespQuestion.ScoringInfo.KeywordValueType = eValueType.Correct Then
                 cboNumRespAnsVal.SelectedItem = My.Resources.CorrectText
                 cboNumRespAnsVal.Text = My.Resources.CorrectText
             Else
@@ -371,7 +371,7 @@ Public Class TTQuestionViewer
 
         ' Priority ranking never uses advanced scoring. Unchecking raises CheckedChanged, which
         ' also hides Clear Points.
-        If oMultiChoiceQuestion.Base.TPQuestionType = eQuestionType.PriorityRank Then
+        If oMultiChoiceQuestion.Base.TPQuestionType = eQuestionType.PriorityRanking Then
             avAnswers.ScoringLocked = True
             chkAdvancedScoring.Checked = False
             chkAdvancedScoring.Visible = False
@@ -481,10 +481,10 @@ Public Class TTQuestionViewer
         If txtAcceptableVal.Text = "" Then
             oNumRespQuestion.AcceptableValue = 0
             Select Case oNumRespQuestion.NumericValueType
-                Case NumericResponseValueType.ExactAndRange
-                    oNumRespQuestion.NumericValueType = NumericResponseValueType.Range
-                Case NumericResponseValueType.Exact
-                    oNumRespQuestion.NumericValueType = NumericResponseValueType.NoRange
+                Case NumericResponseValueType.CorrectAndRange
+                    oNumRespQuestion.NumericValueType = NumericResponseValueType.RangeOnly
+                Case NumericResponseValueType.CorrectOnly
+                    oNumRespQuestion.NumericValueType = NumericResponseValueType.None
             End Select
         Else
             oNumRespQuestion.AcceptableValue = txtAcceptableVal.Value
@@ -502,10 +502,10 @@ Public Class TTQuestionViewer
             End If
 
             Select Case oNumRespQuestion.NumericValueType
-                Case NumericResponseValueType.Range
-                    oNumRespQuestion.NumericValueType = NumericResponseValueType.ExactAndRange
-                Case NumericResponseValueType.NoRange
-                    oNumRespQuestion.NumericValueType = NumericResponseValueType.Exact
+                Case NumericResponseValueType.RangeOnly
+                    oNumRespQuestion.NumericValueType = NumericResponseValueType.CorrectAndRange
+                Case NumericResponseValueType.None
+                    oNumRespQuestion.NumericValueType = NumericResponseValueType.CorrectOnly
             End Select
 
             RaiseEvent DataChanged(oQuestion)
@@ -523,10 +523,10 @@ Public Class TTQuestionViewer
             oNumRespQuestion.MaximumValue = 0
             oNumRespQuestion.MinimumValue = 0
             Select Case oNumRespQuestion.NumericValueType
-                Case NumericResponseValueType.ExactAndRange
-                    oNumRespQuestion.NumericValueType = NumericResponseValueType.Exact
-                Case NumericResponseValueType.Range
-                    oNumRespQuestion.NumericValueType = NumericResponseValueType.NoRange
+                Case NumericResponseValueType.CorrectAndRange
+                    oNumRespQuestion.NumericValueType = NumericResponseValueType.CorrectOnly
+                Case NumericResponseValueType.RangeOnly
+                    oNumRespQuestion.NumericValueType = NumericResponseValueType.None
             End Select
         Else
             oNumRespQuestion.MaximumValue = txtMaxVal.Value
@@ -544,10 +544,10 @@ Public Class TTQuestionViewer
             End If
             txtMinVal.Text = oNumRespQuestion.MinimumValue.ToString
             Select Case oNumRespQuestion.NumericValueType
-                Case NumericResponseValueType.NoRange
-                    oNumRespQuestion.NumericValueType = NumericResponseValueType.Range
-                Case NumericResponseValueType.Exact
-                    oNumRespQuestion.NumericValueType = NumericResponseValueType.ExactAndRange
+                Case NumericResponseValueType.None
+                    oNumRespQuestion.NumericValueType = NumericResponseValueType.RangeOnly
+                Case NumericResponseValueType.CorrectOnly
+                    oNumRespQuestion.NumericValueType = NumericResponseValueType.CorrectAndRange
             End Select
             RaiseEvent DataChanged(oQuestion)
         End If
@@ -563,10 +563,10 @@ Public Class TTQuestionViewer
             oNumRespQuestion.MaximumValue = 0
             oNumRespQuestion.MinimumValue = 0
             Select Case oNumRespQuestion.NumericValueType
-                Case NumericResponseValueType.ExactAndRange
-                    oNumRespQuestion.NumericValueType = NumericResponseValueType.Exact
-                Case NumericResponseValueType.Range
-                    oNumRespQuestion.NumericValueType = NumericResponseValueType.NoRange
+                Case NumericResponseValueType.CorrectAndRange
+                    oNumRespQuestion.NumericValueType = NumericResponseValueType.CorrectOnly
+                Case NumericResponseValueType.RangeOnly
+                    oNumRespQuestion.NumericValueType = NumericResponseValueType.None
             End Select
         Else
             oNumRespQuestion.MinimumValue = txtMinVal.Value
@@ -584,10 +584,10 @@ Public Class TTQuestionViewer
             End If
             txtMaxVal.Text = oNumRespQuestion.MaximumValue.ToString
             Select Case oNumRespQuestion.NumericValueType
-                Case NumericResponseValueType.NoRange
-                    oNumRespQuestion.NumericValueType = NumericResponseValueType.Range
-                Case NumericResponseValueType.Exact
-                    oNumRespQuestion.NumericValueType = NumericResponseValueType.ExactAndRange
+                Case NumericResponseValueType.None
+                    oNumRespQuestion.NumericValueType = NumericResponseValueType.RangeOnly
+                Case NumericResponseValueType.CorrectOnly
+                    oNumRespQuestion.NumericValueType = NumericResponseValueType.CorrectAndRange
             End Select
             RaiseEvent DataChanged(oQuestion)
         End If
@@ -632,9 +632,9 @@ Public Class TTQuestionViewer
 
         Select Case cboKeywordVal.SelectedIndex
             Case 0
-                oQuestion.ScoringInfo.KeywordValueType = eValueType.IsCorrect
+                oQuestion.ScoringInfo.KeywordValueType = eValueType.Correct
             Case 1
-                oQuestion.ScoringInfo.KeywordValueType = eValueType.HasNoValue
+                oQuestion.ScoringInfo.KeywordValueType = eValueType.NoValue
         End Select
     End Sub
 
@@ -643,9 +643,9 @@ Public Class TTQuestionViewer
 
         Select Case cboNumRespAnsVal.SelectedIndex
             Case 0
-                oQuestion.ScoringInfo.KeywordValueType = eValueType.IsCorrect
+                oQuestion.ScoringInfo.KeywordValueType = eValueType.Correct
             Case 1
-                oQuestion.ScoringInfo.KeywordValueType = eValueType.HasNoValue
+                oQuestion.ScoringInfo.KeywordValueType = eValueType.NoValue
         End Select
     End Sub
 
@@ -656,9 +656,9 @@ Public Class TTQuestionViewer
         ' ungraded ones get HasNoValue.
         If oMultiChoiceQuestion.AnswerCount < 10 Then
             If oMultiChoiceQuestion.IsGraded Then
-                oMultiChoiceQuestion.AddAnswer(My.Resources.DefaultAnswerText, eValueType.NotSet)
+                oMultiChoiceQuestion.AddAnswer(My.Resources.DefaultAnswerText, eValueType.Incorrect)
             Else
-                oMultiChoiceQuestion.AddAnswer(My.Resources.DefaultAnswerText, eValueType.HasNoValue)
+                oMultiChoiceQuestion.AddAnswer(My.Resources.DefaultAnswerText, eValueType.NoValue)
             End If
 
             avAnswers.UpdateQuestion()

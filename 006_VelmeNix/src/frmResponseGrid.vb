@@ -52,7 +52,7 @@ Public Class frmResponseGrid
     Private WithEvents oPartList As TTParticipantList
     Private sTemplateMessage As String = "Johnathon Longname" & vbCrLf & "GuestID_5000"
 
-    Private type As TTQuestion.eResponseGrid = TTQuestion.eResponseGrid.ISI_Grid
+    Private type As TTQuestion.eResponseGrid = TTQuestion.eResponseGrid.ResponseGrid
     Private bNeedsRefresh As Boolean = False
     Private bResizing As Boolean = False
     Private bParticipantAdded As Boolean = False

@@ -48,6 +48,10 @@ Public Interface ITTChartSettings
     Property AWChartValueFormat() As DataValueFormat
     Property AWResponseDivisor() As TTResponseDivisor
     Property AWShowResults() As Boolean
+    ''' <summary>
+    ''' The anywhere chart's series colours, indexed by colour slot (0 to 9).
+    ''' </summary>
+    Property AWChartColors(ByVal Index As Integer) As Color
 
     Property TPChartType() As TTChartType
     Property TPChartLabelFormat() As LabelFormat

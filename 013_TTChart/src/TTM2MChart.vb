@@ -174,7 +174,7 @@ Public Class TTM2MChart
     End Sub
     Private Sub oM2MTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles oM2MTimer.Tick
         Dim l_scrPeriodMax As Integer
-        If oM2MQuestion IsNot Nothing AndAlso oM2MQuestion.TPQuestionType = eQuestionType.Magic2Means Then
+        If oM2MQuestion IsNot Nothing AndAlso oM2MQuestion.TPQuestionType = eQuestionType.M2M Then
             If Me.IsPolling Then
                 UpdateData(oM2MQuestion)
                 scrPeriod.Minimum = 1

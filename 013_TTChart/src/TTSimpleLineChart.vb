@@ -237,10 +237,14 @@ Public Class TTSimpleLineChart
         ' A fresh bitmap on each call keeps the image matched to the current control size.
         Dim objImage As New Bitmap(Me.Width, Me.Height, PixelFormat.Format24bppRgb)
         Dim oImageGraphics As Graphics = Graphics.FromImage(objImage)
+        ' The drawing reads ClipBounds as the image size; Mono's is unbounded until a clip is set.
+        oImageGraphics.SetClip(New Rectangle(0, 0, Me.Width, Me.Height))
 
         Me.BackgroundImage = objImage
         Me.BackgroundImageLayout = ImageLayout.Stretch
 
+        ' The window ends at the first data set's newest period, e.g. 100 points give 100.
+        If oDataSets.Count > 0 Then iEnd = oDataSets.Values(0).DataPoints.Count
         ' Keeps the visible span no wider than DisplayPeriods.
         If (iEnd - iStart > iDisplayPeriods) Then
             iEnd = iStart + iDisplayPeriods

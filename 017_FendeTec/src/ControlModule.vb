@@ -296,7 +296,7 @@ Module ControlModule
     Public Sub CreateSession()
 
 
-        m_oSession = New TTSession(TTSessionType.eNormalSession)
+        m_oSession = New TTSession(TTSessionType.DraleZa)
         m_oSession.WorkingDirectory = m_WorkingSessionPath
 
         Select Case TPShowBar.m_oPListType
@@ -312,7 +312,7 @@ Module ControlModule
 
         End Select
 
-        m_oSession.SessionType = TTSessionType.eNormalSession
+        m_oSession.SessionType = TTSessionType.DraleZa
         m_oSession.ProductName = APPNAME
         m_oSession.ProductVersion = Application.ProductVersion
 
@@ -522,7 +522,7 @@ Module ControlModule
                         Repository.DisplayCorruptedSessionMessage(Nothing)
                         oSession = Nothing
                     Else
-                        If oSession.SessionType = TTSessionType.eTemplatesExport Then
+                        If oSession.SessionType = TTSessionType.TorleVia Then
                             oSession = Nothing
                             CYVIRO.DradaVan.ShowForm("Sessions polled as self-paced may not be selected. The session was not loaded.", MsgBoxStyle.OkOnly, APPNAME, Nothing, "OK")
                         End If
@@ -1291,20 +1291,20 @@ Module ControlModule
 
                 ' Change all over the place
                 Select Case eFormat
-                    Case DisplayFormat.eNumberOfResponses
+                    Case TTChart.ITTChartSettings.DataValueFormat.AbsCount
                         sRow = sRow & CStr(oPrimResults.Result(j).Count) & vbTab
 
-                    Case DisplayFormat.eNoDecimals
+                    Case TTChart.ITTChartSettings.DataValueFormat.Per0Dec
                         ' Share of responses: 7 of 20 gives "35%", "35.0%" or "35.00%", depending
                         ' on the format.
                         sRow = _
                             sRow & FormatNumber(100 * oPrimResults.Result(j).Count / oPrimResults.Responses, 0) & "%" & vbTab
 
-                    Case DisplayFormat.eOneDecimal
+                    Case TTChart.ITTChartSettings.DataValueFormat.Per1Dec
                         sRow = _
                             sRow & FormatNumber(100 * oPrimResults.Result(j).Count / oPrimResults.Responses, 1) & "%" & vbTab
 
-                    Case DisplayFormat.eTwoDecimals
+                    Case TTChart.ITTChartSettings.DataValueFormat.Per2Dec
                         sRow = _
                             sRow & FormatNumber(100 * oPrimResults.Result(j).Count / oPrimResults.Responses, 2) & "%" & _
                             vbTab
@@ -1314,13 +1314,13 @@ Module ControlModule
             Next
 
             Select Case eFormat
-                Case DisplayFormat.eNumberOfResponses
+                Case TTChart.ITTChartSettings.DataValueFormat.AbsCount
                     sRow = sRow & CStr(oPrimResults.Result(j).Count)
-                Case DisplayFormat.eNoDecimals
+                Case TTChart.ITTChartSettings.DataValueFormat.Per0Dec
                     sRow = sRow & FormatNumber(100 * oPrimResults.Result(j).Count / oPrimResults.Responses, 0) & "%"
-                Case DisplayFormat.eOneDecimal
+                Case TTChart.ITTChartSettings.DataValueFormat.Per1Dec
                     sRow = sRow & FormatNumber(100 * oPrimResults.Result(j).Count / oPrimResults.Responses, 1) & "%"
-                Case DisplayFormat.eTwoDecimals
+                Case TTChart.ITTChartSettings.DataValueFormat.Per2Dec
                     sRow = sRow & FormatNumber(100 * oPrimResults.Result(j).Count / oPrimResults.Responses, 2) & "%"
             End Select
 
@@ -1414,10 +1414,10 @@ Module ControlModule
 
                 ' Change all over the place
                 Select Case eFormat
-                    Case DisplayFormat.eNumberOfResponses
+                    Case TTChart.ITTChartSettings.DataValueFormat.AbsCount
                         sRow = sRow & CStr(oResults.Result(i).Count) & vbTab
 
-                    Case DisplayFormat.eNoDecimals
+                    Case TTChart.ITTChartSettings.DataValueFormat.Per0Dec
                         ' Share of the group's participants, not of responses: 4 in a group of 10
                         ' gives "40%".
                         sRow = _
@@ -1425,13 +1425,13 @@ Module ControlModule
                             FormatNumber(100*oResults.Result(i).Count/IIf(oResults.Participants < 1, 0, oResults.Participants),
                                          0) & "%" & vbTab
 
-                    Case DisplayFormat.eOneDecimal
+                    Case TTChart.ITTChartSettings.DataValueFormat.Per1Dec
                         sRow = _
                             sRow & _
                             FormatNumber(100*oResults.Result(i).Count/IIf(oResults.Participants < 1, 0, oResults.Participants),
                                          1) & "%" & vbTab
 
-                    Case DisplayFormat.eTwoDecimals
+                    Case TTChart.ITTChartSettings.DataValueFormat.Per2Dec
                         sRow = _
                             sRow & _
                             FormatNumber(100*oResults.Result(i).Count/IIf(oResults.Participants < 1, 0, oResults.Participants),
@@ -1443,19 +1443,19 @@ Module ControlModule
             Next
 
             Select Case eFormat
-                Case DisplayFormat.eNumberOfResponses
+                Case TTChart.ITTChartSettings.DataValueFormat.AbsCount
                     sRow = sRow & CStr(oResults.Result(i).Count)
-                Case DisplayFormat.eNoDecimals
+                Case TTChart.ITTChartSettings.DataValueFormat.Per0Dec
                     sRow =
                         sRow &
                         FormatNumber(100*oResults.Result(i).Count/IIf(oResults.Participants < 1, 0, oResults.Participants),
                                      0) & "%"
-                Case DisplayFormat.eOneDecimal
+                Case TTChart.ITTChartSettings.DataValueFormat.Per1Dec
                     sRow =
                         sRow &
                         FormatNumber(100*oResults.Result(i).Count/IIf(oResults.Participants < 1, 0, oResults.Participants),
                                      1) & "%"
-                Case DisplayFormat.eTwoDecimals
+                Case TTChart.ITTChartSettings.DataValueFormat.Per2Dec
                     sRow =
                         sRow &
                         FormatNumber(100*oResults.Result(i).Count/IIf(oResults.Participants < 1, 0, oResults.Participants),
@@ -1591,7 +1591,7 @@ Module ControlModule
 
         Select Case oQuestion.TPQuestionType
 
-            Case eQuestionType.eMinuteToMinute
+            Case eQuestionType.M2M
 
                 oM2M = CType(oQuestion, Lorvonia.TTSessionLibrary.M2MQuestion)
                 FillM2MResultMessage(oResultsMsg, oM2M)
@@ -2216,13 +2216,13 @@ Module ControlModule
                     End If
 
                 Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowResponseGrid
-                    ResponseGrids.ShowResponseGrid(TTQuestion.eResponseGrid.LiveResults)
+                    ResponseGrids.ShowResponseGrid(TTQuestion.eResponseGrid.ResponseGrid)
 
                 Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowNonResponseGrid
-                    ResponseGrids.ShowResponseGrid(TTQuestion.eResponseGrid.CountDown)
+                    ResponseGrids.ShowResponseGrid(TTQuestion.eResponseGrid.NonResponseGrid)
 
                 Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowResponseTable
-                    ResponseGrids.ShowResponseGrid(TTQuestion.eResponseGrid.ResponseOptions)
+                    ResponseGrids.ShowResponseGrid(TTQuestion.eResponseGrid.ResponseTable)
 
                 Case Lorvonia.TTNamedPipe.Messages.ClientMessages.CreateParticipantList
                     Dim oParticipantEditor As New TTParticipantEditor.frmParticipantEditor
@@ -2261,7 +2261,7 @@ Module ControlModule
                     frm.StopProgress(1)
 
                 Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowHelp
-                    SolveTor.frmHelp.DisplayHelp(SolveTor.frmHelp.eHelpType.eEstimates)
+                    SolveTor.frmHelp.DisplayHelp(SolveTor.frmHelp.eHelpType.PowerPoint)
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
                     oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     g_oPipeServer.SendMessage(oMsg2)
@@ -2341,30 +2341,28 @@ Module ControlModule
     Friend Sub DoActionProgButton(ByRef PresCardProgButtonPressed As Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions)
 
         Select Case PresCardProgButtonPressed
-            Case Settings.TPPresentationCardProgOptions.Null
+            Case Settings.TPPresentationCardProgOptions.None
 
-            Case Settings.TPPresentationCardProgOptions.ChangeMakeToBreak
+            Case Settings.TPPresentationCardProgOptions.ShowPausePlayCountdown
                 SendPresenterWareCommand("pause", "")
 
-            Case Settings.TPPresentationCardProgOptions.GoToLiveResults
+            Case Settings.TPPresentationCardProgOptions.ShowHideResponseGrid
                 If IsPolling Then
-                    ResponseGrids.ToggleResponseGrid(TTQuestion.eResponseGrid.CountDown)
+                    ResponseGrids.ToggleResponseGrid(TTQuestion.eResponseGrid.NonResponseGrid)
                 End If
 
-            Case Settings.TPPresentationCardProgOptions.ShowFeedbackWindow
 
-            Case Settings.TPPresentationCardProgOptions.MakeAnonymous
+            Case Settings.TPPresentationCardProgOptions.MarkQuestionAnon
                 m_ofrmMain.MakeAnonymous()
-            Case Settings.TPPresentationCardProgOptions.GoToCheckResponses
+            Case Settings.TPPresentationCardProgOptions.ShowHideConnInfo
                 'Check Responses
                 m_ofrmMain.ToggleConnectionInformation()
-            Case Settings.TPPresentationCardProgOptions.GoToCountdown
 
             Case Settings.TPPresentationCardProgOptions.Repoll
                 If IsPolling = False Then
                     SendPresenterCommand("repoll")
                 End If
-            Case Settings.TPPresentationCardProgOptions.ToggleChartValue
+            Case Settings.TPPresentationCardProgOptions.TogglePercentCount
                 SendPresenterCommand("togglechartvalue")
         End Select
 

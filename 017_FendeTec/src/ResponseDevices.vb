@@ -406,7 +406,7 @@ Friend Module ResponseDevices
         Dim ePollMode As TTResponseSources.TTResponseSource.TPPollingMode
         Dim i As Integer
 
-        ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.ptSingle
+        ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.SingleResponse
         Dim saAnswers(oPollObject.AnswerCount - 1) As String
 
         For i = 0 To oPollObject.AnswerCount - 1
@@ -756,7 +756,7 @@ Friend Module ResponseDevices
     Public Sub m_oResponseSource_NewResponse(ByRef Source As String, ByRef DeviceID As String, ByRef Response As String) Handles m_oResponseSource.NewResponse
         DeviceID = NewDeviceID(DeviceID)
 
-        If m_oResponseSource.PollingMode = TTResponseSources.TTResponseSource.TPPollingMode.ptNone Then Exit Sub
+        If m_oResponseSource.PollingMode = TTResponseSources.TTResponseSource.TPPollingMode.Closed Then Exit Sub
 
         'the polling object takes the response if one is set
         If oPollingObject IsNot Nothing Then
@@ -928,23 +928,23 @@ Friend Module ResponseDevices
 
         Select Case m_oSession.CurrentQuestion.TPQuestionType
             Case eQuestionType.ShortAnswer
-                ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.ptEssay
-            Case eQuestionType.NumericResponse
-                ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.ptNumeric
-            Case eQuestionType.MultipleChoice
-                ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.ptSingle
+                ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.Essay
+            Case eQuestionType.Numeric
+                ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.Numeric
+            Case eQuestionType.SingleResponse
+                ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.SingleResponse
                 Dim iAnswer As Integer = 0
                 ReDim saAnswers(m_oSession.CurrentQuestion.AnswerCount - 1)
                 For Each oAnswer As TTAnswer In m_oSession.CurrentQuestion.Answers
                     saAnswers(iAnswer) = oAnswer.Text
                     iAnswer += 1
                 Next
-            Case eQuestionType.MomentToMoment
-                ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.ptMtoM
+            Case eQuestionType.M2M
+                ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.MomentToMoment
                 ReDim saAnswers(4)
                 saAnswers = New String() {"1", "2", "3", "4", "5"}
-            Case eQuestionType.MultipleSelect, eQuestionType.Priority
-                ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.ptMulti
+            Case eQuestionType.MultiResponse, eQuestionType.PriorityRanking
+                ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.MultiResponse
                 Dim iAnswer As Integer = 0
                 ReDim saAnswers(m_oSession.CurrentQuestion.AnswerCount - 1)
                 For Each oAnswer As TTAnswer In m_oSession.CurrentQuestion.Answers
@@ -952,12 +952,12 @@ Friend Module ResponseDevices
                     iAnswer += 1
                 Next
             Case eQuestionType.Essay
-                ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.ptEssay
+                ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.Essay
             Case eQuestionType.Custom
                 If m_oSession.CurrentQuestion.ResponseLimit > 1 Then
-                    ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.ptMulti
+                    ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.MultiResponse
                 Else
-                    ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.ptSingle
+                    ePollMode = TTResponseSources.TTResponseSource.TPPollingMode.SingleResponse
                 End If
                 Dim iAnswer As Integer = 0
                 ReDim saAnswers(m_oSession.CurrentQuestion.AnswerCount - 1)
@@ -1114,21 +1114,21 @@ Friend Module ResponseDevices
                     'update PollingMode for remote poll polling mode.
                     Try
                         Select Case m_oResponseSource.PollingMode
-                            Case TTResponseSources.TTResponseSource.TPPollingMode.ptNone
+                            Case TTResponseSources.TTResponseSource.TPPollingMode.Closed
                                 'do not process data.
-                            Case TTResponseSources.TTResponseSource.TPPollingMode.ptEssay
+                            Case TTResponseSources.TTResponseSource.TPPollingMode.Essay
                                 ePollMode = PollingMode.pmText
-                            Case TTResponseSources.TTResponseSource.TPPollingMode.ptFIB
+                            Case TTResponseSources.TTResponseSource.TPPollingMode.FIB
                                 ePollMode = PollingMode.pmText
-                            Case TTResponseSources.TTResponseSource.TPPollingMode.ptMtoM
+                            Case TTResponseSources.TTResponseSource.TPPollingMode.MomentToMoment
                                 ePollMode = PollingMode.pmMtoM
-                            Case TTResponseSources.TTResponseSource.TPPollingMode.ptMulti
+                            Case TTResponseSources.TTResponseSource.TPPollingMode.MultiResponse
                                 ePollMode = PollingMode.pmMulti
-                            Case TTResponseSources.TTResponseSource.TPPollingMode.ptNumeric
+                            Case TTResponseSources.TTResponseSource.TPPollingMode.Numeric
                                 ePollMode = PollingMode.pmText
-                            Case TTResponseSources.TTResponseSource.TPPollingMode.ptText
+                            Case TTResponseSources.TTResponseSource.TPPollingMode.ShortAnswer
                                 ePollMode = PollingMode.pmText
-                            Case TTResponseSources.TTResponseSource.TPPollingMode.ptSingle
+                            Case TTResponseSources.TTResponseSource.TPPollingMode.SingleResponse
                                 ePollMode = PollingMode.pmSingle
                             Case Else
 
@@ -1514,31 +1514,29 @@ Friend Module ResponseDevices
 
         'calculates the polling mode for the question type. Allows a better use of the answer apps (not simple Multi/Single/Tx/Silent mode)
         Select Case m_oResponseSource.PollingMode
-            Case TTResponseSources.TTResponseSource.TPPollingMode.ptNone
+            Case TTResponseSources.TTResponseSource.TPPollingMode.Closed
                 eTextPollQuestion = TextPollMode.None
-            Case TTResponseSources.TTResponseSource.TPPollingMode.ptEssay
+            Case TTResponseSources.TTResponseSource.TPPollingMode.Essay
                 eTextPollQuestion = TextPollMode.Essay
                 ePollMode = PollingMode.pmText
-            Case TTResponseSources.TTResponseSource.TPPollingMode.ptFIB
+            Case TTResponseSources.TTResponseSource.TPPollingMode.FIB
                 eTextPollQuestion = TextPollMode.FIB
                 ePollMode = PollingMode.pmText
-            Case TTResponseSources.TTResponseSource.TPPollingMode.ptMtoM
+            Case TTResponseSources.TTResponseSource.TPPollingMode.MomentToMoment
                 eTextPollQuestion = TextPollMode.None
                 ePollMode = PollingMode.pmMtoM
-            Case TTResponseSources.TTResponseSource.TPPollingMode.ptMulti
+            Case TTResponseSources.TTResponseSource.TPPollingMode.MultiResponse
                 eTextPollQuestion = TextPollMode.None
                 ePollMode = PollingMode.pmMulti
-            Case TTResponseSources.TTResponseSource.TPPollingMode.ptNumeric
+            Case TTResponseSources.TTResponseSource.TPPollingMode.Numeric
                 eTextPollQuestion = TextPollMode.Numeric
                 ePollMode = PollingMode.pmText
-            Case TTResponseSources.TTResponseSource.TPPollingMode.ptText
+            Case TTResponseSources.TTResponseSource.TPPollingMode.ShortAnswer
                 eTextPollQuestion = TextPollMode.Essay
                 ePollMode = PollingMode.pmText
-            Case TTResponseSources.TTResponseSource.TPPollingMode.ptSingle
+            Case TTResponseSources.TTResponseSource.TPPollingMode.SingleResponse
                 eTextPollQuestion = TextPollMode.None
                 ePollMode = PollingMode.pmSingle
-            Case TTResponseSources.TTResponseSource.TPPollingMode.ptInstant
-                eTextPollQuestion = TextPollMode.None
             'no default, if missed, will be pmsilent mode. See initialization of ePollMode at top of sub.
         End Select
 
@@ -2117,8 +2115,8 @@ Friend Module ResponseDevices
             'Build the response top-down...
             If (m_oPresenterware.oClient.Authenticated) Then
                 If (m_oSession IsNot Nothing) AndAlso (m_oSession.CurrentQuestion IsNot Nothing) Then
-                    If (m_oSession.CurrentQuestion.TPQuestionType = TTSessionLibrary.eQuestionType.MultipleChoice) _
-                    OrElse (m_oSession.CurrentQuestion.TPQuestionType = TTSessionLibrary.eQuestionType.MultipleSelect) Then
+                    If (m_oSession.CurrentQuestion.TPQuestionType = TTSessionLibrary.eQuestionType.SingleResponse) _
+                    OrElse (m_oSession.CurrentQuestion.TPQuestionType = TTSessionLibrary.eQuestionType.MultiResponse) Then
                         'Add result information (the polling results) 
                         soResults = m_oSession.CurrentQuestion.GetResults()
                         saResults = soResults.GetCounts()

@@ -215,7 +215,7 @@ Module TPShortcutKeys
         ' The non-response grid only toggles while a poll is running. A press at any other time
         ' does nothing.
         If g_oResponseSource.IsPolling Then
-            ToggleResponseGrid(TTQuestion.eResponseGrid.NonResponse_Grid)
+            ToggleResponseGrid(TTQuestion.eResponseGrid.NonResponseGrid)
         End If
     End Sub
 
@@ -225,7 +225,7 @@ Module TPShortcutKeys
             ' Focus is read before the toggle and given back afterwards only if the main form had
             ' it, so toggling the grid leaves keyboard focus where it was.
             Dim bFocus As Boolean = m_ofrmMain.Focused
-            ToggleResponseGrid(TTQuestion.eResponseGrid.Response_Grid)
+            ToggleResponseGrid(TTQuestion.eResponseGrid.ResponseGrid)
 
             If bFocus Then
                 m_ofrmMain.Focus()

@@ -74,7 +74,7 @@ Public Module TPShowBar
 
 
             ' Create a new session object
-            ControlModule.m_oSession = New TTSession(TTSessionType.TP4)
+            ControlModule.m_oSession = New TTSession(TTSessionType.DraleZa)
             ControlModule.m_oSession.WorkingDirectory = ControlModule.m_WorkingSessionPath
 
 
@@ -91,7 +91,7 @@ Public Module TPShowBar
             End Select
 
 
-            ControlModule.m_oSession.SessionType = TTSessionType.TP4
+            ControlModule.m_oSession.SessionType = TTSessionType.DraleZa
             ControlModule.m_oSession.ProductName = "DraleZa"
             ControlModule.m_oSession.ProductVersion = Application.ProductVersion
 

@@ -7,7 +7,7 @@ Imports Lorvonia.TTSessionLibrary
 ''' </summary>
 Friend Module TTQuestionExtensions
     <Runtime.CompilerServices.Extension()> Public Function AnswerCount(ByVal oQuestion As TTQuestion) As Integer
-        If oQuestion.BaseQuestionType = eQuestionType.ChoiceQuestion Then
+        If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
             ' This relies on every question with base type ChoiceQuestion being a
             ' MultiChoiceQuestion. Otherwise the implicit conversion throws InvalidCastException.
             Dim oMultiChoiceQ As MultiChoiceQuestion = oQuestion
@@ -19,7 +19,7 @@ Friend Module TTQuestionExtensions
     End Function
 
     <Runtime.CompilerServices.Extension()> Public Function Answers(ByVal oQuestion As TTQuestion, ByVal Index As Integer) As TTAnswer
-        If oQuestion.BaseQuestionType = eQuestionType.ChoiceQuestion Then
+        If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
             Dim oMultiChoiceQ As MultiChoiceQuestion = oQuestion
 
             Return oMultiChoiceQ.Answers(Index)
@@ -29,7 +29,7 @@ Friend Module TTQuestionExtensions
     End Function
 
     <Runtime.CompilerServices.Extension()> Public Function Answers(ByVal oQuestion As TTQuestion) As IEnumerable(Of TTAnswer)
-        If oQuestion.BaseQuestionType = eQuestionType.ChoiceQuestion Then
+        If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
             Dim oMultiChoiceQ As MultiChoiceQuestion = oQuestion
 
             Return oMultiChoiceQ.Answers
@@ -40,7 +40,7 @@ Friend Module TTQuestionExtensions
     End Function
 
     <Runtime.CompilerServices.Extension()> Public Sub RemoveAnswer(ByVal oQuestion As TTQuestion, ByVal Index As Integer)
-        If oQuestion.BaseQuestionType = eQuestionType.ChoiceQuestion Then
+        If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
             Dim oMultiChoiceQ As MultiChoiceQuestion = oQuestion
 
             oMultiChoiceQ.RemoveAnswer(Index)
@@ -48,7 +48,7 @@ Friend Module TTQuestionExtensions
     End Sub
 
     <Runtime.CompilerServices.Extension()> Public Function ResponseLimit(ByVal oQuestion As TTQuestion) As Integer
-        If oQuestion.BaseQuestionType = eQuestionType.ChoiceQuestion Then
+        If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
             Dim oMultiChoiceQ As MultiChoiceQuestion = oQuestion
 
             Return oMultiChoiceQ.ResponseLimit
@@ -64,7 +64,7 @@ Friend Module TTQuestionExtensions
         If oQuestion.TPQuestionType = eQuestionType.Keyword Then
             ' Keyword (pseudo) questions always return true
             Return True
-        ElseIf oQuestion.BaseQuestionType = eQuestionType.ChoiceQuestion Then
+        ElseIf oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
             Dim oMultiChoice As MultiChoiceQuestion = oQuestion
 
             Return oMultiChoice.AllowDuplicates
@@ -74,7 +74,7 @@ Friend Module TTQuestionExtensions
     End Function
 
     <Runtime.CompilerServices.Extension()> Public Function BulletStyle(ByVal oQuestion As TTQuestion) As eBulletStyle
-        If oQuestion.BaseQuestionType = eQuestionType.ChoiceQuestion Then
+        If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
             Dim oMultiChoice As MultiChoiceQuestion = oQuestion
 
             Return oMultiChoice.BulletStyle

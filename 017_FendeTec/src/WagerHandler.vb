@@ -1,5 +1,6 @@
 Imports Lorvonia.TTResponseSources
 Imports Lorvonia.TTSessionLibrary
+Imports SolveTor
 
 
 ''' <summary>
@@ -11,18 +12,18 @@ Public Class WagerHandler
 
     Private oWagers As New SortedList(Of String, Double)
     Public Sub New()
-        BulletStyle = eBulletStyle.NS
+        BulletStyle = eBulletStyle.Normal
     End Sub
 
-    Sub Feedback(ByVal Source As String, ByVal DeviceID As String, ByVal Feedback As String)
+    Sub Feedback(ByVal Source As String, ByVal DeviceID As String, ByVal Feedback As String) Implements TTPollingObject.Feedback
         ControlModule.m_oSession.AddFeedback(DeviceID, Feedback, Now)
     End Sub
 
     Public Property BulletStyle As eBulletStyle Implements TTPollingObject.BulletStyle
-    Sub Response(ByVal Source As String, ByVal DeviceID As String, ByVal Response As String)
+    Sub Response(ByVal Source As String, ByVal DeviceID As String, ByVal Response As String) Implements TTPollingObject.Response
         ' NM keys count from 0, so adding one lets both styles share the 1 to 5 map: under NM, key
         ' "2" becomes "3", which is a 50% wager.
-        If BulletStyle = eBulletStyle.NM Then
+        If BulletStyle = eBulletStyle.Zero Then
             'remap the response to 1 greater because NM style has 0 for no response...
             Response = Response + 1
         End If
@@ -102,7 +103,7 @@ Public Class WagerHandler
     End Property
 
 
-    Public Event EndPolling(ByVal obj As TTPollingObject, ByVal bInvoked As Boolean) Implements TTPollingObject.EndPolling
+    Public Event EndPolling() Implements TTPollingObject.EndPolling
 
 
     Public Property IsPolling() As Boolean Implements TTPollingObject.IsPolling

@@ -12,7 +12,7 @@ Public Class frmDataSlicing
         For Each Question As TTQuestion In _Session.Questions
             ' Multiple-choice questions list their answers. Other question types appear only when
             ' graded, so ungraded ones cannot be picked.
-            If Question.BaseQuestionType = eQuestionType.MultipleChoice Then
+            If Question.BaseQuestionType = eQuestionType.SingleResponse Then
                 Dim MCQuestion As MultiChoiceQuestion = Question
                 ' Index is zero-based, so the first question shows as "1. ".
                 Dim MainNode As TreeNode = trvQuestions.Nodes.Add((MCQuestion.Index + 1).ToString() + ". " + MCQuestion.Text)

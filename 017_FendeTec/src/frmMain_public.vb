@@ -33,7 +33,7 @@ Friend Partial Class frmMain
 
         If iSaveResult <> System.Windows.Forms.DialogResult.Cancel Then
             ' Create a new session
-            m_oSession = New Lorvonia.TTSessionLibrary.TTSession(Lorvonia.TTSessionLibrary.TTSessionType.SingleSessionWithTemplates)
+            m_oSession = New Lorvonia.TTSessionLibrary.TTSession(Lorvonia.TTSessionLibrary.TTSessionType.DraleZa)
             ' Must be set before ClearFolder, which clears the new session's working directory.
             m_oSession.WorkingDirectory = m_WorkingSessionPath
 

@@ -233,12 +233,12 @@ Public Class frmShowbar
                 oResponseGridType = CType(g_oSettings, VelmeNix.iTTGridSettings).TPResponseGridType
             End If
             Select Case oResponseGridType
-                Case TTQuestion.eResponseGrid.AnswersAndResponses
-                    ResponseGrids.ShowResponseGrid(TTQuestion.eResponseGrid.AnswersAndResponses)
-                Case TTQuestion.eResponseGrid.ShowResponsesOnly
-                    ResponseGrids.ShowResponseGrid(TTQuestion.eResponseGrid.ShowResponsesOnly)
-                Case TTQuestion.eResponseGrid.ShowAnswersOnly
-                    ResponseGrids.ShowResponseGrid(TTQuestion.eResponseGrid.ShowAnswersOnly)
+                Case TTQuestion.eResponseGrid.ResponseTable
+                    ResponseGrids.ShowResponseGrid(TTQuestion.eResponseGrid.ResponseTable)
+                Case TTQuestion.eResponseGrid.ResponseGrid
+                    ResponseGrids.ShowResponseGrid(TTQuestion.eResponseGrid.ResponseGrid)
+                Case TTQuestion.eResponseGrid.NonResponseGrid
+                    ResponseGrids.ShowResponseGrid(TTQuestion.eResponseGrid.NonResponseGrid)
             End Select
 
         End If

@@ -270,7 +270,7 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
     Private oResponseLock As New Semaphore(1, 1)
 
 
-    Public ReadOnly Property Answers(ByVal Index As Integer) As TTAnswer
+    Public ReadOnly Property Answers(ByVal Index As Integer) As TTAnswer Implements ITTMultiChoiceQuestion.Answers
         Get
             If Index < 0 OrElse Index >= oAnswers.Count Then Return Nothing
             Return oAnswers(Index)

@@ -282,7 +282,7 @@ Partial Public Class TTVersionedMultiChoiceQuestion
         End If
     End Function
 
-    Public ReadOnly Property Answers(Index As Integer) As TTAnswer
+    Public ReadOnly Property Answers(Index As Integer) As TTAnswer Implements ITTMultiChoiceQuestion.Answers
         Get
             If Index < 0 OrElse Index >= oAnswers.Count Then
                 Return Nothing

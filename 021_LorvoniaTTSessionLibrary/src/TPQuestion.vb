@@ -41,6 +41,7 @@ Public Interface ITTMultiChoiceQuestion
     Inherits ITTQuestion
 
     ReadOnly Property AnswerCount() As Integer
+    ReadOnly Property Answers(ByVal Index As Integer) As TTAnswer
     ReadOnly Property IsGraded() As Boolean
     ReadOnly Property HasAdvancedPoints() As Boolean
     ReadOnly Property MCBase() As MultiChoiceQuestion

@@ -81,6 +81,11 @@ Public Enum eQuestionType
     PriorityRanking = 9
     WordCloud = 10
     SoftwareControl = 11
+    Custom = 12
+    Leaderboard = 13
+    Keyword = 14
+    QP = 15
+    e_SemanticDifferential = 16
 End Enum
 
 Public Enum eBulletStyle
@@ -90,6 +95,7 @@ Public Enum eBulletStyle
     LowerAlpha = 3
     UpperRoman = 4
     LowerRoman = 5
+    Checkbox = 6
 End Enum
 
 'Don't change the values in this enumeration!!!

@@ -1,0 +1,64 @@
+Imports System.Drawing
+Imports System.Linq
+Imports System.Windows.Forms
+Imports Lorvonia.TTSessionLibrary
+Imports TTChart
+Imports Xunit
+
+''' <summary>
+''' The moment-to-moment chart: Init plots the average rating of each period for all participants,
+''' and a colour combo adds the line of one team.
+''' </summary>
+Public Class M2MChartTests
+
+    ''' <summary>
+    ''' The most pixels of the colour in one row, over the rows y-1 to y+1 of the line chart's drawing.
+    ''' </summary>
+    Private Shared Function PixelsNearRow(line As TTSimpleLineChart, c As Color, y As Integer) As Integer
+        Dim bmp As Bitmap = line.BackgroundImage
+        Dim best = 0
+        For row = Math.Max(0, y - 1) To Math.Min(bmp.Height - 1, y + 1)
+            Dim n = 0
+            For x = 0 To bmp.Width - 1
+                If bmp.GetPixel(x, row).ToArgb() = c.ToArgb() Then n += 1
+            Next
+            best = Math.Max(best, n)
+        Next
+        Return best
+    End Function
+
+    <Fact>
+    Public Sub Init_PlotsTheAverageOfEachPeriod_AndATeamComboAddsThatTeamsLine()
+        Dim l As New TTParticipantList()
+        Dim team = l.AddGroupHeader("Team", True)
+        team.AddChoice("North") : team.AddChoice("South")
+        For Each p In {({"1", "North"}), ({"2", "North"}), ({"3", "South"})}
+            Dim oPart = l.AddParticipant()
+            oPart.AssignDeviceID(p(0))
+            oPart.Header("Team") = p(1)
+        Next
+        Dim s As New TTSession(TTSessionType.DraleZa)
+        s.ApplyParticipantList(l)
+        Dim q As M2MQuestion = CType(s.AddQuestion(eQuestionType.M2M), M2MQuestion)
+        q.PeriodLength = 1000
+        q.StartTime = Now.AddSeconds(-20)
+        q.AddResponse("1", "1", q.StartTime)
+        q.AddResponse("2", "1", q.StartTime)
+        q.AddResponse("3", "5", q.StartTime)
+
+        Using chart As New TTM2MChart()
+            chart.Init(q)
+            Dim line = chart.Controls.OfType(Of TTSimpleLineChart)().Single()
+            Dim h = line.Height
+            ' Ratings 1 to 5 span the height below a 5 pixel margin: "All" averages 7/3, a third of
+            ' the way up.
+            Assert.True(PixelsNearRow(line, Color.Blue, h - (h - 5) \ 3) > 0.9 * line.Width)
+
+            ' Team South answered 5: the red combo draws its line along the top (one pixel below the
+            ' margin, as the second line is offset by one).
+            CType(chart.Controls.Find("cboRed", True)(0), ComboBox).SelectedItem = "South"
+            Assert.True(PixelsNearRow(line, Color.Red, 6) > 0.9 * line.Width)
+        End Using
+    End Sub
+
+End Class
