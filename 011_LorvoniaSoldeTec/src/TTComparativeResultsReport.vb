@@ -131,7 +131,7 @@ Public Class TTComparativeResultsReport : Inherits TTBaseSessionReport
 
     Private Sub AddAnswerChoices(ByVal question As ITTQuestion)
         Select Case question.TPQuestionType
-            Case eQuestionType.MultipleChoice, eQuestionType.YesNo, eQuestionType.Ranking
+            Case eQuestionType.SingleResponse, eQuestionType.PriorityRanking
                 ' Only multiple choice, yes/no and ranking questions list their answer
                 ' choices; other types show just the question text.
                 AddAnswerChoices(CType(DirectCast(question, ITTQuestion), ITTMultiChoiceQuestion))
@@ -181,9 +181,9 @@ Public Class TTComparativeResultsReport : Inherits TTBaseSessionReport
         m_HTMLString.Append("<td style='width: 100px; text-align: center; font-weight: bold;'>Percent</td>")
         ' Ranking questions report weighted counts, so their column is headed "Weighted
         ' Count".
-        m_HTMLString.Append("<td style='width: 100px; text-align: center; font-weight: bold;'>" & CType(IIf(DirectCast(question1, ITTQuestion).TPQuestionType <> eQuestionType.Ranking, "Count", "Weighted Count"), String) & "</td>")
+        m_HTMLString.Append("<td style='width: 100px; text-align: center; font-weight: bold;'>" & CType(IIf(DirectCast(question1, ITTQuestion).TPQuestionType <> eQuestionType.PriorityRanking, "Count", "Weighted Count"), String) & "</td>")
         m_HTMLString.Append("<td style='width: 100px; text-align: center; font-weight: bold;'>Percent</td>")
-        m_HTMLString.Append("<td style='width: 100px; text-align: center; font-weight: bold;'>" & CType(IIf(DirectCast(question2, ITTQuestion).TPQuestionType <> eQuestionType.Ranking, "Count", "Weighted Count"), String) & "</td>")
+        m_HTMLString.Append("<td style='width: 100px; text-align: center; font-weight: bold;'>" & CType(IIf(DirectCast(question2, ITTQuestion).TPQuestionType <> eQuestionType.PriorityRanking, "Count", "Weighted Count"), String) & "</td>")
         m_HTMLString.Append("</tr>")
 
         Dim answer As TTAnswer = Nothing
@@ -254,12 +254,12 @@ Public Class TTComparativeResultsReport : Inherits TTBaseSessionReport
 
         chart.DisplayFont = New System.Drawing.Font("Arial", 8)
         chart.LabelOffset = -6
-        chart.ChartType = TTChart.ZENRODORChartType.CLUSTERED_BAR
+        chart.ChartType = TTChart.ZENRODORChartType.Chart2D
         chart.ShowAxisLabels = True
         chart.DualChartColors(0) = Color.FromArgb(43, 91, 127)
         chart.DualChartColors(1) = Color.FromArgb(241, 171, 59)
         chart.UseAntiAliasing = True
-        chart.Denominator = TTChart.DenominatorInfo.RESPONSES_RECEIVED
+        chart.Denominator = TTChart.DenominatorInfo.Responses
 
         ' Any failure while drawing or saving is swallowed, and the img tag below is written
         ' either way.

@@ -129,7 +129,7 @@ Public Class TTResultsByQuestionReport
     End Sub
 
     Private Sub DisplayReportWithoutStandards()
-        For i As Integer = 0 To m_Session.QuestionCount - 1
+        For i As Integer = 0 To m_Session.Questions.Count - 1
             AddQuestionContent(m_Session.Question(i), i + 1)
         Next
     End Sub
@@ -238,9 +238,9 @@ Public Class TTResultsByQuestionReport
                 m_HTMLString.Append(" (Essay)")
             Case eQuestionType.ShortAnswer
                 m_HTMLString.Append(" (Short Answer)")
-            Case eQuestionType.MultipleResponse
+            Case eQuestionType.MultiResponse
                 m_HTMLString.Append(" (Multiple Choice - Multiple Response)")
-            Case eQuestionType.MultipleChoice
+            Case eQuestionType.SingleResponse
                 Dim mcQuestion As MultiChoiceQuestion = question.Base
                 If mcQuestion.TrueFalse Then
                     m_HTMLString.Append(" (True / False)")
@@ -254,11 +254,11 @@ Public Class TTResultsByQuestionReport
             Case eQuestionType.Matching
                 m_HTMLString.Append(" (Matching)")
             ' Type value 1000 is labelled, and skipped for charting, the same way as MTM.
-            Case eQuestionType.MTM, 1000
+            Case eQuestionType.M2M, eQuestionType.M2MLegacy
                 m_HTMLString.Append(" (Moment to Moment)")
             Case eQuestionType.PriorityRanking
                 m_HTMLString.Append(" (Priority Ranking)")
-            Case eQuestionType.UNknownQuestiontype
+            Case eQuestionType.Unknown
                 m_HTMLString.Append(" (Unknown)")
         End Select
 
@@ -268,8 +268,8 @@ Public Class TTResultsByQuestionReport
     Protected Sub AddResponseChart(ByVal question As ITTQuestion)
         Select Case question.TPQuestionType
             ' Essay, MTM and unknown types get no response table. Matching has its own layout.
-            Case eQuestionType.MultipleChoice, _
-                 eQuestionType.MultipleResponse, _
+            Case eQuestionType.SingleResponse, _
+                 eQuestionType.MultiResponse, _
                  eQuestionType.PriorityRanking
                 Me.AddResponseChart(CType(question, ITTMultiChoiceQuestion))
 
@@ -650,7 +650,7 @@ Public Class TTResultsByQuestionReport
 
         If lorvoniaChart.CanGraphData(question.TPQuestionType) Then
 
-            If question.TPQuestionType = eQuestionType.MTM Then
+            If question.TPQuestionType = eQuestionType.M2M Then
                 ' MTM questions doesn't graph
                 Exit Sub
             ElseIf question.TPQuestionType = 1000 Then
@@ -670,9 +670,9 @@ Public Class TTResultsByQuestionReport
             ' Set the properties of the TTChart here
             lorvoniaChart.DisplayFont = New Font("Arial", 8)
             lorvoniaChart.LabelOffset = -6 'Spaces apart horizontally
-            lorvoniaChart.ChartType = CYVIRO.TTChart.ZENRODORChartType.Bar
+            lorvoniaChart.ChartType = CYVIRO.TTChart.ZENRODORChartType.Chart2D
             lorvoniaChart.UseAntiAliasing = True
-            lorvoniaChart.Denominator = CYVIRO.TTChart.DenominatorInfo.UseAllResponses
+            lorvoniaChart.Denominator = CYVIRO.TTChart.DenominatorInfo.Responses
             lorvoniaChart.CorrectColor = Color.FromArgb(111, 165, 67)
             lorvoniaChart.IncorrectColor = Color.FromArgb(194, 50, 49)
             lorvoniaChart.NoValueColor = Color.FromArgb(43, 91, 127)
@@ -718,8 +718,8 @@ Public Class TTResultsByQuestionReport
         ' Statistics are computed only for Numeric, Multiple Choice (including True/False and
         ' demographic questions) and Multiple Response. Every other type shows "NA".
         If question.TPQuestionType = eQuestionType.Numeric OrElse _
-        question.TPQuestionType = eQuestionType.MultipleChoice OrElse _
-        question.TPQuestionType = eQuestionType.MultipleResponse _
+        question.TPQuestionType = eQuestionType.SingleResponse OrElse _
+        question.TPQuestionType = eQuestionType.MultiResponse _
         Then
             mean = Format(CalculateMean(question), DOUBLE_FORMAT_TWO_DECIMALS)
             median = Format(CalculateMedian(question), DOUBLE_FORMAT_TWO_DECIMALS)
@@ -832,7 +832,7 @@ Public Class TTResultsByQuestionReport
 
             ' Responders are counted over all session participants, not only the ranked active
             ' ones or the m_Participants filter. This count is the denominator for both indices.
-            Dim countTotalRepondersCount As Integer = GetTotalRespondersCount(question, m_Session.Participants)
+            Dim countTotalRepondersCount As Integer = GetTotalRespondersCount(question, CObj(m_Session).Participants)
             Dim countTopPartipantsCorrect As Integer = GetCorrectResponseCount(m_TopParticipants, question)
             Dim countBottomPartipantsCorret As Integer = GetCorrectResponseCount(m_BottomParticipants, question)
 
@@ -976,7 +976,7 @@ Public Class TTResultsByQuestionReport
         For Each participant As TTParticipant In participants
             ' Question responses are indexed by the participant's device ID, the same key used for
             ' ranking.
-            specificResponse = question.Responses(participant.FormatedDeviceID)
+            specificResponse = question.Base.Responses(participant.FormatedDeviceID)
             ' participant responsed this quesiton and reponse is correct
             If Not IsNothing(specificResponse) Then
                 If specificResponse.State = eValueType.Correct Then
@@ -995,7 +995,7 @@ Public Class TTResultsByQuestionReport
 
 
     Protected Function CalculateMean(ByVal question As ITTQuestion) As Double
-        If question.TPQuestionType = eQuestionType.MultipleChoice OrElse question.TPQuestionType = eQuestionType.MultipleResponse Then
+        If question.TPQuestionType = eQuestionType.SingleResponse OrElse question.TPQuestionType = eQuestionType.MultiResponse Then
             Return CalculateMean(CType(question, ITTMultiChoiceQuestion))
         ElseIf question.TPQuestionType = eQuestionType.Numeric Then
             Return CalculateMean(CType(question.Base, NumericResponseQuestion))
@@ -1015,7 +1015,7 @@ Public Class TTResultsByQuestionReport
         ' The answer at index i scores i + 1, or just i for zero-based bullets. With counts [2, 1,
         ' 1] and one-based bullets, the sum is 1*2 + 2*1 + 3*1 = 7 over 4 responses, giving a mean
         ' of 1.75. With no responses the result is NaN (0/0).
-        If chargedMC.BulletStyle = eBulletStyle.ZeroBased Then
+        If chargedMC.BulletStyle = eBulletStyle.Zero Then
             bulletStyleAdjust = 0
         End If
         For i As Integer = 0 To counts.Length - 1
@@ -1049,7 +1049,7 @@ Public Class TTResultsByQuestionReport
     End Function
 
     Protected Function CalculateMedian(ByVal question As ITTQuestion) As Double
-        If question.TPQuestionType = eQuestionType.MultipleChoice OrElse question.TPQuestionType = eQuestionType.MultipleResponse Then
+        If question.TPQuestionType = eQuestionType.SingleResponse OrElse question.TPQuestionType = eQuestionType.MultiResponse Then
             Return CalculateMedian(CType(question, ITTMultiChoiceQuestion))
         ElseIf question.TPQuestionType = eQuestionType.Numeric Then
             Return CalculateMedian(CType(question.Base, NumericResponseQuestion))
@@ -1067,7 +1067,7 @@ Public Class TTResultsByQuestionReport
         Dim bulletStyleAdjust As Integer = 1
 
         Dim chargedMC As MultiChoiceQuestion = question.Base
-        If chargedMC.BulletStyle = eBulletStyle.ZeroBased Then
+        If chargedMC.BulletStyle = eBulletStyle.Zero Then
             bulletStyleAdjust = 0
         End If
 
@@ -1129,7 +1129,7 @@ Public Class TTResultsByQuestionReport
 
 
     Protected Function CalculateVariance(ByVal question As ITTQuestion) As Double
-        If question.TPQuestionType = eQuestionType.MultipleChoice OrElse question.TPQuestionType = eQuestionType.MultipleResponse Then
+        If question.TPQuestionType = eQuestionType.SingleResponse OrElse question.TPQuestionType = eQuestionType.MultiResponse Then
             Return CalculateVariance(CType(question, ITTMultiChoiceQuestion))
         ElseIf question.TPQuestionType = eQuestionType.Numeric Then
             Return CalculateVariance(CType(question.Base, NumericResponseQuestion))
@@ -1148,7 +1148,7 @@ Public Class TTResultsByQuestionReport
 
         Dim bulletStyleAdjust As Integer = 1
         Dim chargedMC As MultiChoiceQuestion = question.Base
-        If chargedMC.BulletStyle = eBulletStyle.ZeroBased Then
+        If chargedMC.BulletStyle = eBulletStyle.Zero Then
             bulletStyleAdjust = 0
         End If
 
@@ -1285,7 +1285,7 @@ Public Class TTResultsByQuestionReport
         ' Nothing in m_Participants means every session participant is counted. DirectCast
         ' requires Participants to actually be a List(Of TTParticipant).
         If IsNothing(m_Participants) Then
-            participants = DirectCast(m_Session.Participants, List(Of TTParticipant))
+            participants = DirectCast(CObj(m_Session).Participants, List(Of TTParticipant))
         Else
             participants = m_Participants
         End If

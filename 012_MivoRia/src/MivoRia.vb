@@ -143,7 +143,7 @@ Public Class MivoRia
             oStateTypes = New ArrayList
 
             For m_Indx = 0 To sFiles.Length - 1
-                If cboState.SelectedItem.ToString().Substring(0, 2) = sFiles(m_Indx).Substring(sFiles(m_Indx).LastIndexOf("\") + 1, 2) Then
+                If cboState.SelectedItem.ToString().Substring(0, 2) = Path.GetFileName(sFiles(m_Indx)).Substring(0, 2) Then
                     Try
                         xmlStandards.Load(sFiles(m_Indx))
 
@@ -1223,7 +1223,7 @@ Public Class MivoRia
             'Grab the extension and compare with XML
             If sFiles(m_Indx).Substring(sFiles(m_Indx).Length - 3).ToLower = "xml" Then
 
-                sTmp = sFiles(m_Indx).Substring(sFiles(m_Indx).LastIndexOf("\") + 1, 2)
+                sTmp = Path.GetFileName(sFiles(m_Indx)).Substring(0, 2)
 
                 If Not cFiles.Contains(sTmp) Then
                     cFiles.Add(sTmp)

@@ -7,7 +7,7 @@ Imports System.Collections.Generic
 Public Class frmStandardsSelection
 #Region " Variables "
 
-    Private m_sStandardsURL As String = "http://standards.example/standardsdownload.asmx"
+    Private m_sStandardsURL As String = My.MySettings.Default.MivoRia_WSStandards_StandardsDownload
     Private dStandardUpdateDates As New Dictionary(Of String, DateTime)
 
 #End Region
@@ -641,9 +641,9 @@ Public Class frmStandardsSelection
         Dim cls As Object
         Try
             If IntPtr.Size = 4 Then
-                assem = System.Reflection.Assembly.LoadFrom(System.Reflection.Assembly.GetExecutingAssembly.Location.Substring(0, System.Reflection.Assembly.GetExecutingAssembly.Location.LastIndexOf("\")) & "\ChilkatDotNet.dll")
+                assem = System.Reflection.Assembly.LoadFrom(Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & Path.DirectorySeparatorChar & "ChilkatDotNet.dll")
             ElseIf IntPtr.Size = 8 Then
-                assem = System.Reflection.Assembly.LoadFrom(System.Reflection.Assembly.GetExecutingAssembly.Location.Substring(0, System.Reflection.Assembly.GetExecutingAssembly.Location.LastIndexOf("\")) & "\ChilkatDotNet2.dll")
+                assem = System.Reflection.Assembly.LoadFrom(Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & Path.DirectorySeparatorChar & "ChilkatDotNet2.dll")
             End If
             If Not assem Is Nothing Then
                 cls = assem.CreateInstance("Chilkat.Zip")
@@ -669,7 +669,7 @@ Public Class frmStandardsSelection
 
             Dim iCount As Integer = 0
             For iCount = 0 To arrStandards.Length - 1
-                If arrStandards(iCount).Substring(arrStandards(iCount).LastIndexOf("\") + 1, 2).ToUpper = sAbbrev Then
+                If Path.GetFileName(arrStandards(iCount)).Substring(0, 2).ToUpper = sAbbrev Then
                     Try
                         File.Delete(arrStandards(iCount))
                     Catch ex As Exception

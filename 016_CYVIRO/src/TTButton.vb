@@ -206,7 +206,8 @@ Partial Public Class TTButton
     ''' </summary>
     Public Overrides Property Text() As String
         Get
-            Return Me.btnText
+            ' Never Nothing (ButtonText = Nothing is common): Mono's window creation reads Text and fails on Nothing.
+            Return If(Me.btnText, "")
         End Get
         Set(ByVal value As String)
             Me.btnText = value

@@ -404,7 +404,7 @@ Public Class TTChart
                 ' AnswerCount entries, and unknown value types keep their previous colour.
                 If Not m_oQuestion.TPQuestionType = eQuestionType.WordCloud Then
                     For i As Integer = 0 To oMCQuestion.AnswerCount - 1
-                        Select Case CObj(oMCQuestion).Answers(i).ValueType
+                        Select Case oMCQuestion.Answers(i).ValueType
                             Case eValueType.Correct
                                 ChartColors(i) = _CorrectColor
                             Case eValueType.Incorrect
@@ -2247,7 +2247,7 @@ Public Class TTChart
     ''' </summary>
     Private Sub ToggleCorIncor()
 
-        Dim oMCQuestion As Object
+        Dim oMCQuestion As ITTMultiChoiceQuestion
 
         oMCQuestion = m_oQuestion
 
@@ -2359,7 +2359,7 @@ Public Class TTChart
     End Sub
 
     Private Sub SetAsCorrectToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetAsCorrectToolStripMenuItem.Click
-        Dim oMCQuestion As Object
+        Dim oMCQuestion As ITTMultiChoiceQuestion
 
         If m_oQuestion Is Nothing OrElse CanGraphData(m_oQuestion.TPQuestionType) = False Then
             Exit Sub
@@ -2474,7 +2474,7 @@ Public Class TTChart
             Exit Sub
         End If
 
-        Dim oMCQuestion As Object
+        Dim oMCQuestion As ITTMultiChoiceQuestion
 
         ' in edit mode either button toggles the clicked bar's answer directly.
         If m_bEditMode Then

@@ -17,7 +17,8 @@ Public Class RENRENOViewer
         InitializePDFViewer()
         ' Gives the hidden browser a blank document before any fallback HTML is assigned.
         backupWebBrowser.Navigate("about:blank")
-        backupWebBrowser.Document.Write(String.Empty)
+        ' Under Mono the browser has no Document, and there is nothing to clear.
+        backupWebBrowser.Document?.Write(String.Empty)
 
     End Sub
 
