@@ -354,9 +354,12 @@ Class FTDIReceiver
         _USBSerialNumber = SerialNumber
 
 
-        _RcvEvent = FTDIAccess.CreateEvent(0, 0, 0, "")
-        _StopEvent = FTDIAccess.CreateEvent(0, 0, 0, "")
-        _ExitEvent = FTDIAccess.CreateEvent(0, 0, 0, "")
+        Try
+            _RcvEvent = FTDIAccess.CreateEvent(0, 0, 0, "")
+            _StopEvent = FTDIAccess.CreateEvent(0, 0, 0, "")
+            _ExitEvent = FTDIAccess.CreateEvent(0, 0, 0, "")
+        Catch ex As Exception ' no kernel32 events (Mono): PollThread reads on a timer
+        End Try
         _EventHandles(0) = _RcvEvent
         _EventHandles(1) = _StopEvent
         _EventHandles(2) = _ExitEvent
@@ -515,7 +518,7 @@ Class FTDIReceiver
 
     Public Function EndPolling() As Boolean Implements iReceiver.EndPolling
         _PollingOpen = False
-        FTDIAccess.SetEvent(_EventHandles(1))
+        If _EventHandles(1) <> 0 Then FTDIAccess.SetEvent(_EventHandles(1))
         Thread.Sleep(10)
         If _IsLegacy Then
             Write(RcvrCommandEndPoll)
@@ -1207,7 +1210,7 @@ RcvOut:
                 d = 1
             End Try
         End If
-        If Parent._AdvReceiveMode > RIDevices.AdvancedReceiverModes.NoneSelected And CDbl(Version) > 2.8 Then
+        If Parent._AdvReceiveMode > RIDevices.AdvancedReceiverModes.None And CDbl(Version) > 2.8 Then
             SetPollingMode(Parent._AdvReceiveMode, True)
             If Parent._AdvReceiveMode = RIDevices.AdvancedReceiverModes.Alpha And CDbl(Version) > 4.6 Then
                 SetPollingMode(CommandNXTAlphaData, True)
@@ -1215,21 +1218,21 @@ RcvOut:
             SetPollingMode(CommandZeroBased, Parent.bZeroBased)
             SetPollingMode(CommandDuplicates, Parent.bAllowDuplicates)
         Else
-            If Parent.Item(RIDevices.ReceiverModes.KeyData) Then SetPollingMode(CommandKeyData, True)
-            If Parent.Item(RIDevices.ReceiverModes.AlphaData) Then
+            If Parent.ReceiverMode(RIDevices.ReceiverModes.KeyData) Then SetPollingMode(CommandKeyData, True)
+            If Parent.ReceiverMode(RIDevices.ReceiverModes.AlphaData) Then
                 SetPollingMode(CommandAlphaData, True)
                 If CDbl(Version) > 4.6 Then SetPollingMode(CommandNXTAlphaData, True)
             End If
-            If Parent.Item(RIDevices.ReceiverModes.MultiDigitData) Then SetPollingMode(CommandMultiDigit, True)
-            If Parent.Item(RIDevices.ReceiverModes.MultiDigitTestData) Then SetPollingMode(CommandMultiDigitTestData, True)
-            If Parent.Item(RIDevices.ReceiverModes.SingleDigitTestData) Then SetPollingMode(CommandSingleDigitTestData, True)
-            If Parent.Item(RIDevices.ReceiverModes.SpecialUserData) Then SetPollingMode(CommandSpecialUserDataAck, True)
-            If Parent.Item(RIDevices.ReceiverModes.StreamData) Then SetPollingMode(CommandStreamData, True)
+            If Parent.ReceiverMode(RIDevices.ReceiverModes.MultiDigitData) Then SetPollingMode(CommandMultiDigit, True)
+            If Parent.ReceiverMode(RIDevices.ReceiverModes.MultiDigitTestData) Then SetPollingMode(CommandMultiDigitTestData, True)
+            If Parent.ReceiverMode(RIDevices.ReceiverModes.SingleDigitTestData) Then SetPollingMode(CommandSingleDigitTestData, True)
+            If Parent.ReceiverMode(RIDevices.ReceiverModes.SpecialUserData) Then SetPollingMode(CommandSpecialUserDataAck, True)
+            If Parent.ReceiverMode(RIDevices.ReceiverModes.StreamData) Then SetPollingMode(CommandStreamData, True)
         End If
-        If Parent.Item(RIDevices.ReceiverModes.SingleDigitTestData) Then SetPollingMode(CommandSingleDigitTestData, True)
-        If Parent.Item(RIDevices.ReceiverModes.PresenterData) Then SetPollingMode(CommandPresentation, True)
-        If Parent.Item(RIDevices.ReceiverModes.UserData) Then SetPollingMode(CommandUserData, True)
-        If Parent.Item(RIDevices.ReceiverModes.QuestionData) Then
+        If Parent.ReceiverMode(RIDevices.ReceiverModes.SingleDigitTestData) Then SetPollingMode(CommandSingleDigitTestData, True)
+        If Parent.ReceiverMode(RIDevices.ReceiverModes.PresenterData) Then SetPollingMode(CommandPresentation, True)
+        If Parent.ReceiverMode(RIDevices.ReceiverModes.UserData) Then SetPollingMode(CommandUserData, True)
+        If Parent.ReceiverMode(RIDevices.ReceiverModes.QuestionData) Then
             SetPollingMode(CommandQuestionData, True)
             SetPollingMode(CommandNXTFeedback, True)
         End If
@@ -1257,10 +1260,14 @@ RcvOut:
 
         Dim vEventWatched As Int32
         While (_PollingOpen = True)
-            vEventWatched = FTDIAccess.FT_SetEventNotification(_Handle, _
-                FTDIAccess.FT_EVENT_RXCHAR, _EventHandles(0))
-            vEventWatched = FTDIAccess.WaitForMultipleObjects(2, _
-                _EventHandles(0), 0, -1)
+            If _EventHandles(0) = 0 Then
+                Thread.Sleep(20) ' no kernel32 events (Mono): read every 20 ms
+            Else
+                vEventWatched = FTDIAccess.FT_SetEventNotification(_Handle, _
+                    FTDIAccess.FT_EVENT_RXCHAR, _EventHandles(0))
+                vEventWatched = FTDIAccess.WaitForMultipleObjects(2, _
+                    _EventHandles(0), 0, -1)
+            End If
             Dim sReceived As String = ""
             If Read() Then
                 'Read Message Queue

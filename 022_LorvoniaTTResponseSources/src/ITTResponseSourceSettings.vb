@@ -18,7 +18,7 @@ Public Interface ITTResponseSourceSettings
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Property ReceiverChannels(ByVal index As Integer) As Integer
+    Default Property ReceiverChannels(ByVal index As Integer) As Integer
 
     Property ForceChannelChange() As Boolean
     Property AllowMessaging() As Boolean

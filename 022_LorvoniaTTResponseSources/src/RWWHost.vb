@@ -910,27 +910,27 @@ Friend Class RWWHost
         '             , Case 1 to eBulletStyle.eBulletNumber
         '------------------------------------------------------------------
         Select Case Style
-            Case eBulletStyle.eBulletAlphaCapital
+            Case eBulletStyle.UpperAlpha
                 Me.QuestionFlags(eQuestionFlags.AlphaBullets) = True
                 Me.QuestionFlags(eQuestionFlags.RomanBullets) = False
                 Me.QuestionFlags(eQuestionFlags.CapitalBullets) = False
-            Case eBulletStyle.eBulletAlphaLower
+            Case eBulletStyle.LowerAlpha
                 Me.QuestionFlags(eQuestionFlags.AlphaBullets) = False
                 Me.QuestionFlags(eQuestionFlags.RomanBullets) = True
                 Me.QuestionFlags(eQuestionFlags.CapitalBullets) = False
-            Case eBulletStyle.eBulletNone
+            Case eBulletStyle.Normal
                 Me.QuestionFlags(eQuestionFlags.AlphaBullets) = False
                 Me.QuestionFlags(eQuestionFlags.RomanBullets) = False
                 Me.QuestionFlags(eQuestionFlags.CapitalBullets) = False
-            Case eBulletStyle.eBulletRomanCapital
+            Case eBulletStyle.UpperRoman
                 Me.QuestionFlags(eQuestionFlags.AlphaBullets) = True
                 Me.QuestionFlags(eQuestionFlags.RomanBullets) = False
                 Me.QuestionFlags(eQuestionFlags.CapitalBullets) = True
-            Case eBulletStyle.eBulletRomanLower
+            Case eBulletStyle.LowerRoman
                 Me.QuestionFlags(eQuestionFlags.AlphaBullets) = False
                 Me.QuestionFlags(eQuestionFlags.RomanBullets) = True
                 Me.QuestionFlags(eQuestionFlags.CapitalBullets) = True
-            Case eBulletStyle.eBulletNumber
+            Case eBulletStyle.Zero
                 Me.QuestionFlags(eQuestionFlags.AlphaBullets) = False
                 Me.QuestionFlags(eQuestionFlags.RomanBullets) = False
                 Me.QuestionFlags(eQuestionFlags.CapitalBullets) = False

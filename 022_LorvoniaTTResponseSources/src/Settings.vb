@@ -37,6 +37,10 @@ Public Enum TTResponseSourceCodes
     BadResponse = 2003
     BadUserInformation = 2004
     BadFeedback = 2005
+    ReceiverAdded = 2006
+    ReceiverRemoved = 2007
+    ReceiverInfo = 2008
+    ChannelChanged = 2009
 
     ' Remote Poll Response Codes
     UnknownRemotePollErrror = 3000

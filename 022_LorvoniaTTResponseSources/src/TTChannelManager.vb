@@ -16,7 +16,7 @@ Public Class TTChannelManager
         End Get
         Set(ByVal value As Boolean)
             bForceChannelChange = value
-            CYVIRO.Common.m_oSettings.ForceChannelChange = bForceChannelChange
+            Common.m_oSettings.ForceChannelChange = bForceChannelChange
         End Set
     End Property
 
@@ -77,7 +77,7 @@ Public Class TTChannelManager
                     If value = iaPreferredChannels(i) Then
 
                         iaPreferredChannels(i) = iaPreferredChannels(Index)
-                        CYVIRO.Common.m_oSettings(i) = iaPreferredChannels(Index)
+                        Common.m_oSettings(i) = iaPreferredChannels(Index)
                         If i < RFReceivers.Count Then
                             RFReceivers(i).Receiver.Channel = Format(iaPreferredChannels(i), "000")
                         End If
@@ -86,7 +86,7 @@ Public Class TTChannelManager
                 Next
 
                 iaPreferredChannels(Index) = value
-                CYVIRO.Common.m_oSettings(Index) = value
+                Common.m_oSettings(Index) = value
                 RaiseEventDevicesChanged()
             Catch
             End Try
@@ -113,11 +113,11 @@ Public Class TTChannelManager
 
         'Loads the preferred channels from the settings
         For i = 0 To 9
-            iaPreferredChannels(i) = CYVIRO.Common.m_oSettings(i)
+            iaPreferredChannels(i) = Common.m_oSettings(i)
         Next
 
         'Loads whether the Force Channel Change setting is on/off
-        bForceChannelChange = CYVIRO.Common.m_oSettings.ForceChannelChange
+        bForceChannelChange = Common.m_oSettings.ForceChannelChange
     End Sub
 
     Private Function LookupInfo(ByVal SerialNumber As String) As TPReceiverInfo
@@ -142,7 +142,7 @@ Public Class TTChannelManager
         Next
 
         iaPreferredChannels(oInfo.iSlot) = Channel
-        CYVIRO.Common.m_oSettings(oInfo.iSlot) = Channel
+        Common.m_oSettings(oInfo.iSlot) = Channel
         RaiseEventDevicesChanged()
         Return True
     End Function
@@ -451,7 +451,7 @@ Public Class TTChannelManager
                             If oInfo.Channel = iaPreferredChannels(l) Then
 
                                 iaPreferredChannels(l) = iaPreferredChannels(oInfo.iSlot)
-                                CYVIRO.Common.m_oSettings(l) = iaPreferredChannels(oInfo.iSlot)
+                                Common.m_oSettings(l) = iaPreferredChannels(oInfo.iSlot)
                                 Exit For
                             End If
                         Catch ex As Exception
@@ -461,7 +461,7 @@ Public Class TTChannelManager
 
 
                     iaPreferredChannels(oInfo.iSlot) = oInfo.Channel
-                    CYVIRO.Common.m_oSettings(oInfo.iSlot) = oInfo.Channel
+                    Common.m_oSettings(oInfo.iSlot) = oInfo.Channel
                 Next
             End If
 
@@ -598,7 +598,7 @@ Public Class TTChannelManager
                 If Not sLicense.Substring(17, 1) = "/" Then
                     rv.Capacity = 65535
                 Else
-                    rv.Capacity = Val(CYVIRO.Common.GetValue(sLicense.Substring(6, 5)))
+                    rv.Capacity = Val(Common.GetValue(sLicense.Substring(6, 5)))
                     If rv.Capacity = 0 Then
                         rv.Capacity = 65535
                     End If

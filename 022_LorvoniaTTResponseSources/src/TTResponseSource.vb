@@ -437,16 +437,16 @@ Public Class TTResponseSource
 #Region " NXT Test Variables "
     Private bRequestVersion As Boolean = True
     Private bUseHighStakes As Boolean = False
-    Private eResultMode As HIDDevice.ResultsMode = HIDDevice.ResultsMode.PromptDisplay
+    Private eResultMode As HIDDevice.ResultsMode = HIDDevice.ResultsMode.ResultsPrompt
     ''' <summary>
     ''' Holds an NXTTestComplete value chosen in StartTestPolling and read when a device asks
     ''' for its totals.
     ''' </summary>
     Private iTestComplete As Integer = NXTTestComplete.None
     Private sCustomTestCompleteMessage As String = ""
-    Private eStudentIDRequest As HIDDevice.StudentIDMode = HIDDevice.StudentIDMode.Flexible
-    Private eUserIDInput As HIDDevice.UserIDInput = HIDDevice.UserIDInput.UserID
-    Private eVersionInput As HIDDevice.VersionInput = HIDDevice.VersionInput.None
+    Private eStudentIDRequest As HIDDevice.StudentIDMode = HIDDevice.StudentIDMode.PromptOnBlank
+    Private eUserIDInput As HIDDevice.UserIDInput = HIDDevice.UserIDInput.Alpha
+    Private eVersionInput As HIDDevice.VersionInput = HIDDevice.VersionInput.Numeric
     Private bNameVerify As Boolean = False
     Private bTimed As Boolean = False
     Private bWipe As Boolean = False
@@ -479,7 +479,7 @@ Public Class TTResponseSource
     Public Property Title As String = ""
     Public Property Message As String = ""
     Public Answers() As String
-    Public Property BulletStyle As eBulletStyle = eBulletStyle.None
+    Public Property BulletStyle As eBulletStyle = eBulletStyle.Normal
     Public Property ResponseLength As Integer = 1
 
 #End Region
@@ -787,7 +787,8 @@ Public Class TTResponseSource
 
         ' There is only one watcher per instance. Its insert, modify and remove events just
         ' set bNeedsUpdated.
-        If oWatcher Is Nothing Then
+        ' Mono has no WMI: its ManagementEventWatcher ends the process from its finalizer.
+        If oWatcher Is Nothing AndAlso Type.GetType("Mono.Runtime") Is Nothing Then
             oWatcher = New USBWatcher
             oWatcher.Initiate()
         End If
@@ -1246,7 +1247,7 @@ Public Class TTResponseSource
     ''' system.  This is usually a single response, but can also be representative of other situations
     ''' that require multiple responses.</param>
     Public Sub StartPolling(ByVal iNewMode As TPPollingMode, ByVal sTitle As String, Optional ByVal saAnswers() As String = Nothing, _
-          Optional ByVal iBulletStyle As eBulletStyle = eBulletStyle.None, Optional ByVal iLength As Integer = 1, Optional ByVal AllowDuplicates As Boolean = False)
+          Optional ByVal iBulletStyle As eBulletStyle = eBulletStyle.Normal, Optional ByVal iLength As Integer = 1, Optional ByVal AllowDuplicates As Boolean = False)
 
         If iPollingMode <> TPPollingMode.Closed Then
         End If
@@ -1300,7 +1301,7 @@ Public Class TTResponseSource
             ' Zero-based bullets take keys from "0" up. For example 4 answers give "0123",
             ' while other styles give "1234". saAnswers must hold at most 10 entries, or 11
             ' when zero-based, or Substring throws.
-            If Me.BulletStyle = eBulletStyle.One_0_9 Then
+            If Me.BulletStyle = eBulletStyle.Zero Then
                 bZeroBased = True
                 sValid = kVALID.Substring(0, saAnswers.Length)
             Else
@@ -1447,12 +1448,12 @@ Public Class TTResponseSource
         ' bResultsPrompt says.
         If iTestComplete <> NXTTestComplete.None Then ' when completing the test on a device.
             If bResultsPrompt = True Then ' Show the reults, otherwise user transmit results
-                eResultMode = HIDDevice.ResultsMode.PromptDisplay
+                eResultMode = HIDDevice.ResultsMode.ResultsPrompt
             Else
-                eResultMode = HIDDevice.ResultsMode.TransmitDisplay
+                eResultMode = HIDDevice.ResultsMode.ResultsNoPrompt
             End If
         Else
-            eResultMode = HIDDevice.ResultsMode.NoDisplay
+            eResultMode = HIDDevice.ResultsMode.NoResults
         End If
         sCustomTestCompleteMessage = CustomTestCompleteMessage
 
@@ -1570,8 +1571,8 @@ Public Class TTResponseSource
         oRWHost.SessionFlags(eSessionFlags.AllowUnactivatedDevices) = False
         oRWHost.ChangeSessionFlags()
 
-        oRWHost.QuestionFlag(RWWHost.eQuestionFlags.ZeroBased) = (BulletStyle = eBulletStyle.One_0_9)
-        oRWHost.QuestionFlag(RWWHost.eQuestionFlags.AllowDuplicates) = bAllowDuplicates
+        oRWHost.QuestionFlags(RWWHost.eQuestionFlags.ZeroBased) = (BulletStyle = eBulletStyle.Zero)
+        oRWHost.QuestionFlags(RWWHost.eQuestionFlags.AllowDuplicates) = bAllowDuplicates
         oRWHost.SetBulletStyle(BulletStyle)
         oRWHost.ResponseLength = _ResponseLength
         oRWHost.ValidResponses = sValid
@@ -2146,9 +2147,9 @@ Public Class TTResponseSource
             ' A numeric Userinfo makes this device prompt for a student number. Anything else
             ' prompts for a user ID.
             If IsNumeric(oDevicePart.Userinfo) = True Then
-                eUserIDInput = HIDDevice.UserIDInput.StudentNumber
+                eUserIDInput = HIDDevice.UserIDInput.Numeric
             Else
-                eUserIDInput = HIDDevice.UserIDInput.UserID
+                eUserIDInput = HIDDevice.UserIDInput.Alpha
             End If
 
         End If
@@ -2173,7 +2174,7 @@ Public Class TTResponseSource
                 If oTest.ParticipantList Is Nothing Then Exit Sub
                 If oTest.ParticipantList.Participants(e.DeviceId) Is Nothing Then Exit Sub
 
-                oTest.ParticipantList.Participants(e.DeviceId).TestSubmitStatus = TTSessionLibrary.TTSubmitStatus.Working
+                oTest.ParticipantList.Participants(e.DeviceId).TestSubmitStatus = TTSessionLibrary.TTSubmitStatus.InProgress
 
 
                 If oIndexBuffer.ContainsKey(DeviceId) Then
@@ -2183,7 +2184,7 @@ Public Class TTResponseSource
                         oTest.Responder(DeviceId).SetVersion(oIndexBuffer(DeviceId).Version)
                     End If
                     oTest.Responder(DeviceId).DeviceTestIndex = oResponder.DeviceTestIndex
-                    oTest.Responder(DeviceId).TestState = TTResponder.eTestState.No_Activity
+                    oTest.Responder(DeviceId).TestState = TTResponder.eTestState.LoggedIn
                 End If
 
                 ' The first command after login records the "logged in" event only once per
@@ -2218,7 +2219,7 @@ Public Class TTResponseSource
                     oDeviceBuffer.Add(DeviceId)
                 End If
 
-                oTest.ParticipantList.Participants(e.DeviceId).TestSubmitStatus = TTSessionLibrary.TTSubmitStatus.Submitted
+                oTest.ParticipantList.Participants(e.DeviceId).TestSubmitStatus = TTSessionLibrary.TTSubmitStatus.SubmitValid
 
 
             ' The device starts answering. The buffered responder moves into the session as
@@ -2232,7 +2233,7 @@ Public Class TTResponseSource
                         oTest.Responder(DeviceId).SetVersion(oIndexBuffer(DeviceId).Version)
                     End If
                     oTest.Responder(DeviceId).DeviceTestIndex = oResponder.DeviceTestIndex
-                    oTest.Responder(DeviceId).TestState = TTResponder.eTestState.Working
+                    oTest.Responder(DeviceId).TestState = TTResponder.eTestState.Provisional
                     oIndexBuffer.Remove(DeviceId)
                 End If
 
@@ -2287,18 +2288,18 @@ Public Class TTResponseSource
                 ' ExistsTaken, and a mismatch gives Retaken with the device's own index.
                 If oResponder IsNot Nothing AndAlso Val(e.Status) <> 0 Then
                     If Val(e.Status) = oResponder.DeviceTestIndex Then
-                        If oResponder.TestState = TTResponder.eTestState.Working OrElse oResponder.TestState = TTResponder.eTestState.No_Activity Then
-                            SendTestStartResponse(e.DeviceId, bRequestVersion, bUseHighStakes, eStudentIDRequest, eResultMode, eUserIDInput, eVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, HIDDevice.TestStartMode.Exists, oResponder.DeviceTestIndex)
+                        If oResponder.TestState = TTResponder.eTestState.Provisional OrElse oResponder.TestState = TTResponder.eTestState.LoggedIn Then
+                            SendTestStartResponse(e.DeviceId, bRequestVersion, bUseHighStakes, eStudentIDRequest, eResultMode, eUserIDInput, eVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, HIDDevice.TestStartMode.Resume, oResponder.DeviceTestIndex)
                         Else
-                            SendTestStartResponse(e.DeviceId, bRequestVersion, bUseHighStakes, eStudentIDRequest, eResultMode, eUserIDInput, eVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, HIDDevice.TestStartMode.ExistsTaken, oResponder.DeviceTestIndex)
+                            SendTestStartResponse(e.DeviceId, bRequestVersion, bUseHighStakes, eStudentIDRequest, eResultMode, eUserIDInput, eVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, HIDDevice.TestStartMode.Resend, oResponder.DeviceTestIndex)
                         End If
                     Else
-                        SendTestStartResponse(e.DeviceId, bRequestVersion, bUseHighStakes, eStudentIDRequest, eResultMode, eUserIDInput, eVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, HIDDevice.TestStartMode.Retaken, CInt(Val(e.Status)))
+                        SendTestStartResponse(e.DeviceId, bRequestVersion, bUseHighStakes, eStudentIDRequest, eResultMode, eUserIDInput, eVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, HIDDevice.TestStartMode.Ineligible, CInt(Val(e.Status)))
                     End If
-                ElseIf Val(e.Status) = 0 AndAlso oResponder IsNot Nothing AndAlso oResponder.TestState <> TTResponder.eTestState.Working Then
+                ElseIf Val(e.Status) = 0 AndAlso oResponder IsNot Nothing AndAlso oResponder.TestState <> TTResponder.eTestState.Provisional Then
                     ' A device sending 0 for a responder that is not Working gets Retaken with
                     ' index 0.
-                    SendTestStartResponse(e.DeviceId, bRequestVersion, bUseHighStakes, eStudentIDRequest, eResultMode, eUserIDInput, eVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, HIDDevice.TestStartMode.Retaken, CInt(Val(e.Status)))
+                    SendTestStartResponse(e.DeviceId, bRequestVersion, bUseHighStakes, eStudentIDRequest, eResultMode, eUserIDInput, eVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, HIDDevice.TestStartMode.Ineligible, CInt(Val(e.Status)))
                 Else ' New index
                     ' find first non used index code and assign it to this device
                     Dim iIndex As Integer
@@ -2319,24 +2320,24 @@ Public Class TTResponseSource
                             m_oUserIDBuffer.Add(DeviceId)
                         End If
 
-                        eStartMode = HIDDevice.TestStartMode.New_Code_Get_UserID
+                        eStartMode = HIDDevice.TestStartMode.StartNew
 
                     Else
                         ' Without a student-ID mode, a device is asked for a user ID only when
                         ' the participant list can still take it. Otherwise it gets Retaken.
                         If oTest.ParticipantList.CanAddParticipant(e.DeviceId) Then
                             m_oUserIDBuffer.Add(DeviceId)
-                            eStartMode = HIDDevice.TestStartMode.New_Code_Get_UserID
+                            eStartMode = HIDDevice.TestStartMode.StartNew
 
                         Else
-                            eStartMode = HIDDevice.TestStartMode.Retaken
+                            eStartMode = HIDDevice.TestStartMode.Ineligible
                         End If
                     End If
 
                     oResponder = New TTResponder(oTest)
                     oResponder.DeviceID = DeviceId
                     oResponder.DeviceTestIndex = iIndex
-                    oResponder.TestState = TTResponder.eTestState.No_Activity
+                    oResponder.TestState = TTResponder.eTestState.LoggedIn
 
                     ' A test with one version that has questions is assigned that version
                     ' without asking. More than one version makes the device prompt for it.
@@ -2508,7 +2509,7 @@ Public Class TTResponseSource
                     iTotalQuestions = oTest.QuestionCount
                 End If
 
-                SendTestInfoResponse(e.DeviceId, bRequestVersion, bUseHighStakes, eStudentIDRequest, eResultMode, eUserIDInput, eVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, HIDDevice.TestStartMode.New_Code_Get_UserID, iTotalQuestions)
+                SendTestInfoResponse(e.DeviceId, bRequestVersion, bUseHighStakes, eStudentIDRequest, eResultMode, eUserIDInput, eVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, HIDDevice.TestStartMode.StartNew, iTotalQuestions)
 
             ' Sends the question list name as the test description.
             Case &HF5
@@ -2526,7 +2527,7 @@ Public Class TTResponseSource
                 End If
 
                 Dim sFeedBack() As Byte = Common.BuildStringDown(Description, Common.GetLookup(e.DeviceId))
-                SendTestDescriptionResponse(e.DeviceId, bRequestVersion, bUseHighStakes, eStudentIDRequest, eResultMode, eUserIDInput, eVersionInput, bNameVerify, bTimed, bWipe, HIDDevice.TestStartMode.New_Code_Get_UserID, sFeedBack)
+                SendTestDescriptionResponse(e.DeviceId, bRequestVersion, bUseHighStakes, eStudentIDRequest, eResultMode, eUserIDInput, eVersionInput, bNameVerify, bTimed, bWipe, HIDDevice.TestStartMode.StartNew, sFeedBack)
 
 
             ' Sends end-of-test totals as at most two lines, in the form chosen by
@@ -2629,7 +2630,7 @@ Public Class TTResponseSource
             If oIndexBuffer.ContainsKey(deviceId) = True Then
                 oResponder.DeviceTestIndex = oIndexBuffer(deviceId).DeviceTestIndex
             End If
-            oResponder.TestState = TTResponder.eTestState.Working
+            oResponder.TestState = TTResponder.eTestState.Provisional
 
             ' Answer bytes are decoded with the device's NXT character map, then trimmed.
             sResponse = Trim(Common.BuildString(e.Data, Common.GetNXTMap(e.DeviceId), 0, e.Data.Length))
@@ -2640,7 +2641,7 @@ Public Class TTResponseSource
             If oTmpPart Is Nothing Then
                 Exit Sub
             End If
-            oTmpPart.TestSubmitStatus = TTSubmitStatus.Working
+            oTmpPart.TestSubmitStatus = TTSubmitStatus.InProgress
 
             ' if this is a versioned test then we will add the response to the respective version of the question.
             If oTest.HasVersions = True Then
@@ -2659,7 +2660,7 @@ Public Class TTResponseSource
                 If oResponse IsNot Nothing Then
                     oResponse.Responder.SetVersion(oVersion)
                     oResponse.Responder.DeviceTestIndex = oResponder.DeviceTestIndex
-                    oResponse.Responder.TestState = TTResponder.eTestState.Working
+                    oResponse.Responder.TestState = TTResponder.eTestState.Provisional
                 End If
                 oVersionedQuestion.Score()
             Else
@@ -2671,7 +2672,7 @@ Public Class TTResponseSource
                 ' adds response to the question
                 oResponse = oQuestion.AddResponse(e.DeviceId, sResponse, Now)
                 If oResponse IsNot Nothing Then
-                    oResponse.Responder.TestState = TTResponder.eTestState.Working
+                    oResponse.Responder.TestState = TTResponder.eTestState.Provisional
                 End If
 
                 oQuestion.Score()
@@ -2757,7 +2758,7 @@ Public Class TTResponseSource
                 RaiseEvent NewTestData("", 0, oResponder.DeviceID, sStatuses)
             End If
 
-            oResponder.TestState = TTResponder.eTestState.Completed
+            oResponder.TestState = TTResponder.eTestState.Finalized
 
         Else
             If oTest IsNot Nothing Then
@@ -2851,44 +2852,44 @@ Public Class TTResponseSource
         Select Case oQuestiontype
             Case TTSessionLibrary.eQuestionType.Essay
                 bQType = QType.ESSAY + ansEnumCnt
-            Case TTSessionLibrary.eQuestionType.FillInBlank
+            Case TTSessionLibrary.eQuestionType.ShortAnswer
                 bQType = QType.FILL_IN + ansEnumCnt
             Case TTSessionLibrary.eQuestionType.Matching
                 Dim oOpinionQuestion As MatchingQuestion
                 oOpinionQuestion = txtQuestion
                 Select Case oOpinionQuestion.BulletStyle
-                    Case eBulletStyle.A_Z, eBulletStyle.a_z
+                    Case eBulletStyle.UpperAlpha, eBulletStyle.LowerAlpha
                         bQType = QType.MULTI_ALPHA_DUP + ansEnumCnt
-                    Case eBulletStyle.One_0_9
+                    Case eBulletStyle.Zero
                         bQType = QType.MULTI_NUM_BASE0_DUP + ansEnumCnt
                     Case Else
                         bQType = QType.MULTI_NUM_DUP + ansEnumCnt
                 End Select
             ' Multiple choice always maps to a multi type. Only the TrueFalse question type
             ' can give a single-answer or TRUE_FALSE byte.
-            Case TTSessionLibrary.eQuestionType.MultipleChoice, TTSessionLibrary.eQuestionType.TrueFalse
+            Case TTSessionLibrary.eQuestionType.MultiResponse, TTSessionLibrary.eQuestionType.SingleResponse
                 Dim oMultiChoiceQuestion As MultiChoiceQuestion
                 oMultiChoiceQuestion = txtQuestion
                 Select Case oMultiChoiceQuestion.TPQuestionType
-                    Case TTSessionLibrary.eQuestionType.MultipleChoice
+                    Case TTSessionLibrary.eQuestionType.MultiResponse
                         Select Case oMultiChoiceQuestion.BulletStyle
-                            Case eBulletStyle.A_Z, eBulletStyle.a_z
+                            Case eBulletStyle.UpperAlpha, eBulletStyle.LowerAlpha
                                 bQType = QType.MULTI_ALPHA + ansEnumCnt
-                            Case eBulletStyle.One_0_9
+                            Case eBulletStyle.Zero
                                 bQType = QType.MULTI_NUM_BASE0 + ansEnumCnt
                             Case Else
                                 bQType = QType.MULTI_NUM + ansEnumCnt
                         End Select
-                    Case TTSessionLibrary.eQuestionType.TrueFalse
+                    Case TTSessionLibrary.eQuestionType.SingleResponse
                         ' A TrueFalse question with the TrueFalse flag off is sent as a
                         ' single-answer question in its bullet style.
                         If oMultiChoiceQuestion.TrueFalse Then
                             bQType = QType.TRUE_FALSE + ansEnumCnt
                         Else
                             Select Case oMultiChoiceQuestion.BulletStyle
-                                Case eBulletStyle.A_Z, eBulletStyle.a_z
+                                Case eBulletStyle.UpperAlpha, eBulletStyle.LowerAlpha
                                     bQType = QType.SNGL_ALPHA + ansEnumCnt
-                                Case eBulletStyle.One_0_9
+                                Case eBulletStyle.Zero
                                     bQType = QType.SNGL_NUM_BASE0 + ansEnumCnt
                                 Case Else
                                     bQType = QType.SNGL_NUM + ansEnumCnt
@@ -2902,18 +2903,18 @@ Public Class TTResponseSource
                 oPriorityRankingQuestion = txtQuestion
                 If oPriorityRankingQuestion.ResponseLimit > 1 Then
                     Select Case oPriorityRankingQuestion.BulletStyle
-                        Case eBulletStyle.A_Z, eBulletStyle.a_z
+                        Case eBulletStyle.UpperAlpha, eBulletStyle.LowerAlpha
                             bQType = QType.MULTI_ALPHA + ansEnumCnt
-                        Case eBulletStyle.One_0_9
+                        Case eBulletStyle.Zero
                             bQType = QType.MULTI_NUM_BASE0 + ansEnumCnt
                         Case Else
                             bQType = QType.MULTI_NUM + ansEnumCnt
                     End Select
                 Else
                     Select Case oPriorityRankingQuestion.BulletStyle
-                        Case eBulletStyle.A_Z, eBulletStyle.a_z
+                        Case eBulletStyle.UpperAlpha, eBulletStyle.LowerAlpha
                             bQType = QType.SNGL_ALPHA + ansEnumCnt
-                        Case eBulletStyle.One_0_9
+                        Case eBulletStyle.Zero
                             bQType = QType.SNGL_NUM_BASE0 + ansEnumCnt
                         Case Else
                             bQType = QType.SNGL_NUM + ansEnumCnt
@@ -2947,7 +2948,7 @@ Public Class TTResponseSource
                 Else
                     iAnsCnt = oPriorityRankingQuestion.AnswerCount
                 End If
-            Case TTSessionLibrary.eQuestionType.MultipleChoice, TTSessionLibrary.eQuestionType.TrueFalse
+            Case TTSessionLibrary.eQuestionType.MultiResponse, TTSessionLibrary.eQuestionType.SingleResponse
                 oMultiChoiceQuestion = oQuestion
                 If oMultiChoiceQuestion.ResponseLimit > 1 Then
                     iAnsCnt = oMultiChoiceQuestion.ResponseLimit
@@ -3080,7 +3081,7 @@ Public Class TTResponseSource
                 End If
             End If
 
-            oResponder.TestState = TTResponder.eTestState.Completed
+            oResponder.TestState = TTResponder.eTestState.Finalized
 
         End If
 
@@ -3113,7 +3114,7 @@ Public Class TTResponseSource
         Dim I As Integer
 
         For I = 0 To oPollingObject.AnswerCount - 1
-            Answers(I) = oPollingObject.Answers(I)
+            Answers(I) = oPollingObject.Answer(I)
         Next
         StartPolling(eType, oPollingObject.Title, Answers, oPollingObject.BulletStyle)
     End Sub

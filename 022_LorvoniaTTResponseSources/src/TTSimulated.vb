@@ -132,16 +132,16 @@ Class TTSimulated
     ''' the Mod by zero throw.
     ''' </summary>
     Private Function GenerateRandomResponse() As String
-        If ReceiverMode(DalveRix.RIDevices.ReceiverModes.KeyData) Then
+        If ReceiverMode(RIDevices.ReceiverModes.KeyData) Then
             ' Random.Next() is never negative, so Mod gives an index from 0 to Length-1; for
             ' example, "ABCD" with Next() = 10 gives index 2, "C".
             Return sValid.Chars(oRandom.Next() Mod sValid.Length)
-        ElseIf ReceiverMode(DalveRix.RIDevices.ReceiverModes.MultiDigitData) Then
+        ElseIf ReceiverMode(RIDevices.ReceiverModes.MultiDigitData) Then
             Return sValid.Chars(oRandom.Next() Mod sValid.Length)
         ElseIf (AdvancedReceiveMode Or 120) = 120 Then
             ' A single digit from 0 to 9.
             Return CStr(oRandom.Next() Mod 10)
-        ElseIf ReceiverMode(DalveRix.RIDevices.ReceiverModes.AlphaData) Then
+        ElseIf ReceiverMode(RIDevices.ReceiverModes.AlphaData) Then
             Return saShortAnswers(CInt(oRandom.Next() Mod saShortAnswers.Length))
         Else
             Return CStr(1)
@@ -198,9 +198,9 @@ Class TTSimulated
                 ' device that falls behind therefore fires on successive passes until it
                 ' catches up.
                 If iGenerated(iCurrent) < iCurrentTime Then
-                    If ReceiverMode(DalveRix.RIDevices.ReceiverModes.KeyData) Or _
-                        ReceiverMode(DalveRix.RIDevices.ReceiverModes.MultiDigitData) Or _
-                        ReceiverMode(DalveRix.RIDevices.ReceiverModes.AlphaData) Then
+                    If ReceiverMode(RIDevices.ReceiverModes.KeyData) Or _
+                        ReceiverMode(RIDevices.ReceiverModes.MultiDigitData) Or _
+                        ReceiverMode(RIDevices.ReceiverModes.AlphaData) Then
                         RaiseResponse(saDevices(iCurrent), GenerateRandomResponse())
                     Else
                         If (AdvancedReceiveMode Or -1) Then

@@ -72,7 +72,7 @@ Friend Class frmResponseWareWeb
     ''' </summary>
     Private Sub ShowLogin()
         ToggleURLLabel(False)
-        If oRS.GetSessionFlag(eSessionFlags.BasicMode) Then
+        If oRS.RWWSessionFlags(eSessionFlags.BasicMode) Then
             lblBasic.Text = My.Resources.TrueText
         Else
             lblBasic.Text = My.Resources.FalseText
@@ -184,7 +184,7 @@ Friend Class frmResponseWareWeb
 
         ' The flag must be set before RWWLogin and RWWStart, which read it for the session they
         ' open.
-        oRS.SetSessionFlag(eSessionFlags.MustLogin, optForceLogin.Checked)
+        oRS.RWWSessionFlags(eSessionFlags.MustLogin) = optForceLogin.Checked
         ' txtURL holds the current URL even while the label is showing, because ToggleURLLabel
         ' copies the text in both directions.
         iResult = oRS.RWWLogin(txtURL.Text, txtUserName.Text, txtPassword.Text, txtEventCode.Text)
@@ -267,7 +267,7 @@ Friend Class frmResponseWareWeb
 
         ' The current participant option is re-applied, so a new ID follows any change since
         ' login.
-        oRS.SetSessionFlag(eSessionFlags.MustLogin, optForceLogin.Checked)
+        oRS.RWWSessionFlags(eSessionFlags.MustLogin) = optForceLogin.Checked
         iResult = oRS.RWWRestart()
 
         If iResult = TTResponseSourceCodes.Success Then

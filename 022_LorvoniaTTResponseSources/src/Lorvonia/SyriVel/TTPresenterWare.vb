@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 Imports Lorvonia.TTResponseSources
-Namespace Global.Lorvonia.SyriVel
+Namespace Global.Lorvonia.TTResponseSources
 
     Public Class TTPresenterWare
 

@@ -1,0 +1,22 @@
+' Stand-in for an RF receiver on the FTDI driver: plugs the receiver of ftd2xx_standin.c in or out and
+' presses keys on keypads, for a caller or a test. 022 reaches the same receiver through FTD2XX.DLL.
+
+''' <summary>The receiver of the FTD2XX.DLL stand-in.</summary>
+Public NotInheritable Class FTDIStandIn
+    Private Declare Function FTStandIn_Attach Lib "FTD2XX.DLL" (ByVal attached As Integer) As Integer
+    Private Declare Function FTStandIn_PressKey Lib "FTD2XX.DLL" (ByVal deviceId As String, ByVal keys As String) As Integer
+
+    Private Sub New()
+    End Sub
+
+    ''' <summary>Plugs the receiver in (True) or pulls it out (False).</summary>
+    Public Shared Sub Attach(ByVal attached As Boolean)
+        FTStandIn_Attach(If(attached, 1, 0))
+    End Sub
+
+    ''' <summary>The keypad with the 6-character DeviceID presses each key of Keys. Returns how many
+    ''' presses the receiver passed on: none while it is not receiving (not open, or not polling).</summary>
+    Public Shared Function PressKey(ByVal DeviceID As String, ByVal Keys As String) As Integer
+        Return FTStandIn_PressKey(DeviceID, Keys)
+    End Function
+End Class

@@ -1,0 +1,187 @@
+Imports System.Collections.Generic
+Imports System.Threading
+Imports System.Windows.Forms
+Imports Lorvonia.TTResponseSources
+Imports Xunit
+
+' The stand-in receiver and the settings module of 022 are shared: the tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' One response source for all tests, as in a program (its character maps are built once per
+''' process), created on a thread of its own that runs the message loop its events come through.
+''' </summary>
+Public Class ResponseSourceFixture
+    Implements IDisposable
+
+    ''' <summary>The settings a host hands to TTResponseSource.Create.</summary>
+    Private Class TestSettings
+        Implements ITTResponseSourceSettings
+        Private ReadOnly iaChannels() As Integer = {21, 26, 31, 36, 41, 46, 51, 56, 61, 66}
+        Public ReadOnly Property ProductName As String = "DraleZa" Implements ITTResponseSourceSettings.ProductName
+        Public ReadOnly Property LanguageCode As String = "en" Implements ITTResponseSourceSettings.LanguageCode
+        Public ReadOnly Property ProxyInfo As New ProxyInfo Implements ITTResponseSourceSettings.ProxyInfo
+        Default Public Property ReceiverChannels(ByVal index As Integer) As Integer Implements ITTResponseSourceSettings.ReceiverChannels
+            Get
+                Return iaChannels(index)
+            End Get
+            Set(ByVal value As Integer)
+                iaChannels(index) = value
+            End Set
+        End Property
+        Public Property ForceChannelChange As Boolean Implements ITTResponseSourceSettings.ForceChannelChange
+        Public Property AllowMessaging As Boolean Implements ITTResponseSourceSettings.AllowMessaging
+        Public Property EnableRemotePoll As Boolean Implements ITTResponseSourceSettings.EnableRemotePoll
+        Public Property EnableRemotePollMonitor As Boolean Implements ITTResponseSourceSettings.EnableRemotePollMonitor
+        Public Property RemotePollPort As Integer Implements ITTResponseSourceSettings.RemotePollPort
+        Public Property RemotePollMonitorPort As Integer Implements ITTResponseSourceSettings.RemotePollMonitorPort
+        Public Property RWWUsername As String = "" Implements ITTResponseSourceSettings.RWWUsername
+        Public Property RWWPassword As String = "" Implements ITTResponseSourceSettings.RWWPassword
+        Public Property RWWURL As String = "" Implements ITTResponseSourceSettings.RWWURL
+        Public Property RWWSessionID As String = "" Implements ITTResponseSourceSettings.RWWSessionID
+        Public Property Agreement As String = "" Implements ITTResponseSourceSettings.Agreement
+        Public Property GuestAccounts As ITTResponseSourceSettings.GuestAccountType Implements ITTResponseSourceSettings.GuestAccounts
+    End Class
+
+    Public WithEvents RS As TTResponseSource
+    Public ReadOnly Responses As New List(Of String())
+    Public ReadOnly Errors As New List(Of TTResponseSourceCodes)
+    Public Scans As Integer = 0
+    Private oForm As Form
+
+    Public Sub New()
+        Dim oReady As New ManualResetEvent(False)
+        Dim oThread As New Thread(Sub()
+                                      oForm = New Form
+                                      Dim h As IntPtr = oForm.Handle
+                                      RS = TTResponseSource.Create("", New TestSettings, oForm, New SortedList(Of String, String))
+                                      AddHandler RS.ChannelManager.DevicesChanged, Sub() Interlocked.Increment(Scans)
+                                      oReady.Set()
+                                      Application.Run()
+                                  End Sub)
+        oThread.SetApartmentState(ApartmentState.STA)
+        oThread.IsBackground = True
+        oThread.Start()
+        oReady.WaitOne()
+    End Sub
+
+    Private Sub RS_NewResponse(ByRef Source As String, ByRef DeviceID As String, ByRef Response As String) Handles RS.NewResponse
+        SyncLock Responses
+            Responses.Add({Source, DeviceID, Response})
+        End SyncLock
+    End Sub
+
+    Private Sub RS_ErrorMessage(ByVal ErrorCode As TTResponseSourceCodes, ByVal Data As String) Handles RS.ErrorMessage
+        SyncLock Errors
+            Errors.Add(ErrorCode)
+        End SyncLock
+    End Sub
+
+    ''' <summary>Rescans the devices, as after a USB insertion, and waits until the scan has ended.</summary>
+    Public Sub Rescan()
+        Dim iScans As Integer = Scans
+        RS.WorkNeedsUpdated = True
+        Assert.True(WaitFor(Function() Scans > iScans AndAlso RS.Capacity <> 0, 15000), "no device scan")
+    End Sub
+
+    Public Shared Function WaitFor(ByVal Condition As Func(Of Boolean), ByVal Milliseconds As Integer) As Boolean
+        Dim oWatch As Stopwatch = Stopwatch.StartNew()
+        While Not Condition()
+            If oWatch.ElapsedMilliseconds > Milliseconds Then Return False
+            Thread.Sleep(20)
+        End While
+        Return True
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        oForm.Invoke(Sub()
+                         RS.Dispose()
+                         Application.ExitThread()
+                     End Sub)
+        FTD2XXStandIn.FTDIStandIn.Attach(False)
+    End Sub
+End Class
+
+Public Class ResponseSourceTests
+    Implements IClassFixture(Of ResponseSourceFixture)
+
+    Private ReadOnly F As ResponseSourceFixture
+    Private ReadOnly oRS As TTResponseSource
+
+    Public Sub New(ByVal Fixture As ResponseSourceFixture)
+        F = Fixture
+        oRS = F.RS
+        SyncLock F.Responses
+            F.Responses.Clear()
+        End SyncLock
+    End Sub
+
+    Private Function Responses() As String()()
+        SyncLock F.Responses
+            Return F.Responses.ToArray()
+        End SyncLock
+    End Function
+
+    <Fact>
+    Public Sub SimulatedDevicesAnswerAMultipleChoicePollUntilItEnds()
+        oRS.UseSimulated = True
+        oRS.StartPolling(TTResponseSource.TPPollingMode.SingleResponse, "Q1", {"A", "B", "C", "D"})
+
+        Assert.True(ResponseSourceFixture.WaitFor(Function() Responses().Select(Function(r) r(1)).Distinct().Count() >= 3, 10000))
+        Assert.All(Responses(), Sub(r)
+                                    Assert.Equal("Simulated", r(0))
+                                    Assert.Contains(r(2), {"1", "2", "3", "4"})
+                                End Sub)
+
+        oRS.EndPolling()
+        Thread.Sleep(300)
+        Dim iCount As Integer = Responses().Length
+        Thread.Sleep(1500)
+        oRS.UseSimulated = False
+        Assert.Equal(iCount, Responses().Length)
+    End Sub
+
+    <Fact>
+    Public Sub NoReceiverGivesTheUnlicensedCapacity()
+        FTD2XXStandIn.FTDIStandIn.Attach(False)
+        F.Rescan()
+        Assert.Empty(oRS.ChannelManager.RFReceivers)
+        Assert.False(oRS.Unlimited)
+        Assert.Equal(5, oRS.Capacity)
+    End Sub
+
+    <Fact>
+    Public Sub RFReceiverKeyPressesBecomeResponses()
+        oRS.UseSimulated = False
+        FTD2XXStandIn.FTDIStandIn.Attach(True)
+        F.Rescan()
+        Assert.Equal(1, oRS.ChannelManager.RFReceivers.Count)
+        Assert.Equal("RF", oRS.ChannelManager.RFReceivers(0).Type)
+        Assert.Equal(41, oRS.ChannelManager.RFReceivers(0).Channel)
+
+        oRS.StartPolling(TTResponseSource.TPPollingMode.SingleResponse, "Q1", {"A", "B", "C", "D"})
+        ' The receiver passes key presses on once the response source has switched it to polling.
+        Assert.True(ResponseSourceFixture.WaitFor(Function() FTD2XXStandIn.FTDIStandIn.PressKey("12G45Z", "1") > 0, 10000))
+        FTD2XXStandIn.FTDIStandIn.PressKey("1A2B3C", "3")
+        FTD2XXStandIn.FTDIStandIn.PressKey("00FF07", "2")
+
+        Assert.True(ResponseSourceFixture.WaitFor(Function() Responses().Length >= 2, 5000))
+        Dim r As String()() = Responses()
+        Assert.Equal({"0A1B2C", "1A2B3C", "3"}, r(0))
+        Assert.Equal({"0A1B2C", "00FF07", "2"}, r(1))
+        ' The packet with a bad device ID is dropped and reported.
+        SyncLock F.Errors
+            Assert.Contains(TTResponseSourceCodes.BadDeviceID, F.Errors)
+        End SyncLock
+
+        oRS.EndPolling()
+        FTD2XXStandIn.FTDIStandIn.PressKey("1A2B3C", "4")
+        Thread.Sleep(500)
+        Assert.Equal(2, Responses().Length)
+
+        ' A channel set through the channel manager is the one the receiver reports at the next scan.
+        Assert.True(oRS.ChannelManager.RFReceivers(0).SetChannel(26))
+        F.Rescan()
+        Assert.Equal(26, oRS.ChannelManager.RFReceivers(0).Channel)
+    End Sub
+End Class
