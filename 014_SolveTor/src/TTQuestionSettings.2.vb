@@ -40,7 +40,7 @@ Partial Public Class TTQuestionSettings
         If oQuestion Is Nothing Then Exit Sub
         Dim oe As EventArgs = New EventArgs()
 
-        If oQuestion.TPQuestionType = eQuestionType.NumericResponse Then
+        If oQuestion.TPQuestionType = eQuestionType.Numeric Then
             If Me.ActiveControl Is Me.tbAcceptableValue Then
                 Me.InvokeLostFocus(tbAcceptableValue, oe)
             End If
@@ -50,7 +50,7 @@ Partial Public Class TTQuestionSettings
             If Me.ActiveControl Is Me.tbMaximum Then
                 Me.InvokeLostFocus(Me.tbMaximum, oe)
             End If
-        ElseIf oQuestion.TPQuestionType = eQuestionType.Short_Answer Then
+        ElseIf oQuestion.TPQuestionType = eQuestionType.ShortAnswer Then
             If Me.ActiveControl Is tbKeywords Then Me.InvokeLostFocus(Me.tbKeywords, oe)
         End If
         ' Focus is dropped even when no box had to be notified.
@@ -182,13 +182,13 @@ Partial Public Class TTQuestionSettings
         Dim iAnswersHeight As Integer = 5
         Dim iPollingHeight As Integer = 5
         Select Case oQuestion.TPQuestionType
-            Case eQuestionType.TrueFalse, eQuestionType.MultipleChoice
+            Case eQuestionType.SingleResponse, eQuestionType.MultiResponse
                 'Question Options, Scoring Options, Answers
                 AddMultipleChoiceControls(iOptionsHeight, iScoringHeight, iAnswersHeight, iPollingHeight)
-            Case eQuestionType.Short_Answer
+            Case eQuestionType.ShortAnswer
                 'Question Options, Scoring Options, Answers
                 AddShortAnswerControls(iOptionsHeight, iScoringHeight, iAnswersHeight, iPollingHeight)
-            Case eQuestionType.NumericResponse
+            Case eQuestionType.Numeric
                 'Question Options, Scoring Options, Answers
                 AddNumericControls(iOptionsHeight, iScoringHeight, iAnswersHeight, iPollingHeight)
             Case eQuestionType.Essay
@@ -199,7 +199,7 @@ Partial Public Class TTQuestionSettings
             Case eQuestionType.Matching
                 'Question Options, Scoring Options, Answers
                 AddMatchingControls(iOptionsHeight, iScoringHeight, iAnswersHeight, iPollingHeight)
-            Case eQuestionType.Mark_to_Multiple
+            Case eQuestionType.M2M, eQuestionType.M2MLegacy
                 'Polling Options
                 AddM2MControls()
         End Select
@@ -249,11 +249,11 @@ Partial Public Class TTQuestionSettings
         Dim oShortAnswer As ShortAnswerQuestion = Nothing
         Dim oNumeric As NumericResponseQuestion = Nothing
         Select Case oQuestion.TPQuestionType
-            Case eQuestionType.Short_Answer
+            Case eQuestionType.ShortAnswer
                 oShortAnswer = CType(oQuestion.Base, ShortAnswerQuestion)
-            Case eQuestionType.NumericResponse
+            Case eQuestionType.Numeric
                 oNumeric = CType(oQuestion.Base, NumericResponseQuestion)
-            Case eQuestionType.MultipleChoice, eQuestionType.TrueFalse, eQuestionType.PriorityRanking
+            Case eQuestionType.SingleResponse, eQuestionType.MultiResponse, eQuestionType.PriorityRanking
                 oMultiChoice = CType(oQuestion, ITTMultiChoiceQuestion)
 
         End Select
@@ -270,42 +270,42 @@ Partial Public Class TTQuestionSettings
                 If oMultiChoice IsNot Nothing Then
                     ' Answers(0) backs the True option and Answers(1) the False option. A radio
                     ' button is only ever checked here, never cleared.
-                    If oMultiChoice.Answers(0).ValueType = eValueType._True Then
+                    If oMultiChoice.Answers(0).ValueType = eValueType.Correct Then
                         rdoTrue.Checked = True
                     End If
                 End If
             Case BladeConstants.BPROP_ISFALSE
                 If oMultiChoice IsNot Nothing Then
-                    If oMultiChoice.Answers(1).ValueType = eValueType._True Then
+                    If oMultiChoice.Answers(1).ValueType = eValueType.Correct Then
                         rdoFalse.Checked = True
                     End If
                 End If
             Case BladeConstants.BPROP_ISNEITHER
                 If oMultiChoice IsNot Nothing Then
-                    If oMultiChoice.Answers(0).ValueType <> eValueType._True AndAlso _
-                      oMultiChoice.Answers(1).ValueType <> eValueType._True Then
+                    If oMultiChoice.Answers(0).ValueType <> eValueType.Correct AndAlso _
+                      oMultiChoice.Answers(1).ValueType <> eValueType.Correct Then
                         rdoNoCorrect.Checked = True
                     End If
                 End If
             Case BladeConstants.BPROP_ACCVALUE
                 ' A field the question's value type doesn't use is blanked, so a stale number from
                 ' an earlier value type is not left on screen.
-                If oNumeric IsNot Nothing AndAlso (oNumeric.NumericValueType = NumericResponseValueType.Both_AcceptableValue_and_MinMax_Value Or _
-                  oNumeric.NumericValueType = NumericResponseValueType.Value_as_Acceptable_Value_Only) Then
+                If oNumeric IsNot Nothing AndAlso (oNumeric.NumericValueType = NumericResponseValueType.CorrectAndRange Or _
+                  oNumeric.NumericValueType = NumericResponseValueType.CorrectOnly) Then
                     tbAcceptableValue.Text = CStr(oNumeric.AcceptableValue)
                 Else
                     tbAcceptableValue.Text = ""
                 End If
             Case BladeConstants.BPROP_MINVALUE
-                If oNumeric IsNot Nothing AndAlso (oNumeric.NumericValueType = NumericResponseValueType.Both_AcceptableValue_and_MinMax_Value Or _
-                  oNumeric.NumericValueType = NumericResponseValueType.Value_as_Min_Max_Only) Then
+                If oNumeric IsNot Nothing AndAlso (oNumeric.NumericValueType = NumericResponseValueType.CorrectAndRange Or _
+                  oNumeric.NumericValueType = NumericResponseValueType.RangeOnly) Then
                     tbMinimum.Text = CStr(oNumeric.MinimumValue)
                 Else
                     tbMinimum.Text = ""
                 End If
             Case BladeConstants.BPROP_MAXVALUE
-                If oNumeric IsNot Nothing AndAlso (oNumeric.NumericValueType = NumericResponseValueType.Both_AcceptableValue_and_MinMax_Value Or _
-                     oNumeric.NumericValueType = NumericResponseValueType.Value_as_Min_Max_Only) Then
+                If oNumeric IsNot Nothing AndAlso (oNumeric.NumericValueType = NumericResponseValueType.CorrectAndRange Or _
+                     oNumeric.NumericValueType = NumericResponseValueType.RangeOnly) Then
                     tbMaximum.Text = CStr(oNumeric.MaximumValue)
                 Else
                     tbMaximum.Text = ""

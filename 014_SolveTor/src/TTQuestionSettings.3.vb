@@ -304,7 +304,7 @@ Partial Class TTQuestionSettings
         ShowControl(Me.chkAnonymous, QuestionOptionsHeight)
         ' bUpdateNRCorrectValue is True only for the SingleValue numeric type. Range-style types
         ' leave it False.
-        If numericResponseQuestion.NumericValueType <> NumericResponseValueType.SingleValue Then
+        If numericResponseQuestion.NumericValueType <> NumericResponseValueType.CorrectOnly Then
             Me.bUpdateNRCorrectValue = False
         Else
             Me.bUpdateNRCorrectValue = True

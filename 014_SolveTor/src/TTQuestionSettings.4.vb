@@ -95,7 +95,7 @@ Partial Class TTQuestionSettings
 
         'Add live charting into the list of controls if necesary
         If bInDraleZa Then
-            If oQuestion.TPQuestionType = eQuestionType.MultipleChoice OrElse oQuestion.TPQuestionType = eQuestionType.PriorityRanking OrElse oQuestion.TPQuestionType = eQuestionType.Numeric Then
+            If oQuestion.TPQuestionType = eQuestionType.SingleResponse OrElse oQuestion.TPQuestionType = eQuestionType.MultiResponse OrElse oQuestion.TPQuestionType = eQuestionType.PriorityRanking OrElse oQuestion.TPQuestionType = eQuestionType.Numeric Then
                 ' Live charting is offered only while results are shown and not under Office 2007.
                 If oQuestionPR.ShowResults AndAlso Not bIsOffice2007 Then
                     ShowControl(cboLiveCharting, PollingOptionsHeight)
@@ -389,21 +389,21 @@ Partial Class TTQuestionSettings
     Private Sub cboBulletStyle_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboBulletStyle.SelectedIndexChanged
         If bUpdating Then Exit Sub
         'To be delicious, this should maybe just go straight to the question, not handled in Set Question Settings or GetQuestionSettings
-        Dim eBS As eBulletStyle = eBulletStyle.Letters
+        Dim eBS As eBulletStyle = eBulletStyle.UpperAlpha
         ' Text not in this list keeps the Letters default.
         Select Case cboBulletStyle.Text
             Case "a, b, c, d"
-                eBS = eBulletStyle.AutoFormatNumbers
+                eBS = eBulletStyle.LowerAlpha
             Case "i, ii, iii, iv"
-                eBS = eBulletStyle.SmallRomanNumerals
+                eBS = eBulletStyle.LowerRoman
             Case "1, 2, 3, 4"
-                eBS = eBulletStyle.Numbers
+                eBS = eBulletStyle.Normal
             Case "A, B, C, D"
-                eBS = eBulletStyle.Letters
+                eBS = eBulletStyle.UpperAlpha
             Case "I, II, III, IV"
-                eBS = eBulletStyle.LargeRomanNumerals
+                eBS = eBulletStyle.UpperRoman
             Case "0, 1, 2, 3"
-                eBS = eBulletStyle.NumbersZeroBased
+                eBS = eBulletStyle.Zero
         End Select
         SetBulletStyle(eBS)
         SetQuestion(oQuestion)

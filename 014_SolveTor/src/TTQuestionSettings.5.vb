@@ -489,13 +489,13 @@ Partial Public Class TTQuestionSettings
             ' Item strings must match the combo's items exactly; unknown styles show as upper-case
             ' letters.
             Select Case MQ.BulletStyle
-                Case eBulletStyle.BulletLetterLowercase
+                Case eBulletStyle.LowerAlpha
                     cboBulletStyle.SelectedItem = "a, b, c, d"
-                Case eBulletStyle.BulletLetterUppercase
+                Case eBulletStyle.UpperAlpha
                     cboBulletStyle.SelectedItem = "A, B, C, D"
-                Case eBulletStyle.BulletNumberZero
+                Case eBulletStyle.Zero
                     cboBulletStyle.SelectedItem = "0, 1, 2, 3"
-                Case eBulletStyle.BulletNumberOne
+                Case eBulletStyle.Normal
                     cboBulletStyle.SelectedItem = "1, 2, 3, 4"
                 Case Else
                     cboBulletStyle.SelectedItem = "A, B, C, D"
@@ -534,7 +534,7 @@ Partial Public Class TTQuestionSettings
 
             If InDraleZa Then
 
-                If MQ.TPQuestionType = eQuestionType.LightTowerComponent OrElse MQ.TPQuestionType = eQuestionType.VotingComponent Then
+                If MQ.TPQuestionType = eQuestionType.SingleResponse OrElse MQ.TPQuestionType = eQuestionType.MultiResponse Then
 
                     If MQ.TTProperty("LiveCharting") = "True" Then
                         cboLiveCharting.SelectedItem = "During Polling"
@@ -643,13 +643,13 @@ Partial Public Class TTQuestionSettings
         If PRQ IsNot Nothing Then
 
             Select Case CType(PRQ, MultiChoiceQuestion).BulletStyle
-                Case eBulletStyle.BulletLetterLowercase
+                Case eBulletStyle.LowerAlpha
                     cboBulletStyle.SelectedItem = "a, b, c, d"
-                Case eBulletStyle.BulletLetterUppercase
+                Case eBulletStyle.UpperAlpha
                     cboBulletStyle.SelectedItem = "A, B, C, D"
-                Case eBulletStyle.BulletNumberZero
+                Case eBulletStyle.Zero
                     cboBulletStyle.SelectedItem = "0, 1, 2, 3"
-                Case eBulletStyle.BulletNumberOne
+                Case eBulletStyle.Normal
                     cboBulletStyle.SelectedItem = "1, 2, 3, 4"
                 Case Else
                     cboBulletStyle.SelectedItem = "A, B, C, D"
@@ -733,13 +733,13 @@ Partial Public Class TTQuestionSettings
 
             ' Both fills the acceptable value and the range; a field not covered by the type is
             ' cleared.
-            If NR.NumericValueType = NumericResponseValueType.AcceptableValue Or NR.NumericValueType = NumericResponseValueType.Both Then
+            If NR.NumericValueType = NumericResponseValueType.CorrectOnly Or NR.NumericValueType = NumericResponseValueType.CorrectAndRange Then
                 tbAcceptableValue.Text = CType(NR.AcceptableValue, String)
             Else
                 tbAcceptableValue.Text = ""
             End If
 
-            If NR.NumericValueType = NumericResponseValueType.Range Or NR.NumericValueType = NumericResponseValueType.Both Then
+            If NR.NumericValueType = NumericResponseValueType.RangeOnly Or NR.NumericValueType = NumericResponseValueType.CorrectAndRange Then
                 tbMinimum.Text = CType(NR.MinimumValue, String)
                 tbMaximum.Text = CType(NR.MaximumValue, String)
             Else

@@ -70,9 +70,9 @@ Partial Public Class TTQuestionSettings
         ' so a tenth or later match, or any other style, gets an empty bullet.
         Select Case bulletStyle
 
-            Case eBulletStyle.Letters_Capitals, eBulletStyle.Letters_Regulars
+            Case eBulletStyle.UpperAlpha, eBulletStyle.LowerAlpha
                 sBullet = CStr(index + 1)
-            Case eBulletStyle.Digits_Start1, eBulletStyle.Digits_Start0
+            Case eBulletStyle.Normal, eBulletStyle.Zero
                 Select Case index
                     Case 0
                         sBullet = "A"
@@ -217,16 +217,16 @@ Partial Public Class TTQuestionSettings
 
                 ' Bullet style
                 Select Case oM.BulletStyle
-                    Case eBulletStyle.Digits_Start0
+                    Case eBulletStyle.Zero
                         cboBulletStyle.SelectedItem = "0, 1, 2, 3"
 
-                    Case eBulletStyle.Digits_Start1
+                    Case eBulletStyle.Normal
                         cboBulletStyle.SelectedItem = "1, 2, 3, 4"
 
-                    Case eBulletStyle.Letters_Capitals
+                    Case eBulletStyle.UpperAlpha
                         cboBulletStyle.SelectedItem = "A, B, C, D"
 
-                    Case eBulletStyle.Letters_Regulars
+                    Case eBulletStyle.LowerAlpha
                         cboBulletStyle.SelectedItem = "a, b, c, d"
 
                     Case Else
@@ -326,13 +326,13 @@ Partial Public Class TTQuestionSettings
                 ' With no grid, Table is still preselected so that ticking the box starts from the
                 ' same default SetResponseGrid uses.
                 cboResponseGrid.SelectedItem = "Table"
-            Case TTQuestion.eResponseGrid.NonResponses
+            Case TTQuestion.eResponseGrid.NonResponseGrid
                 chkResponseGrid.Checked = True
                 cboResponseGrid.SelectedItem = "Non-response"
-            Case TTQuestion.eResponseGrid.Responses
+            Case TTQuestion.eResponseGrid.ResponseGrid
                 chkResponseGrid.Checked = True
                 cboResponseGrid.SelectedItem = "Response"
-            Case TTQuestion.eResponseGrid.Table
+            Case TTQuestion.eResponseGrid.ResponseTable
                 chkResponseGrid.Checked = True
                 cboResponseGrid.SelectedItem = "Table"
         End Select
@@ -396,7 +396,7 @@ Partial Public Class TTQuestionSettings
 
         If oQuestion Is Nothing Then : Exit Sub : End If
 
-        If oQuestion.Base.TPQuestionType = eQuestionType.SelectOne_MultiChoice Or oQuestion.Base.TPQuestionType = eQuestionType.MultipleSelect_MultiChoice Then
+        If oQuestion.Base.TPQuestionType = eQuestionType.SingleResponse Or oQuestion.Base.TPQuestionType = eQuestionType.MultiResponse Then
             'Highlight the default correct/incorrect values in the answerview
 
             Dim oMC As ITTMultiChoiceQuestion = DirectCast(oQuestion, ITTMultiChoiceQuestion)
@@ -446,7 +446,7 @@ Partial Public Class TTQuestionSettings
         oQuestion.Base.ShowResults = showResults
 
         If bInDraleZa Then
-            If oQuestion.TPQuestionType = eQuestionType.MultipleSelect_MultiChoice OrElse oQuestion.TPQuestionType = eQuestionType.SelectOne_MultiChoice OrElse oQuestion.TPQuestionType = eQuestionType.SelectMultiple_Survey Then
+            If oQuestion.TPQuestionType = eQuestionType.MultiResponse OrElse oQuestion.TPQuestionType = eQuestionType.SingleResponse OrElse oQuestion.TPQuestionType = eQuestionType.PriorityRanking Then
                 If showResults = True AndAlso bIsOffice2007 = False Then
                     ' Live charting is offered only for these three question types, and only
                     ' outside Office 2007. It is inserted directly after chkShowResults.
@@ -494,11 +494,11 @@ Partial Public Class TTQuestionSettings
             End If
             Select Case cboResponseGrid.SelectedItem
                 Case "Table"
-                    eResponseGrid = TTQuestion.eResponseGrid.Table
+                    eResponseGrid = TTQuestion.eResponseGrid.ResponseTable
                 Case "Response"
-                    eResponseGrid = TTQuestion.eResponseGrid.Responses
+                    eResponseGrid = TTQuestion.eResponseGrid.ResponseGrid
                 Case "Non-response"
-                    eResponseGrid = TTQuestion.eResponseGrid.NonResponses
+                    eResponseGrid = TTQuestion.eResponseGrid.NonResponseGrid
             End Select
         Else
             eResponseGrid = TTQuestion.eResponseGrid.None
@@ -557,7 +557,7 @@ Partial Public Class TTQuestionSettings
         Else
             Dim oMultiChoice As MultiChoiceQuestion = DirectCast(oMC.Base, MultiChoiceQuestion)
             oMultiChoice.BulletStyle = style
-            If oMC.TPQuestionType = eQuestionType.SelectOne_MultiChoice Or oMC.TPQuestionType = eQuestionType.MultipleSelect_MultiChoice Then
+            If oMC.TPQuestionType = eQuestionType.SingleResponse Or oMC.TPQuestionType = eQuestionType.MultiResponse Then
                 Dim multichoiceCorrectText As String = GetMultiChoiceCorrectText(oMC)
 
                 bIgnoreBladePropertyChange = True

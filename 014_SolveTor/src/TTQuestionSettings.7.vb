@@ -33,19 +33,19 @@ Partial Public Class TTQuestionSettings
                 ' Unchecking does not make keywords incorrect; it makes them neither correct nor
                 ' incorrect.
                 If correct = True Then
-                    oSA.ScoringInfo.KeywordValueType = eValueType.IsCorrect
+                    oSA.ScoringInfo.KeywordValueType = eValueType.Correct
                 Else
-                    oSA.ScoringInfo.KeywordValueType = eValueType.NeitherCorrectNorIncorrect
+                    oSA.ScoringInfo.KeywordValueType = eValueType.NoValue
                 End If
             End If
-        ElseIf oQuestion.TPQuestionType = eQuestionType.NumericResponse Then
+        ElseIf oQuestion.TPQuestionType = eQuestionType.Numeric Then
             Dim oNumeric As NumericResponseQuestion
             oNumeric = DirectCast(oQuestion.Base, NumericResponseQuestion)
             If Not oNumeric Is Nothing Then
                 If correct = True Then
-                    oNumeric.ScoringInfo.KeywordValueType = eValueType.IsCorrect
+                    oNumeric.ScoringInfo.KeywordValueType = eValueType.Correct
                 Else
-                    oNumeric.ScoringInfo.KeywordValueType = eValueType.NeitherCorrectNorIncorrect
+                    oNumeric.ScoringInfo.KeywordValueType = eValueType.NoValue
                 End If
             End If
         End If
@@ -60,28 +60,28 @@ Partial Public Class TTQuestionSettings
             ' Range, all three give ValueAndRange, and none gives NewQuestion. A single bound, or
             ' a value with one bound, matches no branch, so the previous kind stays.
             If sAcceptableValue = "" And sMinimum = "" And sMaximum = "" Then
-                oNR.NumericValueType = NumericResponseValueType.NewQuestion
+                oNR.NumericValueType = NumericResponseValueType.None
             ElseIf sAcceptableValue <> "" And sMinimum = "" And sMaximum = "" Then
-                oNR.NumericValueType = NumericResponseValueType.Value
+                oNR.NumericValueType = NumericResponseValueType.CorrectOnly
             ElseIf sAcceptableValue = "" And sMinimum <> "" And sMaximum <> "" Then
-                oNR.NumericValueType = NumericResponseValueType.Range
+                oNR.NumericValueType = NumericResponseValueType.RangeOnly
             ElseIf sAcceptableValue <> "" And sMinimum <> "" And sMaximum <> "" Then
-                oNR.NumericValueType = NumericResponseValueType.ValueAndRange
+                oNR.NumericValueType = NumericResponseValueType.CorrectAndRange
             End If
             ' Don't raise bladeproperty changed on controls already set...
             bIgnoreBladePropertyChange = True
-            If oNR.NumericValueType = NumericResponseValueType.NewQuestion Then
+            If oNR.NumericValueType = NumericResponseValueType.None Then
                 RaiseEvent QuestionAccValue("")
                 RaiseEvent QuestionMinValue("")
                 RaiseEvent QuestionMaxValue("")
             Else
-                If oNR.NumericValueType = NumericResponseValueType.Value Or oNR.NumericValueType = NumericResponseValueType.ValueAndRange Then
+                If oNR.NumericValueType = NumericResponseValueType.CorrectOnly Or oNR.NumericValueType = NumericResponseValueType.CorrectAndRange Then
                     ' CDbl throws on a non-numeric string, so every filled field must parse. The
                     ' parsed Double is sent back out as a String, so "5.0" comes back as "5".
                     oNR.AcceptableValue = CDbl(sAcceptableValue)
                     RaiseEvent QuestionAccValue(oNR.AcceptableValue)
                 End If
-                If oNR.NumericValueType = NumericResponseValueType.Range Or oNR.NumericValueType = NumericResponseValueType.ValueAndRange Then
+                If oNR.NumericValueType = NumericResponseValueType.RangeOnly Or oNR.NumericValueType = NumericResponseValueType.CorrectAndRange Then
                     oNR.MinimumValue = CDbl(sMinimum)
                     oNR.MaximumValue = CDbl(sMaximum)
                     RaiseEvent QuestionMinValue(oNR.MinimumValue)
@@ -144,20 +144,20 @@ Partial Public Class TTQuestionSettings
             ' marks the other incorrect. With neither radio checked, both become neither correct
             ' nor incorrect.
             If Me.rdoTrue.Checked = True Then
-                oMC.Answers(0).ValueType = eValueType.IsCorrect
-                oMC.Answers(1).ValueType = eValueType.IsIncorrect
+                oMC.Answers(0).ValueType = eValueType.Correct
+                oMC.Answers(1).ValueType = eValueType.Incorrect
 
                 ' We must let the blade know that the question type has changed.
                 RaiseEvent QuestionIsTrue()
             ElseIf Me.rdoFalse.Checked = True Then
-                oMC.Answers(1).ValueType = eValueType.IsCorrect
-                oMC.Answers(0).ValueType = eValueType.IsIncorrect
+                oMC.Answers(1).ValueType = eValueType.Correct
+                oMC.Answers(0).ValueType = eValueType.Incorrect
 
                 ' We must let the blade know that the question type has changed.
                 RaiseEvent QuestionIsFalse()
             Else
-                oMC.Answers(0).ValueType = eValueType.NeitherCorrectNorIncorrect
-                oMC.Answers(1).ValueType = eValueType.NeitherCorrectNorIncorrect
+                oMC.Answers(0).ValueType = eValueType.NoValue
+                oMC.Answers(1).ValueType = eValueType.NoValue
 
                 ' We must let the blade know that the question type has changed.
                 RaiseEvent QuestionIsNeither()
@@ -464,10 +464,6 @@ Partial Public Class TTQuestionSettings
 
 #Region "Events"
 
-    Private Sub AnswerChoiceChanged(ByVal Question As ITTMultiChoiceQuestion) Handles avAnswers.AnswersChanged
-
-    End Sub
-
     Private Sub cboLiveCharts_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboLiveCharting.SelectedIndexChanged
 
         ' Matches the displayed item text, and any other item leaves LiveCharting as it was. The
@@ -506,10 +502,10 @@ Partial Public Class TTQuestionSettings
     Private Sub btnExcludeFromGrading_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExcludeFromGrading.Click
         ' Only gradable types get zero correct and incorrect points. Both the text boxes and the
         ' question are set, so they stay in step.
-        If oQuestion.TPQuestionType = eQuestionType.MultiChoice _
-            OrElse oQuestion.TPQuestionType = eQuestionType.MultipleResponse _
+        If oQuestion.TPQuestionType = eQuestionType.SingleResponse _
+            OrElse oQuestion.TPQuestionType = eQuestionType.MultiResponse _
             OrElse oQuestion.TPQuestionType = eQuestionType.ShortAnswer _
-            OrElse oQuestion.TPQuestionType = eQuestionType.NumericResponse _
+            OrElse oQuestion.TPQuestionType = eQuestionType.Numeric _
             OrElse oQuestion.TPQuestionType = eQuestionType.Matching Then
             tbCorrectValue.Text = 0
             tbIncorrectValue.Text = 0
@@ -517,8 +513,8 @@ Partial Public Class TTQuestionSettings
             SetIncorrect(0)
         End If
 
-        If oQuestion.TPQuestionType = eQuestionType.MultiChoice _
-            OrElse oQuestion.TPQuestionType = eQuestionType.MultipleResponse Then
+        If oQuestion.TPQuestionType = eQuestionType.SingleResponse _
+            OrElse oQuestion.TPQuestionType = eQuestionType.MultiResponse Then
             Dim mc As MultiChoiceQuestion = DirectCast(oQuestion.Base, MultiChoiceQuestion)
             ' True/false and group-assignment questions keep their all-or-nothing setting and
             ' their answers.
@@ -546,7 +542,7 @@ Partial Public Class TTQuestionSettings
         End If
 
         If oQuestion.TPQuestionType = eQuestionType.ShortAnswer _
-            OrElse oQuestion.TPQuestionType = eQuestionType.NumericResponse Then
+            OrElse oQuestion.TPQuestionType = eQuestionType.Numeric Then
             cboCorrectValue.SelectedIndex = 0
         End If
     End Sub

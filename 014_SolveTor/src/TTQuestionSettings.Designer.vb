@@ -147,7 +147,7 @@ Partial Class TTQuestionSettings
         Me.btnExcludeFromGrading.ButtonAlpha = 255
         Me.btnExcludeFromGrading.ButtonText = "Exclude from Grading"
         Me.btnExcludeFromGrading.CornerRadius = 7
-        Me.btnExcludeFromGrading.DefaultImageColor = CYVIRO.Common.DefaultImageColor.PNColors
+        Me.btnExcludeFromGrading.DefaultImageColor = CYVIRO.Common.DefaultImageColor.ColorImage
         Me.btnExcludeFromGrading.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnExcludeFromGrading.DrawBGColor = False
         Me.btnExcludeFromGrading.DropDownContextMenuStrip = Nothing
@@ -347,7 +347,7 @@ Partial Class TTQuestionSettings
         '
         Me.tbMaximum.AllowDecimal = True
         Me.tbMaximum.AllowNoValue = True
-        Me.tbMaximum.BlankAction = CYVIRO.TTNumericBox.RevertType.NoChange
+        Me.tbMaximum.BlankAction = CYVIRO.TTNumericBox.RevertType.NoAction
         Me.tbMaximum.ForeColor = System.Drawing.Color.Black
         Me.tbMaximum.Location = New System.Drawing.Point(84, 103)
         Me.tbMaximum.MaxLength = 14
@@ -363,7 +363,7 @@ Partial Class TTQuestionSettings
         '
         Me.tbMinimum.AllowDecimal = True
         Me.tbMinimum.AllowNoValue = True
-        Me.tbMinimum.BlankAction = CYVIRO.TTNumericBox.RevertType.NoChange
+        Me.tbMinimum.BlankAction = CYVIRO.TTNumericBox.RevertType.NoAction
         Me.tbMinimum.ForeColor = System.Drawing.Color.Black
         Me.tbMinimum.Location = New System.Drawing.Point(84, 75)
         Me.tbMinimum.MaxLength = 14
@@ -415,7 +415,7 @@ Partial Class TTQuestionSettings
         '
         Me.tbAcceptableValue.AllowDecimal = True
         Me.tbAcceptableValue.AllowNoValue = True
-        Me.tbAcceptableValue.BlankAction = CYVIRO.TTNumericBox.RevertType.NoChange
+        Me.tbAcceptableValue.BlankAction = CYVIRO.TTNumericBox.RevertType.NoAction
         Me.tbAcceptableValue.ForeColor = System.Drawing.Color.Black
         Me.tbAcceptableValue.Location = New System.Drawing.Point(48, 26)
         Me.tbAcceptableValue.MaxLength = 14
@@ -551,7 +551,7 @@ Partial Class TTQuestionSettings
         '
         'tbCountdownTime
         '
-        Me.tbCountdownTime.BlankAction = CYVIRO.TTNumericBox.RevertType.MinValue
+        Me.tbCountdownTime.BlankAction = CYVIRO.TTNumericBox.RevertType.RestoreToMinimum
         Me.tbCountdownTime.ForeColor = System.Drawing.Color.Black
         Me.tbCountdownTime.Location = New System.Drawing.Point(3, 5)
         Me.tbCountdownTime.Maximum = 999.0R
@@ -625,7 +625,7 @@ Partial Class TTQuestionSettings
         Me.btnPollingOptions.ButtonAlpha = 0
         Me.btnPollingOptions.ButtonText = "Polling Options"
         Me.btnPollingOptions.CornerRadius = 7
-        Me.btnPollingOptions.DefaultImageColor = CYVIRO.Common.DefaultImageColor.PNColors
+        Me.btnPollingOptions.DefaultImageColor = CYVIRO.Common.DefaultImageColor.ColorImage
         Me.btnPollingOptions.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnPollingOptions.DrawBGColor = False
         Me.btnPollingOptions.DropDownContextMenuStrip = Nothing
@@ -884,7 +884,7 @@ Partial Class TTQuestionSettings
         'tbCorrectValue
         '
         Me.tbCorrectValue.AllowDecimal = True
-        Me.tbCorrectValue.BlankAction = CYVIRO.TTNumericBox.RevertType.MinValue
+        Me.tbCorrectValue.BlankAction = CYVIRO.TTNumericBox.RevertType.RestoreToMinimum
         Me.tbCorrectValue.ForeColor = System.Drawing.Color.Black
         Me.tbCorrectValue.Location = New System.Drawing.Point(48, 26)
         Me.tbCorrectValue.Maximum = 10000.0R
@@ -920,7 +920,7 @@ Partial Class TTQuestionSettings
         'tbIncorrectValue
         '
         Me.tbIncorrectValue.AllowDecimal = True
-        Me.tbIncorrectValue.BlankAction = CYVIRO.TTNumericBox.RevertType.MinValue
+        Me.tbIncorrectValue.BlankAction = CYVIRO.TTNumericBox.RevertType.RestoreToMinimum
         Me.tbIncorrectValue.ForeColor = System.Drawing.Color.Black
         Me.tbIncorrectValue.Location = New System.Drawing.Point(48, 76)
         Me.tbIncorrectValue.Maximum = 10000.0R
@@ -945,7 +945,7 @@ Partial Class TTQuestionSettings
         Me.btnScoringOptions.ButtonAlpha = 0
         Me.btnScoringOptions.ButtonText = "Scoring Options"
         Me.btnScoringOptions.CornerRadius = 7
-        Me.btnScoringOptions.DefaultImageColor = CYVIRO.Common.DefaultImageColor.PNColors
+        Me.btnScoringOptions.DefaultImageColor = CYVIRO.Common.DefaultImageColor.ColorImage
         Me.btnScoringOptions.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnScoringOptions.DrawBGColor = False
         Me.btnScoringOptions.DropDownContextMenuStrip = Nothing
@@ -985,7 +985,7 @@ Partial Class TTQuestionSettings
         Me.btnQuestionOptions.ButtonAlpha = 0
         Me.btnQuestionOptions.ButtonText = "Question Options"
         Me.btnQuestionOptions.CornerRadius = 7
-        Me.btnQuestionOptions.DefaultImageColor = CYVIRO.Common.DefaultImageColor.PNColors
+        Me.btnQuestionOptions.DefaultImageColor = CYVIRO.Common.DefaultImageColor.ColorImage
         Me.btnQuestionOptions.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnQuestionOptions.DrawBGColor = False
         Me.btnQuestionOptions.DropDownContextMenuStrip = Nothing
@@ -1112,7 +1112,7 @@ Partial Class TTQuestionSettings
         Me.btnDemographicOptions.ButtonAlpha = 0
         Me.btnDemographicOptions.ButtonText = "Demographic Options"
         Me.btnDemographicOptions.CornerRadius = 7
-        Me.btnDemographicOptions.DefaultImageColor = CYVIRO.Common.DefaultImageColor.PNColors
+        Me.btnDemographicOptions.DefaultImageColor = CYVIRO.Common.DefaultImageColor.ColorImage
         Me.btnDemographicOptions.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnDemographicOptions.DrawBGColor = False
         Me.btnDemographicOptions.DropDownContextMenuStrip = Nothing

@@ -37,7 +37,7 @@ Public Class frmPollingTest
     ''' </summary>
     Public Property BulletStyle() As eBulletStyle Implements Lorvonia.TTResponseSources.iTTPollingObject.BulletStyle
         Get
-            Return eBulletStyle.Numbers
+            Return eBulletStyle.Normal
         End Get
         Set(ByVal Value As eBulletStyle)
 

@@ -2,6 +2,10 @@ Imports CYVIRO.TTForm
 
 Public Class frmRWWLicense
 
+    ''' <summary>The ResponseWare server the user logs in to (the URL setting); its privacy statement and terms are shown.</summary>
+    Friend ServerURL As String = ""
+    Private txtPage As New TextBox With {.Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Vertical, .Dock = DockStyle.Fill}
+
     Private Sub frmRWWLicense_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Start compact, with the browser hidden until a view button is checked.
         Me.ResizeForm(True)
@@ -26,7 +30,7 @@ Public Class frmRWWLicense
             ' below must run after that so the window ends up enlarged.
             Me.chkTerms.Checked = False
             Me.ResizeForm(False)
-            Me.webBrowser.Navigate("http://poll.example/privacy.htm")
+            ShowPage("privacy.htm")
         Else
             Me.ResizeForm(True)
         End If
@@ -38,11 +42,24 @@ Public Class frmRWWLicense
             ' Same order as in chkPrivacy_CheckedChanged, for the same reason.
             Me.chkPrivacy.Checked = False
             Me.ResizeForm(False)
-            Me.webBrowser.Navigate("http://poll.example/terms.htm")
+            ShowPage("terms.htm")
         Else
             Me.ResizeForm(True)
         End If
         CheckBothUnChecked()
+    End Sub
+    Private Sub ShowPage(ByVal sPage As String)
+        Dim sURL As String = If(ServerURL.Contains("://"), "", "http://") & ServerURL.TrimEnd("/"c) & "/" & sPage
+        Me.webBrowser.Navigate(sURL)
+        ' Mono's WebBrowser gets no Document: the page's text is shown in its place.
+        If Type.GetType("Mono.Runtime") Is Nothing Then Exit Sub
+        pnlBrowser.Controls.Add(txtPage)
+        txtPage.BringToFront()
+        Try
+            txtPage.Text = Net.WebUtility.HtmlDecode(System.Text.RegularExpressions.Regex.Replace(New Net.WebClient().DownloadString(sURL), "<[^>]+>", "")).Trim()
+        Catch ex As Exception
+            txtPage.Text = ex.Message
+        End Try
     End Sub
     Private Sub CheckBothUnChecked()
         If Not chkPrivacy.Checked And Not chkTerms.Checked Then

@@ -201,6 +201,7 @@ Friend Class frmResponseWareWeb
         If m_oSettings.Agreement = Nothing OrElse m_oSettings.Agreement.Contains(txtUserName.Text) = False Then
             ' Cancelling here ends the attempt without calling RWWStart, even though RWWLogin has
             ' already succeeded.
+            oRWWLicense.ServerURL = txtURL.Text
             If oRWWLicense.ShowDialog = DialogResult.Cancel Then
                 lblError.Text = ""
                 Exit Sub

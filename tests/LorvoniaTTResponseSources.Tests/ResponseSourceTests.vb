@@ -15,7 +15,7 @@ Public Class ResponseSourceFixture
     Implements IDisposable
 
     ''' <summary>The settings a host hands to TTResponseSource.Create.</summary>
-    Private Class TestSettings
+    Public Class TestSettings
         Implements ITTResponseSourceSettings
         Private ReadOnly iaChannels() As Integer = {21, 26, 31, 36, 41, 46, 51, 56, 61, 66}
         Public ReadOnly Property ProductName As String = "DraleZa" Implements ITTResponseSourceSettings.ProductName
@@ -44,6 +44,7 @@ Public Class ResponseSourceFixture
     End Class
 
     Public WithEvents RS As TTResponseSource
+    Public ReadOnly Settings As New TestSettings
     Public ReadOnly Responses As New List(Of String())
     Public ReadOnly Errors As New List(Of TTResponseSourceCodes)
     Public Scans As Integer = 0
@@ -54,7 +55,7 @@ Public Class ResponseSourceFixture
         Dim oThread As New Thread(Sub()
                                       oForm = New Form
                                       Dim h As IntPtr = oForm.Handle
-                                      RS = TTResponseSource.Create("", New TestSettings, oForm, New SortedList(Of String, String))
+                                      RS = TTResponseSource.Create("", Settings, oForm, New SortedList(Of String, String))
                                       AddHandler RS.ChannelManager.DevicesChanged, Sub() Interlocked.Increment(Scans)
                                       oReady.Set()
                                       Application.Run()
@@ -102,8 +103,14 @@ Public Class ResponseSourceFixture
     End Sub
 End Class
 
+''' <summary>The test classes that share the one response source.</summary>
+<CollectionDefinition("ResponseSource")>
+Public Class ResponseSourceCollection
+    Implements ICollectionFixture(Of ResponseSourceFixture)
+End Class
+
+<Collection("ResponseSource")>
 Public Class ResponseSourceTests
-    Implements IClassFixture(Of ResponseSourceFixture)
 
     Private ReadOnly F As ResponseSourceFixture
     Private ReadOnly oRS As TTResponseSource

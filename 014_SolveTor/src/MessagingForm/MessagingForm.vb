@@ -5,7 +5,7 @@ Namespace MessagingForm
 ''' Holds one shared messaging form, created on first use, and relays its actions to the host
 ''' through the module events below.
 ''' </summary>
-Module MessagingForm
+Public Module MessagingForm
 
 
 #Region "Declare Globals"

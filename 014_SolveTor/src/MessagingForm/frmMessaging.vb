@@ -60,6 +60,8 @@ Friend Class frmMessaging
         cboRecipient.BindingContext.Item(cboRecipient.DataSource).SuspendBinding()
         cboRecipient.DataSource = oRecipientComboData
         cboRecipient.BindingContext.Item(cboRecipient.DataSource).ResumeBinding()
+        ' Mono's ResumeBinding leaves the list as it was; Refresh shows the added device.
+        DirectCast(cboRecipient.BindingContext.Item(cboRecipient.DataSource), CurrencyManager).Refresh()
 
         cboRecipient.SelectedItem = oDisplay
 

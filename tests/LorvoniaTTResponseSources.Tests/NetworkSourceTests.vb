@@ -1,0 +1,146 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Text
+Imports System.Threading
+Imports System.Xml
+Imports Lorvonia.TTResponseSources
+Imports Xunit
+
+''' <summary>The ResponseWare stand-in server (stubs/ResponseWareServer), in process, with its shipped accounts.</summary>
+Public Class ResponseWareServerFixture
+    Implements IDisposable
+
+    Public ReadOnly Server As New ResponseWareServer.WebHostServer(Path.Combine(Path.GetDirectoryName(GetType(ResponseWareServerFixture).Assembly.Location), "accounts.txt"))
+
+    Public Sub New()
+        Server.Start(0)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Server.Dispose()
+    End Sub
+End Class
+
+<Collection("ResponseSource")>
+Public Class ResponseWareTests
+    Implements IClassFixture(Of ResponseWareServerFixture)
+
+    Private ReadOnly F As ResponseSourceFixture
+    Private ReadOnly oRS As TTResponseSource
+
+    Public Sub New(ByVal Fixture As ResponseSourceFixture, ByVal Server As ResponseWareServerFixture)
+        F = Fixture
+        oRS = F.RS
+        F.Settings.RWWURL = Server.Server.Url
+    End Sub
+
+    ''' <summary>What a participant's phone sends to the server.</summary>
+    Private Function Device(ByVal sPath As String, ByVal ParamArray saFields() As String) As String
+        Using oClient As New WebClient
+            Return oClient.UploadString(F.Settings.RWWURL & sPath, String.Join("&", saFields))
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub WebDeviceAnswersArriveAsResponseWareResponses()
+        Assert.Equal(TTResponseSourceCodes.Success, oRS.RWWLogin(F.Settings.RWWURL, "demo", "demo123"))
+        Assert.Equal(TTResponseSourceCodes.Success, oRS.RWWStart(F.Settings.RWWURL, "demo", "demo123"))
+        Dim sSession As String = "session=" & oRS.SessionID
+        Dim sDevice As String = Device("join", sSession, "first=Ann", "last=Lee", "userid=A1")
+        Try
+            oRS.UseSimulated = False
+            oRS.StartPolling(TTResponseSource.TPPollingMode.SingleResponse, "Q1", {"A", "B", "C", "D"})
+            ' The device may answer once the response source has accepted it.
+            Assert.True(ResponseSourceFixture.WaitFor(Function() Device("answer", sSession, "device=" & sDevice, "answer=2") = "OK", 10000))
+            Assert.True(ResponseSourceFixture.WaitFor(Function()
+                                                          SyncLock F.Responses
+                                                              Return F.Responses.Any(Function(r) r(0) = "ResponseWare" AndAlso r(1) = sDevice AndAlso r(2) = "2")
+                                                          End SyncLock
+                                                      End Function, 5000))
+
+            oRS.SendDeviceMessage(sDevice, "See me after class")
+            Assert.Contains("Message: See me after class", Device("device", sSession, "device=" & sDevice))
+
+            oRS.EndPolling()
+            Assert.Equal("CLOSED", Device("answer", sSession, "device=" & sDevice, "answer=1"))
+        Finally
+            oRS.RWWStop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LoginFailuresGiveTheServersReason()
+        Assert.Equal(TTResponseSourceCodes.LoginInvalid, oRS.RWWLogin(F.Settings.RWWURL, "demo", "wrong"))
+        Assert.Equal(TTResponseSourceCodes.AccountNotLicensed, oRS.RWWLogin(F.Settings.RWWURL, "expired", "expired123"))
+        Assert.False(oRS.RWWConnected)
+    End Sub
+End Class
+
+<Collection("ResponseSource")>
+Public Class RemoteConnectionTests
+    Private ReadOnly F As ResponseSourceFixture
+
+    Public Sub New(ByVal Fixture As ResponseSourceFixture)
+        F = Fixture
+    End Sub
+
+    Private Shared Function FreePort() As Integer
+        Dim oListener As New TcpListener(IPAddress.Loopback, 0)
+        oListener.Start()
+        FreePort = CType(oListener.LocalEndpoint, IPEndPoint).Port
+        oListener.Stop()
+    End Function
+
+    Private Shared Function Receive(ByVal oStream As NetworkStream) As String
+        Dim buffer(255) As Byte
+        oStream.ReadTimeout = 5000
+        Return Encoding.UTF8.GetString(buffer, 0, oStream.Read(buffer, 0, buffer.Length))
+    End Function
+
+    <Fact>
+    Public Sub RemotePollAnswersAPingWithAPong()
+        F.Settings.RemotePollPort = FreePort()
+        Dim oHost As New RemotePoll
+        Dim iConnected As Integer = 0
+        AddHandler oHost.OnConnected, Sub(e) Interlocked.Increment(iConnected)
+        oHost.LocalPort = F.Settings.RemotePollPort
+        oHost.Listening = True
+        Try
+            Using oClient As New TcpClient("127.0.0.1", F.Settings.RemotePollPort)
+                oClient.GetStream().Write(Encoding.UTF8.GetBytes("vp2PING_]"), 0, 9)
+                Assert.Equal("vp2PONG_]", Receive(oClient.GetStream()))
+                Assert.True(ResponseSourceFixture.WaitFor(Function() iConnected = 1, 2000))
+            End Using
+        Finally
+            oHost.Shutdown(True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PresenterWareRaisesConnectForARemote()
+        Dim oPresenterWare As TTPresenterWare = F.RS.PresenterWare
+        Dim sName As String = Nothing
+        Dim oHandler As TTPresenterWare.ConnectEventHandler = Sub(ByRef oNode As XmlNode) sName = oNode.Attributes("name").Value
+        AddHandler oPresenterWare.Connect, oHandler
+        oPresenterWare.LocalPort = FreePort()
+        oPresenterWare.AcceptData = True
+        Try
+            Dim oClient As TcpClient = Nothing
+            ' The listener starts on the PresenterWare's own thread.
+            Assert.True(ResponseSourceFixture.WaitFor(Function()
+                                                          Try
+                                                              oClient = New TcpClient("127.0.0.1", oPresenterWare.LocalPort)
+                                                          Catch ex As SocketException
+                                                          End Try
+                                                          Return oClient IsNot Nothing
+                                                      End Function, 5000))
+            oClient.GetStream().Write(Encoding.ASCII.GetBytes("<connect name=""iPad"" />"), 0, 23)
+            Assert.True(ResponseSourceFixture.WaitFor(Function() sName = "iPad", 5000))
+            oClient.Close()
+        Finally
+            oPresenterWare.AcceptData = False
+            RemoveHandler oPresenterWare.Connect, oHandler
+        End Try
+    End Sub
+End Class

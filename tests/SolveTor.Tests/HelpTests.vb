@@ -1,0 +1,27 @@
+Imports System.Text
+Imports System.Windows.Forms
+Imports SolveTor
+Imports Xunit
+
+Public Class HelpTests
+
+    <Fact>
+    Public Sub DisplayHelp_OpensTheUserGuideWithItsSections()
+        frmHelp.DisplayHelp(frmHelp.eHelpType.PowerPoint)
+        Using frm As frmHelp = Application.OpenForms.OfType(Of frmHelp)().Single()
+            Dim viewer = frm.Controls.Find("pdfViewer", True).Single().Controls.OfType(Of PdfViewer4WinNet.PdfViewer)().Single()
+            Assert.True(viewer.Visible)
+        End Using
+
+        ' The guide holds a named destination for each section the help types open at.
+        Using guide = GetType(frmHelp).Assembly.GetManifestResourceStream("SolveTor.DraleZa User Guide.pdf"), copy As New IO.MemoryStream()
+            guide.CopyTo(copy)
+            Dim text As String = Encoding.ASCII.GetString(copy.ToArray())
+            For Each section In {"Polling", "SessionEditor", "QuestionListEditor", "Content", "Standards", "ResultsManager",
+                                 "ParticipantListEditor", "SessionManagement", "Reports", "Anywhere", "SelfPaced", "PowerPoint"}
+                Assert.Contains("(" & section & ") [", text)
+            Next
+        End Using
+    End Sub
+
+End Class
