@@ -52,13 +52,12 @@ Public Class ComparativeResultsOptions
         cboQuestion2.Items.Add("None")
 
         Dim i As Integer
-        For i = 0 To m_Session.QuestionCount - 1
+        For i = 0 To m_Session.Questions.Count - 1
             question = m_Session.Question(i)
 
             'Add text/multiple choice/numeric questions
-            If (question.TPQuestionType = eQuestionType.eTrueFalse _
-                    OrElse question.TPQuestionType = eQuestionType.eMultipleChoice _
-                    OrElse question.TPQuestionType = eQuestionType.eNumeric) Then
+            If (question.TPQuestionType = eQuestionType.SingleResponse _
+                    OrElse question.TPQuestionType = eQuestionType.Numeric) Then
                 'Normalize all white space in the question string to be a single space
                 sQuestionText = question.Text _
                     .Replace(ControlChars.CrLf, " ") _

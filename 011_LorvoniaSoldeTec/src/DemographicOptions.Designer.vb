@@ -96,7 +96,7 @@ Partial Class DemographicOptions
         Me.btnNext.ButtonAlpha = 0
         Me.btnNext.ButtonText = ""
         Me.btnNext.CornerRadius = 5
-        Me.btnNext.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Default
+        Me.btnNext.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Black
         Me.btnNext.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnNext.DrawBGColor = False
         Me.btnNext.DropDownContextMenuStrip = Nothing
@@ -129,7 +129,7 @@ Partial Class DemographicOptions
         Me.btnPrevious.ButtonAlpha = 0
         Me.btnPrevious.ButtonText = ""
         Me.btnPrevious.CornerRadius = 5
-        Me.btnPrevious.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Default
+        Me.btnPrevious.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Black
         Me.btnPrevious.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnPrevious.DrawBGColor = False
         Me.btnPrevious.DropDownContextMenuStrip = Nothing

@@ -81,7 +81,7 @@ Partial Class ResultsByQuestionOptions
         Me.btnNext.ButtonAlpha = 0
         Me.btnNext.ButtonText = ""
         Me.btnNext.CornerRadius = 5
-        Me.btnNext.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Standard
+        Me.btnNext.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Black
         Me.btnNext.DisplayMenuArrow = CYVIRO.Common.MenuArrow.none
         Me.btnNext.DrawBGColor = False
         Me.btnNext.DropDownContextMenuStrip = Nothing
@@ -113,7 +113,7 @@ Partial Class ResultsByQuestionOptions
         Me.btnPrevious.ButtonAlpha = 0
         Me.btnPrevious.ButtonText = ""
         Me.btnPrevious.CornerRadius = 5
-        Me.btnPrevious.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Standard
+        Me.btnPrevious.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Black
         Me.btnPrevious.DisplayMenuArrow = CYVIRO.Common.MenuArrow.none
         Me.btnPrevious.DrawBGColor = False
         Me.btnPrevious.DropDownContextMenuStrip = Nothing

@@ -200,7 +200,7 @@ Partial Class SoldeTec
         Me.btnClose.ButtonAlpha = 255
         Me.btnClose.ButtonText = "Close"
         Me.btnClose.CornerRadius = 7
-        Me.btnClose.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Correct
+        Me.btnClose.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Black
         Me.btnClose.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnClose.DrawBGColor = False
         Me.btnClose.DropDownContextMenuStrip = Nothing
@@ -262,7 +262,7 @@ Partial Class SoldeTec
         Me.btnFind.ButtonAlpha = 255
         Me.btnFind.ButtonText = "Find"
         Me.btnFind.CornerRadius = 7
-        Me.btnFind.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Correct
+        Me.btnFind.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Black
         Me.btnFind.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnFind.DrawBGColor = False
         Me.btnFind.DropDownContextMenuStrip = Nothing
@@ -302,8 +302,8 @@ Partial Class SoldeTec
         Me.btnPrint.ButtonAlpha = 0
         Me.btnPrint.ButtonText = "Print"
         Me.btnPrint.CornerRadius = 5
-        Me.btnPrint.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Correct
-        Me.btnPrint.DisplayMenuArrow = CYVIRO.Common.MenuArrow.DownArrowRight
+        Me.btnPrint.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Black
+        Me.btnPrint.DisplayMenuArrow = CYVIRO.Common.MenuArrow.Right
         Me.btnPrint.DrawBGColor = False
         Me.btnPrint.DropDownContextMenuStrip = Me.cmnuPrint
         Me.btnPrint.Font = New System.Drawing.Font("Tahoma", 8.25!)
@@ -335,8 +335,8 @@ Partial Class SoldeTec
         Me.btnData.ButtonAlpha = 0
         Me.btnData.ButtonText = "Export"
         Me.btnData.CornerRadius = 5
-        Me.btnData.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Correct
-        Me.btnData.DisplayMenuArrow = CYVIRO.Common.MenuArrow.DownArrowRight
+        Me.btnData.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Black
+        Me.btnData.DisplayMenuArrow = CYVIRO.Common.MenuArrow.Right
         Me.btnData.DrawBGColor = False
         Me.btnData.DropDownContextMenuStrip = Me.cmnuExport
         Me.btnData.Font = New System.Drawing.Font("Tahoma", 8.25!)

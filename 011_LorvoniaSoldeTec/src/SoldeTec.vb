@@ -63,15 +63,16 @@ Partial Public Class SoldeTec
         InitializeComponent()
 
         ' Initialize the browser with a blank document
+        ' Under Mono the browsers have no Document, and there is nothing to clear.
         sessionInfoBrowser.Navigate("about:blank")
-        sessionInfoBrowser.Document.Write(String.Empty)
+        sessionInfoBrowser.Document?.Write(String.Empty)
 
         oBrowser.Navigate("about:blank")
-        oBrowser.Document.Write(String.Empty)
+        oBrowser.Document?.Write(String.Empty)
 
         ' Add the hidden browser to the control
         oHiddenBrowser.Navigate("about:blank")
-        oHiddenBrowser.Document.Write(String.Empty)
+        oHiddenBrowser.Document?.Write(String.Empty)
 
         ' This browser renders the print layout of the detail report for print and preview.
         Me.Controls.Add(Me.oHiddenBrowser)
@@ -229,7 +230,7 @@ Partial Public Class SoldeTec
     End Sub
 
     Private Sub Print(ByVal browser As WebBrowser)
-        Dim html As String = browser.DocumentText
+        Dim html As String = ReportHtml(browser)
         AddHeaderHtml(html)
 
         frmPrinter = New frmReportPrinter
@@ -241,7 +242,7 @@ Partial Public Class SoldeTec
     End Sub
 
     Private Sub Preview(ByVal browser As WebBrowser)
-        Dim html As String = browser.DocumentText
+        Dim html As String = ReportHtml(browser)
 
         AddHeaderHtml(html)
         frmPrinter = New frmReportPrinter
@@ -290,8 +291,20 @@ Partial Public Class SoldeTec
             If bodyStartPos = -1 Then Exit Sub
 
             html = html.Insert(bodyStartPos + Me.kBodyTagOpen.Length, body)
+        ElseIf ReportHtml(sessionInfoBrowser).Contains(kBodyTagClose) AndAlso html.Contains(kBodyTagOpen) Then
+            ' Under Mono the browser has no Document: the body comes from the HTML it was given.
+            html = html.Insert(html.IndexOf(kBodyTagOpen) + kBodyTagOpen.Length, ReturnHTML(ReportHtml(sessionInfoBrowser), kBodyTagOpen, kBodyTagClose))
         End If
     End Sub
+
+    ''' <summary>
+    ''' The HTML a report put into browser: its DocumentText, or, where that reads back empty (Mono),
+    ''' the HTML the report kept in the browser's Tag.
+    ''' </summary>
+    Private Shared Function ReportHtml(ByVal browser As WebBrowser) As String
+        If String.IsNullOrEmpty(browser.DocumentText) Then Return If(CStr(browser.Tag), "")
+        Return browser.DocumentText
+    End Function
 
 #Region "mnuExport"
 
@@ -356,8 +369,8 @@ Partial Public Class SoldeTec
             ' gets the Java download prompt instead.
             Dim javaPath As String = GetPathForExe("javaws.exe")
             If Not javaPath = "" Then
-                Dim sessionInfoString As String = sessionInfoBrowser.DocumentText
-                Dim questionInfoString As String = oBrowser.DocumentText
+                Dim sessionInfoString As String = ReportHtml(sessionInfoBrowser)
+                Dim questionInfoString As String = ReportHtml(oBrowser)
                 Dim sessionInfoHTML As String = ReturnHTML(sessionInfoString, kBodyTagOpen, kBodyTagClose)
                 Dim questionInfoHTML As String = ReturnHTML(questionInfoString, kBodyTagOpen, kBodyTagClose)
                 Dim questionHead As String = ReturnHTML(questionInfoString, "<head class=""heading"" id=""headtag"">", "</head>")
@@ -724,6 +737,8 @@ Partial Public Class SoldeTec
                 .DisplayFullResponse = False
                 .InitiateReport(oHiddenBrowser, True)
             End With
+            ' Under Mono the browser loads no document and so raises no DocumentCompleted.
+            If oHiddenBrowser.Document Is Nothing Then Preview(oHiddenBrowser)
         End If
     End Sub
 
@@ -739,11 +754,13 @@ Partial Public Class SoldeTec
                 .DisplayFullResponse = False
                 .InitiateReport(oHiddenBrowser, True)
             End With
+            ' Under Mono the browser loads no document and so raises no DocumentCompleted.
+            If oHiddenBrowser.Document Is Nothing Then Print(oHiddenBrowser)
         End If
     End Sub
 
     Private Sub mnuHtml_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHtml.Click
-        Dim html As String = oBrowser.DocumentText
+        Dim html As String = ReportHtml(oBrowser)
         AddHeaderHtml(html)
         ' Exports what oBrowser currently shows, with the session info inserted after its body
         ' tag.

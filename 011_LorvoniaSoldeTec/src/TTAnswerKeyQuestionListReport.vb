@@ -110,7 +110,7 @@ Public Class TTAnswerKeyQuestionListReport : Inherits TTBaseSessionReport
         ' session data, and use the current culture's date format.
         m_HTMLString.Append("<td class='data' nowrap>" & System.IO.File.GetCreationTime(m_Session.BaseSession.FileName) & "</td>")
         m_HTMLString.Append("<td class='header' nowrap><b>Questions:</b></td>")
-        m_HTMLString.Append("<td class='data' nowrap>" & m_Session.QuestionCount & "</td>")
+        m_HTMLString.Append("<td class='data' nowrap>" & m_Session.Questions.Count & "</td>")
         m_HTMLString.Append("</tr>")
         m_HTMLString.Append("<tr>")
         m_HTMLString.Append("<td class='header' nowrap><b>Date Modified:</b></td>")
@@ -131,7 +131,7 @@ Public Class TTAnswerKeyQuestionListReport : Inherits TTBaseSessionReport
     End Sub
 
     Private Sub AddQuestionList()
-        For i As Integer = 0 To m_Session.QuestionCount - 1
+        For i As Integer = 0 To m_Session.Questions.Count - 1
             ' Each question is its own row with page-break-inside avoided, so printing does
             ' not split a question's answer across pages.
             m_HTMLString.Append("<tr style='page-break-inside: avoid;'>")
@@ -151,8 +151,7 @@ Public Class TTAnswerKeyQuestionListReport : Inherits TTBaseSessionReport
     End Sub
 
     Private Sub AddCorrectAnswer(ByVal question As ITTQuestion)
-        If question.TPQuestionType = eQuestionType.MultipleChoice OrElse _
-            question.TPQuestionType = eQuestionType.YesNo OrElse _
+        If question.TPQuestionType = eQuestionType.SingleResponse OrElse _
             question.TPQuestionType = eQuestionType.Matching Then
             ' The multi-choice overload takes the question itself, while the numeric and
             ' short-answer overloads take its Base. The overload is chosen by the static type

@@ -368,10 +368,10 @@ Public MustInherit Class TTBaseReport
     ''' <param name="question">The numeric response question to check.</param>
     Protected Function HasAcceptableValue(ByVal question As NumericResponseQuestion) As Boolean
 
-        ' RangeandSet counts for both HasAcceptableValue and HasRange, so a response to such a
+        ' CorrectAndRange counts for both HasAcceptableValue and HasRange, so a response to such a
         ' question can pass either check.
-        Return ((question.NumericValueType = NumericResponseValueType.ValueSet) _
-            OrElse (question.NumericValueType = NumericResponseValueType.RangeandSet))
+        Return ((question.NumericValueType = NumericResponseValueType.CorrectOnly) _
+            OrElse (question.NumericValueType = NumericResponseValueType.CorrectAndRange))
 
     End Function
 
@@ -381,8 +381,8 @@ Public MustInherit Class TTBaseReport
     ''' <param name="question">The numeric response question to check.</param>
     Protected Function HasRange(ByVal question As NumericResponseQuestion) As Boolean
 
-        Return ((question.NumericValueType = NumericResponseValueType.Range) _
-            OrElse (question.NumericValueType = NumericResponseValueType.RangeandSet))
+        Return ((question.NumericValueType = NumericResponseValueType.RangeOnly) _
+            OrElse (question.NumericValueType = NumericResponseValueType.CorrectAndRange))
 
     End Function
 

@@ -47,13 +47,15 @@ Public MustInherit Class TTBaseSessionReport
                 If m_ReportTitle <> "Session Overview" Then
                     m_HTMLString.Append("No Session Loaded")
                 End If
-            ElseIf m_Session.QuestionCount = 0 Then
+            ElseIf m_Session.Questions.Count = 0 Then
                 m_HTMLString.Append("No Session Data")
             Else
                 DisplayReport()
             End If
             AddFooter()
             browser.DocumentText = m_HTMLString.ToString
+            ' Kept with the browser too: under Mono its DocumentText reads back empty.
+            browser.Tag = m_HTMLString.ToString
             ' The builder is reset after each run so the next InitiateReport starts from an
             ' empty document instead of appending to this one.
             m_HTMLString = New System.Text.StringBuilder
@@ -62,6 +64,7 @@ Public MustInherit Class TTBaseSessionReport
             ' inherit half a report.
             m_HTMLString = New System.Text.StringBuilder
             browser.DocumentText = ""
+            browser.Tag = ""
             CYVIRO.DradaVan.ShowForm("DraleZa cannot generate the selected report. The report may be too large for the system's memory.", MsgBoxStyle.OkOnly, "DraleZa", Nothing, "OK")
         End Try
     End Sub
@@ -75,7 +78,7 @@ Public MustInherit Class TTBaseSessionReport
         ' null check.
         Dim l As New List(Of TTStandard)
 
-        For i As Integer = 0 To m_Session.QuestionCount - 1
+        For i As Integer = 0 To m_Session.Questions.Count - 1
             For Each standard As TTStandard In m_Session.Question(i).Base.Standards
                 ' Contains uses TTStandard's equality, so a standard tagged on several
                 ' questions is listed once, in order of first appearance.
@@ -93,7 +96,7 @@ Public MustInherit Class TTBaseSessionReport
     ''' </summary>
     ''' <returns>Boolean</returns>
     Protected Function ContainsWager() As Boolean
-        For i As Integer = 0 To m_Session.QuestionCount - 1
+        For i As Integer = 0 To m_Session.Questions.Count - 1
             If Not IsNothing(m_Session.Question(i).Base.Wager) Then
                 Return True
             End If
@@ -107,7 +110,7 @@ Public MustInherit Class TTBaseSessionReport
     ''' </summary>
     ''' <returns>Boolean</returns>
     Protected Function ContainsOverriddenPoints() As Boolean
-        For Each p As TTParticipant In m_Session.Participants
+        For Each p As TTParticipant In CObj(m_Session).Participants
             If p.IsOverriden Then
                 Return True
             End If

@@ -269,7 +269,10 @@ Public Class TTComparativeResultsReport : Inherits TTBaseSessionReport
             ' The temp folder is created on demand before the save.
             If Not Directory.Exists(Repository.Repository.ReportsTempDirectory) Then _
                 Directory.CreateDirectory(Repository.Repository.ReportsTempDirectory)
-            chartImage.Save(currentPath, ImageFormat.Png)
+            ' Through a FileStream, which takes the folder's backslashes under Mono too.
+            Using chartFile As New FileStream(currentPath, FileMode.Create)
+                chartImage.Save(chartFile, ImageFormat.Png)
+            End Using
         Catch ex As Exception
         End Try
         m_HTMLString.Append("<div>")

@@ -103,7 +103,7 @@ Public Class TTDemographicReport
             ' Starts from every session participant. Only demographics with at least one selected
             ' option are merged into this list, so a demographic with nothing selected does not
             ' narrow it.
-            Me.m_Participants.AddRange(m_Session.Participants)
+            Me.m_Participants.AddRange(CObj(m_Session).Participants)
 
             'Whether the current demographic has selected options or not
             Dim hasSelectedOptions As Boolean = False

@@ -165,7 +165,7 @@ Public Class TTResultsByParticipantReport
         ' else show all participants
         If ShowActiveParticipantsOnly = False Then
             ' All session participants are listed, including those who never responded.
-            participants = m_Session.Participants
+            participants = CObj(m_Session).Participants
         Else
             ' Only participants the session reports as active are listed.
             participants = m_Session.ActiveParticipants
@@ -324,7 +324,7 @@ Public Class TTResultsByParticipantReport
         Dim index As Integer
 
         ' Without grouping, every session question is listed once, in session order.
-        For index = 0 To m_Session.QuestionCount - 1
+        For index = 0 To m_Session.Questions.Count - 1
 
             AddQuestionRow(m_Session.Question(index), index + 1, evenRow, participant)
             ' Alternating the flag shades every other question row.
@@ -362,7 +362,7 @@ Public Class TTResultsByParticipantReport
             totalCorrect = 0
 
             ' loop through the questions in the session to find those that have the standard
-            For index = 0 To m_Session.QuestionCount - 1
+            For index = 0 To m_Session.Questions.Count - 1
 
                 ' The first pass only tallies for this standard's heading. Rows are written in
                 ' the second loop, because the heading row must come before its questions.
@@ -393,7 +393,7 @@ Public Class TTResultsByParticipantReport
 
 
             ' add rows in the question table that have the current standard
-            For index = 0 To m_Session.QuestionCount - 1
+            For index = 0 To m_Session.Questions.Count - 1
 
                 If m_Session.Question(index).Base.HasStandard(standard) Then
 
@@ -548,8 +548,8 @@ Public Class TTResultsByParticipantReport
 
             ' Move-to-image responses list their answer changes instead of plain answers,
             ' which requires the response to be an M2MResponse.
-            If question.TPQuestionType <> eQuestionType.MoveToImage Then
-                answers = response.Answers(question.IsVersion, True, False)
+            If question.TPQuestionType <> eQuestionType.M2M Then
+                answers = response.Answers(question.IsVersion, False, False)
             Else
                 answers = DirectCast(response, M2MResponse).AnswerChanges
             End If
@@ -584,7 +584,7 @@ Public Class TTResultsByParticipantReport
         m_HTMLString.Append(answerText)
 
         ' budget for a line break in multiple choice questions
-        If question.TPQuestionType = eQuestionType.MultipleChoice Then
+        If question.TPQuestionType = eQuestionType.SingleResponse Then
             m_HTMLString.Append("<br><br class='emptySpace'>")
         End If
 
@@ -596,7 +596,7 @@ Public Class TTResultsByParticipantReport
         Select Case question.TPQuestionType
             ' Other question types leave the cell empty except for the caller's non-breaking
             ' space.
-            Case eQuestionType.Matching, eQuestionType.MultipleChoice, eQuestionType.TrueFalse, eQuestionType.Marking
+            Case eQuestionType.Matching, eQuestionType.SingleResponse
                 AddAnswerChoices(DirectCast(question, ITTMultiChoiceQuestion))
         End Select
     End Sub
@@ -630,7 +630,7 @@ Public Class TTResultsByParticipantReport
 
         ' Types not listed here leave the correct-answer cell empty.
         Select Case question.TPQuestionType
-            Case eQuestionType.MultipleChoice, eQuestionType.TrueFalse
+            Case eQuestionType.SingleResponse
 
                 AddCorrectAnswers(DirectCast(question, ITTMultiChoiceQuestion))
 
@@ -638,7 +638,7 @@ Public Class TTResultsByParticipantReport
 
                 AddCorrectAnswers(DirectCast(question.Base, ShortAnswerQuestion))
 
-            Case eQuestionType.NumericResponse
+            Case eQuestionType.Numeric
 
                 AddCorrectAnswers(DirectCast(question.Base, NumericResponseQuestion))
 
@@ -675,9 +675,8 @@ Public Class TTResultsByParticipantReport
             m_HTMLString.Append(question.AcceptableValue)
         End If
 
-        ' The line break separating acceptable value and range is added only for scientific
-        ' notation.
-        If question.NumericValueType = NumericResponseValueType.ScientificNotation Then
+        ' The line break separates the acceptable value from the range when both are shown.
+        If question.NumericValueType = NumericResponseValueType.CorrectAndRange Then
             m_HTMLString.Append("<br><br class='emptySpace'>")
         End If
 
@@ -709,9 +708,7 @@ Public Class TTResultsByParticipantReport
 
 
     Private Sub AddResponseHistory(ByVal question As ITTQuestion, ByVal participant As TTParticipant)
-        Dim useBullets As Boolean = (question.TPQuestionType = eQuestionType.MultipleChoice _
-                    OrElse question.TPQuestionType = eQuestionType.TrueFalse _
-                    OrElse question.TPQuestionType = eQuestionType.Marking _
+        Dim useBullets As Boolean = (question.TPQuestionType = eQuestionType.SingleResponse _
                     OrElse question.TPQuestionType = eQuestionType.Matching)
         Dim mChecked As Integer  ' value associated with the current char when iterating
         Dim mcQuestion As MultiChoiceQuestion = Nothing
@@ -723,7 +720,7 @@ Public Class TTResultsByParticipantReport
             Return
         End If
 
-        If question.TPQuestionType <> eQuestionType.MoveToImage Then
+        If question.TPQuestionType <> eQuestionType.M2M Then
 
             ' Questions of unknown type produce an empty history cell.
             If question.TPQuestionType = eQuestionType.Unknown Then
@@ -758,7 +755,7 @@ Public Class TTResultsByParticipantReport
                     ' copied through HTML-encoded.
                     For Each digit As Char In entry.Response
                         If Char.IsNumber(digit) Then
-                            If mcQuestion.BulletStyle <> eBulletStyle.Numeric Then
+                            If mcQuestion.BulletStyle <> eBulletStyle.Zero Then
                                 ' Worked values: '1' gives index 0 and '0' gives index 9, so
                                 ' each digit maps one step lower, wrapping zero to the end of
                                 ' the bullet list.

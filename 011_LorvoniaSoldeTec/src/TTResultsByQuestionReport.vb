@@ -687,8 +687,11 @@ Public Class TTResultsByQuestionReport
                     Directory.CreateDirectory(Repository.Repository.ReportsTempDirectory)
                 End If
 
-                ' Save chart to directory specified for use by html file
-                returnChartBitmap.Save(saveChartPath, Imaging.ImageFormat.Png)
+                ' Save chart to directory specified for use by html file (through a FileStream, which
+                ' takes the folder's backslashes under Mono too)
+                Using chartFile As New FileStream(saveChartPath, FileMode.Create)
+                    returnChartBitmap.Save(chartFile, Imaging.ImageFormat.Png)
+                End Using
             Catch ex As Exception
 
             End Try

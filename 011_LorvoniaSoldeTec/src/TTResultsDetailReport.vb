@@ -197,7 +197,7 @@ Public Class TTResultsDetailReport
             ' The participant list is fixed here for the whole report. Every set table, the stats
             ' table and the averages all use the same rows and the same divisor.
             If (Not Me.m_ActiveParticipantsOnly) Then
-                m_Participants = CType(Me.m_Session.Participants, List(Of TTParticipant))
+                m_Participants = CType(CObj(Me.m_Session).Participants, List(Of TTParticipant))
             Else
                 m_Participants = CType(Me.m_Session.ActiveParticipants, List(Of TTParticipant))
             End If
@@ -209,13 +209,13 @@ Public Class TTResultsDetailReport
             If m_DivideQuestions Then
                 m_SetSize = 12
             Else
-                m_SetSize = m_Session.QuestionCount
+                m_SetSize = m_Session.Questions.Count
             End If
 
             ' Math.Ceiling returns a Double, so the set count is converted to Integer here. For
             ' example, 30 questions divided into sets of 12 gives Ceiling(2.5) = 3 sets. Without
             ' division the set size equals the question count, so there is exactly one set.
-            m_SetCount = Math.Ceiling(m_Session.QuestionCount / m_SetSize)
+            m_SetCount = Math.Ceiling(m_Session.Questions.Count / m_SetSize)
 
             For i As Integer = 0 To m_SetCount - 1
                 AdjustSet(i)
@@ -260,7 +260,7 @@ Public Class TTResultsDetailReport
         If setNum < m_SetCount - 1 Then
             m_SetEnd = m_SetStart + m_SetSize - 1
         Else
-            m_SetEnd = m_Session.QuestionCount - 1
+            m_SetEnd = m_Session.Questions.Count - 1
         End If
     End Sub
 
@@ -452,8 +452,7 @@ Public Class TTResultsDetailReport
     Private Function GetCorrectAnswer(question As ITTQuestion) As String
         Dim str As String
 
-        If (question.TPQuestionType = eQuestionType.TrueFalse OrElse
-            question.TPQuestionType = eQuestionType.Standard OrElse
+        If (question.TPQuestionType = eQuestionType.SingleResponse OrElse
             question.TPQuestionType = eQuestionType.Matching) Then
             str = GetCorrectAnswer(CType(question, ITTMultiChoiceQuestion))
         ElseIf question.TPQuestionType = eQuestionType.ShortAnswer Then
@@ -536,7 +535,7 @@ Public Class TTResultsDetailReport
 
         ' When both an exact value and a range apply, they are joined with ", ". For example, a
         ' value of 5 with a range of 4 to 6 gives "5, {4, 6}".
-        If question.NumericValueType = NumericResponseValueType.Both Then
+        If question.NumericValueType = NumericResponseValueType.CorrectAndRange Then
             str.Append(", ")
         End If
 
@@ -685,7 +684,7 @@ Public Class TTResultsDetailReport
             ' empty, so the cell is not colored.
             If response.State = eValueType.Correct Then
                 shadeAreaStr = "correctAnswerShaded"
-            ElseIf response.State = eValueType.Wrong Then
+            ElseIf response.State = eValueType.Incorrect Then
                 shadeAreaStr = "incorrectAnswerShaded"
             End If
 
@@ -693,8 +692,8 @@ Public Class TTResultsDetailReport
                 Case eQuestionType.Essay
                     responseStr = "ESSAY"
                 Case eQuestionType.Numeric, eQuestionType.ShortAnswer
-                    responseStr = Join(response.Answers(), ", ")
-                Case eQuestionType.Matching, eQuestionType.TrueFalse, eQuestionType.Standard, eQuestionType.Survey
+                    responseStr = Join(response.Answers(False), ", ")
+                Case eQuestionType.Matching, eQuestionType.SingleResponse
                     ' The version flag of the first session question is used for every response of
                     ' these types.
                     responseStr = Join(response.Answers(m_Session.Question(0).IsVersion, False, True), ", ")

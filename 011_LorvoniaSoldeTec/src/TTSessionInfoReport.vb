@@ -64,7 +64,7 @@ Public Class TTSessionInfoReport
             ' The AverageScore from m_SessionInfo is shown when m_SessionInfo is supplied and
             ' the list is not an exam. An exam, or a missing m_SessionInfo, falls back to the
             ' session's own AverageScore.
-            If Not IsNothing(m_SessionInfo) AndAlso Not m_Session.QuestionListType = TTSessionLibrary.eQuestionListType.Exam Then
+            If Not IsNothing(m_SessionInfo) AndAlso Not m_Session.QuestionListType = TTSessionLibrary.ITTQuestionList.eQuestionListType.Version Then
                 m_HTMLString.Append(FormatPercent(m_SessionInfo.AverageScore, 2))
             Else
                 m_HTMLString.Append(FormatPercent(m_Session.AverageScore, 2))
@@ -75,7 +75,7 @@ Public Class TTSessionInfoReport
 
         m_HTMLString.Append("</td>")
         m_HTMLString.Append("<td style='padding-right: 8px;' nowrap><b>Questions:</b></td>")
-        m_HTMLString.Append("<td style='padding-right: 50px;' nowrap>" & m_Session.QuestionCount & "</td>")
+        m_HTMLString.Append("<td style='padding-right: 50px;' nowrap>" & m_Session.Questions.Count & "</td>")
         m_HTMLString.Append("</tr>")
         m_HTMLString.Append("</table>")
         m_HTMLString.Append("</div>")

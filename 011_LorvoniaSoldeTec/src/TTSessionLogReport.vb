@@ -215,7 +215,7 @@ Public Class TTSessionLogReport
         ' deviceId must not be Nothing, since ToUpper would throw. "P" in either case maps to
         ' "Presenter" without a participant lookup.
         If deviceId.ToUpper <> "P" Then
-            Dim participant As TTSessionLibrary.TTParticipant = m_Session.BaseSession.Participants(deviceId)
+            Dim participant As TTSessionLibrary.TTParticipant = m_Session.BaseSession.ParticipantList.Participants(deviceId)
             If Not IsNothing(participant) Then
                 Select Case m_ParticipantInfo
                     Case eParticipantInfo.Name

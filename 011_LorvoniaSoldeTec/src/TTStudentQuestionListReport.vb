@@ -120,7 +120,7 @@ Public Class TTStudentQuestionListReport
     End Sub
 
     Private Sub AddQuestionList()
-        For i = 0 To m_Session.QuestionCount - 1
+        For i = 0 To m_Session.Questions.Count - 1
             ' Keeps a question and its choices on one printed page where the browser can.
             m_HTMLString.Append("<tr style='page-break-inside: avoid;'>")
             m_HTMLString.Append("<td>")
@@ -131,7 +131,7 @@ Public Class TTStudentQuestionListReport
             ' Only these four types get an answer block, and other types print just the
             ' numbered question. The argument is converted to ITTMultiChoiceQuestion at
             ' runtime, so each of these types must implement it.
-            If m_Session.Question(i).TPQuestionType = TTSessionLibrary.eQuestionType.MultipleChoice Or m_Session.Question(i).TPQuestionType = TTSessionLibrary.eQuestionType.True_False Or m_Session.Question(i).TPQuestionType = TTSessionLibrary.eQuestionType.DropDown Or m_Session.Question(i).TPQuestionType = TTSessionLibrary.eQuestionType.Matching Then
+            If m_Session.Question(i).TPQuestionType = TTSessionLibrary.eQuestionType.SingleResponse Or m_Session.Question(i).TPQuestionType = TTSessionLibrary.eQuestionType.Matching Then
                 AddAnswerChoices(m_Session.Question(i))
             End If
 

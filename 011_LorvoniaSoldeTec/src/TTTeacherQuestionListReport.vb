@@ -193,7 +193,7 @@ Public Class TTTeacherQuestionListReport
             File.GetCreationTime(m_Session.BaseSession.FileName) & "</td>")
         m_HTMLString.Append("<td class='header' nowrap><b>Questions:</b></td>")
         m_HTMLString.Append("<td class='data' nowrap>" & _
-            m_Session.QuestionCount & "</td>")
+            m_Session.Questions.Count & "</td>")
         m_HTMLString.Append("</tr>")
         m_HTMLString.Append("<tr>")
         m_HTMLString.Append("<td class='header' nowrap><b>Date Modified:</b></td>")
@@ -221,7 +221,7 @@ Public Class TTTeacherQuestionListReport
 
         ' With zero questions the loop body never runs, and only the title and info rows
         ' appear.
-        For i As Integer = 0 To m_Session.QuestionCount - 1
+        For i As Integer = 0 To m_Session.Questions.Count - 1
 
             ' Keeps each question with its answers on one printed page where the browser can
             ' manage it.
@@ -243,12 +243,11 @@ Public Class TTTeacherQuestionListReport
             ' Matching is listed here so its answer choices render through AddAnswerChoices.
             ' Its correct matches are added separately below, so a Matching question gets both
             ' blocks. All four types must implement ITTMultiChoiceQuestion or the cast throws.
-            If question.TPQuestionType = eQuestionType.MultipleChoice OrElse _
-                    question.TPQuestionType = eQuestionType.MultipleSelect OrElse _
-                    question.TPQuestionType = eQuestionType.YesNo OrElse _
+            If question.TPQuestionType = eQuestionType.SingleResponse OrElse _
+                    question.TPQuestionType = eQuestionType.MultiResponse OrElse _
                     question.TPQuestionType = eQuestionType.Matching Then
                 AddAnswerChoices(CType(question, ITTMultiChoiceQuestion))
-            ElseIf question.TPQuestionType = eQuestionType.NumericResponse Then
+            ElseIf question.TPQuestionType = eQuestionType.Numeric Then
                 ' Question.Base must be the concrete type named in each cast. A question whose
                 ' type flag does not match its Base throws InvalidCastException and stops the
                 ' whole report.

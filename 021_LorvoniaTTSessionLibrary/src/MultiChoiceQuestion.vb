@@ -484,6 +484,17 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
         End Get
     End Property
 
+    ''' <summary>
+    ''' The most points one response can earn: under all-or-nothing the larger of Correct and
+    ''' Incorrect, else the ResponseLimit highest answer points; never below 0.
+    ''' </summary>
+    Public Overrides ReadOnly Property MaxPoints() As Double
+        Get
+            If AllOrNothingScoring Then Return Max(0, Max(ScoringInfo.Correct, ScoringInfo.Incorrect))
+            Return oAnswers.Select(Function(a) a.Points).Where(Function(p) p > 0).OrderByDescending(Function(p) p).Take(ResponseLimit).Sum()
+        End Get
+    End Property
+
     Public Overridable Property ResponseLimit As Integer
         Get
             Return _ResponseLimit

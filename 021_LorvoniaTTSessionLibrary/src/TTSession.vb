@@ -2429,8 +2429,8 @@ Partial Public Class TTSession
         Dim oPart As TTParticipant
         If _Responders.ContainsKey(sDeviceID) Then
             'short circuit clear responses for the participant'
-            oPart = Participants(sDeviceID)
-            If oPart IsNot Nothing Then Participants(sDeviceID).ClearResponses()
+            oPart = ParticipantList.Participants(sDeviceID)
+            If oPart IsNot Nothing Then oPart.ClearResponses()
             _Responders.Remove(sDeviceID)
             Return True
         Else

@@ -38,6 +38,7 @@ Public Class ScoringTests
         Assert.Equal(eValueType.Correct, q.Responses("001").State)
         Assert.Equal(eValueType.Incorrect, q.Responses("2").State)
         Assert.Equal(0, q.Responses("2").Points)
+        Assert.Equal(100, q.MaxPoints)
     End Sub
 
     <Fact>
@@ -51,6 +52,7 @@ Public Class ScoringTests
         q.Score()
         Assert.Equal(5, q.Responses("1").Points)
         Assert.Equal(eValueType.NoValue, q.Responses("2").State)
+        Assert.Equal(5, q.MaxPoints)
 
         q.AllOrNothingScoring = True
         q.Score()
