@@ -371,14 +371,14 @@ Public Class TTChart
         Dim bValid As Boolean = True
         lblNoData.Visible = False
 
-        ' every question passed here must implement ITTMultiChoiceQuestion. The implicit
-        ' conversion below throws InvalidCastException otherwise.
+        ' answer colours come from a multiple-choice question; other chartable types (numeric)
+        ' give only their results.
         If oQuestion Is Nothing = False Then
             m_oQuestion = oQuestion
             ' now the main question
-            Dim oMCQuestion As ITTMultiChoiceQuestion = m_oQuestion
+            Dim oMCQuestion As ITTMultiChoiceQuestion = TryCast(m_oQuestion, ITTMultiChoiceQuestion)
             ' oParticipants is passed through unchanged.
-            Dim oResult As TTResults = oMCQuestion.GetResults(oParticipants)
+            Dim oResult As TTResults = m_oQuestion.GetResults(oParticipants)
 
             If oResult Is Nothing = False Then
                 ' set the axis labels 
@@ -402,7 +402,8 @@ Public Class TTChart
 
                 ' bar colours follow each answer's value. _ChartColors must hold at least
                 ' AnswerCount entries, and unknown value types keep their previous colour.
-                If Not m_oQuestion.TPQuestionType = eQuestionType.WordCloud Then
+                If oMCQuestion Is Nothing Then
+                ElseIf Not m_oQuestion.TPQuestionType = eQuestionType.WordCloud Then
                     For i As Integer = 0 To oMCQuestion.AnswerCount - 1
                         Select Case oMCQuestion.Answers(i).ValueType
                             Case eValueType.Correct

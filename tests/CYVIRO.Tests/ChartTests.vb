@@ -47,6 +47,10 @@ Public Class ChartTests
             ' Text answers are not charted.
             Dim sa As ITTQuestion = s.AddQuestion(eQuestionType.ShortAnswer)
             Assert.Null(chart.GetChartBitmap(sa, 300, 200))
+            ' A numeric question is charted from its results alone.
+            Dim nq As TTQuestion = s.AddQuestion(eQuestionType.Numeric)
+            nq.AddResponse("1", "4", T0)
+            Assert.NotNull(chart.GetChartBitmap(nq, 300, 200))
         End Using
     End Sub
 
