@@ -97,23 +97,23 @@ Module Common
     Public Function GetBullets(ByVal BulletStyle As eBulletStyle) As String()
         ' Every style returns 26 labels. Case Else numbers from 1 and eZeroBased numbers from 0.
         Select Case BulletStyle
-            Case eBulletStyle.eArabicLowerCase
+            Case eBulletStyle.LowerAlpha
                 Return New String() {"a.", "b.", "c.", "d.", "e.", "f.", "g.", "h.", "i.", _
                     "j.", "k.", "l.", "m.", "n.", "o.", "p.", "q.", "r.", "s.", "t.", "u.", "v.", _
                     "w.", "x.", "y.", "z."}
-            Case eBulletStyle.eRomanLowerCase
+            Case eBulletStyle.LowerRoman
                 Return New String() {"i.", "ii.", "iii.", "iv.", "v.", "vi.", "vii.", "viii.", "ix.", "x.", "xi.", _
                     "xii.", "xiii.", "xiv.", "xv.", "xvi.", "xvii.", "xviii.", "xix.", "xx.", "xxi.", _
                     "xxii.", "xxiii.", "xxiv.", "xxv.", "xxvi."}
-            Case eBulletStyle.eLetterUppercase
+            Case eBulletStyle.UpperAlpha
                 Return New String() {"A.", "B.", "C.", "D.", "E.", "F.", "G.", "H.", "I.", "J.", "K.", _
                     "L.", "M.", "N.", "O.", "P.", "Q.", "R.", "S.", "T.", "U.", "V.", _
                     "W.", "X.", "Y.", "Z."}
-            Case eBulletStyle.eRomanUpperCase
+            Case eBulletStyle.UpperRoman
                 Return New String() {"I.", "II.", "III.", "IV.", "V.", "VI.", "VII.", "VIII.", "IX.", "X.", "XI.", _
                     "XII.", "XIII.", "XIV.", "XV.", "XVI.", "XVII.", "XVIII.", "XIX.", "XX.", "XXI.", _
                     "XXII.", "XXIII.", "XXIV.", "XXV.", "XXVI."}
-            Case eBulletStyle.eZeroBased
+            Case eBulletStyle.Zero
                 Return New String() {"0.", "1.", "2.", "3.", "4.", "5.", "6.", "7.", "8.", "9.", "10.", _
                     "11.", "12.", "13.", "14.", "15.", "16.", "17.", "18.", "19.", "20.", "21.", _
                     "22.", "23.", "24.", "25."}
@@ -124,15 +124,15 @@ Module Common
         End Select
     End Function
 
-    Private Sub PPApp_ColorSchemeChanged(ByVal SldRange As PowerPoint.SlideRange)
+    Private Sub PPApp_ColorSchemeChanged(ByVal SldRange As PowerPoint.SlideRange) Handles PPApp.ColorSchemeChanged
 
     End Sub
 
-    Private Sub PPApp_NewPresentation(ByVal Pres As PowerPoint.Presentation)
+    Private Sub PPApp_NewPresentation(ByVal Pres As PowerPoint.Presentation) Handles PPApp.NewPresentation
         TPLog.LogMessage("Common.PPApp_NewPresentation", Nothing)
     End Sub
 
-    Private Sub PPApp_PresentationClose(ByVal Pres As PowerPoint.Presentation)
+    Private Sub PPApp_PresentationClose(ByVal Pres As PowerPoint.Presentation) Handles PPApp.PresentationClose
         ' Below version 14 the pane is cleared here as well as in PPApp_PresentationCloseFinal.
         ' CheckPolledPresentation runs for every version.
         If ControlModule.PowerPointVersion < 14 Then
@@ -143,13 +143,13 @@ Module Common
         ControlModule.CheckPolledPresentation(Pres)
     End Sub
 
-    Private Sub PPApp_PresentationCloseFinal(ByVal Pres As PowerPoint.Presentation)
+    Private Sub PPApp_PresentationCloseFinal(ByVal Pres As PowerPoint.Presentation) Handles PPApp.PresentationCloseFinal
         If Not g_frmQuestionSettingsPane Is Nothing Then
             g_frmQuestionSettingsPane.ShowTPSlide(Nothing)
         End If
     End Sub
 
-    Private Sub PPApp_PresentationNewSlide(ByVal Sld As PowerPoint.Slide)
+    Private Sub PPApp_PresentationNewSlide(ByVal Sld As PowerPoint.Slide) Handles PPApp.PresentationNewSlide
         Dim oTPSlide As ITPSlide = TPSlides.LoadSlide(Sld, False)
         If Not oTPSlide Is Nothing AndAlso oTPSlide.IsPollingSlide Then
             ' Give each new polling slide its own GUID. This value is sent as TPSlideID when the
@@ -158,7 +158,7 @@ Module Common
         End If
     End Sub
 
-    Private Sub PPApp_PresentationOpen(ByVal Pres As PowerPoint.Presentation)
+    Private Sub PPApp_PresentationOpen(ByVal Pres As PowerPoint.Presentation) Handles PPApp.PresentationOpen
         ' Versions above 11 are handled at once. Version 11 and below are deferred by 500 ms
         ' through m_tmrOpen2003Pres.
         If ControlModule.PowerPointVersion > 11 Then
@@ -203,18 +203,18 @@ Module Common
         End If
     End Sub
 
-    Private Sub PPApp_PresentationBeforeSave(ByVal Pres As PowerPoint.Presentation, ByRef Cancel As Boolean)
+    Private Sub PPApp_PresentationBeforeSave(ByVal Pres As PowerPoint.Presentation, ByRef Cancel As Boolean) Handles PPApp.PresentationBeforeSave
         Pres.Tags.Add("TPVersion", "5")
         Pres.Tags.Add("TPFullVersion", System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString())
         Pres.Tags.Add("PPTVersion", ControlModule.PowerPointVersion.ToString)
         Pres.Tags.Add("TPOS", CType(Environment.OsVersion.Platform(), String))
     End Sub
 
-    Private Sub PPApp_PresentationSave(ByVal Pres As PowerPoint.Presentation)
+    Private Sub PPApp_PresentationSave(ByVal Pres As PowerPoint.Presentation) Handles PPApp.PresentationSave
 
     End Sub
 
-    Private Sub PPApp_SlideSelectionChanged(ByVal SldRange As PowerPoint.SlideRange)
+    Private Sub PPApp_SlideSelectionChanged(ByVal SldRange As PowerPoint.SlideRange) Handles PPApp.SlideSelectionChanged
         Dim bHideQuestionSettings As Boolean = False
         If PPApp.ActivePresentation.Slides.Count > 0 Then
             ' Flush the slide being edited (selection handling, then SaveSlide) before the
@@ -248,7 +248,7 @@ Module Common
         End If
     End Sub
 
-    Private Sub PPApp_SlideShowBegin(ByVal Wn As PowerPoint.SlideShowWindow)
+    Private Sub PPApp_SlideShowBegin(ByVal Wn As PowerPoint.SlideShowWindow) Handles PPApp.SlideShowBegin
         ' Save pending edits so the show works from the stored slide state.
         If Not TPSlides.g_oCurrentEditTPSlide Is Nothing Then
             TPSlides.g_oCurrentEditTPSlide.HandleWindowSelectionChanged(Nothing)
@@ -261,7 +261,7 @@ Module Common
         ControlModule.g_oPipeClient.SendMessage(oMessage)
     End Sub
 
-    Private Sub PPApp_SlideShowEnd(ByVal Pres As PowerPoint.Presentation)
+    Private Sub PPApp_SlideShowEnd(ByVal Pres As PowerPoint.Presentation) Handles PPApp.SlideShowEnd
         If Not TPSlides.g_oCurrentShowTPSlide Is Nothing Then
             If TPSlides.g_oCurrentShowTPSlide.IsPollingSlide Then
                 With CType(TPSlides.g_oCurrentShowTPSlide, TPPollingSlide)
@@ -284,11 +284,11 @@ Module Common
         ControlModule.g_oPipeClient.SendMessage(oMessage)
     End Sub
 
-    Private Sub PPApp_SlideShowNextClick(ByVal Wn As PowerPoint.SlideShowWindow, ByVal nEffect As PowerPoint.Effect)
+    Private Sub PPApp_SlideShowNextClick(ByVal Wn As PowerPoint.SlideShowWindow, ByVal nEffect As PowerPoint.Effect) Handles PPApp.SlideShowNextClick
 
     End Sub
 
-    Private Sub PPApp_SlideShowNextSlide(ByVal Wn As PowerPoint.SlideShowWindow)
+    Private Sub PPApp_SlideShowNextSlide(ByVal Wn As PowerPoint.SlideShowWindow) Handles PPApp.SlideShowNextSlide
         ' A pending branch target takes priority over all the normal slide handling. The target is
         ' reset to 0 after the jump so the next call takes the normal path.
         If ControlModule.m_BranchSlide > 0 Then
@@ -341,7 +341,7 @@ Module Common
         End If
     End Sub
 
-    Private Sub PPApp_SlideShowNextBuild(ByVal Wn As PowerPoint.SlideShowWindow)
+    Private Sub PPApp_SlideShowNextBuild(ByVal Wn As PowerPoint.SlideShowWindow) Handles PPApp.SlideShowNextBuild
         If ControlModule.PowerPointVersion < 12 Then  '2007 or later has a different event model for animations. Don't want to double fire.
             Try
                 If Not TPSlides.g_oCurrentShowTPSlide Is Nothing AndAlso TPSlides.g_oCurrentShowTPSlide.IsPollingSlide Then
@@ -353,7 +353,7 @@ Module Common
         End If
     End Sub
 
-    Private Sub PPApp_SlideShowOnNext(ByVal Wn As PowerPoint.SlideShowWindow)
+    Private Sub PPApp_SlideShowOnNext(ByVal Wn As PowerPoint.SlideShowWindow) Handles PPApp.SlideShowOnNext
         ' Exceptions are shown in the add-in's own form instead of propagating into PowerPoint's
         ' event.
         Try
@@ -365,7 +365,7 @@ Module Common
         End Try
     End Sub
 
-    Private Sub PPApp_SlideShowOnPrevious(ByVal Wn As PowerPoint.SlideShowWindow)
+    Private Sub PPApp_SlideShowOnPrevious(ByVal Wn As PowerPoint.SlideShowWindow) Handles PPApp.SlideShowOnPrevious
         Try
             If Not TPSlides.g_oCurrentShowTPSlide Is Nothing AndAlso TPSlides.g_oCurrentShowTPSlide.IsPollingSlide Then
                 TPSlides.g_oCurrentShowTPSlide.HandlePreviousAnimation()
@@ -375,7 +375,7 @@ Module Common
         End Try
     End Sub
 
-    Private Sub PPApp_WindowActivate(ByVal Pres As PowerPoint.Presentation, ByVal Wn As PowerPoint.DocumentWindow)
+    Private Sub PPApp_WindowActivate(ByVal Pres As PowerPoint.Presentation, ByVal Wn As PowerPoint.DocumentWindow) Handles PPApp.WindowActivate
         ' Only reported while a slide show window is open.
         If PPApp.SlideShowWindows.Count > 0 Then
             Dim oMessage As Lorvonia.TTNamedPipe.TTMessage = ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.SlideShowActivate)
@@ -383,7 +383,7 @@ Module Common
         End If
     End Sub
 
-    Private Sub PPApp_WindowBeforeRightClick(ByVal Sel As PowerPoint.Selection, ByRef Cancel As Boolean)
+    Private Sub PPApp_WindowBeforeRightClick(ByVal Sel As PowerPoint.Selection, ByRef Cancel As Boolean) Handles PPApp.WindowBeforeRightClick
         Dim bHideQuestionSettings As Boolean = False
 
         If Not TPSlides.g_oCurrentEditTPSlide Is Nothing AndAlso TPSlides.g_oCurrentEditTPSlide.IsValid Then
@@ -426,11 +426,11 @@ Module Common
         End If
     End Sub
 
-    Private Sub PPApp_WindowDeactivate(ByVal Pres As PowerPoint.Presentation, ByVal Wn As PowerPoint.DocumentWindow)
+    Private Sub PPApp_WindowDeactivate(ByVal Pres As PowerPoint.Presentation, ByVal Wn As PowerPoint.DocumentWindow) Handles PPApp.WindowDeactivate
 
     End Sub
 
-    Private Sub PPApp_WindowSelectionChange(ByVal Sel As PowerPoint.Selection)
+    Private Sub PPApp_WindowSelectionChange(ByVal Sel As PowerPoint.Selection) Handles PPApp.WindowSelectionChange
         Try
             ' Errors are ignored here, so a failing selection handler never reaches PowerPoint.
             If Not TPSlides.g_oCurrentEditTPSlide Is Nothing Then

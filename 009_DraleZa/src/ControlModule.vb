@@ -93,7 +93,7 @@ Public Module ControlModule
             ' the location of the charting data: the user's roaming AppData folder if it does, the
             ' add-in's own folder if not.
             If Not File.Exists(My.Application.Info.DirectoryPath + "\install.") Then
-                m_oRepositoryChartingURL = (System.Reflection.Assembly.GetExecutingAssembly.Location.Substring(0, System.Reflection.Assembly.GetExecutingAssembly.Location.LastIndexOf("\")) + "\Charting\data.xml")
+                m_oRepositoryChartingURL = (IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) + "\Charting\data.xml")
             Else
                 m_oRepositoryChartingURL = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TTRepository\Charting\data.xml"
             End If
@@ -108,7 +108,7 @@ Public Module ControlModule
 
 
         dLaunchCore = Now
-        g_oSession = New TTSession(TTSessionType.TTSessionType_None)
+        g_oSession = New TTSession(TTSessionType.Unknown)
 
         'Fill Lists w/ defaults
         oPLists = New List(Of String)
@@ -453,8 +453,8 @@ Public Module ControlModule
         Dim sAppPath As String
 
         sAppPath = System.Reflection.Assembly.GetExecutingAssembly.Location
-        sAppPath = sAppPath.Substring(0, sAppPath.LastIndexOf("\"))
-        sAppPath &= "\DraleZa.exe"
+        sAppPath = IO.Path.GetDirectoryName(sAppPath)
+        sAppPath = IO.Path.Combine(sAppPath, "DraleZa.exe")
 
         oCoreProcess = New Process()
 
@@ -1200,27 +1200,27 @@ Public Module ControlModule
         Select Case nChartType
             ' Only chart types from ThreeDColumnFlash to BarFlash are handled. This relies on
             ' those enum values being contiguous, and any other type is ignored.
-            Case ITPChart.TPChartType.ThreeDColumnFlash To ITPChart.TPChartType.BarFlash
+            Case ITPChart.TPChartType.ThreeDColumn To ITPChart.TPChartType.TwoDBar
                 Select Case nChartType
-                    Case ITPChart.TPChartType.ThreeDColumnFlash
+                    Case ITPChart.TPChartType.ThreeDColumn
                         Dim TDC As New TPThreeDColumnFlash
                         TDC.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
-                    Case ITPChart.TPChartType.TwoDColumnFlash
+                    Case ITPChart.TPChartType.TwoDColumn
                         Dim TDC As New TPTwoDColumnFlash
                         TDC.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
-                    Case ITPChart.TPChartType.ThreeDPieFlash
+                    Case ITPChart.TPChartType.ThreeDPie
                         Dim TDC As New TPThreeDPieFlash
                         TDC.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
-                    Case ITPChart.TPChartType.TwoDPieFlash
+                    Case ITPChart.TPChartType.TwoDPie
                         Dim TDC As New TPTwoDPieFlash
                         TDC.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
-                    Case ITPChart.TPChartType.ThreeDDoughnutFlash
+                    Case ITPChart.TPChartType.ThreeDDoughnut
                         Dim TDC As New TPThreeDDoughnutFlash
                         TDC.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
-                    Case ITPChart.TPChartType.TwoDDoughnutFlash
+                    Case ITPChart.TPChartType.TwoDDoughnut
                         Dim TDC As New TPTwoDDoughnutFlash
                         TDC.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
-                    Case ITPChart.TPChartType.BarFlash
+                    Case ITPChart.TPChartType.TwoDBar
                         Dim TDC As New TPTwoDBarFlash
                         TDC.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
                 End Select

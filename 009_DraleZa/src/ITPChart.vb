@@ -19,6 +19,7 @@ Public Interface ITPChart
         ResponsesOnly = 9
 
         M2M = 10
+        UserSelected = 11
         ''' <summary>
         ''' TwoDColumn through TwoDBar count on from 20 and end at 26, so inserting a member here
         ''' shifts every later value.

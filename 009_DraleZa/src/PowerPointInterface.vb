@@ -179,7 +179,7 @@ Module PowerPointInterface
         Dim oPolledSlide As TPPollingSlide
         Dim oPresentation As PowerPoint.Presentation
 
-        Dim oSession As New TTSession(TTSessionType.Standards)
+        Dim oSession As New TTSession(TTSessionType.DraleZa)
         oPresentation = PPApp.ActivePresentation
         oSession.Name = oPresentation.Name
         ' Slides are indexed from 1.

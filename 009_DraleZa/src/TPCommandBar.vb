@@ -685,27 +685,27 @@ Module TPCommandBar
     End Sub
 
     Private Sub btnRectangle_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnRectangle.Click
-        InsertCorrectAnswerIndicator(TPCorrectAnswerIndicator.TPCorrectAnswerIndicatorType.RectangleIndicator, Nothing)
+        InsertCorrectAnswerIndicator(TPCorrectAnswerIndicator.TPCorrectAnswerIndicatorType.Rectangle, Nothing)
     End Sub
 
     Private Sub btnCheckmark_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnCheckmark.Click
-        InsertCorrectAnswerIndicator(TPCorrectAnswerIndicator.TPCorrectAnswerIndicatorType.CheckMarkIndicator, Nothing)
+        InsertCorrectAnswerIndicator(TPCorrectAnswerIndicator.TPCorrectAnswerIndicatorType.Checkmark, Nothing)
     End Sub
 
     Private Sub btnSmiley_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnSmiley.Click
-        InsertCorrectAnswerIndicator(TPCorrectAnswerIndicator.TPCorrectAnswerIndicatorType.SmileyIndicator, Nothing)
+        InsertCorrectAnswerIndicator(TPCorrectAnswerIndicator.TPCorrectAnswerIndicatorType.Smiley, Nothing)
     End Sub
 
     Private Sub btnStar_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnStar.Click
-        InsertCorrectAnswerIndicator(TPCorrectAnswerIndicator.TPCorrectAnswerIndicatorType.StarIndicator, Nothing)
+        InsertCorrectAnswerIndicator(TPCorrectAnswerIndicator.TPCorrectAnswerIndicatorType.Star, Nothing)
     End Sub
 
     Private Sub btnArrow_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnArrow.Click
-        InsertCorrectAnswerIndicator(TPCorrectAnswerIndicator.TPCorrectAnswerIndicatorType.ArrowIndicator, Nothing)
+        InsertCorrectAnswerIndicator(TPCorrectAnswerIndicator.TPCorrectAnswerIndicatorType.Arrow, Nothing)
     End Sub
 
     Private Sub btnBlinkingRectangle_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnBlinkingRectangle.Click
-        InsertCorrectAnswerIndicator(TPCorrectAnswerIndicator.TPCorrectAnswerIndicatorType.BlinkingRectangleIndicator, Nothing)
+        InsertCorrectAnswerIndicator(TPCorrectAnswerIndicator.TPCorrectAnswerIndicatorType.BlinkingRectangle, Nothing)
     End Sub
 
     Private Sub btnVertical_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnVertical.Click
@@ -771,35 +771,35 @@ Module TPCommandBar
     End Sub
 
     Private Sub btnSquare_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnSquare.Click
-        InsertCountdownTimer(TPCountdownTimer.TPCountdownType.SquareTimer, Nothing)
+        InsertCountdownTimer(TPCountdownTimer.TPCountdownType.Square, Nothing)
     End Sub
 
     Private Sub btnLetter_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnLetter.Click
-        InsertCountdownTimer(TPCountdownTimer.TPCountdownType.LetterTimer, Nothing)
+        InsertCountdownTimer(TPCountdownTimer.TPCountdownType.Letter, Nothing)
     End Sub
 
     Private Sub btnClock_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnClock.Click
-        InsertCountdownTimer(TPCountdownTimer.TPCountdownType.ClockTimer, Nothing)
+        InsertCountdownTimer(TPCountdownTimer.TPCountdownType.Clock, Nothing)
     End Sub
 
     Private Sub btnGemstone_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnGemstone.Click
-        InsertCountdownTimer(TPCountdownTimer.TPCountdownType.GemstoneTimer, Nothing)
+        InsertCountdownTimer(TPCountdownTimer.TPCountdownType.Gemstone, Nothing)
     End Sub
 
     Private Sub btnBevel_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnBevel.Click
-        InsertPrompt(TPPrompts.TPPromptType.BevelPrompt, Nothing)
+        InsertPrompt(TPPrompts.TPPromptType.Bevel, Nothing)
     End Sub
 
     Private Sub btnExplosion_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnExplosion.Click
-        InsertPrompt(TPPrompts.TPPromptType.ExplosionPrompt, Nothing)
+        InsertPrompt(TPPrompts.TPPromptType.Explosion, Nothing)
     End Sub
 
     Private Sub btnSpeech_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnSpeech.Click
-        InsertPrompt(TPPrompts.TPPromptType.SpeechPrompt, Nothing)
+        InsertPrompt(TPPrompts.TPPromptType.Speech, Nothing)
     End Sub
 
     Private Sub btnMarquis_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnMarquis.Click
-        InsertPrompt(TPPrompts.TPPromptType.MarquisPrompt, Nothing)
+        InsertPrompt(TPPrompts.TPPromptType.Marquis, Nothing)
     End Sub
 
     Private Sub btnResponseTable_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnResponseTable.Click
@@ -815,11 +815,11 @@ Module TPCommandBar
     End Sub
 
     Private Sub btnResponseCounter_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnResponseCounter.Click
-        InsertResponseCounters(TPResponseCounter.TPResponseCounterType.StandardCounter, Nothing)
+        InsertResponseCounters(TPResponseCounter.TPResponseCounterType.Oval, Nothing)
     End Sub
 
     Private Sub btnMean_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnMean.Click
-        InsertStats(TPStats.TPStatsType.MeanStats, Nothing)
+        InsertStats(TPStats.TPStatsType.Mean, Nothing)
     End Sub
 
     Private Sub btnMedian_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnMedian.Click
@@ -929,7 +929,7 @@ Module TPCommandBar
         ' The chosen list ID is sent over the pipe, and the reply is passed to UpdateCourses.
         oMsg = g_oPipeClient.CreateMessage(Messages.ClientMessages.ParticipantListChange)
         oMsg.Value("id") = strListID
-        oResult = ShowPhoenixForm(oMsg)
+        oResult = frmTPActivity.ShowPhoenixForm(oMsg)
         UpdateCourses(oResult)
     End Sub
 
@@ -978,7 +978,7 @@ Module TPCommandBar
     Private Sub btnRTR_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnRTR.Click
         ' The reply from the form call is not used.
         Dim oMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.ShowRealTimeRegistration)
-        ShowPhoenixForm(oMsg)
+        frmTPActivity.ShowPhoenixForm(oMsg)
     End Sub
 
     Private Sub btnParticipantMonitor_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnParticipantMonitor.Click
@@ -1229,7 +1229,7 @@ Module TPCommandBar
     ''' Handles the Custom entry in the Correct Answer Indicator submenu.
     ''' </summary>
     Private Sub btnCustom_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnCustom.Click
-        InsertCorrectAnswerIndicator(TPCorrectAnswerIndicator.TPCorrectAnswerIndicatorType.CustomIndicator, Nothing)
+        InsertCorrectAnswerIndicator(TPCorrectAnswerIndicator.TPCorrectAnswerIndicatorType.Custom, Nothing)
     End Sub
 
 

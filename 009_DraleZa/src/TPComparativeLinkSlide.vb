@@ -329,6 +329,16 @@ Friend Class TPComparativeLinkSlide
         End If
     End Sub
 
+    ''' <summary>
+    ''' Turns on the value labels of every series of the chart.
+    ''' </summary>
+    Private Sub DisplayDataLabels(ByRef oChartGraph As Microsoft.Office.Interop.Graph.Chart)
+        For iCount As Int32 = 1 To CInt(oChartGraph.SeriesCollection().Count)
+            oChartGraph.SeriesCollection(iCount).HasDataLabels = True
+            oChartGraph.SeriesCollection(iCount).DataLabels.AutoText = True
+        Next
+    End Sub
+
     Private Sub FormatComparative(ByRef oChartGraph As Microsoft.Office.Interop.Graph.Chart)
         'Clear current formats
         oChartGraph.ChartArea.ClearFormats()

@@ -43,7 +43,7 @@ Public Class TPDistributedPieGraph
             ' On multiple-choice and true/false slides the chart top lines up with the TPResults
             ' shape, and on other slides with TPAnswers. If the slide has no shape of that name,
             ' Item throws and the chart starts at the top edge.
-            Case ITPSlide.TPSlideType.MultipleChoiceSlide, ITPSlide.TPSlideType.TrueFalseSlide
+            Case ITPSlide.TPSlideType.MultiChoiceSlide, ITPSlide.TPSlideType.TrueFalse
                 Try
                     ' get the results first and then the anwers
                     iTop = oSlide.Shapes.Item("TPResults").Top
@@ -97,11 +97,11 @@ Public Class TPDistributedPieGraph
 
 
         Select Case oQuestion.TPQuestionType
-            Case TTSessionLibrary.eQuestionType.QTYPE_MultipleChoice, TTSessionLibrary.eQuestionType.QTYPE_MultipleResponse, TTSessionLibrary.eQuestionType.QTYPE_TrueFalse
+            Case TTSessionLibrary.eQuestionType.SingleResponse, TTSessionLibrary.eQuestionType.MultiResponse
                 Dim oMultiChoiceQuestion As TTSessionLibrary.MultiChoiceQuestion = oQuestion
-            Case TTSessionLibrary.eQuestionType.QTYPE_ShortAnswer
+            Case TTSessionLibrary.eQuestionType.ShortAnswer
                 Dim oShortAnswerQuestion As TTSessionLibrary.ShortAnswerQuestion = oQuestion
-            Case TTSessionLibrary.eQuestionType.QTYPE_Numeric
+            Case TTSessionLibrary.eQuestionType.Numeric
                 Dim oNumericQuestion As TTSessionLibrary.NumericResponseQuestion = oQuestion
 
         End Select
@@ -119,11 +119,11 @@ Public Class TPDistributedPieGraph
         Dim oChartGraph As Graph.Chart = CType(oChartShape.OLEFormat.Object, Graph.Chart)
 
         Select Case oQuestion.TPQuestionType
-            Case TTSessionLibrary.eQuestionType.QTYPE_MultipleChoice, TTSessionLibrary.eQuestionType.QTYPE_MultipleResponse, TTSessionLibrary.eQuestionType.QTYPE_TrueFalse
+            Case TTSessionLibrary.eQuestionType.SingleResponse, TTSessionLibrary.eQuestionType.MultiResponse
                 Dim oMultiChoiceQuestion As TTSessionLibrary.MultiChoiceQuestion = oQuestion
-            Case TTSessionLibrary.eQuestionType.QTYPE_ShortAnswer
+            Case TTSessionLibrary.eQuestionType.ShortAnswer
                 Dim oShortAnswerQuestion As TTSessionLibrary.ShortAnswerQuestion = oQuestion
-            Case TTSessionLibrary.eQuestionType.QTYPE_Numeric
+            Case TTSessionLibrary.eQuestionType.Numeric
                 Dim oNumericQuestion As TTSessionLibrary.NumericResponseQuestion = oQuestion
 
         End Select
@@ -178,11 +178,11 @@ Public Class TPDistributedPieGraph
         oChartGraph.PlotArea.Border.LineStyle = Graph.XlLineStyle.xlLineStyleNone
 
         Select Case oQuestion.TPQuestionType
-            Case TTSessionLibrary.eQuestionType.QTYPE_MultipleChoice, TTSessionLibrary.eQuestionType.QTYPE_MultipleResponse, TTSessionLibrary.eQuestionType.QTYPE_TrueFalse
+            Case TTSessionLibrary.eQuestionType.SingleResponse, TTSessionLibrary.eQuestionType.MultiResponse
                 Dim oMultiChoiceQuestion As TTSessionLibrary.MultiChoiceQuestion = oQuestion
-            Case TTSessionLibrary.eQuestionType.QTYPE_ShortAnswer
+            Case TTSessionLibrary.eQuestionType.ShortAnswer
                 Dim oShortAnswerQuestion As TTSessionLibrary.ShortAnswerQuestion = oQuestion
-            Case TTSessionLibrary.eQuestionType.QTYPE_Numeric
+            Case TTSessionLibrary.eQuestionType.Numeric
                 Dim oNumericQuestion As TTSessionLibrary.NumericResponseQuestion = oQuestion
 
         End Select

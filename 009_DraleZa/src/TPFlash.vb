@@ -128,22 +128,22 @@ Public MustInherit Class TPFlash
 
         ' Placeholder bitmaps are loaded from the Resources folder next to this assembly.
         Dim sPath As String = Assembly.GetExecutingAssembly.Location
-        sPath = sPath.Substring(0, sPath.LastIndexOf("\")) & "\Resources\"
+        sPath = IO.Path.GetDirectoryName(sPath) & "\Resources\"
         Select Case ChartType
-            Case ITPChart.TPChartType.FlashThreeDColumn
+            Case ITPChart.TPChartType.ThreeDColumn
                 oChartShape = oSlide.Shapes.AddPicture(sPath & "3DColumn.bmp", Office.MsoTriState.msoFalse, Office.MsoTriState.msoTrue, iLeft, iTop, iWidth, iHeight)
             ' The Line chart types are drawn with the doughnut placeholder images.
-            Case ITPChart.TPChartType.FlashThreeDLine
+            Case ITPChart.TPChartType.ThreeDDoughnut
                 oChartShape = oSlide.Shapes.AddPicture(sPath & "3DDoughnut.bmp", Office.MsoTriState.msoFalse, Office.MsoTriState.msoTrue, iLeft, iTop, iWidth, iHeight)
-            Case ITPChart.TPChartType.FlashThreeDPie
+            Case ITPChart.TPChartType.ThreeDPie
                 oChartShape = oSlide.Shapes.AddPicture(sPath & "3DPie.bmp", Office.MsoTriState.msoFalse, Office.MsoTriState.msoTrue, iLeft, iTop, iWidth, iHeight)
-            Case ITPChart.TPChartType.FlashTwoDBar
+            Case ITPChart.TPChartType.TwoDBar
                 oChartShape = oSlide.Shapes.AddPicture(sPath & "2DBar.bmp", Office.MsoTriState.msoFalse, Office.MsoTriState.msoTrue, iLeft, iTop, iWidth, iHeight)
-            Case ITPChart.TPChartType.FlashTwoDColumn
+            Case ITPChart.TPChartType.TwoDColumn
                 oChartShape = oSlide.Shapes.AddPicture(sPath & "2DColumn.bmp", Office.MsoTriState.msoFalse, Office.MsoTriState.msoTrue, iLeft, iTop, iWidth, iHeight)
-            Case ITPChart.TPChartType.FlashTwoDLine
+            Case ITPChart.TPChartType.TwoDDoughnut
                 oChartShape = oSlide.Shapes.AddPicture(sPath & "2DDoughnut.bmp", Office.MsoTriState.msoFalse, Office.MsoTriState.msoTrue, iLeft, iTop, iWidth, iHeight)
-            Case ITPChart.TPChartType.FlashTwoDPie
+            Case ITPChart.TPChartType.TwoDPie
                 oChartShape = oSlide.Shapes.AddPicture(sPath & "2DPie.bmp", Office.MsoTriState.msoFalse, Office.MsoTriState.msoTrue, iLeft, iTop, iWidth, iHeight)
         End Select
 
@@ -354,7 +354,7 @@ Public MustInherit Class TPFlash
                             sColors(iColor) = "00FF00"
                         ElseIf oResults.Results.Item(iColor).ValueType = Lorvonia.TTSessionLibrary.eValueType.Incorrect Then
                             sColors(iColor) = "FF0000"
-                        ElseIf oResults.Results.Item(iColor).ValueType = Lorvonia.TTSessionLibrary.eValueType.neither Then
+                        ElseIf oResults.Results.Item(iColor).ValueType = Lorvonia.TTSessionLibrary.eValueType.NoValue Then
                             sColors(iColor) = "8D8A8A"
                         End If
                     Next

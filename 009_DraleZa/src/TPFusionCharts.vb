@@ -43,7 +43,7 @@ Public Class TPThreeDDoughnutFlash
 
         Select Case iTPSlideType
             'slide 2,3
-            Case ITPSlide.TPSlideType.TP_ANSWERS_RESULTS, ITPSlide.TPSlideType.TP_RESULTS
+            Case ITPSlide.TPSlideType.NumericSlide, ITPSlide.TPSlideType.ShortAnswerSlide
                 Try
                     ' Shapes(name) throws when no shape has that name, so the chart then goes
                     ' to the top of the slide.
@@ -63,7 +63,7 @@ Public Class TPThreeDDoughnutFlash
         Dim m_oChart As PowerPoint.Shape
         ' The picture is loaded from the Resources folder next to the add-in assembly. This
         ' bitmap is only the placeholder image on the slide.
-        m_oChart = oSlide.Shapes.AddPicture(Assembly.GetExecutingAssembly.Location.Substring(0, Assembly.GetExecutingAssembly.Location.LastIndexOf("\")) + "\Resources\3DDoughnut.bmp", Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue, iLeft, iTop, iWidth, iHeight)
+        m_oChart = oSlide.Shapes.AddPicture(IO.Path.GetDirectoryName(Assembly.GetExecutingAssembly.Location) + "\Resources\3DDoughnut.bmp", Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue, iLeft, iTop, iWidth, iHeight)
         m_oChart.Name = "TPChart"
         ' Records the chart kind on the shape itself, as the string form of the enum value.
         m_oChart.Tags.Add("Type", CStr(ChartType))
@@ -271,7 +271,7 @@ Public Class TPThreeDPieFlash
 
         Select Case iTPSlideType
             'slide 2,3
-            Case ITPSlide.TPSlideType.TP_ANSWERS_RESULTS, ITPSlide.TPSlideType.TP_RESULTS
+            Case ITPSlide.TPSlideType.NumericSlide, ITPSlide.TPSlideType.ShortAnswerSlide
                 Try
                     iTop = CInt(oSlide.Shapes("TPResults").Top)
                 Catch ex As System.Exception
@@ -289,7 +289,7 @@ Public Class TPThreeDPieFlash
         Dim m_oChart As PowerPoint.Shape
         ' The picture is loaded from the Resources folder next to the add-in assembly, placed
         ' at the same position and size as the doughnut.
-        m_oChart = oSlide.Shapes.AddPicture(Assembly.GetExecutingAssembly.Location.Substring(0, Assembly.GetExecutingAssembly.Location.LastIndexOf("\")) + "\Resources\3DPie.bmp", Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue, iLeft, iTop, iWidth, iHeight)
+        m_oChart = oSlide.Shapes.AddPicture(IO.Path.GetDirectoryName(Assembly.GetExecutingAssembly.Location) + "\Resources\3DPie.bmp", Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue, iLeft, iTop, iWidth, iHeight)
         m_oChart.Name = "TPChart"
         m_oChart.Tags.Add("Type", CStr(ChartType))
 
@@ -490,7 +490,7 @@ Public Class TPTwoDBarFlash
 
         Select Case iTPSlideType
             'slide 2,3
-            Case ITPSlide.TPSlideType.TP_ANSWERS_RESULTS, ITPSlide.TPSlideType.TP_RESULTS
+            Case ITPSlide.TPSlideType.NumericSlide, ITPSlide.TPSlideType.ShortAnswerSlide
                 Try
                     iTop = CInt(oSlide.Shapes("TPResults").Top)
                 Catch ex As System.Exception
@@ -508,7 +508,7 @@ Public Class TPTwoDBarFlash
         Dim m_oChart As PowerPoint.Shape
         ' The picture is loaded from the Resources folder next to the add-in assembly, placed
         ' in the right half of the slide below the answers or results shape.
-        m_oChart = oSlide.Shapes.AddPicture(Assembly.GetExecutingAssembly.Location.Substring(0, Assembly.GetExecutingAssembly.Location.LastIndexOf("\")) + "\Resources\2DBar.bmp", Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue, iLeft, iTop, iWidth, iHeight)
+        m_oChart = oSlide.Shapes.AddPicture(IO.Path.GetDirectoryName(Assembly.GetExecutingAssembly.Location) + "\Resources\2DBar.bmp", Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue, iLeft, iTop, iWidth, iHeight)
         m_oChart.Name = "TPChart"
         m_oChart.Tags.Add("Type", CStr(ChartType))
 

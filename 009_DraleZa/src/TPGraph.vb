@@ -344,7 +344,7 @@ Partial Public MustInherit Class TPGraph
     ''' <param name="oChartShape"></param>
     ''' <remarks></remarks>
     Public Overrides Sub ResetChart(ByVal oQuestion As TTQuestion, ByRef oChartShape As PowerPoint.Shape)
-        Dim Answer As MultiChoiceAnswer
+        Dim Answer As TTAnswer
         Dim oChartGraph As Microsoft.Office.Interop.Graph.Chart
         Dim oMultiChoiceQuestion As MultiChoiceQuestion
         Dim oMultiNumericQuestion As NumericResponseQuestion
@@ -430,7 +430,7 @@ Partial Public MustInherit Class TPGraph
                 Next
 
 
-            Case eQuestionType.MultipleChoice, eQuestionType.MultipleResponse, eQuestionType.TrueFalse
+            Case eQuestionType.SingleResponse, eQuestionType.MultiResponse
                 oMultiChoiceQuestion = oQuestion
 
                 ' An AnswerCount of 0 leaves both strings empty. In bullet mode GetChartBullets
@@ -479,7 +479,7 @@ Partial Public MustInherit Class TPGraph
         ' Bar colours are set before label colours because SetChartColors may write the ColorType
         ' and DefinedColors tags, and SetLabelColors reads those same tags. Text slides keep their
         ' existing colours.
-        If Not oQuestion.TPQuestionType = eQuestionType.TextSlide Then
+        If Not oQuestion.TPQuestionType = eQuestionType.Unknown Then
             SetChartColors(oQuestion, oChartShape, oChartGraph, ChartType, 0)
             SetLabelColors(oChartShape, oChartGraph, ChartType)
         End If
@@ -496,7 +496,7 @@ Partial Public MustInherit Class TPGraph
     ''' <param name="oChartShape"></param>
     ''' <remarks></remarks>
     Public Overrides Sub PopulateChart(ByVal oQuestion As TTQuestion, ByRef oChartShape As PowerPoint.Shape)
-        Dim Answer As MultiChoiceAnswer
+        Dim Answer As TTAnswer
         Dim oChartGraph As Microsoft.Office.Interop.Graph.Chart
         Dim oMultiChoiceQuestion As MultiChoiceQuestion
         Dim oMultiNumericQuestion As NumericResponseQuestion
@@ -577,7 +577,7 @@ Partial Public MustInherit Class TPGraph
                     End If
                 Next
 
-            Case eQuestionType.MultipleChoice, eQuestionType.MultipleResponse, eQuestionType.TrueFalse
+            Case eQuestionType.SingleResponse, eQuestionType.MultiResponse
                 oMultiChoiceQuestion = oQuestion
 
                 ' In bullet mode GetChartBullets must return one label per answer.
@@ -625,7 +625,7 @@ Partial Public MustInherit Class TPGraph
                 oDatasheet.Range("A1:J10").NumberFormat = "0.00%"
         End Select
         System.Windows.Forms.Application.DoEvents()
-        If Not oQuestion.TPQuestionType = eQuestionType.TextSlide Then
+        If Not oQuestion.TPQuestionType = eQuestionType.Unknown Then
             SetChartColors(oQuestion, oChartShape, oChartGraph, ChartType, 0)
             SetLabelColors(oChartShape, oChartGraph, ChartType)
         End If
@@ -765,18 +765,18 @@ Partial Public MustInherit Class TPGraph
                                     ' Palette index 10 marks correct, 3 incorrect and 48
                                     ' noninvolved; points in any other state keep their colour.
                                     For INDEX As Integer = 1 To oChartGraph.SeriesCollection(seriesCount).Points.Count
-                                        If oResults.Results(INDEX - 1).ValueType = eValueType.CorrectState Then
+                                        If oResults.Results(INDEX - 1).ValueType = eValueType.Correct Then
                                             ' The fill is hidden and reset to -4142 before the
                                             ' palette index is set. The same three steps are used
                                             ' wherever this class recolours a point.
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.Visible = False
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.ForeColor.SchemeColor = -4142
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.ForeColor.SchemeColor = 10
-                                        ElseIf oResults.Results(INDEX - 1).ValueType = eValueType.IncorrectState Then
+                                        ElseIf oResults.Results(INDEX - 1).ValueType = eValueType.Incorrect Then
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.Visible = False
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.ForeColor.SchemeColor = -4142
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.ForeColor.SchemeColor = 3
-                                        ElseIf oResults.Results(INDEX - 1).ValueType = eValueType.NoninvolvedState Then
+                                        ElseIf oResults.Results(INDEX - 1).ValueType = eValueType.NoValue Then
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.Visible = False
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.ForeColor.SchemeColor = -4142
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.ForeColor.SchemeColor = 48
@@ -787,7 +787,7 @@ Partial Public MustInherit Class TPGraph
                                 ChartType = ITPChart.TPChartType.Pie OrElse _
                                 ChartType = ITPChart.TPChartType.DistributedPie Then
                                     For INDEX As Integer = 1 To oChartGraph.SeriesCollection(seriesCount).Points.Count
-                                        If oResults.Results(INDEX - 1).ValueType = eValueType.CorrectState Then
+                                        If oResults.Results(INDEX - 1).ValueType = eValueType.Correct Then
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.Visible = False
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.ForeColor.SchemeColor = -4142
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.ForeColor.SchemeColor = 10
@@ -803,11 +803,11 @@ Partial Public MustInherit Class TPGraph
                                                     oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Explosion = 30
                                                 End If
                                             End If
-                                        ElseIf oResults.Results(INDEX - 1).ValueType = eValueType.IncorrectState Then
+                                        ElseIf oResults.Results(INDEX - 1).ValueType = eValueType.Incorrect Then
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.Visible = False
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.ForeColor.SchemeColor = -4142
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.ForeColor.SchemeColor = 3
-                                        ElseIf oResults.Results(INDEX - 1).ValueType = eValueType.NoninvolvedState Then
+                                        ElseIf oResults.Results(INDEX - 1).ValueType = eValueType.NoValue Then
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.Visible = False
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.ForeColor.SchemeColor = -4142
                                             oChartGraph.SeriesCollection(seriesCount).Points(INDEX).Fill.ForeColor.SchemeColor = 48
@@ -849,7 +849,7 @@ Partial Public MustInherit Class TPGraph
                 eColorType = g_oSettings.ChartColorType
                 ReDim astrColors(10)
                 For JJ = 0 To 9
-                    astrColors(JJ) = g_oSettings.Item(JJ)
+                    astrColors(JJ) = g_oSettings.TPChartColors(JJ)
                 Next
                 astrColors(10) = g_oSettings.DefinedLabelColor
 
@@ -882,7 +882,7 @@ Partial Public MustInherit Class TPGraph
                 ElseIf eColorType = TTTPSettings.TPChartColorType.Correct_Incorrect Then
                     oChartGraph.SeriesCollection(CX).Fill.ForeColor.SchemeColor = -4105
                 Else
-                    oChartGraph.SeriesCollection(CX).Fill.ForeColor.SchemeColor = g_oSettings.Item(8)
+                    oChartGraph.SeriesCollection(CX).Fill.ForeColor.SchemeColor = g_oSettings.TPChartColors(8)
                 End If
             Next
         ElseIf iSeriesCount > 0 Then
@@ -965,7 +965,7 @@ Partial Public MustInherit Class TPGraph
                     Next
                 End If
             ElseIf eColorType = TTTPSettings.TPChartColorType.Correct_Incorrect Then
-                If oQuestion.TPQuestionType = eQuestionType.MultipleChoice OrElse oQuestion.TPQuestionType = eQuestionType.MultipleResponse Then
+                If oQuestion.TPQuestionType = eQuestionType.SingleResponse OrElse oQuestion.TPQuestionType = eQuestionType.MultiResponse Then
                     oMultiChoiceQuestion = oQuestion
                     ' Correctness colouring happens only when the answer count equals the point
                     ' count. True/false questions and mismatched counts leave the colours as they

@@ -43,17 +43,17 @@ Public MustInherit Class TPGrids
                 Case TPGridType.ResponseGrid
                     ' THE PICTURE IS INSERTED OFF THE SLIDE AT ITS NATIVE SIZE (-1 WIDTH AND
                     ' HEIGHT) AND MOVED ONCE ITS SIZE IS KNOWN.
-                    oGridShape = .Shapes.AddPicture(System.Reflection.Assembly.GetExecutingAssembly.Location.Substring(0, System.Reflection.Assembly.GetExecutingAssembly.Location.LastIndexOf("\")) & "\Resources\response.png", _
+                    oGridShape = .Shapes.AddPicture(IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\Resources\response.png", _
                                     MsoTriState.msoFalse, _
                                     MsoTriState.msoTrue, _
                                     -100, -100, -1, -1)
                 Case TPGridType.NonResponseGrid
-                    oGridShape = .Shapes.AddPicture(System.Reflection.Assembly.GetExecutingAssembly.Location.Substring(0, System.Reflection.Assembly.GetExecutingAssembly.Location.LastIndexOf("\")) & "\Resources\nonresponse.png", _
+                    oGridShape = .Shapes.AddPicture(IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\Resources\nonresponse.png", _
                                     MsoTriState.msoFalse, _
                                     MsoTriState.msoTrue, _
                                     -100, -100, -1, -1)
                 Case TPGridType.ResponseTable
-                    oGridShape = .Shapes.AddPicture(System.Reflection.Assembly.GetExecutingAssembly.Location.Substring(0, System.Reflection.Assembly.GetExecutingAssembly.Location.LastIndexOf("\")) & "\Resources\table.png", _
+                    oGridShape = .Shapes.AddPicture(IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\Resources\table.png", _
                                     MsoTriState.msoFalse, _
                                     MsoTriState.msoTrue, _
                                     -100, -100, -1, -1)

@@ -114,7 +114,7 @@ Public Class TPHorizontalGraph
 
 		'TP-3871: Set the data label size based on the number of answers
 		Select Case oQuestion.TPQuestionType
-			Case eQuestionType.Standard, eQuestionType.Likert, eQuestionType.RateAnswer
+			Case eQuestionType.SingleResponse, eQuestionType.MultiResponse
 				Dim oMCQuestion As MultiChoiceQuestion = oQuestion
 				' For example, a plot width of 400 with 5 answers passes 400 / 10 / 2 = 20. An
 				' AnswerCount of 0 makes CInt overflow.
@@ -138,7 +138,7 @@ Public Class TPHorizontalGraph
 
 		'TP-3871: Set the data label size based on the number of answers
 		Select Case oQuestion.TPQuestionType
-			Case eQuestionType.Standard, eQuestionType.Likert, eQuestionType.RateAnswer
+			Case eQuestionType.SingleResponse, eQuestionType.MultiResponse
 				Dim oMCQuestion As MultiChoiceQuestion = oQuestion
 				iDataLabelSize = Common.GetClosestFont(CInt(oChartGraph.PlotArea.Width / (2 * oMCQuestion.AnswerCount) / 2))
 		End Select
@@ -264,7 +264,7 @@ Public Class TPHorizontalGraph
 		'Changes the font of the chart based on the question type and number of answers
 		'*****************************************************
 		Select Case _TPSlide.Question.TPQuestionType
-			Case eQuestionType.Standard, eQuestionType.Likert, eQuestionType.RateAnswer
+			Case eQuestionType.SingleResponse, eQuestionType.MultiResponse
 				oMCQuestion = _TPSlide.Question
 				oChartGraph.Axes(XlAxisType.xlCategory).TickLabels.Orientation = 45
 				If oMCQuestion.AnswerCount < 8 Then

@@ -156,7 +156,7 @@ Public MustInherit Class TPLeaderBoardSlide
 		oPPTable.Cell(1, 1).Shape.TextFrame.TextRange.Font.Size = 24
 
 		Select Case iSlideType
-			Case ITPSlide.TPSlideType.AnonymousLeaderboardSlide, ITPSlide.TPSlideType.ParticipantLeaderboardSlide, ITPSlide.TPSlideType.FastestResponderSlide
+			Case ITPSlide.TPSlideType.TeamLeaderboardSlide, ITPSlide.TPSlideType.ParticipantLeaderboardSlide, ITPSlide.TPSlideType.FastestResponderSlide
 				oPPTable.Columns.Add()
 				oPPTable.Columns.Add()
 				oPPTable.Columns.Add()
@@ -184,13 +184,13 @@ Public MustInherit Class TPLeaderBoardSlide
 						oPPTable.Cell(1, 2).Shape.TextFrame.TextRange.Text = "Participant"
 						oPPTable.Cell(1, 3).Shape.TextFrame.TextRange.Text = "Points"
 						oPPTable.Cell(1, 4).Shape.TextFrame.TextRange.Text = "Participant"
-					Case ITPSlide.TPSlideType.AnonymousLeaderboardSlide
+					Case ITPSlide.TPSlideType.TeamLeaderboardSlide
 						oPPTable.Cell(1, 1).Shape.TextFrame.TextRange.Text = "Points"
 						oPPTable.Cell(1, 2).Shape.TextFrame.TextRange.Text = "Team"
 						oPPTable.Cell(1, 3).Shape.TextFrame.TextRange.Text = "Points"
 						oPPTable.Cell(1, 4).Shape.TextFrame.TextRange.Text = "Team"
 				End Select
-			Case ITPSlide.TPSlideType.TeamScoresSlide
+			Case ITPSlide.TPSlideType.TeamMVPSlide
 				oPPTable.Columns.Add()
 				oPPTable.Columns.Add()
 				oPPTable.Rows(1).Height = 25
@@ -238,7 +238,7 @@ Public MustInherit Class TPLeaderBoardSlide
 			oTPShape.Name = "TPLeaderBoardTable"
 			Dim oPPTable As PowerPoint.Table = oTPShape.Table
 			Select Case Me.SlideType
-				Case ITPSlide.TPSlideType.AnonymousLeaderboardSlide, ITPSlide.TPSlideType.ParticipantLeaderboardSlide, ITPSlide.TPSlideType.FastestResponderSlide
+				Case ITPSlide.TPSlideType.TeamLeaderboardSlide, ITPSlide.TPSlideType.ParticipantLeaderboardSlide, ITPSlide.TPSlideType.FastestResponderSlide
 					' Only data rows 2 to 11 are cleared, so the header text stays. The table must
 					' still have at least 11 rows and the expected column count, or the cell
 					' lookup throws.
@@ -248,7 +248,7 @@ Public MustInherit Class TPLeaderBoardSlide
 						oPPTable.Cell(x, 3).Shape.TextFrame.TextRange.Text = ""
 						oPPTable.Cell(x, 4).Shape.TextFrame.TextRange.Text = ""
 					Next
-				Case ITPSlide.TPSlideType.TeamScoresSlide
+				Case ITPSlide.TPSlideType.TeamMVPSlide
 					For x = 2 To 11
 						oPPTable.Cell(x, 1).Shape.TextFrame.TextRange.Text = ""
 						oPPTable.Cell(x, 2).Shape.TextFrame.TextRange.Text = ""
@@ -306,9 +306,9 @@ Public MustInherit Class TPLeaderBoardSlide
 								' Fastest-responder values are shown to 3 decimals; point values
 								' elsewhere are shown to 2.
 								PointValue = Math.Round(oResults.Result(StartAt + x).Count, 3)
-							Case ITPSlide.TPSlideType.AnonymousLeaderboardSlide
+							Case ITPSlide.TPSlideType.TeamLeaderboardSlide
 								PointValue = Math.Round(oResults.Result(StartAt + x).Count, 2)
-							Case ITPSlide.TPSlideType.TeamScoresSlide
+							Case ITPSlide.TPSlideType.TeamMVPSlide
 								PointValue = Math.Round(oResults.Result(StartAt + x).Count, 2)
 							Case ITPSlide.TPSlideType.ParticipantLeaderboardSlide
 								PointValue = Math.Round(oResults.Result(StartAt + x).Count, 2)

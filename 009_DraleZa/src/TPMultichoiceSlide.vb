@@ -31,16 +31,16 @@ Public Class TPMultichoiceSlide
         ' Text that is not numeric makes CInt throw.
         If oSlide.Tags("NumResponses") <> "" Then
             If CInt(oSlide.Tags("NumResponses")) = 1 Then
-                _Question = oSession.AddQuestion(eQuestionType.MultiChoice)
+                _Question = oSession.AddQuestion(eQuestionType.SingleResponse)
             Else
                 If oSlide.Tags("PriorityRanking") = "True" Then
                     _Question = oSession.AddQuestion(eQuestionType.PriorityRanking)
                 Else
-                    _Question = oSession.AddQuestion(eQuestionType.MultiSelect)
+                    _Question = oSession.AddQuestion(eQuestionType.MultiResponse)
                 End If
             End If
         Else
-            _Question = oSession.AddQuestion(eQuestionType.MultiChoice)
+            _Question = oSession.AddQuestion(eQuestionType.SingleResponse)
         End If
 
         'This cast will only work for TPMultichoiceSlide objects
@@ -76,19 +76,19 @@ Public Class TPMultichoiceSlide
             ' Any other tag value, including an empty one, falls back to arabic numbers.
             Select Case oAnswer.Tags("BulletType")
                 Case "ppBulletAlphaLCPeriod", "ppBulletAlphaLCParenRight"
-                    oChoiceQuestion.BulletStyle = eBulletStyle.lowercaseletters
+                    oChoiceQuestion.BulletStyle = eBulletStyle.LowerAlpha
                     oAnswer.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PowerPoint.PpNumberedBulletStyle.ppBulletAlphaLCPeriod
                 Case "ppBulletAlphaUCPeriod", "ppBulletAlphaUCParenRight"
-                    oChoiceQuestion.BulletStyle = eBulletStyle.uppercaseletters
+                    oChoiceQuestion.BulletStyle = eBulletStyle.UpperAlpha
                     oAnswer.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PowerPoint.PpNumberedBulletStyle.ppBulletAlphaUCPeriod
                 Case "ppBulletRomanLCPeriod"
-                    oChoiceQuestion.BulletStyle = eBulletStyle.lowercaseroman
+                    oChoiceQuestion.BulletStyle = eBulletStyle.LowerRoman
                     oAnswer.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PowerPoint.PpNumberedBulletStyle.ppBulletRomanLCPeriod
                 Case "ppBulletRomanUCPeriod"
-                    oChoiceQuestion.BulletStyle = eBulletStyle.uppercaseroman
+                    oChoiceQuestion.BulletStyle = eBulletStyle.UpperRoman
                     oAnswer.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PowerPoint.PpNumberedBulletStyle.ppBulletRomanUCPeriod
                 Case Else
-                    oChoiceQuestion.BulletStyle = eBulletStyle.numbers
+                    oChoiceQuestion.BulletStyle = eBulletStyle.Normal
                     oAnswer.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PowerPoint.PpNumberedBulletStyle.ppBulletArabicPeriod
             End Select
 
@@ -99,16 +99,16 @@ Public Class TPMultichoiceSlide
         ' incorrect values and point scoring are read only for plain multichoice slides.
         If oSlide.Tags("Demographic") = "True" Then
             If oSlide.Tags("TeamAssign") = "True" Then
-                oSlide.Tags.Add("Type", CStr(ePowerpointSlideType.TEAM_ASSIGN))
+                oSlide.Tags.Add("Type", CStr(ITPSlide.TPSlideType.MultiChoiceSlide))
                 _Question.Team = True
             Else
-                oSlide.Tags.Add("Type", CStr(ePowerpointSlideType.DEMOGRAPHIC))
+                oSlide.Tags.Add("Type", CStr(ITPSlide.TPSlideType.MultiChoiceSlide))
                 _Question.GroupAssignment = True
             End If
         ElseIf oSlide.Tags("PriorityRanking") = "True" Then
-            oSlide.Tags.Add("Type", CStr(ePowerpointSlideType.PRIORITY_RANKING))
+            oSlide.Tags.Add("Type", CStr(ITPSlide.TPSlideType.MultiChoiceSlide))
         Else
-            oSlide.Tags.Add("Type", CStr(ePowerpointSlideType.MULTICHOICE))
+            oSlide.Tags.Add("Type", CStr(ITPSlide.TPSlideType.MultiChoiceSlide))
             If oSlide.Tags("Values") <> "" Then
                 ' Values are matched to answers by position, and entries beyond the answer count
                 ' are ignored. Matching ignores case, and any other text leaves that answer's
@@ -118,9 +118,9 @@ Public Class TPMultichoiceSlide
                     If i < oChoiceQuestion.AnswerCount Then
                         Select Case cai(i).ToUpper
                             Case "CORRECT"
-                                oChoiceQuestion.Answers(i).ValueType = eValueType.eCorrect
+                                oChoiceQuestion.Answers(i).ValueType = eValueType.Correct
                             Case "INCORRECT"
-                                oChoiceQuestion.Answers(i).ValueType = eValueType.eWrong
+                                oChoiceQuestion.Answers(i).ValueType = eValueType.Incorrect
                         End Select
                     End If
                 Next i
@@ -146,7 +146,7 @@ Public Class TPMultichoiceSlide
         ' This runs after the bullet style is taken from the answer tag, so a ZeroBased slide
         ' always ends up zero based.
         If oSlide.Tags("ZeroBased") = "True" Then
-            oChoiceQuestion.BulletStyle = eBulletStyle.zero_based
+            oChoiceQuestion.BulletStyle = eBulletStyle.Zero
         End If
 
         If oSlide.Tags("Anonymous") = "True" Then
@@ -211,15 +211,15 @@ Public Class TPMultichoiceSlide
         oAnswer.Tags.Add("Zerobased", "False")
 
         Select Case oChoiceQuestion.BulletStyle
-            Case eBulletStyle.lowercaseletters
+            Case eBulletStyle.LowerAlpha
                 oAnswer.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PowerPoint.PpNumberedBulletStyle.ppBulletAlphaLCPeriod
-            Case eBulletStyle.uppercaseletters
+            Case eBulletStyle.UpperAlpha
                 oAnswer.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PowerPoint.PpNumberedBulletStyle.ppBulletAlphaUCPeriod
-            Case eBulletStyle.lowercaseroman
+            Case eBulletStyle.LowerRoman
                 oAnswer.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PowerPoint.PpNumberedBulletStyle.ppBulletRomanLCPeriod
-            Case eBulletStyle.uppercaseroman
+            Case eBulletStyle.UpperRoman
                 oAnswer.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PowerPoint.PpNumberedBulletStyle.ppBulletRomanUCPeriod
-            Case eBulletStyle.zero_based
+            Case eBulletStyle.Zero
                 oAnswer.Tags.Add("Zerobased", "True")
                 For A As Integer = 1 To oAnswer.TextFrame.TextRange.Paragraphs(, ).Count
                     ' The bullet becomes a digit one lower than the paragraph number. Paragraph 1
@@ -364,7 +364,7 @@ Public Class TPMultichoiceSlide
                     ' add answers
                     iDifference = iCount - .AnswerCount
                     For i As Integer = 1 To iDifference
-                        .AddAnswer("Enter Answer Text", eValueType.eNeutral)
+                        .AddAnswer("Enter Answer Text", eValueType.NoValue)
                     Next
                 ElseIf .AnswerCount > iCount Then
                     ' remove answers

@@ -32,14 +32,14 @@ Public Class TPNumericSlide
 
     Public Overrides Sub Convert2008Slide(ByRef oSlide As PowerPoint.Slide)
 
-        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(Lorvonia.TTSessionLibrary.TTSessionType.Offline)
+        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(Lorvonia.TTSessionLibrary.TTSessionType.DraleZa)
         Dim oNumericQ As NumericResponseQuestion
 
         _Slide = oSlide
 
         oSlide.Tags.Add("Type", CStr(103L))
 
-        _Question = oSession.AddQuestion(eQuestionType.NumericResponse)
+        _Question = oSession.AddQuestion(eQuestionType.Numeric)
         'set base class properties
         oNumericQ = _Question
 
@@ -72,7 +72,7 @@ Public Class TPNumericSlide
 
         If oSlide.Tags("Keywords") <> "" Then
             'if keywords arent blank then create an acceptable value for numeric 
-            oNumericQ.NumericValueType = NumericResponseValueType.AcceptableValue
+            oNumericQ.NumericValueType = NumericResponseValueType.CorrectOnly
             oNumericQ.AcceptableValue = Val(oSlide.Tags("Keywords"))
             oNumericQ.UseCorrectAnswerIndicator = True
         End If
@@ -83,10 +83,10 @@ Public Class TPNumericSlide
         If oSlide.Tags("NRMinimum") <> "" Then
             ' This depends on the Keywords block running first: an acceptable value plus a minimum
             ' becomes MinimumMaximum, while a minimum alone becomes Minimum.
-            If oNumericQ.NumericValueType = NumericResponseValueType.AcceptableValue Then
-                oNumericQ.NumericValueType = NumericResponseValueType.MinimumMaximum
+            If oNumericQ.NumericValueType = NumericResponseValueType.CorrectOnly Then
+                oNumericQ.NumericValueType = NumericResponseValueType.CorrectAndRange
             Else
-                oNumericQ.NumericValueType = NumericResponseValueType.Minimum
+                oNumericQ.NumericValueType = NumericResponseValueType.RangeOnly
             End If
 
             oNumericQ.MinimumValue = Val(oSlide.Tags("NRMinimum"))

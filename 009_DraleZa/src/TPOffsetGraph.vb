@@ -79,12 +79,12 @@ Public Class TPOffsetGraph
 
                     ' -4142 is the Office "none" constant. Here it hides the axis lines, and below
                     ' it hides the tick labels.
-                    oChart.Axes(Microsoft.Office.Interop.PowerPoint.XlAxisType.xlCategory).Border.LineStyle = -4142
-                    oChart.Axes(Microsoft.Office.Interop.PowerPoint.XlAxisType.xlValue).Border.LineStyle = -4142
+                    oChart.Axes(Microsoft.Office.Interop.Graph.XlAxisType.xlCategory).Border.LineStyle = -4142
+                    oChart.Axes(Microsoft.Office.Interop.Graph.XlAxisType.xlValue).Border.LineStyle = -4142
 
                     'Labels
-                    oChart.Axes(Microsoft.Office.Interop.PowerPoint.XlAxisType.xlCategory).TickLabelPosition = -4142
-                    oChart.Axes(Microsoft.Office.Interop.PowerPoint.XlAxisType.xlValue).TickLabelPosition = -4142
+                    oChart.Axes(Microsoft.Office.Interop.Graph.XlAxisType.xlCategory).TickLabelPosition = -4142
+                    oChart.Axes(Microsoft.Office.Interop.Graph.XlAxisType.xlValue).TickLabelPosition = -4142
 
                     'Graph Direction
                     Dim oAxis As Microsoft.Office.Interop.Graph.Axis
@@ -116,7 +116,7 @@ Public Class TPOffsetGraph
 
         'Dynamic Resizing
         Select Case oQuestion.TPQuestionType
-            Case Lorvonia.TTSessionLibrary.eQuestionType.MultipleChoice, Lorvonia.TTSessionLibrary.eQuestionType.TrueFalse, Lorvonia.TTSessionLibrary.eQuestionType.YesNo
+            Case Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse, Lorvonia.TTSessionLibrary.eQuestionType.MultiResponse
                 Dim oQuestionTF As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = oQuestion
                 ' Example: a plot area 400 wide with 5 answers passes 400 / 10 / 2 = 20 to
                 ' GetClosestFont. Other question types keep 12.
@@ -138,7 +138,7 @@ Public Class TPOffsetGraph
 
         'Dynamic Resizing
         Select Case oQuestion.TPQuestionType
-            Case Lorvonia.TTSessionLibrary.eQuestionType.MultipleChoice, Lorvonia.TTSessionLibrary.eQuestionType.TrueFalse, Lorvonia.TTSessionLibrary.eQuestionType.YesNo
+            Case Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse, Lorvonia.TTSessionLibrary.eQuestionType.MultiResponse
                 Dim oQuestionTF As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = oQuestion
                 iTickLabelFontSize = Common.GetClosestFont((oChartGraph.PlotArea.Width / (oQuestionTF.AnswerCount * 2)) / 2)
         End Select
@@ -293,7 +293,7 @@ Public Class TPOffsetGraph
             oChartGraph.Refresh()
 
             Select Case _TPSlide.Question.TPQuestionType
-                Case Lorvonia.TTSessionLibrary.eQuestionType.MultipleChoice, Lorvonia.TTSessionLibrary.eQuestionType.TrueFalse, Lorvonia.TTSessionLibrary.eQuestionType.YesNo
+                Case Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse, Lorvonia.TTSessionLibrary.eQuestionType.MultiResponse
                     Dim oQuestionTF As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = _TPSlide.Question
                     ' Example: a plot height of 300 with 5 answers passes 300 / 10 = 30 to
                     ' GetClosestFont. Then 2 is subtracted because 5 is under 8.

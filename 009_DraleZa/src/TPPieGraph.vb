@@ -82,7 +82,7 @@ Public Class TPPieGraph
                 Dim oQuestionSA As Lorvonia.TTSessionLibrary.ShortAnswerQuestion = oQuestion
             Case Lorvonia.TTSessionLibrary.eQuestionType.Numeric
                 Dim oQuestionNR As Lorvonia.TTSessionLibrary.NumericResponseQuestion = oQuestion
-            Case Lorvonia.TTSessionLibrary.eQuestionType.MultipleChoice, Lorvonia.TTSessionLibrary.eQuestionType.TrueFalse, Lorvonia.TTSessionLibrary.eQuestionType.YesNo
+            Case Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse, Lorvonia.TTSessionLibrary.eQuestionType.MultiResponse
                 Dim oQuestionTF As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = oQuestion
         End Select
         ' The labels are rebuilt after the base reset.
@@ -100,7 +100,7 @@ Public Class TPPieGraph
                 Dim oQuestionSA As Lorvonia.TTSessionLibrary.ShortAnswerQuestion = oQuestion
             Case Lorvonia.TTSessionLibrary.eQuestionType.Numeric
                 Dim oQuestionNR As Lorvonia.TTSessionLibrary.NumericResponseQuestion = oQuestion
-            Case Lorvonia.TTSessionLibrary.eQuestionType.MultipleChoice, Lorvonia.TTSessionLibrary.eQuestionType.TrueFalse, Lorvonia.TTSessionLibrary.eQuestionType.YesNo
+            Case Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse, Lorvonia.TTSessionLibrary.eQuestionType.MultiResponse
                 Dim oQuestionTF As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = oQuestion
         End Select
 
@@ -150,7 +150,7 @@ Public Class TPPieGraph
                 Dim oQuestionSA As Lorvonia.TTSessionLibrary.ShortAnswerQuestion = oQuestion
             Case Lorvonia.TTSessionLibrary.eQuestionType.Numeric
                 Dim oQuestionNR As Lorvonia.TTSessionLibrary.NumericResponseQuestion = oQuestion
-            Case Lorvonia.TTSessionLibrary.eQuestionType.MultipleChoice, Lorvonia.TTSessionLibrary.eQuestionType.TrueFalse, Lorvonia.TTSessionLibrary.eQuestionType.YesNo
+            Case Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse, Lorvonia.TTSessionLibrary.eQuestionType.MultiResponse
                 Dim oQuestionTF As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = oQuestion
         End Select
 

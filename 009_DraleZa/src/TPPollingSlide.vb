@@ -268,7 +268,7 @@ Public MustInherit Class TPPollingSlide
         _Slide = oSlide
 
         'Load the question XML from the Slide
-        Dim oSession As New TTSession(TTSessionType.TTSessionUnknown)
+        Dim oSession As New TTSession(TTSessionType.Unknown)
         Dim oByteArray() As Byte = System.Text.Encoding.UTF8.GetBytes(oSlide.Tags.Item("TPQuestionXML"))
         Dim oStream As New System.IO.MemoryStream(oByteArray)
         oSession.LoadQuestionList(oStream, Nothing, True)
@@ -318,21 +318,21 @@ Public MustInherit Class TPPollingSlide
                         _Chart = New TPResponsesOnlyGraph(Me)
                     Case Is = ITPChart.TPChartType.Vertical
                         _Chart = New TPVerticalGraph(Me)
-                    Case Is = ITPChart.TPChartType.ThreeDColumnFlash
+                    Case Is = ITPChart.TPChartType.ThreeDColumn
                         ' Flash chart objects are built without a reference to this slide, unlike
                         ' the Graph-based charts.
                         _Chart = New TPThreeDColumnFlash()
-                    Case Is = ITPChart.TPChartType.TwoDColumnFlash
+                    Case Is = ITPChart.TPChartType.TwoDColumn
                         _Chart = New TPTwoDColumnFlash()
-                    Case Is = ITPChart.TPChartType.ThreeDPieFlash
+                    Case Is = ITPChart.TPChartType.ThreeDPie
                         _Chart = New TPThreeDPieFlash()
-                    Case Is = ITPChart.TPChartType.TwoDPieFlash
+                    Case Is = ITPChart.TPChartType.TwoDPie
                         _Chart = New TPTwoDPieFlash()
-                    Case Is = ITPChart.TPChartType.ThreeDDoughnutFlash
+                    Case Is = ITPChart.TPChartType.ThreeDDoughnut
                         _Chart = New TPThreeDDoughnutFlash()
-                    Case Is = ITPChart.TPChartType.TwoDDoughnutFlash
+                    Case Is = ITPChart.TPChartType.TwoDDoughnut
                         _Chart = New TPTwoDDoughnutFlash()
-                    Case Is = ITPChart.TPChartType.TwoDBarFlash
+                    Case Is = ITPChart.TPChartType.TwoDBar
                         _Chart = New TPTwoDBarFlash()
                     Case Else
                         _Chart = Nothing
@@ -398,7 +398,7 @@ Public MustInherit Class TPPollingSlide
                             oSlideObjects.Add(New TPPromptExplosion())
                         Case Is = TPPrompts.TPPromptType.Marquis
                             oSlideObjects.Add(New TPPromptMarquis())
-                        Case Is = TPPrompts.TPPromptType.Text
+                        Case Is = TPPrompts.TPPromptType.Speech
                             oSlideObjects.Add(New TPPromptSpeech())
                     End Select
                 End If
@@ -657,15 +657,15 @@ Public MustInherit Class TPPollingSlide
             Dim iQuestion As MultiChoiceQuestion = _Question
             'Set TPAnswers text box bullet style based on the question settings
             Select Case iQuestion.BulletStyle
-                Case eBulletStyle.AlphaLC
+                Case eBulletStyle.LowerAlpha
                     iAnswerPlaceholder.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PpNumberedBulletStyle.ppBulletAlphaLCPeriod
-                Case eBulletStyle.AlphaUC
+                Case eBulletStyle.UpperAlpha
                     iAnswerPlaceholder.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PpNumberedBulletStyle.ppBulletAlphaUCPeriod
-                Case eBulletStyle.RomanLC
+                Case eBulletStyle.LowerRoman
                     iAnswerPlaceholder.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PpNumberedBulletStyle.ppBulletRomanLCPeriod
-                Case eBulletStyle.RomanUC
+                Case eBulletStyle.UpperRoman
                     iAnswerPlaceholder.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PpNumberedBulletStyle.ppBulletRomanUCPeriod
-                Case eBulletStyle.Zerobased
+                Case eBulletStyle.Zero
                     iAnswerPlaceholder.Tags.Add("Zerobased", "True")
                     For i = 1 To iAnswerPlaceholder.TextFrame.TextRange.Paragraphs.Count
                         ' This uses the same 47 + i labelling as UpdateAnswers, so the first
@@ -803,7 +803,7 @@ Public MustInherit Class TPPollingSlide
                 Dim iPrompt As New TPPromptMarquis()
                 iPrompt.AddObject(_Question, _Slide, iTPSlideType)
                 oSlideObjects.Add(iPrompt)
-            Case Is = TPPrompts.TPPromptType.Text
+            Case Is = TPPrompts.TPPromptType.Speech
                 Dim iPrompt As New TPPromptSpeech()
                 iPrompt.AddObject(_Question, _Slide, iTPSlideType)
                 oSlideObjects.Add(iPrompt)
@@ -877,7 +877,7 @@ Public MustInherit Class TPPollingSlide
             Case Is = ITPChart.TPChartType.M2M
                 _Chart = New TPM2MGraph(Me)
 
-            Case Is = ITPChart.TPChartType.ThreeDColumnFlash
+            Case Is = ITPChart.TPChartType.ThreeDColumn
                 If Not iTPSlideType = ITPSlide.TPSlideType.ShortAnswerSlide Then
                     If Not iTPSlideType = ITPSlide.TPSlideType.NumericSlide Then
                         'create chart
@@ -888,7 +888,7 @@ Public MustInherit Class TPPollingSlide
                 Else
                     Exit Sub
                 End If
-            Case Is = ITPChart.TPChartType.TwoDColumnFlash
+            Case Is = ITPChart.TPChartType.TwoDColumn
                 If Not iTPSlideType = ITPSlide.TPSlideType.ShortAnswerSlide Then
                     If Not iTPSlideType = ITPSlide.TPSlideType.NumericSlide Then
                         'create chart
@@ -899,7 +899,7 @@ Public MustInherit Class TPPollingSlide
                 Else
                     Exit Sub
                 End If
-            Case Is = ITPChart.TPChartType.ThreeDPieFlash
+            Case Is = ITPChart.TPChartType.ThreeDPie
                 If Not iTPSlideType = ITPSlide.TPSlideType.ShortAnswerSlide Then
                     If Not iTPSlideType = ITPSlide.TPSlideType.NumericSlide Then
                         'create chart
@@ -910,7 +910,7 @@ Public MustInherit Class TPPollingSlide
                 Else
                     Exit Sub
                 End If
-            Case Is = ITPChart.TPChartType.TwoDPieFlash
+            Case Is = ITPChart.TPChartType.TwoDPie
                 If Not iTPSlideType = ITPSlide.TPSlideType.ShortAnswerSlide Then
                     If Not iTPSlideType = ITPSlide.TPSlideType.NumericSlide Then
                         'create chart
@@ -921,7 +921,7 @@ Public MustInherit Class TPPollingSlide
                 Else
                     Exit Sub
                 End If
-            Case Is = ITPChart.TPChartType.ThreeDDoughnutFlash
+            Case Is = ITPChart.TPChartType.ThreeDDoughnut
                 If Not iTPSlideType = ITPSlide.TPSlideType.ShortAnswerSlide Then
                     If Not iTPSlideType = ITPSlide.TPSlideType.NumericSlide Then
                         'create chart
@@ -932,7 +932,7 @@ Public MustInherit Class TPPollingSlide
                 Else
                     Exit Sub
                 End If
-            Case Is = ITPChart.TPChartType.TwoDDoughnutFlash
+            Case Is = ITPChart.TPChartType.TwoDDoughnut
                 If Not iTPSlideType = ITPSlide.TPSlideType.ShortAnswerSlide Then
                     If Not iTPSlideType = ITPSlide.TPSlideType.NumericSlide Then
                         'create chart
@@ -943,7 +943,7 @@ Public MustInherit Class TPPollingSlide
                 Else
                     Exit Sub
                 End If
-            Case Is = ITPChart.TPChartType.TwoDBarFlash
+            Case Is = ITPChart.TPChartType.TwoDBar
                 If Not iTPSlideType = ITPSlide.TPSlideType.ShortAnswerSlide Then
                     If Not iTPSlideType = ITPSlide.TPSlideType.NumericSlide Then
                         'create chart
@@ -1329,16 +1329,16 @@ Public MustInherit Class TPPollingSlide
             Dim BulletStyle As String = [Enum].GetName(oTPAnswers.TextFrame.TextRange.ParagraphFormat.Bullet.Style.GetType(), oTPAnswers.TextFrame.TextRange.ParagraphFormat.Bullet.Style)
 
             If BulletStyle.Contains("RomanUC") Then
-                iQuestion.BulletStyle = eBulletStyle.RomanUC
+                iQuestion.BulletStyle = eBulletStyle.UpperRoman
                 oTPAnswers.Tags.Add("Zerobased", "False")
             ElseIf BulletStyle.Contains("RomanLC") Then
-                iQuestion.BulletStyle = eBulletStyle.RomanLC
+                iQuestion.BulletStyle = eBulletStyle.LowerRoman
                 oTPAnswers.Tags.Add("Zerobased", "False")
             ElseIf BulletStyle.Contains("AlphaUC") Then
-                iQuestion.BulletStyle = eBulletStyle.AlphaUC
+                iQuestion.BulletStyle = eBulletStyle.UpperAlpha
                 oTPAnswers.Tags.Add("Zerobased", "False")
             ElseIf BulletStyle.Contains("AlphaLC") Then
-                iQuestion.BulletStyle = eBulletStyle.AlphaLC
+                iQuestion.BulletStyle = eBulletStyle.LowerAlpha
                 oTPAnswers.Tags.Add("Zerobased", "False")
             Else
                 ' A missing tag counts as "False". Only an explicit "True" keeps zero-based
@@ -1351,7 +1351,7 @@ Public MustInherit Class TPPollingSlide
                         oTPAnswers.TextFrame.TextRange.Paragraphs(i).ParagraphFormat.Bullet.Character = 47 + i
                     Next
                 Else
-                    iQuestion.BulletStyle = eBulletStyle.Numbers
+                    iQuestion.BulletStyle = eBulletStyle.Normal
                     oTPAnswers.Tags.Add("Zerobased", "False")
                 End If
             End If
@@ -1614,7 +1614,7 @@ Public MustInherit Class TPPollingSlide
     ''' list is what SaveSlide and StartPolling serialize.
     ''' </summary>
     Public Sub SetQuestion(ByVal oQuestion As TTQuestion)
-        Dim oSession As New TTSession(TTSessionType.TTSessionUnknown)
+        Dim oSession As New TTSession(TTSessionType.Unknown)
         _Question = oSession.CopyQuestion(oQuestion)
     End Sub
 
@@ -1743,21 +1743,21 @@ Public MustInherit Class TPPollingSlide
             Select Case bulletStyle
                 'for every bulletstyle set the bullet propertys of the shape in the slidedisplay
                 'set the label on the chart
-                Case Is = eBulletStyle.AlphaLC
+                Case Is = eBulletStyle.LowerAlpha
                     oTPShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PpNumberedBulletStyle.ppBulletAlphaLCPeriod
                     ' StartValue 1 restarts numbering, so the first answer is always A, a, I, i or
                     ' 1.
                     oTPShape.TextFrame.TextRange.ParagraphFormat.Bullet.StartValue = 1
-                Case Is = eBulletStyle.AlphaUC
+                Case Is = eBulletStyle.UpperAlpha
                     oTPShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PpNumberedBulletStyle.ppBulletAlphaUCPeriod
                     oTPShape.TextFrame.TextRange.ParagraphFormat.Bullet.StartValue = 1
-                Case Is = eBulletStyle.RomanLC
+                Case Is = eBulletStyle.LowerRoman
                     oTPShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PpNumberedBulletStyle.ppBulletRomanLCPeriod
                     oTPShape.TextFrame.TextRange.ParagraphFormat.Bullet.StartValue = 1
-                Case Is = eBulletStyle.RomanUC
+                Case Is = eBulletStyle.UpperRoman
                     oTPShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PpNumberedBulletStyle.ppBulletRomanUCPeriod
                     oTPShape.TextFrame.TextRange.ParagraphFormat.Bullet.StartValue = 1
-                Case Is = eBulletStyle.Zerobased
+                Case Is = eBulletStyle.Zero
                     oTPShape.TextFrame.TextRange.ParagraphFormat.Bullet.Type = PpBulletType.ppBulletNumbered
                     oTPShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = PpNumberedBulletStyle.ppBulletArabicPeriod
                     oTPShape.Tags.Add("Zerobased", "True")
@@ -1923,10 +1923,10 @@ Public MustInherit Class TPPollingSlide
             'Handle Chart Animation - DEFINE TIMING AND REMOVE VALUES
             If Not oTPChart Is Nothing Then
                 Dim AnswerCount As Integer
-                If _Question.TPQuestionType = TTSessionLibrary.eQuestionType.MultipleChoice Or _Question.TPQuestionType = TTSessionLibrary.eQuestionType.TrueFalse Then
+                If _Question.TPQuestionType = TTSessionLibrary.eQuestionType.SingleResponse Or _Question.TPQuestionType = TTSessionLibrary.eQuestionType.MultiResponse Then
                     Dim iQuestion As MultiChoiceQuestion = _Question
                     AnswerCount = iQuestion.AnswerCount
-                ElseIf _Question.TPQuestionType = TTSessionLibrary.eQuestionType.Ranking Or _Question.TPQuestionType = TTSessionLibrary.eQuestionType.Wager Then
+                ElseIf _Question.TPQuestionType = TTSessionLibrary.eQuestionType.PriorityRanking Then
                     AnswerCount = 6
                 End If
 
@@ -3028,19 +3028,19 @@ Public MustInherit Class TPPollingSlide
                         'Pie
                         oChartShape.Tags.Add("Type", DraleZa.ITPChart.TPChartType.Pie)
                     Case 50
-                        oChartShape.Tags.Add("Type", DraleZa.ITPChart.TPChartType.ThreeDColumnFlash)
+                        oChartShape.Tags.Add("Type", DraleZa.ITPChart.TPChartType.ThreeDColumn)
                     Case 51
-                        oChartShape.Tags.Add("Type", DraleZa.ITPChart.TPChartType.TwoDColumnFlash)
+                        oChartShape.Tags.Add("Type", DraleZa.ITPChart.TPChartType.TwoDColumn)
                     Case 52
-                        oChartShape.Tags.Add("Type", DraleZa.ITPChart.TPChartType.ThreeDPieFlash)
+                        oChartShape.Tags.Add("Type", DraleZa.ITPChart.TPChartType.ThreeDPie)
                     Case 53
-                        oChartShape.Tags.Add("Type", DraleZa.ITPChart.TPChartType.TwoDPieFlash)
+                        oChartShape.Tags.Add("Type", DraleZa.ITPChart.TPChartType.TwoDPie)
                     Case 54
-                        oChartShape.Tags.Add("Type", DraleZa.ITPChart.TPChartType.ThreeDDoughnutFlash)
+                        oChartShape.Tags.Add("Type", DraleZa.ITPChart.TPChartType.ThreeDDoughnut)
                     Case 55
-                        oChartShape.Tags.Add("Type", DraleZa.ITPChart.TPChartType.TwoDDoughnutFlash)
+                        oChartShape.Tags.Add("Type", DraleZa.ITPChart.TPChartType.TwoDDoughnut)
                     Case 56
-                        oChartShape.Tags.Add("Type", DraleZa.ITPChart.TPChartType.TwoDBarFlash)
+                        oChartShape.Tags.Add("Type", DraleZa.ITPChart.TPChartType.TwoDBar)
                     Case Else
                         'Defaulting to %Only
                         oChartShape.Tags.Add("Type", DraleZa.ITPChart.TPChartType.ResponsesOnly)

@@ -21,9 +21,9 @@ Public Class TPEssaySlide
     ''' is written from the enum value, not from its name.
     ''' </summary>
     Public Overrides Sub Convert2008Slide(ByRef oSlide As Microsoft.Office.Interop.PowerPoint.Slide)
-        Dim oTTSession As New Lorvonia.TTSessionLibrary.TTSession(Lorvonia.TTSessionLibrary.TTSessionType.FormingSession)
+        Dim oTTSession As New Lorvonia.TTSessionLibrary.TTSession(Lorvonia.TTSessionLibrary.TTSessionType.DraleZa)
         _Slide = oSlide
-        _Question = oTTSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.EssayQuestionType)
+        _Question = oTTSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.Essay)
         oSlide.Tags.Add("Type", ITPSlide.TPSlideType.EssaySlide)
         oSlide.Tags.Add("AutoOpenPoll", "True")
         MyBase.Convert2008Slide(oSlide)
@@ -70,9 +70,9 @@ Public Class TPM2MSlide
         End Get
     End Property
     Public Overrides Sub Convert2008Slide(ByRef oSlide As Microsoft.Office.Interop.PowerPoint.Slide)
-        Dim oTTSession As New Lorvonia.TTSessionLibrary.TTSession(Lorvonia.TTSessionLibrary.TTSessionType.FormingSession)
+        Dim oTTSession As New Lorvonia.TTSessionLibrary.TTSession(Lorvonia.TTSessionLibrary.TTSessionType.DraleZa)
         _Slide = oSlide
-        _Question = oTTSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.M2MQuestionType)
+        _Question = oTTSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.M2M)
         ' The chart shape is retagged as M2M only if a shape named "TPChart" exists.
         oSlide.Tags.Add("Type", ITPSlide.TPSlideType.M2MSlide)
 

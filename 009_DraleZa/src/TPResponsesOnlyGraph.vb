@@ -123,7 +123,7 @@ Public Class TPResponsesOnlyGraph
 
             ' Need to add a new paragraph to the chart shape for each paragraph in the answers shape
             If iLoop + 1 < oAnswersShape.TextFrame.TextRange.Paragraphs(-1, -1).Count Then
-                If PowerPointVersion() > 11 Then
+                If PowerPointVersion > 11 Then
                     oChartShape.TextFrame.TextRange.Paragraphs(iLoop + 1, -1).InsertAfter(Chr(13))
                 Else
                     oChartShape.TextFrame.TextRange.Paragraphs(iLoop + 1, -1).InsertAfter(vbCrLf)
@@ -174,7 +174,7 @@ Public Class TPResponsesOnlyGraph
 
             ' Need to add a new paragraph to the chart shape for each paragraph in the answers shape
             If iAnswer < oAnswersShape.TextFrame.TextRange.Paragraphs(-1, -1).Count Then
-                If PowerPointVersion() > 11 Then
+                If PowerPointVersion > 11 Then
                     oPercentagesShape.TextFrame.TextRange.Paragraphs(iAnswer, -1).InsertAfter(Chr(13))
                 Else
                     oPercentagesShape.TextFrame.TextRange.Paragraphs(iAnswer, -1).InsertAfter(vbCrLf)
@@ -214,7 +214,7 @@ Public Class TPResponsesOnlyGraph
             oTPPercentages.TextFrame.TextRange.Paragraphs(iBulletLoop, -1).ParagraphFormat.SpaceBefore = oTPAnswers.TextFrame.TextRange.Paragraphs(iBulletLoop, -1).ParagraphFormat.SpaceBefore
             oTPPercentages.TextFrame.TextRange.Paragraphs(iBulletLoop, -1).ParagraphFormat.SpaceWithin = oTPAnswers.TextFrame.TextRange.Paragraphs(iBulletLoop, -1).ParagraphFormat.SpaceWithin
         Next
-        If PowerPointVersion() = 11 Then
+        If PowerPointVersion = 11 Then
             oTPPercentages.TextFrame.TextRange.Font.Size = oTPAnswers.TextFrame.TextRange.Font.Size
         End If
 

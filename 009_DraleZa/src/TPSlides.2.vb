@@ -12,7 +12,7 @@ Friend Module TPSlides
     ''' Nothing if none matches. Each slide goes through LoadSlide, so untagged slides and slides
     ''' that fail to load are skipped.
     ''' </summary>
-    Public Function FindSlideBySlideGUID(ByVal oGUID As Guid) As ITPSlide
+    Public Function FindSlideBySlideGUID(ByVal oGUID As System.Guid) As ITPSlide
         Dim oSlide As ITPSlide
 
         For I As Integer = 1 To PPApp.ActivePresentation.Slides.Count
@@ -41,7 +41,7 @@ Friend Module TPSlides
             .CountdownTime = g_oSettings.DefaultCountdownTime
             .FirstResponseOnly = g_oSettings.AcceptFirstResponseOnly
 
-            If .BaseQuestionType = Lorvonia.TTSessionLibrary.eQuestionType.MultiChoice Then
+            If .BaseQuestionType = Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse Then
                 With CType(oQuestion, Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
                     .AllOrNothingScoring = g_oSettings.AllOrNothingScoring
                     .AllowDuplicates = g_oSettings.AllowDuplicates
@@ -74,7 +74,7 @@ Friend Module TPSlides
 
         Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
 
-        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.MultiChoice), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
         QuestionSettings(oMCQ)
 
         If PPApp.SlideShowWindows.Count = 0 Then
@@ -146,7 +146,7 @@ Friend Module TPSlides
     Public Function InsertNumericResponse(Optional ByVal bFromImport As Boolean = False) As ITPSlide
         Dim iTPChartType As ITPChart.TPChartType = ITPChart.TPChartType.Vertical
         Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
-        Dim oNR As Lorvonia.TTSessionLibrary.NumericResponseQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.NumericResponse), Lorvonia.TTSessionLibrary.NumericResponseQuestion)
+        Dim oNR As Lorvonia.TTSessionLibrary.NumericResponseQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.Numeric), Lorvonia.TTSessionLibrary.NumericResponseQuestion)
         QuestionSettings(oNR)
 
         If PPApp.SlideShowWindows.Count = 0 Then
@@ -162,7 +162,7 @@ Friend Module TPSlides
         Dim iTPChartType As ITPChart.TPChartType = GetDefaultChartType()
         Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
         Dim iTPSlideType As ITPSlide.TPSlideType = ITPSlide.TPSlideType.TrueFalse
-        Dim oQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.MultiChoice), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        Dim oQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
         QuestionSettings(oQ)
 
         ' Set after QuestionSettings, so a single response holds whatever the global response
@@ -172,7 +172,7 @@ Friend Module TPSlides
         oQ.Text = "Enter Question Text"
         oQ.TrueFalse = True
         oQ.AddAnswer("True", Lorvonia.TTSessionLibrary.eValueType.Correct)
-        oQ.AddAnswer("False", Lorvonia.TTSessionLibrary.eValueType.Wrong)
+        oQ.AddAnswer("False", Lorvonia.TTSessionLibrary.eValueType.Incorrect)
 
         Return CreateSpecialPollingSlide(oQ, iTPChartType, iTPSlideType, bFromImport)
     End Function
@@ -184,7 +184,7 @@ Friend Module TPSlides
     Public Function InsertPriorityRanking(Optional ByVal bFromImport As Boolean = False) As ITPSlide
         Dim iTPChartType As ITPChart.TPChartType = GetDefaultChartType()
         Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
-        Dim oPRQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.Priority), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        Dim oPRQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.PriorityRanking), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
         QuestionSettings(oPRQ)
 
         oPRQ.Text = "Enter Question Text"
@@ -197,7 +197,7 @@ Friend Module TPSlides
         Dim I As Integer
         Dim iTPChartType As ITPChart.TPChartType = GetDefaultChartType()
         Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
-        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.MultiChoice), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
         ' QuestionSettings does not touch the group settings, so they can be set before it.
         oMCQ.GroupAssignment = True
         oMCQ.Team = bTeam
@@ -245,7 +245,7 @@ Friend Module TPSlides
         Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
         ' QuestionSettings is not applied to wager questions; only the bullet style is copied from
         ' the settings.
-        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.Wager), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
         oMCQ.Text = "What percentage of your current points would you like to wager on the next question?"
         oMCQ.AddAnswer("0%")
         oMCQ.AddAnswer("25%")
@@ -263,7 +263,7 @@ Friend Module TPSlides
 
         Dim iTPChartType As ITPChart.TPChartType = GetDefaultChartType()
         Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
-        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.MultiChoice), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
         QuestionSettings(oMCQ)
         ' Set after QuestionSettings, so only one response is accepted.
         oMCQ.ResponseLimit = 1
@@ -313,7 +313,7 @@ Friend Module TPSlides
             If I = iCorrect Then
                 oMCQ.AddAnswer(aAnswers(I), Lorvonia.TTSessionLibrary.eValueType.Correct)
             Else
-                oMCQ.AddAnswer(aAnswers(I), Lorvonia.TTSessionLibrary.eValueType.Wrong)
+                oMCQ.AddAnswer(aAnswers(I), Lorvonia.TTSessionLibrary.eValueType.Incorrect)
             End If
         Next
 
@@ -370,7 +370,7 @@ Friend Module TPSlides
     Public Function InsertLikert(Optional ByVal bFromImport As Boolean = False) As ITPSlide
         Dim iTPChartType As ITPChart.TPChartType = GetDefaultChartType()
         Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
-        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.MultiChoice), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
         QuestionSettings(oMCQ)
         oMCQ.ResponseLimit = 1
 
@@ -389,7 +389,7 @@ Friend Module TPSlides
     Public Function InsertWordScramble(Optional ByVal bFromImport As Boolean = False) As ITPSlide
         Dim iTPChartType As ITPChart.TPChartType = GetDefaultChartType()
         Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
-        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.MultiChoice), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
         QuestionSettings(oMCQ)
         oMCQ.ResponseLimit = 1
 
@@ -491,7 +491,7 @@ Friend Module TPSlides
                 If I = iCorrect Then
                     oMCQ.AddAnswer(aAnswers(I), Lorvonia.TTSessionLibrary.eValueType.Correct)
                 Else
-                    oMCQ.AddAnswer(aAnswers(I), Lorvonia.TTSessionLibrary.eValueType.Wrong)
+                    oMCQ.AddAnswer(aAnswers(I), Lorvonia.TTSessionLibrary.eValueType.Incorrect)
                 End If
             Next
 
@@ -886,13 +886,13 @@ Friend Module TPSlides
         ' Wager and priority questions get the multiple choice slide type here. InsertWager goes
         ' through CreateSpecialPollingSlide instead.
         Select Case oQuestion.TPQuestionType
-            Case Lorvonia.TTSessionLibrary.eQuestionType.MultiChoice, Lorvonia.TTSessionLibrary.eQuestionType.Wager, Lorvonia.TTSessionLibrary.eQuestionType.Priority
+            Case Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse, Lorvonia.TTSessionLibrary.eQuestionType.MultiResponse, Lorvonia.TTSessionLibrary.eQuestionType.PriorityRanking
                 oTPPollingSlide = New TPMultichoiceSlide : iTPSlideType = ITPSlide.TPSlideType.MultiChoiceSlide
 
             Case Lorvonia.TTSessionLibrary.eQuestionType.ShortAnswer
                 oTPPollingSlide = New TPShortAnswerSlide : iTPSlideType = ITPSlide.TPSlideType.ShortAnswerSlide
 
-            Case Lorvonia.TTSessionLibrary.eQuestionType.NumericResponse
+            Case Lorvonia.TTSessionLibrary.eQuestionType.Numeric
                 oTPPollingSlide = New TPNumericSlide : iTPSlideType = ITPSlide.TPSlideType.NumericSlide
 
             Case Lorvonia.TTSessionLibrary.eQuestionType.Essay
@@ -902,7 +902,7 @@ Friend Module TPSlides
                 oTPPollingSlide = New TPM2MSlide : iTPSlideType = ITPSlide.TPSlideType.M2MSlide
 
             ' ModifiedMultiChoice questions produce no slide.
-            Case Lorvonia.TTSessionLibrary.eQuestionType.ModifiedMultiChoice
+            Case Lorvonia.TTSessionLibrary.eQuestionType.Unknown
                 Return Nothing
 
             Case Else : Return Nothing
@@ -950,9 +950,9 @@ Friend Module TPSlides
             Select Case g_oSettings.TPResponseGridType
                 ' The grid settings do not map name for name: ResponseOnly gives a response table
                 ' and OnlyResponses gives a response grid.
-                Case Lorvonia.TTSessionLibrary.TTQuestion.eResponseGrid.ResponseOnly : TPSlideObjects.InsertGrid(TPGrids.TPGridType.ResponseTable, oSlide)
-                Case Lorvonia.TTSessionLibrary.TTQuestion.eResponseGrid.OnlyResponses : TPSlideObjects.InsertGrid(TPGrids.TPGridType.ResponseGrid, oSlide)
-                Case Lorvonia.TTSessionLibrary.TTQuestion.eResponseGrid.NoResponses : TPSlideObjects.InsertGrid(TPGrids.TPGridType.NonResponseGrid, oSlide)
+                Case Lorvonia.TTSessionLibrary.TTQuestion.eResponseGrid.ResponseTable : TPSlideObjects.InsertGrid(TPGrids.TPGridType.ResponseTable, oSlide)
+                Case Lorvonia.TTSessionLibrary.TTQuestion.eResponseGrid.ResponseGrid : TPSlideObjects.InsertGrid(TPGrids.TPGridType.ResponseGrid, oSlide)
+                Case Lorvonia.TTSessionLibrary.TTQuestion.eResponseGrid.NonResponseGrid : TPSlideObjects.InsertGrid(TPGrids.TPGridType.NonResponseGrid, oSlide)
             End Select
         End If
 
@@ -1057,7 +1057,7 @@ Friend Module TPSlides
             oPTitleShape.TextFrame.TextRange.ParagraphFormat.Bullet.StartValue = 1
 
             Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
-            Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.MultiChoice), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+            Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
             ' ShowResults is forced on, and QuestionSettings is not applied here.
             oMCQ.ShowResults = True
             ' Line breaks, vertical tabs and tabs become spaces. CrLf is replaced first so that a

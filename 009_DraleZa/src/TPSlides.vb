@@ -30,11 +30,11 @@ Public Class TPRankingDataSlide
     ''' </summary>
     Public Overrides Sub Convert2008Slide(ByRef oSlide As Microsoft.Office.Interop.PowerPoint.Slide)
 
-        Dim oTPSession As New Lorvonia.TTSessionLibrary.TTSession(TTSessionLibrary.TTSessionType.PowerPoint2007)
+        Dim oTPSession As New Lorvonia.TTSessionLibrary.TTSession(TTSessionLibrary.TTSessionType.DraleZa)
         Dim oTPQuestion As Lorvonia.TTSessionLibrary.MultiChoiceQuestion,
             oQuestionShape, oAnswerShape As Microsoft.Office.Interop.PowerPoint.Shape
 
-        _Question = oTPSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.MultipleChoice)
+        _Question = oTPSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse)
 
         oTPQuestion = _Question
 
@@ -145,7 +145,7 @@ Public Class TPRankingDataSlide
         ' Only the exact text "True" switches to zero-based bullets; otherwise the style stays as
         ' AddQuestion set it.
         If oSlide.Tags.Item("ZeroBased") = "True" Then
-            oTPQuestion.BulletStyle = Lorvonia.TTSessionLibrary.eBulletStyle.ZeroBased
+            oTPQuestion.BulletStyle = Lorvonia.TTSessionLibrary.eBulletStyle.Zero
         End If
 
         ' Any ReviewOnly value other than "True" leaves results shown.
@@ -324,13 +324,13 @@ Public Class TPRankingDataSlide
             ' Enum.Parse throw, and a type not listed below sends nothing.
             Dim eType As TPGrids.TPGridType = System.Enum.Parse(GetType(TPGrids.TPGridType), oShape.Tags.Item("Type"))
             Select Case eType
-                Case TPGrids.TPGridType.Student
+                Case TPGrids.TPGridType.ResponseTable
                     oMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.ShowResponseTable)
                     g_oPipeClient.SendMessage(oMessage)
-                Case TPGrids.TPGridType.Participation
+                Case TPGrids.TPGridType.NonResponseGrid
                     oMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.ShowNonResponseGrid)
                     g_oPipeClient.SendMessage(oMessage)
-                Case TPGrids.TPGridType.Response
+                Case TPGrids.TPGridType.ResponseGrid
                     oMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.ShowResponseGrid)
                     g_oPipeClient.SendMessage(oMessage)
             End Select
@@ -378,7 +378,7 @@ Public Class TPShortAnswerSlide
     ''' </summary>
     Public Overrides Sub Convert2008Slide(ByRef oSlide As Microsoft.Office.Interop.PowerPoint.Slide)
         Dim i As Integer
-        Dim oSession As New TTSessionLibrary.TTSession(TTSessionLibrary.TTSessionType.PowerPoint2007)
+        Dim oSession As New TTSessionLibrary.TTSession(TTSessionLibrary.TTSessionType.DraleZa)
         _Slide = oSlide
         oSlide.Tags.Add("Type", CStr(102))
 
@@ -406,7 +406,7 @@ Public Class TPShortAnswerSlide
                 Case "INCORRECT"
                     oSAQuestion.ScoringInfo.KeywordValueType = Lorvonia.TTSessionLibrary.eValueType.Incorrect
                 Case "NO VALUE"
-                    oSAQuestion.ScoringInfo.KeywordValueType = Lorvonia.TTSessionLibrary.eValueType.None
+                    oSAQuestion.ScoringInfo.KeywordValueType = Lorvonia.TTSessionLibrary.eValueType.NoValue
             End Select
         End If
 
@@ -564,13 +564,13 @@ Public Class TPTrueFalseSlide
         ' NumberedLC maps to lowercase letters; every other style, including ZeroBased, falls back
         ' to Arabic numbers.
         Select Case oTPQuestion.BulletStyle
-            Case TTSessionLibrary.eBulletStyle.NumberedLC
+            Case TTSessionLibrary.eBulletStyle.LowerAlpha
                 oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletAlphaLCPeriod
-            Case TTSessionLibrary.eBulletStyle.Alpha
+            Case TTSessionLibrary.eBulletStyle.UpperAlpha
                 oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletAlphaUCPeriod
-            Case TTSessionLibrary.eBulletStyle.RomanLC
+            Case TTSessionLibrary.eBulletStyle.LowerRoman
                 oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletRomanLCPeriod
-            Case TTSessionLibrary.eBulletStyle.RomanUC
+            Case TTSessionLibrary.eBulletStyle.UpperRoman
                 oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletRomanUCPeriod
             Case Else
                 oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletArabicPeriod
@@ -616,16 +616,16 @@ Public Class TPTrueFalseSlide
             sBullet = System.Enum.GetName(oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style.GetType, oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style)
 
             If sBullet.Contains("RomanUC") Then
-                oQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.RomanUC
+                oQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.UpperRoman
                 oAnswerShape.Tags.Add("Zerobased", "False")
             ElseIf sBullet.Contains("RomanLC") Then
-                oQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.RomanLC
+                oQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.LowerRoman
                 oAnswerShape.Tags.Add("Zerobased", "False")
             ElseIf sBullet.Contains("AlphaUC") Then
-                oQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.Alpha
+                oQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.UpperAlpha
                 oAnswerShape.Tags.Add("Zerobased", "False")
             ElseIf sBullet.Contains("AlphaLC") Then
-                oQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.NumberedLC
+                oQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.LowerAlpha
                 oAnswerShape.Tags.Add("Zerobased", "False")
             Else
                 ' A missing tag defaults to "False" so CBool never receives an empty string, which
@@ -643,7 +643,7 @@ Public Class TPTrueFalseSlide
                     Next
                 Else
                     ' Any style that is not a letter or Roman style is stored as Numbered.
-                    oQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.Numbered
+                    oQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.Normal
                     oAnswerShape.Tags.Add("Zerobased", "False")
                 End If
             End If

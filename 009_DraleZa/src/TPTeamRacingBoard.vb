@@ -118,10 +118,10 @@ Public Class TPTeamRacingBoard
             If File.Exists(_Slide.Tags.Item("AnimatedImage")) Then
                 ImagePath = _Slide.Tags.Item("AnimatedImage")
             Else
-                ImagePath = System.Reflection.Assembly.GetExecutingAssembly().Location.Substring(0, System.Reflection.Assembly.GetExecutingAssembly().Location.LastIndexOf("\")) & "\Resources\HotAirBalloon.png"
+                ImagePath = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location) & "\Resources\HotAirBalloon.png"
             End If
         Else
-            ImagePath = System.Reflection.Assembly.GetExecutingAssembly.Location.Substring(0, System.Reflection.Assembly.GetExecutingAssembly.Location.LastIndexOf("\")) & "\Resources\HotAirBalloon.png"
+            ImagePath = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\Resources\HotAirBalloon.png"
         End If
 
         Dim oResults As TTSessionLibrary.TTResults
@@ -364,10 +364,10 @@ Public Class TPTeamWinnerSlide
             If File.Exists(g_oSettings.AnimatedImage) Then
                 ImagePath = g_oSettings.AnimatedImage
             Else
-                ImagePath = System.Reflection.Assembly.GetExecutingAssembly().Location.Substring(0, System.Reflection.Assembly.GetExecutingAssembly().Location.LastIndexOf("\")) & "\Resources\HotAirBalloon.png"
+                ImagePath = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location) & "\Resources\HotAirBalloon.png"
             End If
         Else
-            ImagePath = System.Reflection.Assembly.GetExecutingAssembly.Location.Substring(0, System.Reflection.Assembly.GetExecutingAssembly.Location.LastIndexOf("\")) & "\Resources\HotAirBalloon.png"
+            ImagePath = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\Resources\HotAirBalloon.png"
         End If
 
 

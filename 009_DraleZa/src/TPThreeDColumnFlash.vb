@@ -47,7 +47,7 @@ Public Class TPThreeDColumnFlash
         ' on other slides. If that shape is missing, the lookup throws and the top falls back to
         ' 0.
         Select Case iTPSlideType
-            Case ITPSlide.TPSlideType.PollingSlide, ITPSlide.TPSlideType.PollingQuestionSlide
+            Case ITPSlide.TPSlideType.ShortAnswerSlide, ITPSlide.TPSlideType.NumericSlide
                 Try
                     iTop = CInt(oSlide.Shapes.Item("TPResults").Top)
                 Catch ex As Exception
@@ -62,7 +62,7 @@ Public Class TPThreeDColumnFlash
         End Select
 
 
-        Dim oChartShape As PowerPoint.Shape = oSlide.Shapes.AddPicture(Assembly.GetExecutingAssembly.Location.Substring(0, Assembly.GetExecutingAssembly.Location.LastIndexOf("\")) & "\Resources\" & "3DColumn.bmp", Office.MsoTriState.msoFalse, Office.MsoTriState.msoTrue, iLeft, iTop, iWidth, iHeight)
+        Dim oChartShape As PowerPoint.Shape = oSlide.Shapes.AddPicture(IO.Path.GetDirectoryName(Assembly.GetExecutingAssembly.Location) & "\Resources\" & "3DColumn.bmp", Office.MsoTriState.msoFalse, Office.MsoTriState.msoTrue, iLeft, iTop, iWidth, iHeight)
 
         With oChartShape
             ' The name must be set before FormatChart, because FormatChart finds the chart again

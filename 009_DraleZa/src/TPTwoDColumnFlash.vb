@@ -41,7 +41,7 @@ Public Class TPTwoDColumnFlash
         shpWidth = PPApp.ActivePresentation.PageSetup.SlideWidth / 2
         shpHeight = (PPApp.ActivePresentation.PageSetup.SlideHeight * 0.75)
         Select Case iTPSlideType
-            Case ITPSlide.TPSlideType.PollingSlide, ITPSlide.TPSlideType.ComparisonSlide
+            Case ITPSlide.TPSlideType.ShortAnswerSlide, ITPSlide.TPSlideType.NumericSlide
                 ' Shapes(name) throws when no such shape exists; the chart then starts at the
                 ' slide's top.
                 Try
@@ -57,7 +57,7 @@ Public Class TPTwoDColumnFlash
                 End Try
         End Select
 
-        oShape = oSlide.Shapes.AddPicture(Reflection.Assembly.GetExecutingAssembly.Location.Substring(0, Reflection.Assembly.GetExecutingAssembly.Location.LastIndexOf("\")) & "\Resources\2DColumn.bmp", Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue, shpLeft, shpTop, shpWidth, shpHeight)
+        oShape = oSlide.Shapes.AddPicture(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location) & "\Resources\2DColumn.bmp", Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue, shpLeft, shpTop, shpWidth, shpHeight)
 
         oShape.Name = "TPChart"
         oShape.Tags.Add("Type", ChartType)
@@ -166,7 +166,7 @@ Public Class TPTwoDColumnFlash
 
             setElement.SetAttribute("toolText", ResultItem.Count)
 
-            If ResultItem.ValueType = eValueType.TTCorrect Then
+            If ResultItem.ValueType = eValueType.Correct Then
                 setElement.SetAttribute("isSliced", "1")
             End If
 

@@ -39,7 +39,7 @@ Public Class TPTwoDDoughnutFlash
         shpWidth = PPApp.ActivePresentation.PageSetup.SlideWidth / 2
         shpHeight = (PPApp.ActivePresentation.PageSetup.SlideHeight * 0.75)
         Select Case iTPSlideType
-            Case ITPSlide.TPSlideType.PollingSlide, ITPSlide.TPSlideType.ComparisonSlide
+            Case ITPSlide.TPSlideType.ShortAnswerSlide, ITPSlide.TPSlideType.NumericSlide
                 Try
                     shpTop = oSlide.Shapes("TPResults").Top
                 Catch ex As Exception
@@ -56,7 +56,7 @@ Public Class TPTwoDDoughnutFlash
 
         ' The bitmap comes from the Resources folder next to this assembly and is embedded, not
         ' linked.
-        oShape = oSlide.Shapes.AddPicture(Reflection.Assembly.GetExecutingAssembly.Location.Substring(0, Reflection.Assembly.GetExecutingAssembly.Location.LastIndexOf("\")) & "\Resources\2DDoughnut.bmp", Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue, shpLeft, shpTop, shpWidth, shpHeight)
+        oShape = oSlide.Shapes.AddPicture(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location) & "\Resources\2DDoughnut.bmp", Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue, shpLeft, shpTop, shpWidth, shpHeight)
 
         oShape.Name = "TPChart"
         oShape.Tags.Add("Type", ChartType)
@@ -163,7 +163,7 @@ Public Class TPTwoDDoughnutFlash
 
             setElement.SetAttribute("toolText", ResultItem.Count)
 
-            If ResultItem.ValueType = eValueType.TTCorrect Then
+            If ResultItem.ValueType = eValueType.Correct Then
                 setElement.SetAttribute("isSliced", "1")
             End If
 

@@ -41,7 +41,7 @@ Public Class TPTwoDPieFlash
         shpHeight = (PPApp.ActivePresentation.PageSetup.SlideHeight * 0.75)
 
         Select Case iTPSlideType
-            Case ITPSlide.TPSlideType.PollingSlide, ITPSlide.TPSlideType.ComparisonSlide
+            Case ITPSlide.TPSlideType.ShortAnswerSlide, ITPSlide.TPSlideType.NumericSlide
                 Try
                     ' When no shape has that name, Shapes throws and the chart is placed at the
                     ' top of the slide.
@@ -57,7 +57,7 @@ Public Class TPTwoDPieFlash
                 End Try
         End Select
 
-        oShape = oSlide.Shapes.AddPicture(Reflection.Assembly.GetExecutingAssembly.Location.Substring(0, Reflection.Assembly.GetExecutingAssembly.Location.LastIndexOf("\")) & "\Resources\2DPie.bmp", Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue, shpLeft, shpTop, shpWidth, shpHeight)
+        oShape = oSlide.Shapes.AddPicture(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location) & "\Resources\2DPie.bmp", Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue, shpLeft, shpTop, shpWidth, shpHeight)
 
         oShape.Name = "TPChart"
         oShape.Tags.Add("Type", ChartType)
@@ -161,7 +161,7 @@ Public Class TPTwoDPieFlash
             setElement.SetAttribute("toolText", ResultItem.Count)
 
             ' The correct answer's slice is marked as sliced out.
-            If ResultItem.ValueType = eValueType.TTCorrect Then
+            If ResultItem.ValueType = eValueType.Correct Then
                 setElement.SetAttribute("isSliced", "1")
             End If
 

@@ -35,7 +35,7 @@ Public Class TPVerticalGraph
          iHeight = (PPApp.ActivePresentation.PageSetup.SlideHeight) * 0.75
 
       Select Case iTPSlideType
-         Case ITPSlide.TPSlideType.HiddenResponseSlide, ITPSlide.TPSlideType.ShowResponseSlide
+         Case ITPSlide.TPSlideType.ShortAnswerSlide, ITPSlide.TPSlideType.NumericSlide
          Try
             ' Shapes("TPResults") throws when no shape has that name, so the fallback top of 125
             ' is used.
@@ -93,7 +93,7 @@ Public Class TPVerticalGraph
          Case eQuestionType.Numeric
             oNRQ = oQuestion
 
-         Case eQuestionType.MultipleChoice, eQuestionType.YesNo, eQuestionType.TrueFalse
+         Case eQuestionType.SingleResponse, eQuestionType.MultiResponse
             oMCQ = oQuestion
             ' The label size is derived from plot width / (4 x answer count). For example, a
             ' 480-point plot with 4 answers passes 30 to GetClosestFont.
@@ -142,7 +142,7 @@ Public Class TPVerticalGraph
          Case eQuestionType.Numeric
             oNRQ = oQuestion
 
-         Case eQuestionType.MultipleChoice, eQuestionType.YesNo, eQuestionType.TrueFalse
+         Case eQuestionType.SingleResponse, eQuestionType.MultiResponse
             oMCQ = oQuestion
             iLabelSize = Common.GetClosestFont(oChart.PlotArea.Width / (2 * oMCQ.AnswerCount) / 2)
 
@@ -250,7 +250,7 @@ Public Class TPVerticalGraph
             Dim oNRQ As Lorvonia.TTSessionLibrary.NumericResponseQuestion = oQuestion
             oGraph.Axes(Microsoft.Office.Interop.Graph.XlAxisType.xlCategory).TickLabels.Orientation = 0
 
-         Case eQuestionType.MultipleChoice, eQuestionType.YesNo, eQuestionType.TrueFalse
+         Case eQuestionType.SingleResponse, eQuestionType.MultiResponse
             Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = oQuestion
 
             If eLabelFormat = TTTPSettings.LabelFormat.Text Then

@@ -41,17 +41,17 @@ Public Class TPWagerSlide
         ' _Slide and the Type tag are set before the base conversion runs, so the base sees a
         ' tagged wager slide.
         _Slide.Tags.Add("Type", CStr(ITPSlide.TPSlideType.WagerSlide))
-        _Question = oSession.AddQuestion(TTSessionLibrary.eQuestionType.eMultiChoice)
+        _Question = oSession.AddQuestion(TTSessionLibrary.eQuestionType.SingleResponse)
         oQ = DirectCast(_Question, TTSessionLibrary.MultiChoiceQuestion)
         oQ.Text = "What percentage of your current points would you like to wager on the next question?"
         oQ.ClearAnswers()         ' need to get rid of ABCDE created by CreateQuestion
         ' Every answer is added as eCorrect with 0, so no choice is treated differently from
         ' another.
-        oQ.AddAnswer("0%", TTSessionLibrary.eValueType.eCorrect, 0)
-        oQ.AddAnswer("25%", TTSessionLibrary.eValueType.eCorrect, 0)
-        oQ.AddAnswer("50%", TTSessionLibrary.eValueType.eCorrect, 0)
-        oQ.AddAnswer("75%", TTSessionLibrary.eValueType.eCorrect, 0)
-        oQ.AddAnswer("100%", TTSessionLibrary.eValueType.eCorrect, 0)
+        oQ.AddAnswer("0%", TTSessionLibrary.eValueType.Correct, 0)
+        oQ.AddAnswer("25%", TTSessionLibrary.eValueType.Correct, 0)
+        oQ.AddAnswer("50%", TTSessionLibrary.eValueType.Correct, 0)
+        oQ.AddAnswer("75%", TTSessionLibrary.eValueType.Correct, 0)
+        oQ.AddAnswer("100%", TTSessionLibrary.eValueType.Correct, 0)
 
         'now to handle the response shape
         oShape = GetShape(oSlide, "TPAnswers")
@@ -61,19 +61,19 @@ Public Class TPWagerSlide
             ' becomes eNone with Arabic numbering on the shape.
             Select Case oShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style
                 Case Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletAlphaLCPeriod, Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletAlphaLCParenRight
-                    oQ.BulletStyle = TTSessionLibrary.eBulletStyle.eAlphaAlc
+                    oQ.BulletStyle = TTSessionLibrary.eBulletStyle.LowerAlpha
                     oShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletAlphaLCPeriod
                 Case Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletAlphaUCPeriod, Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletAlphaUCParenRight
-                    oQ.BulletStyle = TTSessionLibrary.eBulletStyle.eAlphaAUC
+                    oQ.BulletStyle = TTSessionLibrary.eBulletStyle.UpperAlpha
                     oShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletAlphaUCPeriod
                 Case Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletRomanLCPeriod
-                    oQ.BulletStyle = TTSessionLibrary.eBulletStyle.eRomanLC
+                    oQ.BulletStyle = TTSessionLibrary.eBulletStyle.LowerRoman
                     oShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletRomanLCPeriod
                 Case Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletRomanUCPeriod
-                    oQ.BulletStyle = TTSessionLibrary.eBulletStyle.eRomanUC
+                    oQ.BulletStyle = TTSessionLibrary.eBulletStyle.UpperRoman
                     oShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletRomanUCPeriod
                 Case Else
-                    oQ.BulletStyle = TTSessionLibrary.eBulletStyle.eNone
+                    oQ.BulletStyle = TTSessionLibrary.eBulletStyle.Normal
                     oShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletArabicPeriod
             End Select
         End If
@@ -102,11 +102,11 @@ Public Class TPWagerSlide
         oQ.Text = "What percentage of your current points would you like to wager on the next question?"
 
         oQ.ClearAnswers()         ' need to get rid of ABCDE created by CreateQuestion
-        oQ.AddAnswer("0%", TTSessionLibrary.eValueType.eCorrect, 0)
-        oQ.AddAnswer("25%", TTSessionLibrary.eValueType.eCorrect, 0)
-        oQ.AddAnswer("50%", TTSessionLibrary.eValueType.eCorrect, 0)
-        oQ.AddAnswer("75%", TTSessionLibrary.eValueType.eCorrect, 0)
-        oQ.AddAnswer("100%", TTSessionLibrary.eValueType.eCorrect, 0)
+        oQ.AddAnswer("0%", TTSessionLibrary.eValueType.Correct, 0)
+        oQ.AddAnswer("25%", TTSessionLibrary.eValueType.Correct, 0)
+        oQ.AddAnswer("50%", TTSessionLibrary.eValueType.Correct, 0)
+        oQ.AddAnswer("75%", TTSessionLibrary.eValueType.Correct, 0)
+        oQ.AddAnswer("100%", TTSessionLibrary.eValueType.Correct, 0)
 
         'now to handle the response shape
         oShape = oSlide.Shapes(2)
@@ -127,15 +127,15 @@ Public Class TPWagerSlide
         ' Defaults to False; only eGroup_A_to_E sets it to True.
         oShape.Tags.Add("Zerobased", "False")
         Select Case oQ.BulletStyle
-            Case TTSessionLibrary.eBulletStyle.eAlphaAlc
+            Case TTSessionLibrary.eBulletStyle.LowerAlpha
                 oShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletAlphaLCPeriod
-            Case TTSessionLibrary.eBulletStyle.eAlphaAUC
+            Case TTSessionLibrary.eBulletStyle.UpperAlpha
                 oShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletAlphaUCPeriod
-            Case TTSessionLibrary.eBulletStyle.eRomanLC
+            Case TTSessionLibrary.eBulletStyle.LowerRoman
                 oShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletRomanLCPeriod
-            Case TTSessionLibrary.eBulletStyle.eRomanUC
+            Case TTSessionLibrary.eBulletStyle.UpperRoman
                 oShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletRomanUCPeriod
-            Case TTSessionLibrary.eBulletStyle.eGroup_A_to_E
+            Case TTSessionLibrary.eBulletStyle.Zero
                 oShape.Tags.Add("Zerobased", "True")
                 For iPara = 1 To oShape.TextFrame.TextRange.Paragraphs.Count
                     ' Paragraph 1 gets character code 48 ('0') and paragraph 5 gets 52 ('4'), so
@@ -211,26 +211,26 @@ Public Class TPWagerSlide
 
             sBulletStyle = System.Enum.GetName(oShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style.GetType, oShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style)
             If sBulletStyle.Contains("RomanUC") Then
-                oMC.BulletStyle = TTSessionLibrary.eBulletStyle.eRomanUC
+                oMC.BulletStyle = TTSessionLibrary.eBulletStyle.UpperRoman
             ElseIf sBulletStyle.Contains("RomanLC") Then
-                oMC.BulletStyle = TTSessionLibrary.eBulletStyle.eRomanLC
+                oMC.BulletStyle = TTSessionLibrary.eBulletStyle.LowerRoman
             ElseIf sBulletStyle.Contains("AlphaUC") Then
-                oMC.BulletStyle = TTSessionLibrary.eBulletStyle.eAlphaAUC
+                oMC.BulletStyle = TTSessionLibrary.eBulletStyle.UpperAlpha
             ElseIf sBulletStyle.Contains("AlphaLC") Then
-                oMC.BulletStyle = TTSessionLibrary.eBulletStyle.eAlphaAlc
+                oMC.BulletStyle = TTSessionLibrary.eBulletStyle.LowerAlpha
             Else
                 ' special bullet A to E here - the clue is that unbulleted text will have zero based tag added
                 ' if an odd user decides to delete them it will not work but nobody ought to be able to 
                 ' delete the bullets!
                 ' if the style is unknown then the text is probably unbulleted then
-                If oMC.BulletStyle = TTSessionLibrary.eBulletStyle.eGroup_A_to_E Then
-                    oMC.BulletStyle = TTSessionLibrary.eBulletStyle.eGroup_A_to_E
+                If oMC.BulletStyle = TTSessionLibrary.eBulletStyle.Zero Then
+                    oMC.BulletStyle = TTSessionLibrary.eBulletStyle.Zero
                     ' The digit characters are applied again because the text was rewritten above.
                     For iPara = 1 To oShape.TextFrame.TextRange.Paragraphs(-1, -1).Count
                         oShape.TextFrame.TextRange.Paragraphs(iPara).ParagraphFormat.Bullet.Character = 47 + iPara
                     Next iPara
                 Else
-                    oMC.BulletStyle = TTSessionLibrary.eBulletStyle.eNone
+                    oMC.BulletStyle = TTSessionLibrary.eBulletStyle.Normal
                 End If
             End If
 

@@ -533,7 +533,7 @@ Partial Class TTSlideSettings
         Me.btnAnimatedImage.ButtonAlpha = 255
         Me.btnAnimatedImage.ButtonText = "..."
         Me.btnAnimatedImage.CornerRadius = 7
-        Me.btnAnimatedImage.DefaultImageColor = CYVIRO.Common.DefaultImageColor.DarkGray_Black
+        Me.btnAnimatedImage.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Black
         Me.btnAnimatedImage.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnAnimatedImage.DrawBGColor = False
         Me.btnAnimatedImage.DropDownContextMenuStrip = Nothing

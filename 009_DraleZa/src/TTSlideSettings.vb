@@ -466,7 +466,7 @@ Public Class TTSlideSettings
                     ' settings and 10 for the label colour.
                     strColors = New String(10) {}
                     For i = 0 To 9
-                        strColors(i) = g_oSettings.Item(i)
+                        strColors(i) = g_oSettings.TPChartColors(i)
                     Next
                     strColors(10) = g_oSettings.DefinedLabelColor
                     m_oTPChartShape.Tags.Add("DefinedColors", Join(strColors, ","))
@@ -510,17 +510,17 @@ Public Class TTSlideSettings
     End Sub
     Public Sub ShowBulletStyle(ByVal style As Lorvonia.TTSessionLibrary.eBulletStyle)
         Select Case style
-            Case Lorvonia.TTSessionLibrary.eBulletStyle.Numeric_Std
+            Case Lorvonia.TTSessionLibrary.eBulletStyle.Normal
                 cboBulletStyle.SelectedItem = "1, 2, 3, 4"
-            Case Lorvonia.TTSessionLibrary.eBulletStyle.LowerCaseAlpha_NoParens
+            Case Lorvonia.TTSessionLibrary.eBulletStyle.LowerAlpha
                 cboBulletStyle.SelectedItem = "a, b, c, d"
-            Case Lorvonia.TTSessionLibrary.eBulletStyle.LowerRoman_NoParens
+            Case Lorvonia.TTSessionLibrary.eBulletStyle.LowerRoman
                 cboBulletStyle.SelectedItem = "i, ii, iii, iv"
-            Case Lorvonia.TTSessionLibrary.eBulletStyle.NumericZeroBased_NoParens
+            Case Lorvonia.TTSessionLibrary.eBulletStyle.Zero
                 cboBulletStyle.SelectedItem = "0, 1, 2, 3"
-            Case Lorvonia.TTSessionLibrary.eBulletStyle.UpperCaseAlpha_NoParens
+            Case Lorvonia.TTSessionLibrary.eBulletStyle.UpperAlpha
                 cboBulletStyle.SelectedItem = "A, B, C, D"
-            Case Lorvonia.TTSessionLibrary.eBulletStyle.UpperRoman_NoParens
+            Case Lorvonia.TTSessionLibrary.eBulletStyle.UpperRoman
                 cboBulletStyle.SelectedItem = "I, II, III, IV"
             Case Else
                 cboBulletStyle.SelectedItem = "1, 2, 3, 4"
@@ -539,21 +539,21 @@ Public Class TTSlideSettings
     Private Sub cboBulletStyle_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboBulletStyle.SelectedIndexChanged
         If bUpdating Then Exit Sub
         ' Text outside the known formats falls back to upper-case letters.
-        Dim style As Lorvonia.TTSessionLibrary.eBulletStyle = Lorvonia.TTSessionLibrary.eBulletStyle.UpperCaseAlpha_NoParens
+        Dim style As Lorvonia.TTSessionLibrary.eBulletStyle = Lorvonia.TTSessionLibrary.eBulletStyle.UpperAlpha
 
         Select Case cboBulletStyle.Text
             Case "a, b, c, d"
-                style = Lorvonia.TTSessionLibrary.eBulletStyle.LowerCaseAlpha_NoParens
+                style = Lorvonia.TTSessionLibrary.eBulletStyle.LowerAlpha
             Case "i, ii, iii, iv"
-                style = Lorvonia.TTSessionLibrary.eBulletStyle.LowerRoman_NoParens
+                style = Lorvonia.TTSessionLibrary.eBulletStyle.LowerRoman
             Case "1, 2, 3, 4"
-                style = Lorvonia.TTSessionLibrary.eBulletStyle.Numeric_Std
+                style = Lorvonia.TTSessionLibrary.eBulletStyle.Normal
             Case "A, B, C, D"
-                style = Lorvonia.TTSessionLibrary.eBulletStyle.UpperCaseAlpha_NoParens
+                style = Lorvonia.TTSessionLibrary.eBulletStyle.UpperAlpha
             Case "I, II, III, IV"
-                style = Lorvonia.TTSessionLibrary.eBulletStyle.UpperRoman_NoParens
+                style = Lorvonia.TTSessionLibrary.eBulletStyle.UpperRoman
             Case "0, 1, 2, 3"
-                style = Lorvonia.TTSessionLibrary.eBulletStyle.NumericZeroBased_NoParens
+                style = Lorvonia.TTSessionLibrary.eBulletStyle.Zero
         End Select
         SetBulletStyle(style)
     End Sub
@@ -729,15 +729,15 @@ Public Class TTSlideSettings
                         ' The setting string is the colour type, a newline, then the
                         ' comma-separated DefinedColors list. The list is sent for every colour
                         ' type.
-                        sVal = TTTPSettings.ColorType.ColorScheme & ControlChars.NewLine
+                        sVal = TTTPSettings.TPChartColorType.PowerPointScheme & ControlChars.NewLine
                         sVal &= m_oTPChartShape.Tags("DefinedColors")
 
                     Case 1          'Defined
-                        sVal = TTTPSettings.ColorType.Defined & ControlChars.NewLine
+                        sVal = TTTPSettings.TPChartColorType.Defined & ControlChars.NewLine
                         sVal &= m_oTPChartShape.Tags("DefinedColors")
 
                     Case 2          'Correct/Incorrect
-                        sVal = TTTPSettings.ColorType.CorrectIncorrect & ControlChars.NewLine
+                        sVal = TTTPSettings.TPChartColorType.Correct_Incorrect & ControlChars.NewLine
                         sVal &= m_oTPChartShape.Tags("DefinedColors")
 
                 End Select
@@ -861,7 +861,7 @@ Public Class TTSlideSettings
             ' only updated in that mode.
             If cboChartColors.SelectedIndex = 1 AndAlso m_oTPSlide.IsPollingSlide Then
                 oTPPolling = CType(m_oTPSlide, TPPollingSlide)
-                oTPPolling.ApplySetting("TPChartColors", TTTPSettings.ColorType.Defined & ControlChars.NewLine & Join(strColors, ","))
+                oTPPolling.ApplySetting("TPChartColors", TTTPSettings.TPChartColorType.Defined & ControlChars.NewLine & Join(strColors, ","))
             End If
         End If
     End Sub

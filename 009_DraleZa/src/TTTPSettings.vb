@@ -29,7 +29,7 @@ Public Class TTTPSettings
             ' against the stored value, so that change will not be sent again unless the call is
             ' forced.
             If g_oPipeClient IsNot Nothing Then
-                Dim oMsg As TTMessage = g_oPipeClient.CreateMessage(TTNamedPipe.Messages.ClientMessages.SendTaskPaneSetting)
+                Dim oMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.SendTaskPaneSetting)
                 oMsg.Value("TaskPaneLocation") = sFinish
                 ' The expanded flags come from g_oSettings, not from this instance. They travel
                 ' with every layout message but do not by themselves trigger one.

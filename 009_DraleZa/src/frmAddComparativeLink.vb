@@ -71,7 +71,7 @@ Public Class frmAddComparativeLink
                     Select Case oITPSLide.SlideType
                         ' Only APQ and PAQ polling slides are offered. The same instance goes into
                         ' oList and both lists, so the Is checks below compare by reference.
-                        Case ITPSlide.TPSlideType.PollingAPQSlide, ITPSlide.TPSlideType.PollingPAQSlide
+                        Case ITPSlide.TPSlideType.MultiChoiceSlide, ITPSlide.TPSlideType.TrueFalse
                             oList.Add(CType(oITPSLide, TPPollingSlide))
                             cboPrimary.Items.Add(oITPSLide)
                             cboSecondary.Items.Add(oITPSLide)

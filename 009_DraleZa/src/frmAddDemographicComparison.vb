@@ -106,7 +106,7 @@ Friend Class frmAddDemographicComparison
                 Select Case oNewSlide.SlideType
                     ' A grouping multiple-choice slide lands in both lists, which is why each list
                     ' excludes the other's chosen slide.
-                    Case ITPSlide.TPSlideType.MultiChoiceSlide, ITPSlide.TPSlideType.RankSlide
+                    Case ITPSlide.TPSlideType.MultiChoiceSlide, ITPSlide.TPSlideType.RankingDataSlide
                         oQuestions.Add(CType(oNewSlide, TPPollingSlide))
                         cboQuestion.Items.Add(oNewSlide)
                 End Select

@@ -358,7 +358,7 @@ Public Class frmBranchingRules
                 End If
                 If sslide.IsQuestionSlide Then
                     Dim qslide As TPPollingSlide = sslide
-                    If qslide.Question.BaseQuestionType = eQuestionType.MultiChoice Then
+                    If qslide.Question.BaseQuestionType = eQuestionType.SingleResponse Then
                         Dim q As MultiChoiceQuestion = qslide.Question
                         i = 1
                         For Each oAnswer As TTAnswer In q.Answers
@@ -1168,6 +1168,121 @@ Public Class frmBranchingRules
         m_frmCompound.Close()
         m_frmCompound.Dispose()
     End Sub
+
+    '//////////////////////////////////////////////////////////////
+    'Removes the condition being edited from its rule. A rule keeps at least one condition: its last one
+    'goes back to an unset condition instead.
+    '//////////////////////////////////////////////////////////////
+    Private Sub m_bCompoundDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim sCond As String = Chr(34) & Chr(94) & My.Resources.Branching.Branch_lblCond & Chr(34)
+        With m_acrtCurrent(m_iLastRule)
+            If Not .oRule Is Nothing AndAlso m_iCondition < .oRule.Length Then
+                If .iCount > 1 Then
+                    ' The condition's placeholder goes with the " and "/" or " that joins it to its neighbour.
+                    Dim index As Integer = -1
+                    For i As Integer = 0 To m_iCondition
+                        index = .sTemplate.IndexOf(sCond, index + 1)
+                    Next
+                    If m_iCondition > 0 Then
+                        Dim iJoin As Integer = .sTemplate.LastIndexOf(" ", .sTemplate.LastIndexOf(" ", index - 1) - 1)
+                        .sTemplate = .sTemplate.Remove(iJoin, index + sCond.Length - iJoin)
+                    Else
+                        Dim iNext As Integer = .sTemplate.IndexOf(sCond, index + sCond.Length)
+                        .sTemplate = .sTemplate.Remove(index, iNext - index)
+                    End If
+                    For i As Integer = m_iCondition To .oRule.Length - 2
+                        .oRule(i) = .oRule(i + 1)
+                    Next
+                    ReDim Preserve .oRule(.oRule.Length - 2)
+                    .iCount -= 1
+                Else
+                    .oRule(m_iCondition) = New CompoundRule("")
+                End If
+            End If
+        End With
+        ' The dialog closes once this handler returns, without deleting a second time.
+        m_bNew = False
+        m_bClosing = True
+        m_frmCompound.DialogResult = DialogResult.Cancel
+        createLabel()
+    End Sub
+
+    '//////////////////////////////////////////////////////////////
+    'Gives the condition being edited another kind; its parts are then chosen again.
+    '//////////////////////////////////////////////////////////////
+    Private Sub m_bCompoundChange_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim oOldForm As Form = m_frmCompound
+        Dim iCondition As Integer = m_iCondition
+        If getRule(iCondition) = -1 Then Return
+        m_bNew = False
+        m_bClosing = True
+        oOldForm.DialogResult = DialogResult.OK
+        compoundCondition(Templates(m_acrtCurrent(m_iLastRule).oRule(iCondition).iTemplateID).sTemplate, iCondition)
+    End Sub
+
+    '//////////////////////////////////////////////////////////////
+    'Asks which kind of condition (one of the Templates) condition item of the selected rule is, and makes
+    'it a new condition of that kind. Returns the template ID, or -1 when cancelled.
+    '//////////////////////////////////////////////////////////////
+    Private Function getRule(ByVal item As Integer) As Integer
+        Dim frmRule As New Form()
+        frmRule.Width = 260
+        frmRule.Height = 190
+        frmRule.Text = My.Resources.Branching.Branch_NewRule
+        frmRule.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
+        frmRule.StartPosition = FormStartPosition.CenterParent
+        frmRule.MinimizeBox = False
+        frmRule.MaximizeBox = False
+        frmRule.ShowInTaskbar = False
+
+        Dim lRule As New Label()
+        lRule.Text = My.Resources.Branching.Branch_ChooseRule
+        lRule.SetBounds(10, 10, 230, 20)
+
+        Dim lbRules As New ListBox()
+        For i As Integer = 0 To Templates.Length - 1
+            lbRules.Items.Add(Templates(i).sName)
+        Next
+        lbRules.SetBounds(10, 35, 230, 70)
+        AddHandler lbRules.DoubleClick, Sub() frmRule.DialogResult = DialogResult.OK
+
+        Dim bRuleOK As New Button()
+        bRuleOK.Text = "Ok"
+        bRuleOK.DialogResult = DialogResult.OK
+        bRuleOK.SetBounds(75, 115, 80, 24)
+        Dim bRuleCancel As New Button()
+        bRuleCancel.Text = "Cancel"
+        bRuleCancel.DialogResult = DialogResult.Cancel
+        bRuleCancel.SetBounds(160, 115, 80, 24)
+
+        frmRule.Controls.Add(lRule)
+        frmRule.Controls.Add(lbRules)
+        frmRule.Controls.Add(bRuleOK)
+        frmRule.Controls.Add(bRuleCancel)
+        frmRule.AcceptButton = bRuleOK
+        frmRule.CancelButton = bRuleCancel
+
+        RTLAlignForm(frmRule)
+
+        Dim iTemplate As Integer = -1
+        If frmRule.ShowDialog() = DialogResult.OK Then iTemplate = lbRules.SelectedIndex
+        frmRule.Dispose()
+        If iTemplate = -1 Then Return -1
+
+        With m_acrtCurrent(m_iLastRule)
+            If .oRule Is Nothing Then
+                ReDim .oRule(item)
+            ElseIf .oRule.Length <= item Then
+                ReDim Preserve .oRule(item)
+            End If
+            If .iCount <= item Then .iCount = item + 1
+            ' The majority template's comparison is fixed at equal; the other parts are chosen in the
+            ' compound dialog.
+            .oRule(item) = New CompoundRule(Templates(iTemplate).sTemplate, iTemplate, "", -1, If(iTemplate = 2, "3", ""), .oRule(item).iLogOp)
+        End With
+        m_iCurrentRule = item
+        Return iTemplate
+    End Function
 
     ''//////////////////////////////////////////////////////////////
     ''//////////////////////////////////////////////////////////////

@@ -163,7 +163,7 @@ Public Class frmFlashCharts
     End Sub
 
     Private Sub Play()
-        Dim oSharedCharts As String = System.Reflection.Assembly.GetExecutingAssembly.Location.Substring(0, System.Reflection.Assembly.GetExecutingAssembly.Location.LastIndexOf("\"))
+        Dim oSharedCharts As String = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         Dim oSharedPath As String
 
         Select Case _ChartType
@@ -453,7 +453,7 @@ Public Class frmFlashCharts
                 End If
                 'clear the clipboard
                 Clipboard.SetDataObject("")
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
             End If
 
 

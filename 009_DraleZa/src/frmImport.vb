@@ -367,7 +367,7 @@ Public Class frmImport
                 bAnswerHTML = False
                 Dim oSlide As TPPollingSlide = Nothing
                 Select Case oQuestion.TPQuestionType
-                    Case eQuestionType.MultipleChoice, eQuestionType.TrueFalse
+                    Case eQuestionType.SingleResponse, eQuestionType.MultiResponse
                         ' MultipleChoice and TrueFalse questions are both read as
                         ' MultiChoiceQuestion. Its flags choose between the true/false, team,
                         ' group and plain multiple-choice slides.
@@ -387,7 +387,7 @@ Public Class frmImport
                         End If
                     Case eQuestionType.ShortAnswer
                         oSlide = TPSlides.InsertShortAnswer(True)
-                    Case eQuestionType.NumericResponse
+                    Case eQuestionType.Numeric
                         oSlide = TPSlides.InsertNumericResponse(True)
                     Case eQuestionType.PriorityRanking
                         oSlide = TPSlides.InsertPriorityRanking(True)
@@ -398,7 +398,7 @@ Public Class frmImport
                         iSkipped += 1
                     Case eQuestionType.Essay
                         oSlide = TPSlides.InsertEssay(True)
-                    Case eQuestionType.MomentToMoment
+                    Case eQuestionType.M2M
                         oSlide = TPSlides.InsertM2M(True)
                 End Select
 
@@ -452,7 +452,7 @@ Public Class frmImport
                     oQuestion.ClearFiles()
 
                     'do answers if MC
-                    If oQuestion.BaseQuestionType = eQuestionType.MultipleChoice Then
+                    If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                         'answers
                         Dim oMCQuestion As MultiChoiceQuestion = oQuestion
                         Dim oAnswerText As PowerPoint.Shape = Common.GetShape(oSlide.PowerPointSlide, "TPAnswers")

@@ -330,7 +330,7 @@ Partial Class frmRankingWizard
         Me.btnItemsSave.ButtonAlpha = 0
         Me.btnItemsSave.ButtonText = Nothing
         Me.btnItemsSave.CornerRadius = 7
-        Me.btnItemsSave.DefaultImageColor = CYVIRO.Common.DefaultImageColor.LorvoniaOrange
+        Me.btnItemsSave.DefaultImageColor = CYVIRO.Common.DefaultImageColor.ColorImage
         Me.btnItemsSave.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnItemsSave.DrawBGColor = False
         Me.btnItemsSave.DropDownContextMenuStrip = Nothing
@@ -361,7 +361,7 @@ Partial Class frmRankingWizard
         Me.btnItemsImport.ButtonAlpha = 0
         Me.btnItemsImport.ButtonText = Nothing
         Me.btnItemsImport.CornerRadius = 7
-        Me.btnItemsImport.DefaultImageColor = CYVIRO.Common.DefaultImageColor.LorvoniaOrange
+        Me.btnItemsImport.DefaultImageColor = CYVIRO.Common.DefaultImageColor.ColorImage
         Me.btnItemsImport.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnItemsImport.DrawBGColor = False
         Me.btnItemsImport.DropDownContextMenuStrip = Nothing
@@ -392,7 +392,7 @@ Partial Class frmRankingWizard
         Me.btnSaveScale.ButtonAlpha = 0
         Me.btnSaveScale.ButtonText = Nothing
         Me.btnSaveScale.CornerRadius = 7
-        Me.btnSaveScale.DefaultImageColor = CYVIRO.Common.DefaultImageColor.LorvoniaOrange
+        Me.btnSaveScale.DefaultImageColor = CYVIRO.Common.DefaultImageColor.ColorImage
         Me.btnSaveScale.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnSaveScale.DrawBGColor = False
         Me.btnSaveScale.DropDownContextMenuStrip = Nothing
@@ -423,7 +423,7 @@ Partial Class frmRankingWizard
         Me.btnImportScale.ButtonAlpha = 0
         Me.btnImportScale.ButtonText = Nothing
         Me.btnImportScale.CornerRadius = 7
-        Me.btnImportScale.DefaultImageColor = CYVIRO.Common.DefaultImageColor.LorvoniaOrange
+        Me.btnImportScale.DefaultImageColor = CYVIRO.Common.DefaultImageColor.ColorImage
         Me.btnImportScale.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnImportScale.DrawBGColor = False
         Me.btnImportScale.DropDownContextMenuStrip = Nothing

@@ -326,7 +326,7 @@ Public Class frmRankingWizard
         ' whenever a new base slide is built.
         Static oLastSlide As Integer = 0
         Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(CType(-1000, Lorvonia.TTSessionLibrary.TTSessionType))
-        Dim oQuestion As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.MultipleChoice)
+        Dim oQuestion As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse)
         TPSlides.QuestionSettings(oQuestion) 'force standard settings.
         oQuestion.ResponseLimit = 1
         oQuestion.ShowResults = chkShowChart.Checked
@@ -334,10 +334,10 @@ Public Class frmRankingWizard
         ' The criterion is the question. The two items, plus "No Preference" when chosen, are the
         ' answers.
         oQuestion.Text = oCriteria.Item(iCriteria)
-        oQuestion.AddAnswer(oItems.Item(iFirst).Name, Lorvonia.TTSessionLibrary.eValueType.eText)
-        oQuestion.AddAnswer(oItems.Item(iSecond).Name, Lorvonia.TTSessionLibrary.eValueType.eText)
+        oQuestion.AddAnswer(oItems.Item(iFirst).Name, Lorvonia.TTSessionLibrary.eValueType.NoValue)
+        oQuestion.AddAnswer(oItems.Item(iSecond).Name, Lorvonia.TTSessionLibrary.eValueType.NoValue)
         If bNoPreference = True Then
-            oQuestion.AddAnswer("No Preference", Lorvonia.TTSessionLibrary.eValueType.eText)
+            oQuestion.AddAnswer("No Preference", Lorvonia.TTSessionLibrary.eValueType.NoValue)
         End If
         If oBaseSlide Is Nothing Then
             Dim oSlideChartType As ITPChart.TPChartType
@@ -363,7 +363,7 @@ Public Class frmRankingWizard
         Static oLastSlide As Integer = 0
         Dim iScaleScore As Integer
         Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(CType(-1000, Lorvonia.TTSessionLibrary.TTSessionType))
-        Dim oQuestion As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.MultipleChoice)
+        Dim oQuestion As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse)
         TPSlides.QuestionSettings(oQuestion) 'force standard settings.
         oQuestion.ResponseLimit = 1
         oQuestion.ShowResults = chkShowChart.Checked
@@ -371,7 +371,7 @@ Public Class frmRankingWizard
         ' Item name, a line break, then the criterion indented by four spaces.
         oQuestion.Text = oItems.Item(iItem).Name & vbCrLf & "    " & Me.oCriteria.Item(iCriteria)
         For iScaleScore = 0 To Me.oScale.Count - 1
-            oQuestion.AddAnswer(oScale.Item(iScaleScore), Lorvonia.TTSessionLibrary.eValueType.eText)
+            oQuestion.AddAnswer(oScale.Item(iScaleScore), Lorvonia.TTSessionLibrary.eValueType.NoValue)
         Next
         If oBaseSlide Is Nothing Then
             Dim oSlideChartType As ITPChart.TPChartType
