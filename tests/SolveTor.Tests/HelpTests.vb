@@ -3,10 +3,21 @@ Imports System.Windows.Forms
 Imports SolveTor
 Imports Xunit
 
+<Collection("ResponseSource")>
 Public Class HelpTests
+
+    Private ReadOnly F As ResponseSource
+
+    Public Sub New(ByVal Fixture As ResponseSource)
+        F = Fixture
+    End Sub
 
     <Fact>
     Public Sub DisplayHelp_OpensTheUserGuideWithItsSections()
+        F.Run(AddressOf DisplayHelpSteps)
+    End Sub
+
+    Private Sub DisplayHelpSteps()
         frmHelp.DisplayHelp(frmHelp.eHelpType.PowerPoint)
         Using frm As frmHelp = Application.OpenForms.OfType(Of frmHelp)().Single()
             Dim viewer = frm.Controls.Find("pdfViewer", True).Single().Controls.OfType(Of PdfViewer4WinNet.PdfViewer)().Single()

@@ -8,7 +8,15 @@ Imports Xunit
 ''' The question settings pane of the add-in: SetQuestion builds the controls for the question, and
 ''' edits in them go straight into the question.
 ''' </summary>
+<Collection("ResponseSource")>
 Public Class QuestionSettingsTests
+
+    ' Mono's windows are safe on one thread only: the pane runs on the window thread of the host.
+    Private ReadOnly F As ResponseSource
+
+    Public Sub New(ByVal Fixture As ResponseSource)
+        F = Fixture
+    End Sub
 
     Friend Shared Function Find(Of T As Control)(parent As Control, name As String) As T
         Return CType(parent.Controls.Find(name, True).Single(), T)
@@ -38,6 +46,10 @@ Public Class QuestionSettingsTests
 
     <Fact>
     Public Sub MultipleChoice_PointsCorrectAnswerAndBulletStyleGoIntoTheQuestion()
+        F.Run(Sub() MultipleChoice_PointsCorrectAnswerAndBulletStyleGoIntoTheQuestion_Steps())
+    End Sub
+
+    Private Sub MultipleChoice_PointsCorrectAnswerAndBulletStyleGoIntoTheQuestion_Steps()
         Dim q = MultipleChoice(4)
         q.BulletStyle = eBulletStyle.LowerAlpha
         Dim pane As New TTQuestionSettings()
@@ -71,6 +83,10 @@ Public Class QuestionSettingsTests
 
     <Fact>
     Public Sub TrueFalse_RadioButtonsSetTheCorrectAnswer()
+        F.Run(Sub() TrueFalse_RadioButtonsSetTheCorrectAnswer_Steps())
+    End Sub
+
+    Private Sub TrueFalse_RadioButtonsSetTheCorrectAnswer_Steps()
         Dim q = MultipleChoice(2, trueFalse:=True)
         Dim pane As New TTQuestionSettings()
         Using Host(pane)
@@ -90,6 +106,10 @@ Public Class QuestionSettingsTests
 
     <Fact>
     Public Sub Numeric_ValueAndRangeSetTheValueTypeAndShowAgain()
+        F.Run(Sub() Numeric_ValueAndRangeSetTheValueTypeAndShowAgain_Steps())
+    End Sub
+
+    Private Sub Numeric_ValueAndRangeSetTheValueTypeAndShowAgain_Steps()
         Dim s As New TTSession(TTSessionType.DraleZa)
         Dim q As NumericResponseQuestion = CType(s.AddQuestion(eQuestionType.Numeric), NumericResponseQuestion)
         Dim pane As New TTQuestionSettings()
@@ -128,6 +148,10 @@ Public Class QuestionSettingsTests
     <InlineData(eQuestionType.Matching, "pnlMatching")>
     <InlineData(eQuestionType.M2M, "pnlM2M")>
     Public Sub SetQuestion_ShowsTheControlsOfEachQuestionType(type As eQuestionType, control As String)
+        F.Run(Sub() SetQuestion_ShowsTheControlsOfEachQuestionType_Steps(type, control))
+    End Sub
+
+    Private Sub SetQuestion_ShowsTheControlsOfEachQuestionType_Steps(type As eQuestionType, control As String)
         Dim s As New TTSession(TTSessionType.DraleZa)
         Dim q = s.AddQuestion(type)
         If TypeOf q Is MultiChoiceQuestion Then

@@ -62,30 +62,41 @@ Public Class RegistrationTests
 End Class
 
 ''' <summary>The prompt the core shows before a session with unsaved responses is closed.</summary>
+<Collection("ResponseSource")>
 Public Class UnsavedSessionTests
+
+    Private ReadOnly F As ResponseSource
+
+    Public Sub New(ByVal Fixture As ResponseSource)
+        F = Fixture
+    End Sub
 
     <Theory>
     <InlineData("btnSave", DialogResult.Yes)>
     <InlineData("btnDontSave", DialogResult.No)>
     <InlineData("btnCancel", DialogResult.Cancel)>
     Public Sub AnswersWithTheButtonClicked(button As String, expected As DialogResult)
-        Using frm As New frmUnsavedSession()
-            AddHandler frm.Shown, Sub() QuestionSettingsTests.Find(Of CYVIRO.TTButton)(frm, button).PerformClick()
-            Assert.Equal(expected, frm.ShowDialog())
-        End Using
+        F.Run(Sub()
+                  Using frm As New frmUnsavedSession()
+                      AddHandler frm.Shown, Sub() QuestionSettingsTests.Find(Of CYVIRO.TTButton)(frm, button).PerformClick()
+                      Assert.Equal(expected, frm.ShowDialog())
+                  End Using
+              End Sub)
     End Sub
 
     <Fact>
     Public Sub SupressCancel_HidesCancel()
-        Using frm As New frmUnsavedSession With {.SupressCancel = True}
-            Dim cancelShown As Boolean = True
-            AddHandler frm.Shown, Sub()
-                                      cancelShown = QuestionSettingsTests.Find(Of CYVIRO.TTButton)(frm, "btnCancel").Visible
-                                      QuestionSettingsTests.Find(Of CYVIRO.TTButton)(frm, "btnDontSave").PerformClick()
-                                  End Sub
-            Assert.Equal(DialogResult.No, frm.ShowDialog())
-            Assert.False(cancelShown)
-        End Using
+        F.Run(Sub()
+                  Using frm As New frmUnsavedSession With {.SupressCancel = True}
+                      Dim cancelShown As Boolean = True
+                      AddHandler frm.Shown, Sub()
+                                                cancelShown = QuestionSettingsTests.Find(Of CYVIRO.TTButton)(frm, "btnCancel").Visible
+                                                QuestionSettingsTests.Find(Of CYVIRO.TTButton)(frm, "btnDontSave").PerformClick()
+                                            End Sub
+                      Assert.Equal(DialogResult.No, frm.ShowDialog())
+                      Assert.False(cancelShown)
+                  End Using
+              End Sub)
     End Sub
 
 End Class
