@@ -130,12 +130,12 @@ Module Common
     Public Function ColumnExists(ByVal sColName As String) As Boolean
 
         Dim lColIndex As Integer
-        Dim oCurColState As GroupColumnState
+        Dim oCurColState As TTParticipantEditor.GroupColumnState
 
         If g_oParticipantEditor IsNot Nothing Then
             For lColIndex = 0 To g_oParticipantEditor.TtDataGridView1.ColumnCount - 1
                 If g_oParticipantEditor.TtDataGridView1.Columns(lColIndex).GetType Is GetType(System.Windows.Forms.DataGridViewComboBoxColumn) Then
-                    oCurColState = CType(g_oParticipantEditor.TtDataGridView1.Columns(lColIndex).Tag, GroupColumnState)
+                    oCurColState = CType(g_oParticipantEditor.TtDataGridView1.Columns(lColIndex).Tag, TTParticipantEditor.GroupColumnState)
                     If oCurColState IsNot Nothing Then
                         If Trim(sColName.ToUpper) = oCurColState.HeaderName.ToUpper Then
                             Return True

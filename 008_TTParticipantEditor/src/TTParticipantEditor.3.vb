@@ -454,7 +454,8 @@ Partial Public Class TTParticipantEditor
             'Remove any spaces in the device string.
             tempString = Replace(tempString, " ", "", 1, -1, CompareMethod.Binary)
             'Add new list to cell.
-            TtDataGridView1.Item(iColumnIndex, iRowIndex).Value = tempString
+            ' Written only when it differs: Mono raises CellValueChanged on every set, which would call this again.
+            If Not tempString.Equals(TtDataGridView1.Item(iColumnIndex, iRowIndex).Value) Then TtDataGridView1.Item(iColumnIndex, iRowIndex).Value = tempString
             If TtDataGridView1.Rows(iRowIndex).Cells(iColumnIndex).Value IsNot Nothing Then
                 ' Only a semicolon list is rebuilt; a single ID keeps just the normalization
                 ' above. Blank entries are dropped, repeats are kept once and flagged, and the
@@ -480,7 +481,7 @@ Partial Public Class TTParticipantEditor
                     If valueString.EndsWith(";") Then
                         valueString = valueString.Substring(0, valueString.Length - 1)
                     End If
-                    TtDataGridView1.Rows(iRowIndex).Cells(iColumnIndex).Value = valueString
+                    If Not valueString.Equals(TtDataGridView1.Rows(iRowIndex).Cells(iColumnIndex).Value) Then TtDataGridView1.Rows(iRowIndex).Cells(iColumnIndex).Value = valueString
                 End If
             End If
         End If

@@ -101,7 +101,7 @@ Partial Class TTParticipantEditor
         Me.btnSave.ButtonAlpha = 0
         Me.btnSave.ButtonText = "Save"
         Me.btnSave.CornerRadius = 5
-        Me.btnSave.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Light
+        Me.btnSave.DefaultImageColor = CYVIRO.Common.DefaultImageColor.White
         Me.btnSave.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnSave.DrawBGColor = False
         Me.btnSave.DropDownContextMenuStrip = Nothing
@@ -130,7 +130,7 @@ Partial Class TTParticipantEditor
         Me.btnPrint.ButtonAlpha = 0
         Me.btnPrint.ButtonText = "Print"
         Me.btnPrint.CornerRadius = 5
-        Me.btnPrint.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Light
+        Me.btnPrint.DefaultImageColor = CYVIRO.Common.DefaultImageColor.White
         Me.btnPrint.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnPrint.DrawBGColor = False
         Me.btnPrint.DropDownContextMenuStrip = Nothing
@@ -159,7 +159,7 @@ Partial Class TTParticipantEditor
         Me.btnGroups.ButtonAlpha = 0
         Me.btnGroups.ButtonText = "Demographic"
         Me.btnGroups.CornerRadius = 5
-        Me.btnGroups.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Light
+        Me.btnGroups.DefaultImageColor = CYVIRO.Common.DefaultImageColor.White
         Me.btnGroups.DisplayMenuArrow = CYVIRO.Common.MenuArrow.Triangle
         Me.btnGroups.DrawBGColor = False
         Me.btnGroups.DropDownContextMenuStrip = Me.cmnuGroups
@@ -209,7 +209,7 @@ Partial Class TTParticipantEditor
         Me.btnColumns.ButtonAlpha = 0
         Me.btnColumns.ButtonText = "Column"
         Me.btnColumns.CornerRadius = 5
-        Me.btnColumns.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Light
+        Me.btnColumns.DefaultImageColor = CYVIRO.Common.DefaultImageColor.White
         Me.btnColumns.DisplayMenuArrow = CYVIRO.Common.MenuArrow.Triangle
         Me.btnColumns.DrawBGColor = False
         Me.btnColumns.DropDownContextMenuStrip = Me.cmnuColumns
@@ -265,7 +265,7 @@ Partial Class TTParticipantEditor
         Me.btnEdit.ButtonAlpha = 0
         Me.btnEdit.ButtonText = "Edit"
         Me.btnEdit.CornerRadius = 5
-        Me.btnEdit.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Light
+        Me.btnEdit.DefaultImageColor = CYVIRO.Common.DefaultImageColor.White
         Me.btnEdit.DisplayMenuArrow = CYVIRO.Common.MenuArrow.Triangle
         Me.btnEdit.DrawBGColor = False
         Me.btnEdit.DropDownContextMenuStrip = Me.cmnuEdit
@@ -337,7 +337,7 @@ Partial Class TTParticipantEditor
         Me.btnRows.ButtonAlpha = 0
         Me.btnRows.ButtonText = "Participant"
         Me.btnRows.CornerRadius = 5
-        Me.btnRows.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Light
+        Me.btnRows.DefaultImageColor = CYVIRO.Common.DefaultImageColor.White
         Me.btnRows.DisplayMenuArrow = CYVIRO.Common.MenuArrow.Triangle
         Me.btnRows.DrawBGColor = False
         Me.btnRows.DropDownContextMenuStrip = Me.cmnuRows
@@ -524,7 +524,7 @@ Partial Class TTParticipantEditor
         Me.btnOpen.ButtonAlpha = 255
         Me.btnOpen.ButtonText = "Cancel"
         Me.btnOpen.CornerRadius = 7
-        Me.btnOpen.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Light
+        Me.btnOpen.DefaultImageColor = CYVIRO.Common.DefaultImageColor.White
         Me.btnOpen.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnOpen.DrawBGColor = False
         Me.btnOpen.DropDownContextMenuStrip = Nothing
@@ -551,7 +551,7 @@ Partial Class TTParticipantEditor
         Me.btnSaveClose.ButtonAlpha = 255
         Me.btnSaveClose.ButtonText = "Save and Close"
         Me.btnSaveClose.CornerRadius = 7
-        Me.btnSaveClose.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Light
+        Me.btnSaveClose.DefaultImageColor = CYVIRO.Common.DefaultImageColor.White
         Me.btnSaveClose.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnSaveClose.DrawBGColor = False
         Me.btnSaveClose.DropDownContextMenuStrip = Nothing
@@ -577,7 +577,7 @@ Partial Class TTParticipantEditor
         Me.btnCancel.ButtonAlpha = 255
         Me.btnCancel.ButtonText = "Cancel"
         Me.btnCancel.CornerRadius = 7
-        Me.btnCancel.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Light
+        Me.btnCancel.DefaultImageColor = CYVIRO.Common.DefaultImageColor.White
         Me.btnCancel.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnCancel.DrawBGColor = False
         Me.btnCancel.DropDownContextMenuStrip = Nothing

@@ -156,6 +156,8 @@ Public Class frmFind
             ' leaves only the start cell selected by the next line.
             PLGridView.SelectionMode = DataGridViewSelectionMode.FullRowSelect
             PLGridView.SelectionMode = DataGridViewSelectionMode.CellSelect
+            ' Mono keeps the selection when the mode changes; it is cleared here as .NET does.
+            PLGridView.ClearSelection()
             PLGridView(iColumnStart, iRowStart).Selected = True
 
             For iRowCount = iRowStart To PLGridView.RowCount - 1
@@ -174,6 +176,7 @@ Public Class frmFind
                                 If PLGridView(iColCount, iRowCount).Value.ToString.ToUpper = sVal.ToString.ToUpper Then
                                     PLGridView.SelectionMode = DataGridViewSelectionMode.FullRowSelect
                                     PLGridView.SelectionMode = DataGridViewSelectionMode.CellSelect
+                                    PLGridView.ClearSelection()
                                     If Replace Then
                                         PLGridView(iColCount, iRowCount).Value = cboReplace.Text
                                     End If
@@ -200,6 +203,7 @@ Public Class frmFind
                                 If PLGridView(iColCount, iRowCount).Value.ToString.ToUpper = sVal.ToString.ToUpper Then
                                     PLGridView.SelectionMode = DataGridViewSelectionMode.FullRowSelect
                                     PLGridView.SelectionMode = DataGridViewSelectionMode.CellSelect
+                                    PLGridView.ClearSelection()
                                     If Replace Then
                                         PLGridView(iColCount, iRowCount).Value = cboReplace.Text
                                     End If
@@ -230,6 +234,7 @@ Public Class frmFind
                                     If PLGridView(iColCount, iRowCount).Value.ToString.ToUpper = sVal.ToString.ToUpper Then
                                         PLGridView.SelectionMode = DataGridViewSelectionMode.FullRowSelect
                                         PLGridView.SelectionMode = DataGridViewSelectionMode.CellSelect
+                                        PLGridView.ClearSelection()
                                         If Replace Then
                                             PLGridView(iColCount, iRowCount).Value = cboReplace.Text
                                         End If
@@ -252,6 +257,7 @@ Public Class frmFind
                                     If PLGridView(iColCount, iRowCount).Value.ToString.ToUpper = sVal.ToString.ToUpper Then
                                         PLGridView.SelectionMode = DataGridViewSelectionMode.FullRowSelect
                                         PLGridView.SelectionMode = DataGridViewSelectionMode.CellSelect
+                                        PLGridView.ClearSelection()
                                         If Replace Then
                                             PLGridView(iColCount, iRowCount).Value = cboReplace.Text
                                         End If
@@ -275,6 +281,7 @@ Public Class frmFind
             ' grid guarantees row 0 exists.
             PLGridView.SelectionMode = DataGridViewSelectionMode.FullRowSelect
             PLGridView.SelectionMode = DataGridViewSelectionMode.CellSelect
+            PLGridView.ClearSelection()
             PLGridView(0, 0).Selected = True
             For iRowCount = 0 To PLGridView.RowCount - 1
                 For iColCount = 0 To PLGridView.ColumnCount - 1
@@ -283,6 +290,7 @@ Public Class frmFind
                             If PLGridView(iColCount, iRowCount).Value.ToString.ToUpper = sVal.ToString.ToUpper Then
                                 PLGridView.SelectionMode = DataGridViewSelectionMode.FullRowSelect
                                 PLGridView.SelectionMode = DataGridViewSelectionMode.CellSelect
+                                PLGridView.ClearSelection()
                                 If Replace Then
                                     PLGridView(iColCount, iRowCount).Value = cboReplace.Text
                                 End If

@@ -44,7 +44,7 @@ Partial Class frmGroups
         Me.btnOK.ButtonAlpha = 255
         Me.btnOK.ButtonText = "OK"
         Me.btnOK.CornerRadius = 7
-        Me.btnOK.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Toolbar
+        Me.btnOK.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Black
         Me.btnOK.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnOK.DrawBGColor = False
         Me.btnOK.DropDownContextMenuStrip = Nothing
@@ -73,7 +73,7 @@ Partial Class frmGroups
         Me.btnCancel.ButtonAlpha = 255
         Me.btnCancel.ButtonText = "Cancel"
         Me.btnCancel.CornerRadius = 7
-        Me.btnCancel.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Toolbar
+        Me.btnCancel.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Black
         Me.btnCancel.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnCancel.DrawBGColor = False
         Me.btnCancel.DropDownContextMenuStrip = Nothing
@@ -149,7 +149,7 @@ Partial Class frmGroups
         Me.btnAdd.ButtonAlpha = 255
         Me.btnAdd.ButtonText = "Add"
         Me.btnAdd.CornerRadius = 7
-        Me.btnAdd.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Toolbar
+        Me.btnAdd.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Black
         Me.btnAdd.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnAdd.DrawBGColor = False
         Me.btnAdd.DropDownContextMenuStrip = Nothing
@@ -187,7 +187,7 @@ Partial Class frmGroups
         Me.btnRemove.ButtonAlpha = 255
         Me.btnRemove.ButtonText = "Remove"
         Me.btnRemove.CornerRadius = 7
-        Me.btnRemove.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Toolbar
+        Me.btnRemove.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Black
         Me.btnRemove.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnRemove.DrawBGColor = False
         Me.btnRemove.DropDownContextMenuStrip = Nothing

@@ -48,7 +48,7 @@ Partial Class frmHeaderName
         Me.btnCancel.ButtonAlpha = 255
         Me.btnCancel.ButtonText = "Cancel"
         Me.btnCancel.CornerRadius = 7
-        Me.btnCancel.DefaultImageColor = CYVIRO.Common.DefaultImageColor.DraleZaBlue
+        Me.btnCancel.DefaultImageColor = CYVIRO.Common.DefaultImageColor.ColorImage
         Me.btnCancel.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnCancel.DrawBGColor = False
         Me.btnCancel.DropDownContextMenuStrip = Nothing
@@ -76,7 +76,7 @@ Partial Class frmHeaderName
         Me.btnOK.ButtonAlpha = 255
         Me.btnOK.ButtonText = "OK"
         Me.btnOK.CornerRadius = 7
-        Me.btnOK.DefaultImageColor = CYVIRO.Common.DefaultImageColor.DraleZaBlue
+        Me.btnOK.DefaultImageColor = CYVIRO.Common.DefaultImageColor.ColorImage
         Me.btnOK.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnOK.DrawBGColor = False
         Me.btnOK.DropDownContextMenuStrip = Nothing

@@ -257,7 +257,7 @@ Partial Class frmImportDelimitedParticipantList
         Me.btnCancel.ButtonAlpha = 255
         Me.btnCancel.ButtonText = "Cancel"
         Me.btnCancel.CornerRadius = 7
-        Me.btnCancel.DefaultImageColor = CYVIRO.Common.DefaultImageColor.NotAssigned
+        Me.btnCancel.DefaultImageColor = CYVIRO.Common.DefaultImageColor.None
         Me.btnCancel.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnCancel.DrawBGColor = False
         Me.btnCancel.DropDownContextMenuStrip = Nothing
@@ -285,7 +285,7 @@ Partial Class frmImportDelimitedParticipantList
         Me.btnImport.ButtonAlpha = 255
         Me.btnImport.ButtonText = "Import"
         Me.btnImport.CornerRadius = 7
-        Me.btnImport.DefaultImageColor = CYVIRO.Common.DefaultImageColor.NotAssigned
+        Me.btnImport.DefaultImageColor = CYVIRO.Common.DefaultImageColor.None
         Me.btnImport.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
         Me.btnImport.DrawBGColor = False
         Me.btnImport.DropDownContextMenuStrip = Nothing

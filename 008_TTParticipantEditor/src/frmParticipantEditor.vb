@@ -73,7 +73,7 @@ Public Class frmParticipantEditor
     Public Sub StateChange(ByVal StateChange As CYVIRO.iTTPhoenixChild.eTTStateType) Implements iTTPhoenixChild.StateChange
 
     End Sub
-    Public Event StatusChange(ByVal sStatus As String) Implements iTTPhoenixChild.StatusChange
+    Public Event StatusChange(ByVal StateType As CYVIRO.iTTPhoenixChild.eTTStateType, ByVal StateText As String) Implements iTTPhoenixChild.StatusChange
 
     Private Sub TtParticipantEditor1_CloseMe() Handles oTTParticipantEditor.CloseMe
         Dim oTempPList As TTParticipantList
@@ -121,6 +121,6 @@ Public Class frmParticipantEditor
     End Sub
 
     Public Sub DisplayHelp() Implements CYVIRO.iTTPhoenixChild.DisplayHelp
-        SolveTor.frmHelp.DisplayHelp(SolveTor.frmHelp.eHelpType.ParticipantEditor)
+        SolveTor.frmHelp.DisplayHelp(SolveTor.frmHelp.eHelpType.ParticipantLists)
     End Sub
 End Class

@@ -8,6 +8,7 @@ Public Class LMSException
     ''' Callers compare on these numbers, so existing values must not be renumbered.
     ''' </summary>
     Public Enum Type
+        LMSSuccess = 0
         LMSNotFound = 1
         LMSInstitutionNotFound = 2
         LMSCoursesNotFound = 2

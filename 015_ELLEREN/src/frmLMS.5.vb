@@ -321,17 +321,17 @@ Partial Public Class frmLMS
 
                 'QUESTION TYPE
                 Select Case question.TPQuestionType
-                    Case eQuestionType.MC
+                    Case eQuestionType.SingleResponse
                         mcQuestion = question
                         If mcQuestion.MCBase.TrueFalse = False Then
                             sQuestionType = "SR" 'single answer multiple choice
                         Else
                             sQuestionType = "TF" 'true/false multiple choice
                         End If
-                    Case eQuestionType.NR
+                    Case eQuestionType.Numeric
                         nrQuestion = question
                         sQuestionType = "GR" 'numeric response
-                    Case eQuestionType.SA
+                    Case eQuestionType.ShortAnswer
                         saQuestion = question
                         sQuestionType = "GR" 'short answer
                 End Select
@@ -380,12 +380,12 @@ Partial Public Class frmLMS
 
                 Select Case question.TPQuestionType
 
-                    Case eQuestionType.MC
+                    Case eQuestionType.SingleResponse
                         Dim mcAnswer As TTAnswer = Nothing
                         Dim dCorrectValue As Double = 0
 
                         For j As Integer = 0 To mcQuestion.AnswerCount - 1
-                            mcAnswer = mcQuestion.Answers(j)
+                            mcAnswer = mcQuestion.MCBase.Answers(j)
 
                             If mcAnswer.IsCorrect Then
                                 ' A correct answer with zero points is sent as worth 1. Incorrect
@@ -403,7 +403,7 @@ Partial Public Class frmLMS
                             AppendNode(answerElement, "answerNumber", mcQuestion.GetBullet(mcAnswer))
                             Select Case mcQuestion.MCBase.BulletStyle
                                 ' Only these bullet styles count as numeric answer labels.
-                                Case eBulletStyle.Numeric, eBulletStyle.Numeric10, eBulletStyle.Numeric100, eBulletStyle.Binary
+                                Case eBulletStyle.Normal, eBulletStyle.Zero
                                     AppendNode(answerElement, "answerType", "numeric")
                                 Case Else
                                     AppendNode(answerElement, "answerType", "alphanumeric")
@@ -411,7 +411,7 @@ Partial Public Class frmLMS
                             AppendNode(answerElement, "correctValue", dCorrectValue)
                         Next
 
-                    Case eQuestionType.NR
+                    Case eQuestionType.Numeric
                         answerElement = AppendNode(answersElement, "answer")
                         ' IsValidPMQuestion has already ruled out range and decimal values, so
                         ' AcceptableValue is a single value.
@@ -419,7 +419,7 @@ Partial Public Class frmLMS
                         AppendNode(answerElement, "answerType", "numeric") 'only "numeric" or "alphanumeric" allowed
                         AppendNode(answerElement, "correctValue", DirectCast(nrQuestion, TTQuestion).ScoringInfo.Correct)
 
-                    Case eQuestionType.SA
+                    Case eQuestionType.ShortAnswer
 
                         answerElement = AppendNode(answersElement, "answer")
                         ' Keywords(0) exists and is numeric because IsValidPMQuestion requires
@@ -450,7 +450,7 @@ Partial Public Class frmLMS
                     End If
 
                     ' Responses are looked up by the participant's assigned device ID.
-                    response = question.Responses(participant.AssignedDeviceID)
+                    response = question.Base.Responses(participant.AssignedDeviceID)
 
                     If IsNothing(response) = False Then
                         responseElement = AppendNode(questionResponsesElement, "response")
@@ -502,13 +502,13 @@ Partial Public Class frmLMS
     Private Function IsValidPMQuestion(question As ITTQuestion) As Boolean
 
         Select Case question.TPQuestionType
-            Case eQuestionType.MC
+            Case eQuestionType.SingleResponse
                 Dim totalCorrect As Integer
 
                 Dim mcQuestion As ITTMultiChoiceQuestion = question
                 totalCorrect = 0
                 For j As Integer = 0 To mcQuestion.AnswerCount - 1
-                    If mcQuestion.Answers(j).IsCorrect Then
+                    If mcQuestion.MCBase.Answers(j).IsCorrect Then
                         totalCorrect += 1
                     End If
                 Next
@@ -517,12 +517,12 @@ Partial Public Class frmLMS
                 If totalCorrect <> 1 Then
                     Return False
                 End If
-            Case eQuestionType.NR
+            Case eQuestionType.Numeric
                 Dim nrQuestion As NumericResponseQuestion = question
-                If nrQuestion.NumericValueType = NumericResponseValueType.Range OrElse nrQuestion.NumericValueType = NumericResponseValueType.Decimal Then
+                If nrQuestion.NumericValueType = NumericResponseValueType.RangeOnly OrElse nrQuestion.AcceptableValue <> Fix(nrQuestion.AcceptableValue) Then
                     Return False
                 End If
-            Case eQuestionType.SA
+            Case eQuestionType.ShortAnswer
                 Dim saQuestion As ShortAnswerQuestion = question
                 'SA questions should have 1 numeric, acceptable answer
                 If (saQuestion.KeywordCount <> 1) OrElse (IsNumeric(saQuestion.Keywords(0)) = False) Then

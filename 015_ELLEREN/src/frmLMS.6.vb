@@ -279,7 +279,7 @@ Partial Public Class frmLMS
 
     Protected Sub AddResponse(ByVal question As ITTQuestion)
         Select Case question.TPQuestionType
-            Case eQuestionType.MultipleChoice, eQuestionType.TrueFalse, eQuestionType.Likert
+            Case eQuestionType.SingleResponse, eQuestionType.MultiResponse
                 ' The cast selects the ITTMultiChoiceQuestion overload. Short-answer questions
                 ' match a case that does nothing.
                 AddResponse(CType(question, ITTMultiChoiceQuestion))

@@ -28,13 +28,13 @@ Partial Public Class frmLMS
     Public WorkingPath As String
     Public RootDocumentsPath As String
     Private oSession As Lorvonia.TTSessionLibrary.TTSession
-    Private help As LMSHelper
-    Private XmlPars As LMSDescriptor.LMSXmlParser
+    Private help As New LMSHelper
+    Private XmlPars As New LMSDescriptor.LMSXmlParser
     Public CallFrom As String
     Public checkauthentication As Boolean
 
     '***********CODE REALTED TO NEW LMSService ADAPTER*******
-    Private objLMSMangerClass As LMSMangerClass
+    Private objLMSMangerClass As LMSMangerClass = LMSMangerClass.Instance()
     Private objILMSService As LMSServiceAdapter.ILMSServiceAdapter
     '*******************************************************
 
@@ -63,7 +63,7 @@ Partial Public Class frmLMS
     ''' D2L sign-in state is kept in fields, so it lasts as long as this dialog instance and is
     ''' lost when the form is disposed.
     ''' </summary>
-    Private factory As D2LAppContextFactory
+    Private factory As New D2LAppContextFactory
 
     Private appContext As ID2LAppContext
     Private d2l_userid As String
@@ -74,7 +74,8 @@ Partial Public Class frmLMS
 #End Region
     Private _CurrentLMS As String
 
-    Private kFenraRiaDescription As String
+    ''' <summary>The Description of the Performance Matters entry in lms_properties.xml.</summary>
+    Private kFenraRiaDescription As String = "Performance Matters"
 
 #Region "Control Initialization"
 

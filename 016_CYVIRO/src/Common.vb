@@ -39,6 +39,7 @@ Public Module Common
         None = 0
         Left = 1
         Right = 2
+        Triangle = 3
     End Enum
 
 End Module

@@ -244,7 +244,7 @@ Namespace Helper
             Dim xmlPath As String
             Try
                 If Not Directory.Exists(PhoenixFilesPath) Then
-                    Directory.CreateDirectory(WorkingPath)
+                    Directory.CreateDirectory(PhoenixFilesPath)
                 End If
                 xmlPath = Convert.ToString(PhoenixFilesPath) + FileName
 
@@ -269,7 +269,7 @@ Namespace Helper
                     ' it with the LMS login error.
                     Throw New Exception
                 End If
-                xmlPath = Convert.ToString(CurrentDirectory) + "\lms_properties.xml"
+                xmlPath = Path.Combine(CurrentDirectory, "lms_properties.xml")
 
 
             Catch ex As Exception
@@ -311,12 +311,14 @@ Namespace Helper
         ''' <summary>
         ''' The type name must be a Form in the entry assembly with a public parameterless
         ''' constructor, and the named method is called with no arguments. Only exceptions thrown
-        ''' inside that method are caught and shown. An unknown type or method name raises to the
-        ''' caller.
+        ''' inside that method are caught and shown. A type the entry assembly doesn't hold is skipped
+        ''' (Nothing is returned); an unknown method name raises to the caller.
         ''' </summary>
         Public Function CreateAssemblyObject(ByVal ObjectName As String, ByVal MethodName As String) As Object
             Dim objAssemblyFile As Assembly = System.Reflection.Assembly.GetEntryAssembly()
             Dim objObjectType As Type = objAssemblyFile.GetType(ObjectName.Trim)
+            ' A program without that form has nothing to refresh.
+            If objObjectType Is Nothing Then Return Nothing
             Dim objObjectTypeInstance As Object = Nothing
             Dim objForm As Form
 
@@ -339,6 +341,8 @@ Namespace Helper
         Public Function CreatePrarameterisedAssemblyObject(ByVal ObjectName As String, ByVal MethodName As String, ByVal Parameters As Object) As Object
             Dim objAssemblyFile As Assembly = System.Reflection.Assembly.GetEntryAssembly()
             Dim objObjectType As Type = objAssemblyFile.GetType(ObjectName.Trim)
+            ' A program without that form has nothing to refresh.
+            If objObjectType Is Nothing Then Return Nothing
             Dim objObjectTypeInstance As Object = Nothing
             Dim objForm As Form
 

@@ -90,7 +90,7 @@ Namespace LMSDescriptor
 
                 ' Check for <LMS_Settings> - end of TP_LMS element
                 If Not (String.IsNullOrEmpty(objLMSDescriptor.LmsName)) Then
-                    If Lorvonia.Repository.Repository.FIPSEnabled Then
+                    If Global.Lorvonia.Repository.Repository.FIPSEnabled Then
                         If objLMSDescriptor.FIPSCompliant Then
                             objList.Add(objLMSDescriptor)
                         End If

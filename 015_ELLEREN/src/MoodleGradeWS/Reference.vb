@@ -678,4 +678,20 @@ Namespace MoodleGradeWS
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.1")>  _
     Public Delegate Sub overrideIndividualScoreCompletedEventHandler(ByVal sender As Object, ByVal e As overrideIndividualScoreCompletedEventArgs)
 
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.1")>  _
+    Public Delegate Sub postIndividualScoreCompletedEventHandler(ByVal sender As Object, ByVal e As postIndividualScoreCompletedEventArgs)
+
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.1")>  _
+    Public Delegate Sub postIndividualScoreByDtoCompletedEventHandler(ByVal sender As Object, ByVal e As postIndividualScoreByDtoCompletedEventArgs)
+
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.1")>  _
+    Public Delegate Sub postScoresCompletedEventHandler(ByVal sender As Object, ByVal e As postScoresCompletedEventArgs)
+
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.1")>  _
+    Public Delegate Sub postScoresOverrideAllCompletedEventHandler(ByVal sender As Object, ByVal e As postScoresOverrideAllCompletedEventArgs)
+
 End Namespace

@@ -135,8 +135,8 @@ Namespace LMS.Services.Angel
                     Dim key As String
                     Dim value As String
                     For Each element In objXMLnodelist
-                        key = element.Attributes.Item("instituteid").Value
-                        value = element.Attributes.Item("institutename").Value
+                        key = element.Attributes("instituteid").Value
+                        value = element.Attributes("institutename").Value
                         Dim inst As New LMS.API.LMSInstitution(key, value)
                         institutions.Add(inst)
                     Next
@@ -190,8 +190,8 @@ Namespace LMS.Services.Angel
                         ' Courses are keyed as COURSE_ID and LESSON_ID joined by "¶", so "123" and
                         ' "45" give "123¶45". getParticipantList splits this key again, so the
                         ' separator must stay the same in both places.
-                        key = element.Attributes.Item("COURSE_ID").Value + "¶" + element.Attributes.Item("LESSON_ID").Value
-                        value = element.Attributes.Item("LESSON_TITLE").Value
+                        key = element.Attributes("COURSE_ID").Value + "¶" + element.Attributes("LESSON_ID").Value
+                        value = element.Attributes("LESSON_TITLE").Value
 
                         Dim crs As New LMS.API.LMSCourse(key, value)
                         Courses.Add(crs)
@@ -265,15 +265,15 @@ Namespace LMS.Services.Angel
             Dim rights As String
 
             For Each element In objXMLnodelist
-                role = element.Attributes.Item("Role").Value
-                rights = element.Attributes.Item("Rights").Value
+                role = element.Attributes("Role").Value
+                rights = element.Attributes("Rights").Value
                 ' Only entries whose Rights attribute is exactly "2" become participants. All
                 ' other rights values are left out of the list.
                 If rights = "2" Then
-                    firstname = element.Attributes.Item("FirstName").Value
-                    lastname = element.Attributes.Item("LastName").Value
-                    deviceId = element.Attributes.Item("deviceId").Value
-                    uniqueid = element.Attributes.Item("UserId").Value
+                    firstname = element.Attributes("FirstName").Value
+                    lastname = element.Attributes("LastName").Value
+                    deviceId = element.Attributes("deviceId").Value
+                    uniqueid = element.Attributes("UserId").Value
                     part = participantlist.AddParticipant
                     part.FirstName = firstname
                     part.LastName = lastname
@@ -314,7 +314,7 @@ Namespace LMS.Services.Angel
         Public Function SaveIntoRepository(ByVal objPartList As Lorvonia.TTSessionLibrary.TTParticipantList) As Object
             Try
                 Dim obj As New TTCourse
-                obj = Lorvonia.Repository.Repository.CreateCourse(objPartList, False)
+                obj = Global.Lorvonia.Repository.Repository.CreateCourse(objPartList, False)
                 ' The same LMSSource value is passed for both LMS info arguments.
                 obj.UpdateLMSInfo(objPartList.LMSSource, objPartList.LMSSource)
                 obj.SaveFile()

@@ -328,7 +328,7 @@ Public Class BlackboardServiceAdapter
         Dim ok As Boolean
         Try
             Dim ttcourse As TTCourse = New TTCourse()
-            ttcourse = Lorvonia.Repository.Repository.CreateCourse(objPartList, False)
+            ttcourse = Global.Lorvonia.Repository.Repository.CreateCourse(objPartList, False)
             ' The LMS course ID is passed for both LMS fields.
             ttcourse.UpdateLMSInfo(objPartList.LMSSource, objPartList.LMSSource)
             ttcourse.SaveFile()

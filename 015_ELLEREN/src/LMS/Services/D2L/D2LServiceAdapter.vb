@@ -274,7 +274,7 @@ Public Class D2LServiceAdapter
     Public Function SaveIntoRepository(ByVal objPartList As TTParticipantList) As Object
         Try
             Dim ttcourse As New Lorvonia.Repository.TTCourse
-            ttcourse = Lorvonia.Repository.Repository.CreateCourse(objPartList, False)
+            ttcourse = Global.Lorvonia.Repository.Repository.CreateCourse(objPartList, False)
 
             ttcourse.UpdateLMSInfo(objPartList.LMSSource, objPartList.LMSSource)
             ttcourse.SaveFile()

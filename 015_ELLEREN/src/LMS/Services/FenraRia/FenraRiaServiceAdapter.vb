@@ -437,6 +437,14 @@ Namespace LMS.Services.FenraRia
         ''' value.
         ''' </summary>
         Public Const kFenraRiaId As String = "Performance Matters ID"
+
+        ''' <summary>
+        ''' Name of the roster's key column. Participants store the Performance Matters id under this
+        ''' header (SetHeader) and the export reads it back by the same name, so it keeps its name.
+        ''' </summary>
+        Private Shared Function MakePrimary(ByVal headerName As String) As String
+            Return headerName
+        End Function
         Private Const PMNAME As String = "Performance Matters"
 
     End Class

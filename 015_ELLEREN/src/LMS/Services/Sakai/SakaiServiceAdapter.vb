@@ -196,7 +196,7 @@ Namespace LMS.Services.Sakai
     Function SaveIntoRepository(ByVal objPartList As Lorvonia.TTSessionLibrary.TTParticipantList) As Object
       Try
         Dim courseObject As New TTCourse
-        courseObject = Lorvonia.Repository.Repository.CreateCourse(objPartList, False)
+        courseObject = Global.Lorvonia.Repository.Repository.CreateCourse(objPartList, False)
         courseObject.UpdateLMSInfo(objPartList.LMSSource, objPartList.LMSSource)
         courseObject.SaveFile()
         Return True
