@@ -514,10 +514,11 @@ Partial Public Class frmLMS
             sp = ServicePointManager.FindServicePoint(New Uri(strURL))
             'Settings for that perticular Servicepoint.
             sp.ConnectionLimit = 1
-            ' A lease timeout of 0 closes the connection after each request, and MaxIdleTime 0
-            ' drops idle connections. The last assignment leaves ConnectionLimit at 10.
+            ' A lease timeout of 0 closes the connection after each request, and a MaxIdleTime of
+            ' 1 ms drops idle connections (0 sets Mono's connection scheduler spinning). The last
+            ' assignment leaves ConnectionLimit at 10.
             sp.ConnectionLeaseTimeout = 0
-            sp.MaxIdleTime = 0
+            sp.MaxIdleTime = 1
             sp.ConnectionLimit = 10
 
             If response.StatusDescription = "OK" Then

@@ -219,11 +219,11 @@ Public Class WRT_ServiceAdapter
         End If
 
         ' The last assignment wins, so the limit is 10. A lease timeout of 0 closes each
-        ' connection after its request, and a MaxIdleTime of 0 keeps no idle connections.
+        ' connection after its request, and a MaxIdleTime of 1 ms keeps no idle connections.
         Dim sp As ServicePoint = ServicePointManager.FindServicePoint(New Uri(WRTService.Url))
         sp.ConnectionLimit = 1
         sp.ConnectionLeaseTimeout = 0
-        sp.MaxIdleTime = 0
+        sp.MaxIdleTime = 1 ' 0 sets Mono's connection scheduler spinning
         sp.ConnectionLimit = 10
         Return WRTService
     End Function
