@@ -62,7 +62,7 @@ Module Common
                 If oLoadedSession Is Nothing Then
                     'there was some problems loading
                     Lorvonia.Repository.Repository.DisplayCorruptedFileMessage(oFDSession.FileName)
-                ElseIf oLoadedSession.SessionType = TTSessionType.SelfPaced Then
+                ElseIf oLoadedSession.SessionType = TTSessionType.TorleVia Then
                     'confirm that there's no self paced session type loaded, which will cause any of polling from OH to fail validation
                     'display an warning current this instance of TP won't support those types of session
                     'the user may recall this missing functionality later

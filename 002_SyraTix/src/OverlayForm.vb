@@ -311,8 +311,8 @@ Public Class OverlayForm
             e.Graphics.FillRectangle(Brushes.DarkGray, Me.Width - 12, 0, 10, 10)
             e.Graphics.FillRectangle(Brushes.DarkGray, Me.Width - 12, Me.Height - 12, 10, 10)
 
-            e.Graphics.FillRectangle(Brushes.DarkGray, Me.Width / 2 - 5, 0, 10, 10)
-            e.Graphics.FillRectangle(Brushes.DarkGray, Me.Width / 2 - 5, Me.Height - 12, 10, 10)
+            e.Graphics.FillRectangle(Brushes.DarkGray, CInt(Me.Width / 2 - 5), 0, 10, 10)
+            e.Graphics.FillRectangle(Brushes.DarkGray, CInt(Me.Width / 2 - 5), Me.Height - 12, 10, 10)
         End If
 
         e.Graphics.DrawString(Me.Message, TestFont, Brushes.Black, CInt(Me.Width / 2 - 5), 10, oSF)

@@ -107,19 +107,19 @@ Partial Friend Module ResponseDevices
                                                ByVal Message As String) Handles m_oResponseSource.ErrorMessage
         Select Case ErrorCode
 
-            Case Lorvonia.TTResponseSources.TTResponseSourceCodes.RWRegistrationError
+            Case Lorvonia.TTResponseSources.TTResponseSourceCodes.LoginInvalid
                 If Not ControlModule.m_oSession Is Nothing Then
                     ControlModule.m_oSession.AddEvent(Message, Now())
                 End If
-            Case Lorvonia.TTResponseSources.TTResponseSourceCodes.RWAnywherePermissionError
+            Case Lorvonia.TTResponseSources.TTResponseSourceCodes.AccountDisabled
                 If Not ControlModule.m_oSession Is Nothing Then
                     ControlModule.m_oSession.AddEvent(Message, Now())
                 End If
-            Case Lorvonia.TTResponseSources.TTResponseSourceCodes.RWLicenseNotFound
+            Case Lorvonia.TTResponseSources.TTResponseSourceCodes.AccountNotLicensed
                 If Not ControlModule.m_oSession Is Nothing Then
                     ControlModule.m_oSession.AddEvent(Message, Now())
                 End If
-            Case Lorvonia.TTResponseSources.TTResponseSourceCodes.RWLicenseExpired
+            Case Lorvonia.TTResponseSources.TTResponseSourceCodes.EventUnlicensed
                 If Not ControlModule.m_oSession Is Nothing Then
                     ControlModule.m_oSession.AddEvent(Message, Now())
                 End If
@@ -181,7 +181,7 @@ Partial Friend Module ResponseDevices
 
         DeviceID = NewDeviceID(DeviceID)
 
-        If m_oResponseSource.PollingMode = TTResponseSource.TPPollingMode.None Then Exit Sub
+        If m_oResponseSource.PollingMode = TTResponseSource.TPPollingMode.Closed Then Exit Sub
 
         If Not oPollingObject Is Nothing Then
             oPollingObject.Response(Source, DeviceID, Response)
@@ -365,22 +365,22 @@ Partial Friend Module ResponseDevices
 
             Case Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.None
                 Exit Select
-            Case Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.btnCharts
+            Case Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.ShowHideChartWindow
                 ControlModule.m_ofrmMain.ToggleChart(Not ControlModule.m_ofrmMain.b_ShowCharts)
 
-            Case Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.btnCountDownTimer
+            Case Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.ShowPausePlayCountdown
                 ToggleCountdownTimer()
 
-            Case Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.btnResponseGrid
+            Case Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.ShowHideResponseGrid
                 ControlModule.m_ofrmMain.btnResponseGrid.PerformClick()
 
-            Case Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.btnPresentationWin
+            Case Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.ShowHidePresentationWindow
                 ControlModule.m_ofrmMain.btnPresentation.PerformClick()
 
-            Case Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.btnMasking
+            Case Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.MarkQuestionAnon
                 ControlModule.m_ofrmMain.mnuAnonymousQuestion.PerformClick()
 
-            Case Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.btnConnInfo
+            Case Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.ShowHideConnInfo
                 ControlModule.m_ofrmMain.btnConnInfo.PerformClick()
 
             Case Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.MarkCorrectAnswer
@@ -398,28 +398,28 @@ Partial Friend Module ResponseDevices
         ' check if question is multichoice
         If Not IsPolling AndAlso Not ControlModule.oResultsForm Is Nothing AndAlso ControlModule.oResultsForm.Visible Then
             If Not ControlModule.m_oSession.CurrentQuestion Is Nothing Then
-                If ControlModule.m_oSession.CurrentQuestion.TPQuestionType = eQuestionType.MultipleChoice Or _
+                If ControlModule.m_oSession.CurrentQuestion.TPQuestionType = eQuestionType.SingleResponse Or _
                                 ControlModule.m_oSession.CurrentQuestion.TPQuestionType = eQuestionType.TrueFalse Then
                     Dim o As TTSessionLibrary.MultiChoiceQuestion = DirectCast(ControlModule.m_oSession.CurrentQuestion, MultiChoiceQuestion)
                     If o.Team Or o.GroupAssignment Then Return
                     If Not ControlModule.oResultsForm.EditMode Then ControlModule.oResultsForm.ToggleEditMode()
 
                     Dim i As Integer
-                    If iCorrectButtonPressCount < ControlModule.m_oSession.CurrentQuestion.AnswerCount Then
-                        For i = 0 To ControlModule.m_oSession.CurrentQuestion.AnswerCount - 1
+                    If iCorrectButtonPressCount < o.AnswerCount Then
+                        For i = 0 To o.AnswerCount - 1
                             If i = iCorrectButtonPressCount Then
-                                ControlModule.m_oSession.CurrentQuestion.Answers(i).ValueType = eValueType.vtCorrect
+                                o.Answers(i).ValueType = eValueType.Correct
                             Else
-                                ControlModule.m_oSession.CurrentQuestion.Answers(i).ValueType = eValueType.vtIncorrect
+                                o.Answers(i).ValueType = eValueType.Incorrect
                             End If
                         Next
                         iCorrectButtonPressCount += 1
                         If ControlModule.oResultsForm.EditMode Then
                             ControlModule.oResultsForm.UpdateData(ControlModule.m_oSession.CurrentQuestion, Nothing, True)
                         End If
-                    ElseIf iCorrectButtonPressCount = ControlModule.m_oSession.CurrentQuestion.AnswerCount Then
-                        For i = 0 To ControlModule.m_oSession.CurrentQuestion.AnswerCount - 1
-                            ControlModule.m_oSession.CurrentQuestion.Answers(i).ValueType = eValueType.vtUnspecified
+                    ElseIf iCorrectButtonPressCount = o.AnswerCount Then
+                        For i = 0 To o.AnswerCount - 1
+                            o.Answers(i).ValueType = eValueType.NoValue
                         Next
                         iCorrectButtonPressCount = 0
                         If ControlModule.oResultsForm.EditMode Then
@@ -430,6 +430,18 @@ Partial Friend Module ResponseDevices
                     End If
                 End If
             End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The presenter card's countdown button: opens the countdown when none is shown, otherwise
+    ''' pauses or resumes it.
+    ''' </summary>
+    Private Sub ToggleCountdownTimer()
+        If ControlModule.m_ofrmCountdown Is Nothing OrElse ControlModule.m_ofrmCountdown.IsDisposed Then
+            ControlModule.m_ofrmMain.ToggleCountdown(False)
+        Else
+            ControlModule.m_ofrmCountdown.ToggleTimer()
         End If
     End Sub
 
@@ -583,7 +595,7 @@ Partial Friend Module ResponseDevices
             ControlModule.m_oSession.CurrentQuestion.ScoringInfo.Correct = ControlModule.g_oSettings.DefaultCorrectPointValue
             ControlModule.m_oSession.CurrentQuestion.ScoringInfo.Incorrect = ControlModule.g_oSettings.DefaultIncorrectPointValue
 
-            If ControlModule.m_oSession.CurrentQuestion.BaseQuestionType = eQuestionType.MultipleChoice Or _
+            If ControlModule.m_oSession.CurrentQuestion.BaseQuestionType = eQuestionType.SingleResponse Or _
                     ControlModule.m_oSession.CurrentQuestion.BaseQuestionType = eQuestionType.TrueFalse Then
 
                 Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion
@@ -624,42 +636,42 @@ Partial Friend Module ResponseDevices
 
         Select Case ControlModule.m_oSession.CurrentQuestion.TPQuestionType
             Case eQuestionType.ShortAnswer
-                m_eMode = TTResponseSource.TPPollingMode.ppmEssay
+                m_eMode = TTResponseSource.TPPollingMode.Essay
                 ControlModule.m_ofrmMain.ToggleChart(False)
                 ControlModule.m_ofrmMain.btnCharts.Enabled = False
-            Case eQuestionType.NumericResponse
-                m_eMode = TTResponseSource.TPPollingMode.ppmNR
+            Case eQuestionType.Numeric
+                m_eMode = TTResponseSource.TPPollingMode.Numeric
                 ControlModule.m_ofrmMain.ToggleChart(False)
                 ControlModule.m_ofrmMain.btnCharts.Enabled = False
-            Case eQuestionType.MultipleChoice
-                m_eMode = TTResponseSource.TPPollingMode.ppmSingleChoice
+            Case eQuestionType.SingleResponse
+                m_eMode = TTResponseSource.TPPollingMode.SingleResponse
                 Dim i As Integer = 0
-                ReDim sAnswerText(ControlModule.m_oSession.CurrentQuestion.AnswerCount - 1)
-                For Each oAnswer As TTAnswer In ControlModule.m_oSession.CurrentQuestion.Answers
+                ReDim sAnswerText(DirectCast(ControlModule.m_oSession.CurrentQuestion, MultiChoiceQuestion).AnswerCount - 1)
+                For Each oAnswer As TTAnswer In DirectCast(ControlModule.m_oSession.CurrentQuestion, MultiChoiceQuestion).Answers
                     sAnswerText(i) = oAnswer.Text
                     i += 1
                 Next
             Case eQuestionType.TrueFalse, eQuestionType.Matching
-                m_eMode = TTResponseSource.TPPollingMode.ppmMultiChoice
+                m_eMode = TTResponseSource.TPPollingMode.MultiResponse
                 Dim i As Integer = 0
-                ReDim sAnswerText(ControlModule.m_oSession.CurrentQuestion.AnswerCount - 1)
-                For Each oAnswer As TTAnswer In ControlModule.m_oSession.CurrentQuestion.Answers
+                ReDim sAnswerText(DirectCast(ControlModule.m_oSession.CurrentQuestion, MultiChoiceQuestion).AnswerCount - 1)
+                For Each oAnswer As TTAnswer In DirectCast(ControlModule.m_oSession.CurrentQuestion, MultiChoiceQuestion).Answers
                     sAnswerText(i) = oAnswer.Text
                     i += 1
                 Next
             Case eQuestionType.Essay
-                m_eMode = TTResponseSource.TPPollingMode.ppmEssay
+                m_eMode = TTResponseSource.TPPollingMode.Essay
                 ControlModule.m_ofrmMain.ToggleChart(False)
                 ControlModule.m_ofrmMain.btnCharts.Enabled = False
-            Case eQuestionType.SurveyMtoM
-                If ControlModule.m_oSession.CurrentQuestion.ResponseLimit > 1 Then
-                    m_eMode = TTResponseSource.TPPollingMode.ppmMultiChoice
+            Case eQuestionType.MultiResponse
+                If DirectCast(ControlModule.m_oSession.CurrentQuestion, MultiChoiceQuestion).ResponseLimit > 1 Then
+                    m_eMode = TTResponseSource.TPPollingMode.MultiResponse
                 Else
-                    m_eMode = TTResponseSource.TPPollingMode.ppmSingleChoice
+                    m_eMode = TTResponseSource.TPPollingMode.SingleResponse
                 End If
                 Dim i As Integer = 0
-                ReDim sAnswerText(ControlModule.m_oSession.CurrentQuestion.AnswerCount - 1)
-                For Each oAnswer As TTAnswer In ControlModule.m_oSession.CurrentQuestion.Answers
+                ReDim sAnswerText(DirectCast(ControlModule.m_oSession.CurrentQuestion, MultiChoiceQuestion).AnswerCount - 1)
+                For Each oAnswer As TTAnswer In DirectCast(ControlModule.m_oSession.CurrentQuestion, MultiChoiceQuestion).Answers
                     sAnswerText(i) = oAnswer.Text
                     i += 1
                 Next
@@ -676,7 +688,12 @@ Partial Friend Module ResponseDevices
 
         If ControlModule.m_ofrmMain.mnuAnonymousQuestion.Checked Then OverlayForm.ShowOverlay(My.Resources.Main.plwiz_Anon)
 
-        m_oResponseSource.StartPolling(m_eMode, ControlModule.m_oSession.CurrentQuestion.Text, sAnswerText, ControlModule.m_oSession.CurrentQuestion.BulletStyle(), ControlModule.m_oSession.CurrentQuestion.ResponseLimit, ControlModule.m_oSession.CurrentQuestion.AllowDuplicates)
+        Dim oMCQuestion As MultiChoiceQuestion = TryCast(ControlModule.m_oSession.CurrentQuestion, MultiChoiceQuestion)
+        If oMCQuestion Is Nothing Then
+            m_oResponseSource.StartPolling(m_eMode, ControlModule.m_oSession.CurrentQuestion.Text, sAnswerText)
+        Else
+            m_oResponseSource.StartPolling(m_eMode, oMCQuestion.Text, sAnswerText, oMCQuestion.BulletStyle(), oMCQuestion.ResponseLimit, oMCQuestion.AllowDuplicates)
+        End If
 
         If Not m_oResponseSource.PollTest Then
             SendRPQnA()
@@ -747,8 +764,10 @@ Partial Friend Module ResponseDevices
                 If m_bOnTheFlyTeamSlide Then
                     Dim i As Integer
                     With CType(ControlModule.m_oSession.CurrentQuestion, Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
-                        For i = ControlModule.m_oSession.CurrentQuestion.AnswerCount - 1 To .HighestResponse + 1 Step -1
-                            ControlModule.m_oSession.CurrentQuestion.RemoveAnswer(i)
+                        ' HighestResponse is that of the last results taken, so they are taken now.
+                        .GetResults()
+                        For i = .AnswerCount - 1 To .HighestResponse + 1 Step -1
+                            .RemoveAnswer(i)
                         Next
                     End With
                 End If
@@ -801,6 +820,8 @@ Partial Friend Module ResponseDevices
 
     Public Sub Initialize(ByVal oRS As Lorvonia.TTResponseSources.TTResponseSource)
 
+        oValidDevices = New Dictionary(Of String, String)
+        oGaveFeedbackList = New SortedList(Of String, Int32)
         m_oResponseSource = oRS
         m_oResponseSource.RIDeviceStart()
 
@@ -1014,7 +1035,7 @@ Partial Friend Module ResponseDevices
         End If
 
         bUseDefaultQuestion = True
-        ControlModule.m_oSession.AddQuestion(eQuestionType.NumericResponse)
+        ControlModule.m_oSession.AddQuestion(eQuestionType.Numeric)
         ControlModule.m_oSession.CurrentQuestion.Anonymous = ControlModule.m_ofrmMain.mnuAnonymousQuestion.Checked
         ControlModule.m_oSession.CurrentQuestion.UseCorrectAnswerIndicator = True
         ControlModule.m_oSession.CurrentQuestion.Text = Common.DisplayString(My.Resources.Main.DefQuestText, ControlModule.m_oSession.QuestionCount)
@@ -1032,7 +1053,7 @@ Partial Friend Module ResponseDevices
         End If
 
         Dim oQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion
-        oQ = DirectCast(ControlModule.m_oSession.AddQuestion(eQuestionType.MultipleChoice), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        oQ = DirectCast(ControlModule.m_oSession.AddQuestion(eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
 
         oQ.Anonymous = ControlModule.m_ofrmMain.mnuAnonymousQuestion.Checked
 
@@ -1051,7 +1072,7 @@ Partial Friend Module ResponseDevices
 
         Dim i As Integer
         For i = 0 To AnswerCount - 1
-            oQ.AddAnswer(Common.DisplayString(My.Resources.Main.DefAnswerText, oQ.GetBullet(i)), Lorvonia.TTSessionLibrary.eValueType.vtUnspecified)
+            oQ.AddAnswer(Common.DisplayString(My.Resources.Main.DefAnswerText, oQ.GetBullet(i)), Lorvonia.TTSessionLibrary.eValueType.NoValue)
         Next
         ApplyQuickPollHTMLFont()
         StartPolling()
@@ -1065,9 +1086,9 @@ Partial Friend Module ResponseDevices
 
         oQ.HTML = "<SPAN style='FONT-FAMILY: " & ControlModule.g_oSettings.QuickPollFontFamily & "; FONT-SIZE: " & ControlModule.g_oSettings.QuickPollFontSize & "px;'>" & ControlModule.m_oSession.CurrentQuestion.Text & "</SPAN>"
 
-        If ControlModule.m_oSession.CurrentQuestion.TPQuestionType = eQuestionType.MultipleChoice OrElse _
+        If ControlModule.m_oSession.CurrentQuestion.TPQuestionType = eQuestionType.SingleResponse OrElse _
                 ControlModule.m_oSession.CurrentQuestion.TPQuestionType = eQuestionType.TrueFalse OrElse _
-                ControlModule.m_oSession.CurrentQuestion.TPQuestionType = eQuestionType.SurveyMtoM Then
+                ControlModule.m_oSession.CurrentQuestion.TPQuestionType = eQuestionType.MultiResponse Then
             Dim oQM As TTSessionLibrary.MultiChoiceQuestion = DirectCast(ControlModule.m_oSession.CurrentQuestion, MultiChoiceQuestion)
             For Each oA In oQM.Answers
                 oA.HTML = "<SPAN style='FONT-FAMILY: " & ControlModule.g_oSettings.QuickPollFontFamily & "; FONT-SIZE: " & ControlModule.g_oSettings.QuickPollFontSize & "px;'>" & oA.Text & "</SPAN>"
@@ -1089,13 +1110,13 @@ Partial Friend Module ResponseDevices
         If Not IsSessionReady() Then Exit Sub
 
         Dim oQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion
-        oQ = DirectCast(ControlModule.m_oSession.AddQuestion(eQuestionType.MultipleChoice), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        oQ = DirectCast(ControlModule.m_oSession.AddQuestion(eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
         oQ.FirstResponseOnly = ControlModule.g_oSettings.AcceptFirstResponseOnly
         ControlModule.m_oSession.CurrentQuestion.GroupAssignment = True
         ControlModule.m_oSession.CurrentQuestion.Text = My.Resources.Main.PleaseSelectGroup
 
         For i As Integer = 1 To 10
-            oQ.AddAnswer(Common.DisplayString(My.Resources.Main.GroupSpaceNumber, i), Lorvonia.TTSessionLibrary.eValueType.vtUnspecified)
+            oQ.AddAnswer(Common.DisplayString(My.Resources.Main.GroupSpaceNumber, i), Lorvonia.TTSessionLibrary.eValueType.NoValue)
         Next
         ApplyQuickPollHTMLFont()
         StartPolling()
@@ -1108,13 +1129,13 @@ Partial Friend Module ResponseDevices
         If Not IsSessionReady() Then Exit Sub
 
         Dim oQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion
-        oQ = DirectCast(ControlModule.m_oSession.AddQuestion(eQuestionType.MultipleChoice), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        oQ = DirectCast(ControlModule.m_oSession.AddQuestion(eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
         ControlModule.m_oSession.CurrentQuestion.GroupAssignment = True
         ControlModule.m_oSession.CurrentQuestion.Team = True
         ControlModule.m_oSession.CurrentQuestion.Text = My.Resources.Main.PleaseSelectTeam
 
         For i As Integer = 1 To 10
-            oQ.AddAnswer(Common.DisplayString(My.Resources.Main.TeamSpaceNumber, i), Lorvonia.TTSessionLibrary.eValueType.vtUnspecified)
+            oQ.AddAnswer(Common.DisplayString(My.Resources.Main.TeamSpaceNumber, i), Lorvonia.TTSessionLibrary.eValueType.NoValue)
         Next
         ApplyQuickPollHTMLFont()
         StartPolling()
@@ -1130,7 +1151,7 @@ Partial Friend Module ResponseDevices
 
         Dim i As Integer
         Dim oQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion
-        oQ = DirectCast(ControlModule.m_oSession.AddQuestion(eQuestionType.MultipleChoice), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        oQ = DirectCast(ControlModule.m_oSession.AddQuestion(eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
         oQ.Anonymous = ControlModule.m_ofrmMain.mnuAnonymousQuestion.Checked
 
         If ControlModule.g_oSettings.QuickPollMultipleResponses Then
@@ -1145,7 +1166,7 @@ Partial Friend Module ResponseDevices
         ControlModule.m_oSession.CurrentQuestion.Text = QuestionTitle
 
         For i = 0 To Answers.Length - 1
-            oQ.AddAnswer(Answers(i), Lorvonia.TTSessionLibrary.eValueType.vtUnspecified)
+            oQ.AddAnswer(Answers(i), Lorvonia.TTSessionLibrary.eValueType.NoValue)
         Next
         ApplyQuickPollHTMLFont()
         StartPolling()
@@ -1195,17 +1216,19 @@ Partial Friend Module ResponseDevices
     End Sub
 
     Public Sub StartPolling(ByVal oPollObject As SolveTor.TTPollingObject)
-        Dim m_eMode As TTResponseSource.TPPollingMode = TTResponseSource.TPPollingMode.ppmSingleChoice
+        Dim m_eMode As TTResponseSource.TPPollingMode = TTResponseSource.TPPollingMode.SingleResponse
         Dim sAnswerText(0) As String
 
         If ControlModule.g_oSettings.DefaultNumericBulletFormat Then
-            m_oResponseSource.StartPolling(m_eMode, oPollObject.Title, Nothing, eBulletStyle.Alphabetic_Upper_Case, 1, False)
+            m_oResponseSource.StartPolling(m_eMode, oPollObject.Title, Nothing, eBulletStyle.UpperAlpha, 1, False)
         Else
-            m_oResponseSource.StartPolling(m_eMode, oPollObject.Title, Nothing, eBulletStyle.Alphabetic_Lower_Case, 1, False)
+            m_oResponseSource.StartPolling(m_eMode, oPollObject.Title, Nothing, eBulletStyle.LowerAlpha, 1, False)
         End If
     End Sub
 
     Public Sub ShowResults(ByVal oResults As Lorvonia.TTSessionLibrary.TTResults)
+        ' An essay question has no results to send.
+        If oResults Is Nothing Then Exit Sub
         Select Case ControlModule.g_oSettings.AWResponseDivisor
             Case TTChart.ITTChartSettings.TTResponseDivisor.Participants
                 ControlModule.g_oResponseSource.ShowResults(oResults, oResults.Participants)
@@ -1250,7 +1273,7 @@ Partial Friend Module ResponseDevices
         Static bSessionReady As Boolean
         If ControlModule.m_oSession Is Nothing Then
             'initializing as sims if no session is open
-            ControlModule.m_oSession = New Lorvonia.TTSessionLibrary.TTSession(Lorvonia.TTSessionLibrary.TTSessionType.stSim)
+            ControlModule.m_oSession = New Lorvonia.TTSessionLibrary.TTSession(Lorvonia.TTSessionLibrary.TTSessionType.Unknown)
         End If
 
         If ControlModule.m_oSession.Simulated AndAlso Not m_oResponseSource.UseSimulated Then
@@ -1408,24 +1431,19 @@ Partial Friend Module ResponseDevices
 
                     Try
                         Select Case m_oResponseSource.PollingMode
-                            Case TTResponseSource.TPPollingMode.None
-                            Case TTResponseSource.TPPollingMode.ppmEssay
+                            Case TTResponseSource.TPPollingMode.Closed
+                            Case TTResponseSource.TPPollingMode.Essay
                                 m_ePM = PollingMode.pmText
-                            Case TTResponseSource.TPPollingMode.ppmFIB
+                            Case TTResponseSource.TPPollingMode.FIB
                                 m_ePM = PollingMode.pmText
-                            Case TTResponseSource.TPPollingMode.ppmMtoM
+                            Case TTResponseSource.TPPollingMode.MomentToMoment
                                 m_ePM = PollingMode.pmMtoM
-                            Case TTResponseSource.TPPollingMode.ppmMultiChoice
+                            Case TTResponseSource.TPPollingMode.MultiResponse
                                 m_ePM = PollingMode.pmMulti
-                            Case TTResponseSource.TPPollingMode.ppmNR
+                            Case TTResponseSource.TPPollingMode.Numeric
                                 m_ePM = PollingMode.pmText
-                            Case TTResponseSource.TPPollingMode.ppmRank
-                                m_ePM = PollingMode.pmText
-                            Case TTResponseSource.TPPollingMode.ppmSingleChoice
+                            Case TTResponseSource.TPPollingMode.SingleResponse
                                 m_ePM = PollingMode.pmSingle
-                            Case TTResponseSource.TPPollingMode.ppmTTScript
-                            Case TTResponseSource.TPPollingMode.ppmTTScriptPresentation
-                            Case TTResponseSource.TPPollingMode.ppmWordCloud
                         End Select
                     Catch ex As Exception
 
@@ -1660,10 +1678,11 @@ Partial Friend Module ResponseDevices
                 Dim oQuestion As String = ControlModule.m_oSession.CurrentQuestion.Text
                 Dim strQuestion As String = Replace(oQuestion, vbCrLf, " ")
                 Dim i As Integer
+                Dim oMCQuestion As MultiChoiceQuestion = TryCast(ControlModule.m_oSession.CurrentQuestion, MultiChoiceQuestion)
                 'If the question has an answer
-                If ControlModule.m_oSession.CurrentQuestion.TPQuestionType <> TTSessionLibrary.eQuestionType.ShortAnswer AndAlso ControlModule.m_oSession.CurrentQuestion.AnswerCount > 0 Then
-                    For i = 0 To ControlModule.m_oSession.CurrentQuestion.AnswerCount - 1
-                        strQuestion = strQuestion & vbCrLf & ControlModule.m_oSession.CurrentQuestion.Answers(i).Text
+                If oMCQuestion IsNot Nothing AndAlso oMCQuestion.AnswerCount > 0 Then
+                    For i = 0 To oMCQuestion.AnswerCount - 1
+                        strQuestion = strQuestion & vbCrLf & oMCQuestion.Answers(i).Text
                     Next
                 End If
                 Dim OType As String
@@ -1672,19 +1691,19 @@ Partial Friend Module ResponseDevices
                         OType = "E"
                     Case TTSessionLibrary.eQuestionType.ShortAnswer
                         OType = "F"
-                    Case TTSessionLibrary.eQuestionType.Priority
+                    Case TTSessionLibrary.eQuestionType.PriorityRanking
                         OType = "M"
                     Case TTSessionLibrary.eQuestionType.TrueFalse
                         OType = "Z"
-                    Case TTSessionLibrary.eQuestionType.NumericResponse
+                    Case TTSessionLibrary.eQuestionType.Numeric
                         OType = "N"
-                    Case TTSessionLibrary.eQuestionType.MultipleChoice
+                    Case TTSessionLibrary.eQuestionType.SingleResponse
                         OType = "Q"
                     Case TTSessionLibrary.eQuestionType.Survey
                         OType = "Q"
                 End Select
 
-                If ControlModule.m_oSession.CurrentQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.Numeric Then
+                If oMCQuestion IsNot Nothing AndAlso oMCQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.Normal Then
                     bBal = True
                 End If
                 If CID = -1 Then
@@ -1708,38 +1727,33 @@ Partial Friend Module ResponseDevices
         bBulletFormat = False
         iResources = 0
         Select Case m_oResponseSource.PollingMode
-            Case TTResponseSource.TPPollingMode.None
+            Case TTResponseSource.TPPollingMode.Closed
                 iTextPollMode = TextPollMode.None
-            Case TTResponseSource.TPPollingMode.ppmEssay
+            Case TTResponseSource.TPPollingMode.Essay
                 iTextPollMode = TextPollMode.Essay
                 m_ePM = PollingMode.pmText
-            Case TTResponseSource.TPPollingMode.ppmFIB
+            Case TTResponseSource.TPPollingMode.FIB
                 iTextPollMode = TextPollMode.FIB
                 m_ePM = PollingMode.pmText
-            Case TTResponseSource.TPPollingMode.ppmMtoM
+            Case TTResponseSource.TPPollingMode.MomentToMoment
                 iTextPollMode = TextPollMode.None
                 m_ePM = PollingMode.pmMtoM
-            Case TTResponseSource.TPPollingMode.ppmMultiChoice
+            Case TTResponseSource.TPPollingMode.MultiResponse
                 iTextPollMode = TextPollMode.None
                 m_ePM = PollingMode.pmMulti
-            Case TTResponseSource.TPPollingMode.ppmNR
+            Case TTResponseSource.TPPollingMode.Numeric
                 iTextPollMode = TextPollMode.Numeric
                 m_ePM = PollingMode.pmText
-            Case TTResponseSource.TPPollingMode.ppmRank
-                iTextPollMode = TextPollMode.Essay
-                m_ePM = PollingMode.pmText
-            Case TTResponseSource.TPPollingMode.ppmSingleChoice
+            Case TTResponseSource.TPPollingMode.SingleResponse
                 iTextPollMode = TextPollMode.None
                 m_ePM = PollingMode.pmSingle
-            Case TTResponseSource.TPPollingMode.ppmWordCloud
-                iTextPollMode = TextPollMode.None
         End Select
 
-        If Not ControlModule.m_oSession Is Nothing AndAlso Not ControlModule.m_oSession.CurrentQuestion Is Nothing Then
-            If ControlModule.m_oSession.CurrentQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.Numeric Then
+        If Not ControlModule.m_oSession Is Nothing AndAlso TypeOf ControlModule.m_oSession.CurrentQuestion Is MultiChoiceQuestion Then
+            If DirectCast(ControlModule.m_oSession.CurrentQuestion, MultiChoiceQuestion).BulletStyle = TTSessionLibrary.eBulletStyle.Normal Then
                 bBulletFormat = True
             End If
-            iResources = ControlModule.m_oSession.CurrentQuestion.ResponseLimit
+            iResources = DirectCast(ControlModule.m_oSession.CurrentQuestion, MultiChoiceQuestion).ResponseLimit
         End If
 
         If CID = -1 Then
@@ -2287,7 +2301,7 @@ Partial Friend Module ResponseDevices
 
                 If Not ControlModule.m_oSession Is Nothing AndAlso Not ControlModule.m_oSession.CurrentQuestion Is Nothing Then
 
-                    If ControlModule.m_oSession.CurrentQuestion.TPQuestionType = TTSessionLibrary.eQuestionType.MultipleChoice OrElse _
+                    If ControlModule.m_oSession.CurrentQuestion.TPQuestionType = TTSessionLibrary.eQuestionType.SingleResponse OrElse _
                             ControlModule.m_oSession.CurrentQuestion.TPQuestionType = TTSessionLibrary.eQuestionType.TrueFalse Then
 
                         Dim oResults As TTResults = ControlModule.m_oSession.CurrentQuestion.GetResults()
@@ -2404,6 +2418,43 @@ Partial Friend Module ResponseDevices
         xmlRoot = Nothing
         xmlData = Nothing
 
+    End Sub
+
+    ''' <summary>
+    ''' The iPad's countdown and grid buttons. PresenterWare raises these on its reader thread, so
+    ''' the main form runs them.
+    ''' </summary>
+    Private Sub m_oPresenterware_CountdownTimer() Handles m_oPresenterware.CountdownTimer
+        If ControlModule.m_ofrmMain Is Nothing OrElse ControlModule.m_ofrmMain.IsDisposed Then Return
+        ControlModule.m_ofrmMain.Invoke(New ToggleCountdown(AddressOf CountdownShowHide))
+    End Sub
+
+    Private Sub m_oPresenterware_ToggleResponseGrid() Handles m_oPresenterware.ToggleResponseGrid
+        If ControlModule.m_ofrmMain Is Nothing OrElse ControlModule.m_ofrmMain.IsDisposed Then Return
+        ControlModule.m_ofrmMain.Invoke(New ToggleResponseGrid(AddressOf ControlModule.m_ofrmMain.ToggleResponseGrid), False)
+    End Sub
+
+    Private Sub m_oPresenterware_ToggleNonResponseGrid() Handles m_oPresenterware.ToggleNonResponseGrid
+        If ControlModule.m_ofrmMain Is Nothing OrElse ControlModule.m_ofrmMain.IsDisposed Then Return
+        ControlModule.m_ofrmMain.Invoke(New ToggleNonResponseGrid(AddressOf ToggleNonResponseGridMain), False)
+    End Sub
+
+    Private Sub CountdownShowHide()
+        ControlModule.m_ofrmMain.ToggleCountdown(False)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the response grid as a non-response grid (who has not answered), or hides it when it
+    ''' already shows as one.
+    ''' </summary>
+    Private Sub ToggleNonResponseGridMain(ByVal bDoNotToggle As Boolean)
+        If ControlModule.m_oGrid Is Nothing OrElse ControlModule.m_oGrid.IsDisposed Then Return
+        If ControlModule.m_ofrmMain.btnResponseGrid.Selected AndAlso ControlModule.m_oGrid.ResponseGridType = TTQuestion.eResponseGrid.NonResponseGrid Then
+            ControlModule.m_ofrmMain.ToggleResponseGrid(bDoNotToggle)
+        Else
+            ControlModule.m_ofrmMain.ToggleResponseGrid(ControlModule.m_ofrmMain.btnResponseGrid.Selected)
+            If ControlModule.m_ofrmMain.btnResponseGrid.Selected Then ControlModule.m_oGrid.ResponseGridType = TTQuestion.eResponseGrid.NonResponseGrid
+        End If
     End Sub
 
     Private Sub m_Presenterware_StateRequest() Handles m_oPresenterware.StateRequest

@@ -32,12 +32,12 @@ Public Module ZENRODORShowBar
         m_QuestionPath = Repository.WorkingQuestionListPath
         m_WorkingSessionPath = Repository.ActiveSessionPath
 
-        m_oSession = New TTSession(TTSessionType.RegularSession)
+        m_oSession = New TTSession(TTSessionType.ZENRODOR)
 
         m_oSession.WorkingDirectory = m_WorkingSessionPath
         m_oSession.ProductName = "DraleZa"
         m_oSession.ProductVersion = Application.ProductVersion
-        m_oSession.SessionType = TTSessionType.RegularSession
+        m_oSession.SessionType = TTSessionType.ZENRODOR
         m_oSession.Anonymous = m_Anonymous
 
         '' Make sure the session directories have been built so we don't get caught up trying to add an image file that hasn't been copied.

@@ -21,6 +21,23 @@ Partial Public Class frmMain
     Private WithEvents tpStyle As TTStyle
 #End Region
 
+    ''' <summary>
+    ''' The shared style, the backup timer that runs while polling is open, and the timer ticks of
+    ''' the expand and collapse animations (25 ticks to each 250 ms stage).
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+        tpStyle = TTStyle.GetInstance()
+        oUnsavedDataTimer = New System.Windows.Forms.Timer()
+        oUnsavedDataTimer.Interval = 30000
+        kEXPAND_TICK = EXPAND_DURATION \ 25
+        kCOLLAPSE_TICK = MOVE_DURATION \ 25
+        kUP_TICK = MOVE_DURATION \ 25
+        kDOWN_TICK = MOVE_DURATION \ 25
+        kRIGHT_TICK = MOVE_DURATION \ 25
+        kLEFT_TICK = MOVE_DURATION \ 25
+    End Sub
+
 #Region "Controls"
 
 #End Region
@@ -279,7 +296,7 @@ Partial Public Class frmMain
 
 #Region "Event Handlers"
 #Region "Forms"
-    Private Sub frmMain_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmMain_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         ' Static keeps the value across calls. It is set when focus is pulled back to this form,
         ' so the Activated event caused by that Focus call is skipped once.
         Static activationLock As Boolean = False
@@ -320,7 +337,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The bar starts at the top right of the primary screen's working area.
         Me.Top = 0
         Me.Left = Screen.PrimaryScreen.WorkingArea.Width - Me.Width
@@ -372,7 +389,7 @@ Partial Public Class frmMain
         End If
 
         m_oGrid = New frmResponseGrid(g_oSettings, frmResponseGrid.TTSettingsType.ZENRODOR)
-        Dim oStudents As SortedList(Of String, ResponseInfo) = m_oSession.ParticipantList
+        Dim oStudents As Lorvonia.TTSessionLibrary.TTParticipantList = m_oSession.ParticipantList
 
         m_oGrid.LoadParticipants(oStudents)
 

@@ -150,7 +150,7 @@ Partial Public Class frmMain
             tTime = 0
 
             If btnConnInfo.Selected Then
-                LoginInfo.DisplayLoginInfo()
+                TPLoginInfo.LoginInfo.DisplayLoginInfo()
             End If
 
             ShowExpandedControls()
@@ -324,7 +324,7 @@ Partial Public Class frmMain
 
     ' Used to repossition the dockable forms.
     Private Sub frmMain_LocationChanged(ByVal sender As System.Object,
-                                        ByVal e As EventArgs)
+                                        ByVal e As EventArgs) Handles Me.LocationChanged
 
         If Not IsNothing(oDockedCI) Then
             ' A disposed docked form returns early, which also skips the Refresh below.
@@ -354,7 +354,7 @@ Partial Public Class frmMain
                 oResults.Results.RemoveAt(i)
                 ' The same index is removed from the session's current question so its answers
                 ' stay aligned one-to-one with the results collection.
-                m_oSession.CurrentQuestion.RemoveAnswer(i)
+                DirectCast(m_oSession.CurrentQuestion, MultiChoiceQuestion).RemoveAnswer(i)
             Else
                 Exit For
             End If
@@ -402,7 +402,7 @@ Partial Public Class frmMain
             ' Multiple-choice and true/false charts always refresh, while other question types
             ' refresh only when bForceUpdate is set. Nothing happens unless the chart form exists
             ' and is visible.
-            If m_oSession.CurrentQuestion.TPQuestionType = eQuestionType.Polling_Multiple_Choice Then
+            If m_oSession.CurrentQuestion.TPQuestionType = eQuestionType.SingleResponse Then
                 oResultsForm.UpdateData(m_oSession.CurrentQuestion, Nothing, True)
             ElseIf m_oSession.CurrentQuestion.TPQuestionType = eQuestionType.Polling_True_False Then
                 oResultsForm.UpdateData(m_oSession.CurrentQuestion, Nothing, True)
@@ -482,7 +482,7 @@ Partial Public Class frmMain
                 ' For list questions the grid opens only if the question carries its own grid
                 ' type. Blank slides take the grid type from settings below instead.
                 If Not bPolledBlank AndAlso
-                   m_oSession.CurrentQuestion.ResponseGrid <> TTQuestion.eResponseGrid.Unknown Then
+                   m_oSession.CurrentQuestion.ResponseGrid <> TTQuestion.eResponseGrid.None Then
 
                     ShowResponseGrid()
 
@@ -535,7 +535,7 @@ Partial Public Class frmMain
     ''' Uses the CloseReason parameter to handle the shutdown of TAW.
     ''' </summary>
     Private Sub frmMain_FormClosing(sender As Object,
-                                    e As System.Windows.Forms.FormClosingEventArgs)
+                                    e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Closing through Application.Exit skips the unsaved-data prompt and all of the cleanup
         ' below.
         If e.CloseReason = Windows.Forms.CloseReason.ApplicationExitCall Then
@@ -579,7 +579,7 @@ Partial Public Class frmMain
             m_ofrmPresentation.Dispose()
         End If
 
-        LoginInfo.HideLoginInfo()
+        TPLoginInfo.LoginInfo.HideLoginInfo()
 
         If btnResponseGrid.Selected Then ToggleResponseGrid(False)
 
@@ -593,7 +593,7 @@ Partial Public Class frmMain
 
         ' LoginInfo was hidden above and is destroyed here. The globals are disposed last so the
         ' steps above can still reach them.
-        LoginInfo.Destroy()
+        TPLoginInfo.LoginInfo.Destroy()
 
         ' Dispose of the globals.
         ControlModule.Dispose()
@@ -846,7 +846,7 @@ Partial Public Class frmMain
             ' For these types the method returns while polling without changing b_ShowCharts or
             ' the button state.
             Select Case m_oSession.CurrentQuestion.TPQuestionType
-                Case eQuestionType.Discrete_Data, eQuestionType.Polling_Essay, eQuestionType.Polling_Group
+                Case eQuestionType.Discrete_Data, eQuestionType.Essay, eQuestionType.Polling_Group
                     Exit Sub
             End Select
         End If
@@ -919,7 +919,7 @@ Partial Public Class frmMain
 
     Private Sub mnuHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelp.Click
         ' Display the user's guide
-        frmHelp.DisplayHelp(frmHelp.eHelpType.TAW)
+        frmHelp.DisplayHelp(frmHelp.eHelpType.Anywhere)
     End Sub
 
     Private Sub mnuShowbar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuShowbar.Click
@@ -932,7 +932,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub frmMain_Resize(sender As Object, e As System.EventArgs)
+    Private Sub frmMain_Resize(sender As Object, e As System.EventArgs) Handles Me.Resize
         ' Make sure that the Polling button is refreshed to properly display
         ' based on the current polling state.
         btnPoll.Refresh()

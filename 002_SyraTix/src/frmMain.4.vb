@@ -11,11 +11,7 @@ Imports Lorvonia.TTResponseSources
 Partial Public Class frmMain
     Inherits CYVIRO.PillBoxForm
 
-    Private Const WM_NCLBUTTONDOWN As Integer = 161
-
 #Region " Subs/Functions "
-
-    Public Declare Function GetUserName Lib "advapi32.dll" Alias "GetUserNameA" (ByVal lpBuffer As String, ByRef nSize As Integer) As Integer
 
 #Region " Toggles "
 
@@ -109,20 +105,20 @@ Partial Public Class frmMain
                 btnResponseGrid.Selected = True
                 m_oGrid.UpdateSettings()
                 'Determine the ResponseGridType based on the Question and g_oSettings.
-                If IsNothing(oQuestion) OrElse oQuestion.ResponseGrid = TTQuestion.eResponseGrid.DEFAULT Then
+                If IsNothing(oQuestion) OrElse oQuestion.ResponseGrid = TTQuestion.eResponseGrid.None Then
                     ' The name list layout gets no cell-text setting, both here and for an
                     ' explicit NAME_LIST question.
-                    If g_oSettings.ZENRODORResponseGridType <> TTQuestion.eResponseGrid.NAME_LIST Then
+                    If g_oSettings.ZENRODORResponseGridType <> TTQuestion.eResponseGrid.ResponseTable Then
                         m_oGrid.SetDisplayType(g_oSettings.ZENRODORCellText)
                     End If
                     m_oGrid.ResponseGridType = g_oSettings.ZENRODORResponseGridType
-                ElseIf oQuestion.ResponseGrid = TTQuestion.eResponseGrid.VOTE_PERCENT Then
-                    m_oGrid.ResponseGridType = TTQuestion.eResponseGrid.VOTE_PERCENT
+                ElseIf oQuestion.ResponseGrid = TTQuestion.eResponseGrid.ResponseGrid Then
+                    m_oGrid.ResponseGridType = TTQuestion.eResponseGrid.ResponseGrid
                     m_oGrid.SetDisplayType(g_oSettings.ZENRODORCellText)
-                ElseIf oQuestion.ResponseGrid = TTQuestion.eResponseGrid.NAME_LIST Then
-                    m_oGrid.ResponseGridType = TTQuestion.eResponseGrid.NAME_LIST
-                ElseIf oQuestion.ResponseGrid = TTQuestion.eResponseGrid.VOTE_PERCENT_HIDE Then
-                    m_oGrid.ResponseGridType = TTQuestion.eResponseGrid.VOTE_PERCENT_HIDE
+                ElseIf oQuestion.ResponseGrid = TTQuestion.eResponseGrid.ResponseTable Then
+                    m_oGrid.ResponseGridType = TTQuestion.eResponseGrid.ResponseTable
+                ElseIf oQuestion.ResponseGrid = TTQuestion.eResponseGrid.NonResponseGrid Then
+                    m_oGrid.ResponseGridType = TTQuestion.eResponseGrid.NonResponseGrid
                     m_oGrid.SetDisplayType(g_oSettings.ZENRODORCellText)
                 End If
                 m_oGrid.Show()
@@ -143,7 +139,7 @@ Partial Public Class frmMain
 
 #End Region
 
-    Private Sub frmMain_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmMain_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         m_oKeyStrokes.HandleKeyDown(e)
     End Sub
 
@@ -184,10 +180,10 @@ Partial Public Class frmMain
                 sQuestionType = My.Resources.Main.NumericResponse
             ElseIf m_oSession.CurrentQuestion.TPQuestionType = eQuestionType.Essay Then
                 sQuestionType = My.Resources.Main.Essay
-            ElseIf m_oSession.CurrentQuestion.AnswerCount > 1 Then
-                sQuestionType = Common.DisplayString(My.Resources.Main.NumberAnswers, m_oSession.CurrentQuestion.AnswerCount)
+            ElseIf DirectCast(m_oSession.CurrentQuestion, MultiChoiceQuestion).AnswerCount > 1 Then
+                sQuestionType = Common.DisplayString(My.Resources.Main.NumberAnswers, DirectCast(m_oSession.CurrentQuestion, MultiChoiceQuestion).AnswerCount)
             Else
-                sQuestionType = Common.DisplayString(My.Resources.Main.NumberAnswer, m_oSession.CurrentQuestion.AnswerCount)
+                sQuestionType = Common.DisplayString(My.Resources.Main.NumberAnswer, DirectCast(m_oSession.CurrentQuestion, MultiChoiceQuestion).AnswerCount)
             End If
 
 
@@ -221,7 +217,7 @@ Partial Public Class frmMain
             ' The backup file is set while the old session is still held, before it is replaced
             ' and its working folder cleared.
             SetBackupFile()
-            m_oSession = New TTSession(TTSessionType.Testing)
+            m_oSession = New TTSession(TTSessionType.TestingPoint)
             m_oSession.WorkingDirectory = m_WorkingSessionPath
             m_oSession.ProductName = "DraleZa"
             ' Clears files left in the working folder by the previous session, so it must run only
@@ -407,7 +403,7 @@ Partial Public Class frmMain
     End Sub
 
 
-    Private Sub frmMain_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmMain_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
         Me.Focus()
     End Sub
 
@@ -425,7 +421,7 @@ Partial Public Class frmMain
         Me.WindowState = FormWindowState.Minimized
     End Sub
 
-    Private Sub MainForm_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub MainForm_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         ' Dragging starts only with the left button inside the top 26 pixels given by TitleBar.
         FormDrag = ((e.Button = Windows.Forms.MouseButtons.Left) AndAlso TitleBar.IsVisible(e.X, e.Y))
         If FormDrag Then
@@ -445,7 +441,7 @@ Partial Public Class frmMain
         Me.Invalidate()
     End Sub
 
-    Private Sub MainForm_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub MainForm_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         FormDrag = False
         Me.Invalidate()
     End Sub
@@ -463,7 +459,7 @@ Partial Public Class frmMain
     ''' dialog. TopMost is then dropped, for this form and the login info window, so the other
     ''' window can come forward.
     ''' </summary>
-    Private Sub frmMain_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmMain_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
         If Me.TopMost <> Me.CanFocus Then
             Me.TopMost = Me.CanFocus
 
@@ -586,7 +582,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub frmMain_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub frmMain_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         ' An 18-pixel title strip is drawn above a gradient body.
         Dim barRect As Rectangle = New Rectangle(Me.ClientRectangle.X, Me.ClientRectangle.Y, Me.ClientRectangle.Width, 18)
         Dim clientRect As Rectangle = New Rectangle(Me.ClientRectangle.X, Me.ClientRectangle.Y + barRect.Height, Me.ClientRectangle.Width, Me.ClientRectangle.Height - barRect.Height)

@@ -168,7 +168,7 @@ Partial Public Class frmMain
             ' assigned.
             oResults = m_oSession.CurrentQuestion.GetResults
 
-            If bStartPollingButtonFlag AndAlso (Not oResults Is Nothing) AndAlso m_oSession.CurrentQuestion.BaseQuestionType = eQuestionType.MultiChoice Then
+            If bStartPollingButtonFlag AndAlso (Not oResults Is Nothing) AndAlso m_oSession.CurrentQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
                 'truncate answers
                 '' If we're in read only mode, then we have to make the answers equal
                 ' to the equivalent ID returned.  Also, if there are no answers

@@ -110,6 +110,31 @@ Public Class frmPresentation
         wbPresentation.DocumentText = oQuestion.GetQuestionHTML(bShowCorrect)
         ' Pumps pending messages so the new document can start loading before the caller goes on.
         Application.DoEvents()
+        ' Without a browser engine (Mono) the browser gets no document: the question's text shows
+        ' in its place.
+        If wbPresentation.Document Is Nothing Then ShowPlainText(oQuestion)
+    End Sub
+
+    Private lblPlainText As Label
+
+    ''' <summary>
+    ''' The question and its answers, each after its bullet, in the default question font.
+    ''' </summary>
+    Private Sub ShowPlainText(ByVal oQuestion As TTQuestion)
+        If lblPlainText Is Nothing Then
+            lblPlainText = New Label With {.Dock = DockStyle.Fill, .BackColor = Color.White, .UseMnemonic = False,
+                                           .Padding = New Padding(20), .Font = g_oSettings.DefaultQuestionFont}
+            Controls.Add(lblPlainText)
+            lblPlainText.BringToFront()
+        End If
+        Dim sText As String = oQuestion.Text
+        Dim oMCQuestion As MultiChoiceQuestion = TryCast(oQuestion, MultiChoiceQuestion)
+        If oMCQuestion IsNot Nothing Then
+            For i As Integer = 0 To oMCQuestion.AnswerCount - 1
+                sText &= vbCrLf & oMCQuestion.GetBullet(i) & "  " & oMCQuestion.Answers(i).Text
+            Next
+        End If
+        lblPlainText.Text = sText
     End Sub
 
     ''' <summary>
@@ -208,7 +233,7 @@ Public Class frmPresentation
         End If
     End Sub
 
-    Private Sub frmPresentation_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmPresentation_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then
             Me.Close()
         End If
@@ -216,7 +241,11 @@ Public Class frmPresentation
 
     Private Sub frmPresentation_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         'Not in taskbar, not in alt-tab
-        SetWindowLong(hWnd, GWL_EXSTYLE, GetWindowLong(hWnd, GWL_EXSTYLE) And Not WS_EX_APPWINDOW)
+        Try
+            SetWindowLong(hWnd, GWL_EXSTYLE, GetWindowLong(hWnd, GWL_EXSTYLE) And Not WS_EX_APPWINDOW)
+        Catch ex As EntryPointNotFoundException
+            ' No user32 (Mono): ShowInTaskbar already keeps it off the taskbar.
+        End Try
 
         'Maximize to the current screen
         If g_oSettings.DisplayFullScreen Then

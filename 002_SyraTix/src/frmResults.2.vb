@@ -65,7 +65,7 @@ Partial Public Class frmResults
                 mnuPartLeaderBoard.Checked = False
                 If Not m_oQuestion Is Nothing Then
                     ' Numeric and text fill-in-the-blank questions both use the FIB numeric panel.
-                    If m_oQuestion.TPQuestionType = Lorvonia.TTSessionLibrary.eQuestionType.FIBNumeric OrElse m_oQuestion.TPQuestionType = Lorvonia.TTSessionLibrary.eQuestionType.FIBText Then
+                    If m_oQuestion.TPQuestionType = Lorvonia.TTSessionLibrary.eQuestionType.Numeric OrElse m_oQuestion.TPQuestionType = Lorvonia.TTSessionLibrary.eQuestionType.ShortAnswer Then
                         pnlChart.Visible = False
                         Me.pnlLeaderBoard.Visible = False
                         Me.pnlFIBNumericMain.Visible = True
@@ -85,7 +85,7 @@ Partial Public Class frmResults
                         cmsToggle.Enabled = True
                         ' Changing the display is blocked while devices are polling. The same rule
                         ' is repeated in the essay branch.
-                        If Me.ResponseDevices.IsPolling Then
+                        If ResponseDevices.IsPolling Then
                             Me.btnChangeDisplay.Enabled = False
                         Else
                             Me.btnChangeDisplay.Enabled = True
@@ -113,7 +113,7 @@ Partial Public Class frmResults
                         Me.lblEssayQuestion.BringToFront()
                         Me.cmsRightClick.Enabled = False
                         Me.cmsToggle.Enabled = False
-                        If Me.ResponseDevices.IsPolling Then
+                        If ResponseDevices.IsPolling Then
                             Me.btnChangeDisplay.Enabled = False
                         Else
                             Me.btnChangeDisplay.Enabled = True
@@ -140,7 +140,7 @@ Partial Public Class frmResults
                         If (cboLink.SelectedIndex = 0 OrElse cboLink.SelectedIndex = -1) Then
                             cmsToggle.Enabled = True
                             cmsRightClick.Enabled = True
-                            If Me.ResponseDevices.IsPolling Then
+                            If ResponseDevices.IsPolling Then
                                 Me.btnEditMode.Enabled = False
                                 Me.btnChangeDisplay.Enabled = False
                                 Me.btnToggle.Enabled = True
@@ -178,7 +178,7 @@ Partial Public Class frmResults
                             Me.btnToggle.Visible = True
                             m_CanToggleResultType = True
                             Me.btnEditMode.Visible = True
-                            If m_oQuestion.TPQuestionType = Lorvonia.TTSessionLibrary.eQuestionType.eventIDCommand OrElse (m_oQuestion.TPQuestionType = Lorvonia.TTSessionLibrary.eQuestionType.Ranking) Then
+                            If m_oQuestion.TPQuestionType = Lorvonia.TTSessionLibrary.eQuestionType.eventIDCommand OrElse (m_oQuestion.TPQuestionType = Lorvonia.TTSessionLibrary.eQuestionType.PriorityRanking) Then
                                 Me.btnEditMode.Enabled = False
                             End If
                         Else
@@ -309,10 +309,7 @@ Partial Public Class frmResults
         End Set
     End Property
 
-    ''' <summary>
-    ''' Has no Handles clause, so it only runs if attached with AddHandler.
-    ''' </summary>
-    Private Sub frmResults_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmResults_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then
             Me.Close()
         End If

@@ -20,14 +20,14 @@ Partial Public Class frmResults
             If oResults IsNot Nothing Then
                 ' Word and Numeric questions skip the chart labels here. Their labels and counts
                 ' are filled from the top results further down.
-                If Not (m_oQuestion.TPQuestionType = eQuestionType.Word Or m_oQuestion.TPQuestionType = eQuestionType.Numeric) Then
+                If Not (m_oQuestion.TPQuestionType = eQuestionType.ShortAnswer Or m_oQuestion.TPQuestionType = eQuestionType.Numeric) Then
 
                     If (m_Settings.AWChartLabelFormat = ITTChartSettings.LabelFormat.Bullets) Then
                         ' With the Data label format, multiple choice, multiple response and
                         ' true/false bars are labelled by bullet position, one per result, instead
                         ' of by answer text.
-                        If (m_oQuestion.TPQuestionType = eQuestionType.MultipleChoice Or
-                            m_oQuestion.TPQuestionType = eQuestionType.MultipleResponse Or
+                        If (m_oQuestion.TPQuestionType = eQuestionType.SingleResponse Or
+                            m_oQuestion.TPQuestionType = eQuestionType.MultiResponse Or
                             m_oQuestion.TPQuestionType = eQuestionType.TrueFalse) Then
                             Dim oMCQuestion As MultiChoiceQuestion = m_oQuestion.Base
                             ReDim m_oAxisLabels(0 To oResults.Results.Count - 1)
@@ -45,7 +45,7 @@ Partial Public Class frmResults
 
                 End If
 
-                If (m_oQuestion.TPQuestionType <> eQuestionType.LongAnswer) Then
+                If (m_oQuestion.TPQuestionType <> eQuestionType.Essay) Then
                     m_oDivisor = oResults.Denominator(m_Settings.AWResponseDivisor)
                 Else
                     m_oDivisor = oResults.Denominator(0)
@@ -53,7 +53,7 @@ Partial Public Class frmResults
             End If
 
             Dim i2 As Integer
-            If (m_oQuestion.TPQuestionType = eQuestionType.Word) Then
+            If (m_oQuestion.TPQuestionType = eQuestionType.ShortAnswer) Then
                 If (oCorrectValueDescription IsNot Nothing) Then
                     oCorrectValueDescription.Text = My.Resources.Main.KeywordsColon
                 End If
@@ -77,11 +77,11 @@ Partial Public Class frmResults
                 End If
                 Dim oQ As NumericResponseQuestion = m_oQuestion.Base
                 Select Case oQ.NumericValueType
-                    Case NumericResponseValueType.SingleValue
+                    Case NumericResponseValueType.CorrectOnly
                         m_CorrectValue = oQ.AcceptableValue
-                    Case NumericResponseValueType.Range
+                    Case NumericResponseValueType.RangeOnly
                         m_CorrectValue = "{" & oQ.MinimumValue & "," & oQ.MaximumValue & "}"
-                    Case NumericResponseValueType.SingleValueAndRange
+                    Case NumericResponseValueType.CorrectAndRange
                         m_CorrectValue = oQ.AcceptableValue & ", " & "{" & oQ.MinimumValue & "," & oQ.MaximumValue & "}"
                     Case Else
                         m_CorrectValue = ""
@@ -93,7 +93,7 @@ Partial Public Class frmResults
                     m_MatchCount = ""
                 End If
             End If
-            If (m_oQuestion.TPQuestionType = eQuestionType.Word) Or (m_oQuestion.TPQuestionType = eQuestionType.Numeric) Then
+            If (m_oQuestion.TPQuestionType = eQuestionType.ShortAnswer) Or (m_oQuestion.TPQuestionType = eQuestionType.Numeric) Then
                 ' Only the six top answers are charted for keyword and numeric questions.
                 Dim oTR = oResults.ShowTopResults(6, True)
                 m_oAxisLabels = oTR.GetAnswers
@@ -118,8 +118,8 @@ Partial Public Class frmResults
             If oPartList Is Nothing Then DisplayControls()
             ' Only multiple choice, multiple response and true/false questions can be linked. Any
             ' other type drops the link.
-            If (m_oQuestion.TPQuestionType = eQuestionType.MultipleResponse Or
-                       m_oQuestion.TPQuestionType = eQuestionType.MultipleChoice Or
+            If (m_oQuestion.TPQuestionType = eQuestionType.MultiResponse Or
+                       m_oQuestion.TPQuestionType = eQuestionType.SingleResponse Or
                        m_oQuestion.TPQuestionType = eQuestionType.TrueFalse) Then
                 If bUpdateLinkedQuestions Then UpdateLinkedQuestions(oQuestion)
             Else
@@ -198,10 +198,10 @@ Partial Public Class frmResults
         cboLink.DisplayMember = "Text"
         cboLink.ValueMember = "Question"
 
-        For i As Integer = 0 To oQuestion.Parent.QuestionCount - 1
+        For i As Integer = 0 To oQuestion.Parent.Questions.Count - 1
             Dim oQ As ITTQuestion
             oQ = oQuestion.Parent.Question(i)
-            If ((oQ.TPQuestionType = eQuestionType.MultipleResponse) Or (oQ.TPQuestionType = eQuestionType.MultipleChoice) Or oQ.TPQuestionType = eQuestionType.TrueFalse) Then
+            If ((oQ.TPQuestionType = eQuestionType.MultiResponse) Or (oQ.TPQuestionType = eQuestionType.SingleResponse) Or oQ.TPQuestionType = eQuestionType.TrueFalse) Then
                 ' A question cannot be linked to itself.
                 If Not (oQ Is m_oQuestion) Then
                     sName = ReplaceSpecialChars(oQ.Text)

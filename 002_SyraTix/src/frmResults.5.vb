@@ -568,7 +568,7 @@ Partial Public Class frmResults
                     ' gray. Survey and open-ended bars are all gray, and other question types keep
                     ' the palette.
                     If m_oQuestion.TPQuestionType = eQuestionType.TrueFalse Or m_oQuestion.TPQuestionType = eQuestionType.YesNo Then
-                        Select Case m_oQuestion.Answers(I).ValueType
+                        Select Case DirectCast(m_oQuestion, ITTMultiChoiceQuestion).Answers(I).ValueType
                             Case 1
                                 oColorArray(I) = Color.FromArgb(0, 128, 0)
                             Case -1 
@@ -724,7 +724,7 @@ Partial Public Class frmResults
                     ' open-ended questions.
                     DataLabelsFont = New Font("Arial Unicode MS", m_Settings.ZENRODORFontSize)
                     If m_oQuestion.TPQuestionType = eQuestionType.TrueFalse Or m_oQuestion.TPQuestionType = eQuestionType.YesNo Then
-                        Select Case m_oQuestion.Answers(I).ValueType
+                        Select Case DirectCast(m_oQuestion, ITTMultiChoiceQuestion).Answers(I).ValueType
                         Case 1
                             strValue = "✓"
                         Case -1 'False

@@ -280,7 +280,7 @@ Partial Public Class frmResults
 
 #End Region
 
-    Private Sub frmResults_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub frmResults_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
     End Sub
 
@@ -289,7 +289,7 @@ Partial Public Class frmResults
     ''' are cleared so they match the hidden state. With no main form, or a hidden one, the close
     ''' goes ahead.
     ''' </summary>
-    Private Sub frmResults_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmResults_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         If Not IsNothing(m_ofrmMain) Then
             If m_ofrmMain.Visible = True Then
@@ -306,7 +306,7 @@ Partial Public Class frmResults
     ''' <summary>
     ''' The paint styles are set before any sizing or drawing.
     ''' </summary>
-    Private Sub frmResults_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmResults_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         'These need to be set for flicker free drawing in Xp
         Me.SetStyle(ControlStyles.UserPaint, True)
@@ -336,11 +336,11 @@ Partial Public Class frmResults
 
     End Sub
 
-    Private Sub frmResults_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub frmResults_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
 
     End Sub
 
-    Private Sub frmResults_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmResults_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
 
         ' Refresh repaints at once, form and child panels included. The charts are drawn from the
         ' current panel size, so they must be redrawn after every resize.
@@ -348,7 +348,7 @@ Partial Public Class frmResults
 
     End Sub
 
-    Private Sub frmResults_Move(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmResults_Move(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Move
 
     End Sub
 
@@ -418,7 +418,7 @@ Partial Public Class frmResults
                             ' click then toggles that same answer.
                             iAnswerCorrect = iAnwser + 1
                             If Not m_oQuestion Is Nothing Then
-                                If m_oQuestion.Answers(iAnwser).IsCorrect = True Then
+                                If DirectCast(m_oQuestion, ITTMultiChoiceQuestion).Answers(iAnwser).IsCorrect = True Then
                                     cmsRightClick.Items.Item(0).Text = DisplayString(My.Resources.Main.MarkIncorrect, iAnwser + 1)
                                 Else
                                     cmsRightClick.Items.Item(0).Text = DisplayString(My.Resources.Main.MarkCorrect, iAnwser + 1)
@@ -534,20 +534,20 @@ Partial Public Class frmResults
 
         If m_oQuestion Is Nothing Then Return
 
-        If m_oQuestion.Answers(iAnswerCorrect - 1) Is Nothing Then
+        If DirectCast(m_oQuestion, ITTMultiChoiceQuestion).Answers(iAnswerCorrect - 1) Is Nothing Then
             Exit Sub
         End If
-        If m_oQuestion.Answers(iAnswerCorrect - 1).ValueType = eValueType.vtIsCorrect Then
-            m_oQuestion.Answers(iAnswerCorrect - 1).ValueType = eValueType.vtIsIncorrect
+        If DirectCast(m_oQuestion, ITTMultiChoiceQuestion).Answers(iAnswerCorrect - 1).ValueType = eValueType.Correct Then
+            DirectCast(m_oQuestion, ITTMultiChoiceQuestion).Answers(iAnswerCorrect - 1).ValueType = eValueType.Incorrect
         Else
-            m_oQuestion.Answers(iAnswerCorrect - 1).ValueType = eValueType.vtIsCorrect
+            DirectCast(m_oQuestion, ITTMultiChoiceQuestion).Answers(iAnswerCorrect - 1).ValueType = eValueType.Correct
         End If
 
         ' Any answer still holding a plain value becomes incorrect. After the first marking, every
         ' answer is either correct or incorrect before the question is rescored.
-        For index As Integer = 0 To m_oQuestion.Base.AnswerCount - 1
-            If m_oQuestion.Answers(index).ValueType = eValueType.vtValue Then
-                m_oQuestion.Answers(index).ValueType = eValueType.vtIsIncorrect
+        For index As Integer = 0 To DirectCast(m_oQuestion, ITTMultiChoiceQuestion).AnswerCount - 1
+            If DirectCast(m_oQuestion, ITTMultiChoiceQuestion).Answers(index).ValueType = eValueType.NoValue Then
+                DirectCast(m_oQuestion, ITTMultiChoiceQuestion).Answers(index).ValueType = eValueType.Incorrect
             End If
         Next
 

@@ -630,9 +630,9 @@ Partial Public Class frmResults
                             ' rounded to two places with midpoints away from zero; a response 2125
                             ' ms after start shows 2.13. In anonymous mode the response is read by
                             ' the position j, otherwise by the participant's device ID.
-                            lbl.Text = Math.Round(((m_oQuestion.Responses(j).Time - m_oQuestion.Base.StartTime).TotalMilliseconds / 1000), 2, System.MidpointRounding.AwayFromZero)
+                            lbl.Text = Math.Round(((m_oQuestion.Base.Responses(j).Time - m_oQuestion.Base.StartTime).TotalMilliseconds / 1000), 2, System.MidpointRounding.AwayFromZero)
                         Else
-                            lbl.Text = Math.Round(((m_oQuestion.Responses(oFastest.Item(j).AssignedDeviceID).Time - m_oQuestion.Base.StartTime).TotalMilliseconds / 1000), 2, System.MidpointRounding.AwayFromZero)
+                            lbl.Text = Math.Round(((m_oQuestion.Base.Responses(oFastest.Item(j).AssignedDeviceID).Time - m_oQuestion.Base.StartTime).TotalMilliseconds / 1000), 2, System.MidpointRounding.AwayFromZero)
                         End If
                     End If
                 End If
@@ -698,9 +698,9 @@ Partial Public Class frmResults
                     If j < oFastest.Count AndAlso j < m_Settings.ParticipantCount_FastestResponders Then
                         iParticipants += 1
                         If ControlModule.m_oSession.Anonymous OrElse m_oQuestion.Base.Anonymous Then
-                            lbl.Text = Math.Round(((m_oQuestion.Responses(j).Time - m_oQuestion.Base.StartTime).TotalMilliseconds / 1000), 2, System.MidpointRounding.AwayFromZero)
+                            lbl.Text = Math.Round(((m_oQuestion.Base.Responses(j).Time - m_oQuestion.Base.StartTime).TotalMilliseconds / 1000), 2, System.MidpointRounding.AwayFromZero)
                         Else
-                            lbl.Text = Math.Round(((m_oQuestion.Responses(oFastest.Item(j).AssignedDeviceID).Time - m_oQuestion.Base.StartTime).TotalMilliseconds / 1000), 2, System.MidpointRounding.AwayFromZero)
+                            lbl.Text = Math.Round(((m_oQuestion.Base.Responses(oFastest.Item(j).AssignedDeviceID).Time - m_oQuestion.Base.StartTime).TotalMilliseconds / 1000), 2, System.MidpointRounding.AwayFromZero)
                         End If
                     End If
                 End If

@@ -1,7 +1,6 @@
 Option Explicit On
 
 Imports TTChart
-Imports TTChart.ITTChartSettings
 Imports System.ComponentModel
 Imports TTAnywhere.Repository
 Imports Lorvonia.TTSessionLibrary
@@ -117,7 +116,7 @@ Partial Public Class frmResults
         lblComparative.Visible = cboLink.Visible
     End Sub
 
-    Private Sub frmResults_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmResults_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         If Me.Visible = True Then
             Me.Activate()
         End If
@@ -194,17 +193,17 @@ Partial Public Class frmResults
     Private Function HasDemographics() As Boolean
         If Not m_oQuestion Is Nothing Then ' IsNothing(m_oQuestion) renders HasDemographics as null type, resulting in runtime error
             ' Any other question type has no demographic breakdown.
-            If m_oQuestion.TPQuestionType = eQuestionType.MultiChoice _
+            If m_oQuestion.TPQuestionType = eQuestionType.SingleResponse _
                 Or m_oQuestion.TPQuestionType = eQuestionType.YesNo _
-                Or m_oQuestion.TPQuestionType = eQuestionType.FIBNumeric _
+                Or m_oQuestion.TPQuestionType = eQuestionType.Numeric _
                 Or m_oQuestion.TPQuestionType = eQuestionType.FIBAlphanumeric Then
 
                 ' isolate GA questions (MC, TF)
                 Dim mcq As Lorvonia.TTSessionLibrary.MultiChoiceQuestion
-                mcq = m_oQuestion.Base
+                mcq = TryCast(m_oQuestion.Base, MultiChoiceQuestion)
 
                 ' GA does not currently support demographics, BTS 8430
-                If (mcq.GroupAssignment) Then
+                If (mcq IsNot Nothing AndAlso mcq.GroupAssignment) Then
                     Return False
                 End If
 
@@ -261,7 +260,7 @@ Partial Public Class frmResults
         Dim sText As String
 
         ' Add a "None" entry. Differentiate between "None" and "No demographic"
-        Dim mnu As New ToolStripMenuItem(My.Resources.NoneSquareBrackets, Nothing, AddressOf Demographic_Click, My.Resources.NoneSquareBrackets)
+        Dim mnu As New ToolStripMenuItem(My.Resources.Main.NoneSquareBrackets, Nothing, AddressOf Demographic_Click, My.Resources.Main.NoneSquareBrackets)
         mnu.Tag = Nothing
         cmsDemographics.Items.Add(mnu)
 

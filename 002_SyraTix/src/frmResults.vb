@@ -128,4 +128,25 @@ Partial Public Class frmResults
 
     Private iSelectedDemographic As Integer
 
+    Public Sub New(ByVal oSettings As iTTTPAWSettings)
+        Me.New(oSettings, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' The settings give the chart's look and the first display; a question, when given, is shown
+    ''' at once.
+    ''' </summary>
+    Public Sub New(ByVal oSettings As iTTTPAWSettings, ByVal oQuestion As ITTQuestion)
+        InitializeComponent()
+        m_Settings = oSettings
+        oSeriesPaths = New List(Of Rectangle)
+        ReDim oAnswerLabels(5)
+        ReDim oCountLabels(5)
+        m_oAxisLabels = New String() {}
+        m_oElements = New Double() {}
+        eResultsDisplay = m_Settings.DefaultResultsDisplay
+        SetFormText()
+        UpdateData(oQuestion)
+    End Sub
+
 End Class

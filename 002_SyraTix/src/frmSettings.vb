@@ -40,13 +40,13 @@ Public Class frmSettings
         Me.lblPresCardDeviceID.Text = g_oSettings.PresentationCardPairedDeviceId
 
         Dim optionItems As OptionItem() = { _
-            New OptionItem(Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.CountdownShowHide, My.Resources.Main.CountdownShowHide), _
-            New OptionItem(Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.ToggleResponseGrid, My.Resources.Main.ToggleResponseGrid), _
-            New OptionItem(Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.ChartShowHide, My.Resources.Main.ChartShowHide), _
-            New OptionItem(Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.ShowHidePresentation, My.Resources.Main.Show_HidePresentation), _
-            New OptionItem(Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.AnonymousMarking, My.Resources.Main.MarkQuestionAnonymous), _
-            New OptionItem(Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.ShowHidePresentationInfo, My.Resources.Main.ConnectionInformationShowHide), _
-            New OptionItem(Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.CorrectAnswerMarking, My.Resources.Main.MarkCorrectAnswer), _
+            New OptionItem(Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.ShowPausePlayCountdown, My.Resources.Main.CountdownShowHide), _
+            New OptionItem(Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.ShowHideResponseGrid, My.Resources.Main.ToggleResponseGrid), _
+            New OptionItem(Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.ShowHideChartWindow, My.Resources.Main.ChartShowHide), _
+            New OptionItem(Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.ShowHidePresentationWindow, My.Resources.Main.Show_HidePresentation), _
+            New OptionItem(Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.MarkQuestionAnon, My.Resources.Main.MarkQuestionAnonymous), _
+            New OptionItem(Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.ShowHideConnInfo, My.Resources.Main.ConnectionInformationShowHide), _
+            New OptionItem(Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.MarkCorrectAnswer, My.Resources.Main.MarkCorrectAnswer), _
             New OptionItem(Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.None, My.Resources.Main.NoneSquareBrackets) _
         }
 

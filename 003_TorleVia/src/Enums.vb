@@ -54,6 +54,14 @@ Public Enum MenuArrow
     Right = 2
 End Enum
 
+''' <summary>
+''' The version code a responder takes when no version is given (the control value 0 of a device
+''' that sends none).
+''' </summary>
+Public Enum eTestVersion
+    tvDefault = 0
+End Enum
+
 Public Enum TTPollingState
     AcceptingLogins = 0
     PollingOpen = 1

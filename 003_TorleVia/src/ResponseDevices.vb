@@ -70,18 +70,18 @@ Friend Module ResponseDevices
     End Sub
 
     Private Function GetUserIDInputMode(ByRef oTest As TTSession) As Integer
-        Dim eInputMode As Integer = TTResponseSource.eInputMode.eFullID
+        Dim eInputMode As Integer = DalveRix.HIDDevice.UserIDInput.Numeric
 
         ' Full ID mode is used only when there is at least one participant and every participant's
         ' Userinfo is numeric. An empty roster or a single non-numeric entry switches to serial
         ' numbers.
         If oTest.ParticipantCount = 0 Then
-            eInputMode = TTResponseSource.eInputMode.eSerialNumber
+            eInputMode = DalveRix.HIDDevice.UserIDInput.Alpha
         Else
             For i As Integer = 0 To oTest.ParticipantCount - 1
                 Dim oParticipant = oTest.Participants(i)
                 If Not IsNumeric(oParticipant.Userinfo) Then
-                    eInputMode = TTResponseSource.eInputMode.eSerialNumber
+                    eInputMode = DalveRix.HIDDevice.UserIDInput.Alpha
                     Exit For
                 End If
             Next
@@ -288,7 +288,7 @@ Friend Module ResponseDevices
         '           will take a copy of the versino information here.
         '       Raise the Received Event so that the session library can clear the device
         '       of previous answers if it is still being used.
-        oPart.TestSubmitStatus = TTSubmitStatus.Pending
+        oPart.TestSubmitStatus = TTSubmitStatus.InProgress
         ' Queued before any answer is stored or any version is checked. It is queued even when the
         ' version lookup later fails.
         m_ofrmMain.qParticipants.Enqueue(oPart)
@@ -371,7 +371,7 @@ Friend Module ResponseDevices
                     If Not oResp Is Nothing Then
                         oResp.Responder.SetVersion(oVer)
                         oResp.Responder.DeviceTestIndex = iDeviceTestIndex
-                        oResp.Responder.TestState = TTResponder.eTestState.Received
+                        oResp.Responder.TestState = TTResponder.eTestState.Finalized
                         UpdateResponse(oResp, j)
                     End If
 
@@ -379,8 +379,15 @@ Friend Module ResponseDevices
                     oVer.Questions(j).Score()
                 Next
             Else
-                ' The participant was already queued as Pending above. This exit skips the
-                ' participant update and the "test received" event.
+                ' The participant was already queued as Pending above. The answers are kept, in
+                ' the order sent, on the session's own questions and the test is marked invalid:
+                ' frmValidateVersion scores them under the version the presenter picks. This exit
+                ' skips the "test received" event.
+                For j As Integer = 0 To Math.Min(sResponses.Count, m_oSession.QuestionCount) - 1
+                    If sResponses(j) <> "" Then m_oSession.Question(j).AddResponse(DeviceID, sResponses(j), Now)
+                Next
+                oPart.TestSubmitStatus = TTSubmitStatus.SubmitInvalid
+                ParticipantInfoChanged(oPart)
                 m_oResponseSource.CallInvalidVersion(DeviceID, oPart)
                 '   No version found so we can just exit at this point.
                 Exit Sub
@@ -422,7 +429,7 @@ Friend Module ResponseDevices
 
                 If Not oResp Is Nothing Then
                     oResp.Responder.DeviceTestIndex = iDeviceTestIndex
-                    oResp.Responder.TestState = TTResponder.eTestState.Received
+                    oResp.Responder.TestState = TTResponder.eTestState.Finalized
                     UpdateResponse(oResp, j)
                 End If
 
@@ -433,6 +440,8 @@ Friend Module ResponseDevices
 
         '========================
 
+        '       The whole test is in and scored: it counts as received (status grid, completed tests).
+        oPart.TestSubmitStatus = TTSubmitStatus.SubmitValid
         '       Raise the event for the response update
         '       Raise the event to update the participant
         ParticipantInfoChanged(oPart)
@@ -445,7 +454,7 @@ Friend Module ResponseDevices
             ' apart.
             m_oSession.AddEvent("test received", Now, oPart.AssignedDeviceID)
         Else
-            m_oSession.AddEvent("test received, " & oVer.VersionName, Now, oPart.AssignedDeviceID)
+            m_oSession.AddEvent("test received, " & oVer.Text, Now, oPart.AssignedDeviceID)
         End If
 
     End Sub

@@ -41,7 +41,7 @@ Public Module TKShowBar
     End Sub
 
     Sub DisplayHelp()
-        SolveTor.frmHelp.DisplayHelp(SolveTor.frmHelp.eHelpType.TKSelfPaced)
+        SolveTor.frmHelp.DisplayHelp(SolveTor.frmHelp.eHelpType.SelfPaced)
     End Sub
 
 End Module

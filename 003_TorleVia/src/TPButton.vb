@@ -189,7 +189,8 @@ Partial Public Class TPButton
     ''' </summary>
     Public Overrides Property Text() As String
         Get
-            Return btnText
+            ' Never Nothing: Mono's window creation reads Text and fails on Nothing.
+            Return If(btnText, "")
         End Get
         Set(ByVal value As String)
             btnText = value
@@ -858,6 +859,20 @@ Partial Public Class TPButton
             Return True
         End If
         Return False
+    End Function
+
+    ''' <summary>
+    ''' The menu arrow: a triangle pointing left or right, 5 px wide and 10 px high, 5 px in from the
+    ''' right edge, over the rows its gradient brush spans (14 to 4 px above the bottom).
+    ''' </summary>
+    Private Function GetArrowCoords() As Point()
+        Dim xNear As Integer = Me.ClientRectangle.Width - 10
+        Dim xFar As Integer = xNear + 5
+        Dim yTop As Integer = Me.ClientRectangle.Height - 14
+        If m_eDisplayMenuArrow = MenuArrow.Left Then
+            Return New Point() {New Point(xFar, yTop), New Point(xFar, yTop + 10), New Point(xNear, yTop + 5)}
+        End If
+        Return New Point() {New Point(xNear, yTop), New Point(xNear, yTop + 10), New Point(xFar, yTop + 5)}
     End Function
 
     ''' <summary>

@@ -178,6 +178,16 @@ Public Class TPButtonAndText
 
     End Sub
 
+    ''' <summary>
+    ''' A downward triangle, 7 px wide and 4 px high, in the 10 px kept right of the caption and
+    ''' centred on the label's height.
+    ''' </summary>
+    Private Function GetArrowCoords() As Point()
+        Dim x As Integer = Me.oLabel.Right - 9
+        Dim y As Integer = Me.oLabel.Top + Me.oLabel.Height \ 2 - 2
+        Return New Point() {New Point(x, y), New Point(x + 7, y), New Point(x + 3, y + 4)}
+    End Function
+
     Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
         MyBase.OnPaintBackground(e)
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias

@@ -165,13 +165,13 @@ Public Class UILoadTest
         If Not oResponderBuff Is Nothing Then
             ' The responder is marked as submitting here, and as submitted only once a response
             ' has been stored.
-            oResponderBuff.TestState = TTResponder.eTestState.tsSubmitting
+            oResponderBuff.TestState = TTResponder.eTestState.Provisional
         End If
 
         Dim oParticipant As TTParticipant = m_oSession.ParticipantList.Participants(e_DeviceID)
         ' Without a participant for this exact device ID, nothing is scored, raised or queued.
         If oParticipant Is Nothing Then Exit Sub
-        oParticipant.TestSubmitStatus = TTSubmitStatus.tssSubmitted
+        oParticipant.TestSubmitStatus = TTSubmitStatus.SubmitValid
         Dim oResponse As TTResponse
         ' With versions, the responder's version code picks the question list, and the participant
         ' is tied to that version.
@@ -184,7 +184,7 @@ Public Class UILoadTest
             If oResponse IsNot Nothing Then
                 oResponse.Responder.SetVersion(oTestVersion)
                 oResponse.Responder.DeviceTestIndex = oResponderBuff.DeviceTestIndex
-                oResponse.Responder.TestState = TTResponder.eTestState.tsSubmitted
+                oResponse.Responder.TestState = TTResponder.eTestState.Finalized
             End If
             ' The question is rescored after every single response.
             oVersionedQuestion.Score()
@@ -193,7 +193,7 @@ Public Class UILoadTest
             oResponse = oQuestion.AddResponse(e_DeviceID, sResponse, Now)
             If oResponse IsNot Nothing Then
                 oResponse.Responder.DeviceTestIndex = oResponderBuff.DeviceTestIndex
-                oResponse.Responder.TestState = TTResponder.eTestState.tsSubmitted
+                oResponse.Responder.TestState = TTResponder.eTestState.Finalized
             End If
             oQuestion.Score()
         End If

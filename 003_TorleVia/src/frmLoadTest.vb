@@ -80,7 +80,7 @@ Public Class frmLoadTest
                         Else
                             iMaxChoice = oQ.AnswerCount
                         End If
-                    Case eQuestionType.MultipleChoice, eQuestionType.TrueFalse
+                    Case eQuestionType.SingleResponse, eQuestionType.MultiResponse
                         Dim oQ As MultiChoiceQuestion = m_oSession.Question(iQCount)
                         If oQ.ResponseLimit > 1 Then
                             iMaxChoice = oQ.ResponseLimit

@@ -133,7 +133,7 @@ Partial Public Class frmMain
 
     End Sub
     Private Function CheckRemoveParticipant(ByVal oPart As TTParticipant) As Boolean
-        If oPart.TestSubmitStatus = TTSubmitStatus.NotSubmitted Then
+        If oPart.TestSubmitStatus = TTSubmitStatus.NoSubmit Then
             Return True
         End If
         Return False
@@ -156,12 +156,12 @@ Partial Public Class frmMain
         ' Submitted uses image 1, Invalid uses invalid image 1, pending uses 3 while logins are
         ' accepted and 4 once polling is open, and any other status uses 0.
         Select Case oParticipant.TestSubmitStatus
-            Case TTSubmitStatus.Submitted
+            Case TTSubmitStatus.SubmitValid
                 oImage = ilComplete.Images(1)
                 dgvParticipants.Rows(Index).Cells(5).ToolTipText = "Test Received"
-            Case TTSubmitStatus.Invalid
+            Case TTSubmitStatus.SubmitInvalid
                 oImage = ilInvalid.Images(1)
-            Case TTSubmitStatus.Pending
+            Case TTSubmitStatus.InProgress
                 If ResponseDevices.PollingState = TTPollingState.AcceptingLogins Then
                     oImage = ilComplete.Images(3)
                     dgvParticipants.Rows(Index).Cells(5).ToolTipText = "Logged In"
@@ -233,7 +233,7 @@ Partial Public Class frmMain
             dgvParticipants.Columns(2).Width = 86   'first name
             dgvParticipants.Columns(3).Width = 86  'last name
             dgvParticipants.Columns(4).Width = 69  'user ID
-            dgvParticipants.Columns(5).Width = 50  'status
+            dgvParticipants.Columns(5).Width = Math.Max(50, dgvParticipants.Columns(5).MinimumWidth)  'status (not below its minimum, which Mono refuses)
             dgvParticipants.Columns(5).SortMode = DataGridViewColumnSortMode.Automatic
 
         End If
@@ -311,7 +311,7 @@ Partial Public Class frmMain
                 Dim oPart As TTParticipant = m_oSession.ParticipantList.CheckAddParticipant(partID)
 
                 If oPart.ResponseCount > 0 Then
-                    If oPart.TestSubmitStatus = TTSubmitStatus.Invalid Then
+                    If oPart.TestSubmitStatus = TTSubmitStatus.SubmitInvalid Then
                         Dim ofrmValidate As New frmValidateVersion(oPart)
                         ofrmValidate.ShowDialog()
                         UpdatePartGrid()

@@ -1,9 +1,8 @@
-Imports TorleVia_Desktop_Client
 Imports Lorvonia
 
 Partial Public Class frmMain
 
-    Inherits Lorvonia.TPForm
+    Inherits TPForm
 
 #Region " FIELDS "
 
@@ -305,6 +304,42 @@ Partial Public Class frmMain
             End If
 
         End If
+    End Sub
+
+    Private Sub AddTime(Optional ByVal Length As Integer = 1)
+        ' Like RemoveTime, only a duration timer takes extra minutes.
+        If oTestDuration <> Nothing Then
+            oTestDuration += New TimeSpan(0, Length, 0)
+            CalculateTimeRemaining()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The poll menu (login, time limit, completed-test message) before logins open; without the
+    ''' login window its choices are saved as they stand. A committed menu sets the test timer from
+    ''' the chosen time limit.
+    ''' </summary>
+    Private Sub ShowPollMenu()
+        Dim oMenu As New frmPollMenu
+        If g_oSettings.ShowLoginWindow Then
+            oMenu.ShowDialog(Me)
+        Else
+            oMenu.SaveSettings()
+        End If
+        Dim bCommitted As Boolean = oMenu.UserCommitted
+        oMenu.Dispose()
+        If Not bCommitted Then Return
+
+        oTestDuration = Nothing
+        oTestEndTime = Nothing
+        Select Case m_LocalSettings.TimeLimit
+            Case 1
+                oTestDuration = New TimeSpan(m_LocalSettings.Hours, m_LocalSettings.Minutes, 0)
+            Case 2
+                oTestEndTime = m_LocalSettings.EndTime
+        End Select
+        bTimerSet = (oTestDuration <> Nothing OrElse oTestEndTime <> Nothing)
+        CalculateTimeRemaining()
     End Sub
 
     Public Sub PlayPauseTimer()

@@ -209,12 +209,12 @@ Partial Public Class frmMain
                 oQ.ScoringInfo.SpeedScoring = False
                 oQ.FirstResponseOnly = False
 
-                If oQ.TPQuestionType = eQuestionType.MultipleChoice Then
+                If oQ.TPQuestionType = eQuestionType.SingleResponse Then
                     Dim oMCQ As MultiChoiceQuestion = oQ
                     ' Only true/false questions that use number bullets switch to letters. Other
                     ' bullet styles stay as they are.
-                    If oMCQ.TrueFalse AndAlso oMCQ.BulletStyle = eBulletStyle.Numbers Then
-                        oMCQ.BulletStyle = eBulletStyle.Letters
+                    If oMCQ.TrueFalse AndAlso oMCQ.BulletStyle = eBulletStyle.Normal Then
+                        oMCQ.BulletStyle = eBulletStyle.UpperAlpha
                     End If
                 End If
 
@@ -357,11 +357,11 @@ Partial Public Class frmMain
                 ' not call EndPolling twice.
                 Select Case m.WParam
                     Case 4 'we got a response! must be in single poll mode
-                        If ResponseDevices.PollingState = Lorvonia.TTPollingState.PollingOpen Then
+                        If ResponseDevices.PollingState = TTPollingState.PollingOpen Then
                             EndPolling()
                         End If
                     Case 5 'response we just received was timed out 
-                        If ResponseDevices.PollingState = Lorvonia.TTPollingState.PollingOpen Then
+                        If ResponseDevices.PollingState = TTPollingState.PollingOpen Then
 
                             EndPolling()
                         End If

@@ -25,10 +25,6 @@ Partial Public Class frmMain
 
 #End Region
 
-#Region " Windows API calls for forcing text box to top without scrolling "
-    Private Declare Function HideCaret Lib "user32" (ByVal hWnd As IntPtr) As Boolean
-#End Region
-
     Private WithEvents oUpdateTimer As System.Windows.Forms.Timer
     Private dClickTime As Date
     Private oEventQueue As Queue(Of AKProgress)
@@ -350,7 +346,7 @@ Partial Public Class frmMain
         m_bSetQuestionStartTime = False
         m_oSession = test
         ' Every session handled here is forced to answer-key type, whatever the loaded test held.
-        m_oSession.SessionType = TTSessionType.ANSWER_KEY
+        m_oSession.SessionType = TTSessionType.TorleVia
         m_oSession.WorkingDirectory = Repository.ActiveSessionPath
         m_oSession.ApplyParticipantList(participantList, Nothing, False)
         m_QuestionListName = m_oSession.Name
@@ -385,7 +381,7 @@ Partial Public Class frmMain
                 Exit Sub
             End If
             ' Only answer-key sessions can be continued here.
-            If oSession.SessionType <> TTSessionType.ANSWER_KEY Then
+            If oSession.SessionType <> TTSessionType.TorleVia Then
                 CYVIRO.DradaVan.ShowForm(My.Resources.Main.InvalidSessionMsg, MsgBoxStyle.OkOnly, "DraleZa", Nothing, "OK")
                 Exit Sub
             End If
@@ -427,7 +423,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub InitializeSession()
         If m_oSession Is Nothing Then Exit Sub
-        m_oSession.SessionType = TTSessionType.ANSWER_KEY
+        m_oSession.SessionType = TTSessionType.TorleVia
         m_oSession.WorkingDirectory = Repository.ActiveSessionPath
         For Each oParticipant As TTParticipant In m_oSession.Participants
             Dim oResponder As TTResponder = oParticipant.Responder
@@ -441,13 +437,13 @@ Partial Public Class frmMain
                 ' A participant-terminated test counts as submitted and an interrupted test as
                 ' interrupted. Every other state is treated as not submitted.
                 Select Case oResponder.TestState
-                    Case TTResponder.eTestState.TEST_TERMINATED_BY_PARTICIPANT
-                        oParticipant.TestSubmitStatus = TTSubmitStatus.UserSubmitted
-                    Case TTResponder.eTestState.TEST_INTERRUPTED
-                        oParticipant.TestSubmitStatus = TTSubmitStatus.Interrupted
-                        oResponder.TestState = TTResponder.eTestState.TEST_INTERRUPTED
+                    Case TTResponder.eTestState.Finalized
+                        oParticipant.TestSubmitStatus = TTSubmitStatus.SubmitValid
+                    Case TTResponder.eTestState.Provisional
+                        oParticipant.TestSubmitStatus = TTSubmitStatus.InProgress
+                        oResponder.TestState = TTResponder.eTestState.Provisional
                     Case Else
-                        oParticipant.TestSubmitStatus = TTSubmitStatus.NotSubmitted
+                        oParticipant.TestSubmitStatus = TTSubmitStatus.NoSubmit
                 End Select
             End If
         Next

@@ -533,6 +533,8 @@ Public Class frmNewLMS
             Me.QuestionList = Me.AcuityImportControl.Test
             Me.Task = LMSTask.ImportTests
             CYVIRO.DradaVan.ShowForm("The data has been imported successfully.", MsgBoxStyle.OkOnly, "DraleZa", Nothing, "OK")
+            ' Enabled first: Mono doesn't close a disabled form.
+            Me.Enabled = True
             Me.Close()
         Else
             CYVIRO.DradaVan.ShowForm("The data has failed to download.", MsgBoxStyle.OkOnly, "DraleZa", Nothing, "OK")

@@ -828,7 +828,7 @@ Public Class frmProgressMonitor
         IndividualData.Rows(iRowIndex).Item(6) = GetVersionNumber(oParticipant) 'Grabs the participant version number
 
         Dim oMCP As ITTMultiChoiceQuestion = Nothing
-        If (oResponse.Question Is Nothing = False) AndAlso (oResponse.Question.BaseQuestionType = eQuestionType.msc Or oResponse.Question.BaseQuestionType = eQuestionType.mss) Then
+        If (oResponse.Question Is Nothing = False) AndAlso (oResponse.Question.BaseQuestionType = eQuestionType.SingleResponse Or oResponse.Question.BaseQuestionType = eQuestionType.MultiResponse) Then
             oMCP = oResponse.Question
         End If
 
@@ -848,9 +848,9 @@ Public Class frmProgressMonitor
         Else
             If oResponse.Response = "" Then
                 IndividualData.Rows(iRowIndex).Item(iQuestionIndex + 10) = "-"
-            ElseIf oResponse.State = eValueType.Valid Then
+            ElseIf oResponse.State = Lorvonia.TTSessionLibrary.eValueType.Correct Then
                 IndividualData.Rows(iRowIndex).Item(iQuestionIndex + 10) = "✓"
-            ElseIf oResponse.State = eValueType.NoValueRequired Then
+            ElseIf oResponse.State = Lorvonia.TTSessionLibrary.eValueType.NoValue Then
                 IndividualData.Rows(iRowIndex).Item(iQuestionIndex + 10) = "⊘"
             Else
                 IndividualData.Rows(iRowIndex).Item(iQuestionIndex + 10) = "✗"
@@ -945,11 +945,11 @@ Public Class frmProgressMonitor
         Dim Stream As New MemoryStream
         Dim img As Image
         Select Case oParticipant.TestSubmitStatus
-            Case TTSubmitStatus.testSubmittedComplete
+            Case TTSubmitStatus.SubmitValid
                 img = ilComplete.Images(1)
-            Case TTSubmitStatus.testSubmittedIncomplete
+            Case TTSubmitStatus.SubmitInvalid
                 img = ilComplete.Images(2)
-            Case TTSubmitStatus.testStartedAnswered
+            Case TTSubmitStatus.InProgress
                 If ResponseDevices.PollingState = TTPollingState.AcceptingLogins Then
                     img = ilComplete.Images(3)
                 Else
@@ -971,11 +971,11 @@ Public Class frmProgressMonitor
     Private Function GetStatusTooltip(ByVal oParticipant As TTParticipant, Optional ByVal Index As Integer = 0) As String
 
         Select Case oParticipant.TestSubmitStatus
-            Case TTSubmitStatus.testSubmittedComplete
+            Case TTSubmitStatus.SubmitValid
                 Return "Test Received"
-            Case TTSubmitStatus.testSubmittedIncomplete
+            Case TTSubmitStatus.SubmitInvalid
                 Return ""
-            Case TTSubmitStatus.testStartedAnswered
+            Case TTSubmitStatus.InProgress
                 If ResponseDevices.PollingState = TTPollingState.AcceptingLogins Then
                     Return "Logged In"
                 Else
@@ -989,11 +989,11 @@ Public Class frmProgressMonitor
     Private Function GetReceivedStatusImage(ByVal oParticipant As TTParticipant) As Image
 
         Select Case oParticipant.TestSubmitStatus
-            Case TTSubmitStatus.testSubmittedComplete
+            Case TTSubmitStatus.SubmitValid
                 Return ilComplete.Images(1)
-            Case TTSubmitStatus.testSubmittedIncomplete
+            Case TTSubmitStatus.SubmitInvalid
                 Return ilComplete.Images(2)
-            Case TTSubmitStatus.testStartedAnswered
+            Case TTSubmitStatus.InProgress
                 If ResponseDevices.PollingState = TTPollingState.AcceptingLogins Then
                     Return ilComplete.Images(3)
                 Else

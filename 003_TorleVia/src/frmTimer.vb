@@ -113,6 +113,50 @@ Partial Public Class frmTimer
 
     End Sub
 
+    Private Sub rdoDuration_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        If rdoDuration.Checked Then
+            ' Without a duration yet, the boxes' values (the saved defaults) are taken.
+            If oTempDuration = Nothing Then oTempDuration = New TimeSpan(CInt(Val(txtHours.Text)), CInt(Val(txtMinutes.Text)), 0)
+            oTempEndTime = Nothing
+            ToggleEndTimeEnabled(False)
+            ToggleDurationEnabled(True)
+        End If
+    End Sub
+
+    Private Sub rdoEndTime_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        If rdoEndTime.Checked Then
+            ' Without an end time yet, the picker starts at the latest time it allows.
+            If oTempEndTime = Nothing Then oTempEndTime = dtTime.MaxDate
+            oTempDuration = Nothing
+            ToggleDurationEnabled(False)
+            ToggleEndTimeEnabled(True)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Commits the chosen timer to the test (and to this session's settings, which the next
+    ''' opening shows).
+    ''' </summary>
+    Private Sub btnSet_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        oTestDuration = Nothing
+        oTestEndTime = Nothing
+        m_LocalSettings.TimeLimit = 0
+        If rdoDuration.Checked Then
+            oTestDuration = New TimeSpan(CInt(Val(txtHours.Text)), CInt(Val(txtMinutes.Text)), 0)
+            m_LocalSettings.TimeLimit = 1
+            m_LocalSettings.Hours = oTestDuration.Hours
+            m_LocalSettings.Minutes = oTestDuration.Minutes
+        ElseIf rdoEndTime.Checked Then
+            oTestEndTime = dtTime.Value
+            m_LocalSettings.TimeLimit = 2
+            m_LocalSettings.EndTime = oTestEndTime
+        End If
+        bTimerSet = (oTestDuration <> Nothing OrElse oTestEndTime <> Nothing)
+        bUserCommitted = True
+        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
     Private Sub frmTimer_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
     End Sub
 

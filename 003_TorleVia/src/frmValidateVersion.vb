@@ -44,10 +44,11 @@ Public Class frmValidateVersion
         Next
 
         ' Adds all empty rows in one call so the loop can fill them by index.
-        dgvResponses.Rows.Add(oParticipant.ResponseCount)
-        For i As Integer = 0 To oParticipant.ResponseCount - 1
+        Dim aResponses As List(Of String) = SentResponses()
+        If aResponses.Count > 0 Then dgvResponses.Rows.Add(aResponses.Count)
+        For i As Integer = 0 To aResponses.Count - 1
             dgvResponses.Rows(i).Cells(0).Value = (i + 1).ToString
-            dgvResponses.Rows(i).Cells(1).Value = oParticipant.Responses(i).Response
+            dgvResponses.Rows(i).Cells(1).Value = aResponses(i)
         Next
         ' OK stays disabled until a version is picked, because btnOK_Click reads SelectedItem,
         ' which is Nothing before any choice.
@@ -63,16 +64,16 @@ Public Class frmValidateVersion
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Dim oResponses = New List(Of String)
+        Dim oResponses = SentResponses()
 
         Dim sCode As String = cboVersions.SelectedItem.ToString
         sCode = sCode.Substring(sCode.LastIndexOf(" ") + 1)
 
-        'Loop through each response that the user needs to validate
-        For Each Response As TTResponse In oParticipant.Responses
-            oResponses.Add(Response.Response)
-        Next
-
+        ' The responses are scored under the chosen version and the test now counts as received.
+        ApplyVersion(m_oSession, oParticipant.Responder.DeviceID, oResponses, sCode)
+        m_oSession.MakeDirty()
+        frmInvalidVersion.RemoveInvalid(oParticipant.Responder.DeviceID)
+        DialogResult = DialogResult.OK
         Close()
     End Sub
 
@@ -81,7 +82,8 @@ Public Class frmValidateVersion
     End Sub
 
     Private Sub PreviewScore(ByVal Code As String)
-        Dim dPoints As Double
+        ' Scored on a copy of the session, so nothing changes before OK.
+        Dim dPoints As Double = ApplyVersion(m_oSession.CopySession(), oParticipant.Responder.DeviceID, SentResponses(), Code).CalculatedPoints
         lblPointsData.Text = Math.Round(dPoints, 2)
         Dim version = m_oSession.Version(Code)
         ' Skips the division when the version carries no points. For example, 7 of 20 points shows
@@ -93,5 +95,37 @@ Public Class frmValidateVersion
         End If
         btnOK.Enabled = True
     End Sub
+
+    ''' <summary>
+    ''' The answers of the participant's test in the order sent: ResponseDevices keeps the answers of
+    ''' a test with an unknown version on the session's own questions, one per question.
+    ''' </summary>
+    Private Function SentResponses() As List(Of String)
+        Dim aResponses As New List(Of String)
+        For Each oQuestion As TTQuestion In m_oSession.Questions
+            Dim oResponse As TTResponse = oParticipant.Responder(oQuestion.Key)
+            aResponses.Add(If(oResponse Is Nothing, "", oResponse.RawResponse))
+        Next
+        Return aResponses
+    End Function
+
+    ''' <summary>
+    ''' Scores the answers in oSession under the version with this code: they replace the device's
+    ''' answers, its responder takes the version, and its participant's test counts as valid.
+    ''' </summary>
+    Private Shared Function ApplyVersion(ByVal oSession As TTSession, ByVal sDeviceID As String, ByVal aResponses As List(Of String), ByVal sCode As String) As TTParticipant
+        Dim oVersion As TTVersion = oSession.Version(sCode)
+        Dim oResponder As TTResponder = oSession.Responder(sDeviceID)
+        oResponder.ClearResponses()
+        oResponder.SetVersion(oVersion)
+        For j As Integer = 0 To Math.Min(aResponses.Count, oVersion.QuestionCount) - 1
+            If aResponses(j) <> "" Then oVersion.Questions(j).AddResponse(sDeviceID, aResponses(j), Now)
+            oVersion.Questions(j).Score()
+        Next
+        Dim oPart As TTParticipant = oSession.ParticipantList.Participants(sDeviceID)
+        oPart.ValidVersionRef = oVersion
+        oPart.TestSubmitStatus = TTSubmitStatus.SubmitValid
+        Return oPart
+    End Function
 
 End Class

@@ -1112,7 +1112,7 @@ Public Class ucAcuityImport
         Dim oQuestion As Lorvonia.TTSessionLibrary.TTQuestion
         ' This local oTest shadows the field of the same name. CreateTest stores the returned
         ' session in the field.
-        Dim oTest As New TTSession(Lorvonia.TTSessionLibrary.TTSessionType.LMS)
+        Dim oTest As New TTSession(Lorvonia.TTSessionLibrary.TTSessionType.QuestionList)
         Dim oTestVersion As TTVersion
         Dim sTestDescription As String = sAssessmentName
 
@@ -1132,7 +1132,7 @@ Public Class ucAcuityImport
 
         oTest.Name = sAssessmentName
         oTest.Description = sTestDescription
-        oTest.SessionType = Lorvonia.TTSessionLibrary.TTSessionType.LMS
+        oTest.SessionType = Lorvonia.TTSessionLibrary.TTSessionType.QuestionList
         oTest.Template.CorrectValue = 1
         oTest.Template.IncorrectValue = 0
         oTest.IsReadOnly = True
@@ -1146,16 +1146,16 @@ Public Class ucAcuityImport
         ' to "Answer n". Every other item becomes an Other-type question that holds its place.
         For Each oItem In oTestSession.questionList
             If oItem.noOfChoices > 0 AndAlso Not oItem.correctAnswer Is Nothing AndAlso oItem.correctAnswer <> "" Then
-                oQuestion = oTest.AddQuestion(eQuestionType.Pick1)
+                oQuestion = oTest.AddQuestion(eQuestionType.SingleResponse)
                 oTestVersion.AddQuestion(oQuestion)
                 Dim oMC As MultiChoiceQuestion = oQuestion
-                oMC.BulletStyle = eBulletStyle.ByLetter
+                oMC.BulletStyle = eBulletStyle.UpperAlpha
 
                 For x As Integer = 0 To oItem.noOfChoices - 1
                     oMC.AddAnswer("Answer " & x + 1)
                 Next
             Else
-                oQuestion = oTest.AddQuestion(eQuestionType.Other)
+                oQuestion = oTest.AddQuestion(eQuestionType.Unknown)
                 oTestVersion.AddQuestion(oQuestion)
             End If
         Next

@@ -265,7 +265,11 @@ Public Class Connect
                 If oReply.Value("Handle") <> "" Then
                     ' The handle arrives as a string and is converted implicitly to an Integer.
                     iMainWindowHwnd = oReply.Value("Handle")
-                    frmTPActivity.SetForegroundWindow(CType(iMainWindowHwnd, IntPtr))
+                    Try
+                        frmTPActivity.SetForegroundWindow(CType(iMainWindowHwnd, IntPtr))
+                    Catch ex As EntryPointNotFoundException
+                        ' No user32 (Mono): the core's window stays where it is.
+                    End Try
                 End If
             End If
 

@@ -40,6 +40,15 @@ Friend Class TPComparativeLinkSlide
     End Sub
 
     ''' <summary>
+    ''' Reads back the two linked slides that SaveSlide stored in the tags.
+    ''' </summary>
+    Public Overrides Sub LoadSlide(ByRef oSlide As PowerPoint.Slide)
+        MyBase.LoadSlide(oSlide)
+        If oSlide.Tags("PrimaryGUID") <> "" Then _Primary = New Guid(oSlide.Tags("PrimaryGUID"))
+        If oSlide.Tags("SecondaryGUID") <> "" Then _Secondary = New Guid(oSlide.Tags("SecondaryGUID"))
+    End Sub
+
+    ''' <summary>
     ''' Converts a slide that used the older CompSlideGUID and CompLinkToGUID tags by matching them
     ''' against each slide's SlideGUID.
     ''' </summary>

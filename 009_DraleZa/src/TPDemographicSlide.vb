@@ -82,10 +82,30 @@ Friend Class TPDemographicSlide
 
             Return d.InnerXml
         End Function
+
+        ''' <summary>
+        ''' Reads back what Save wrote: the name and the slide GUID (the groups are not stored).
+        ''' </summary>
+        Public Shared Function Load(ByVal sXml As String) As DemoData
+            Dim d As New Xml.XmlDocument
+            d.LoadXml(sXml)
+            Dim oDemo As New DemoData(d.SelectSingleNode("demodata/name").InnerText)
+            oDemo.SlideGUID = New Guid(d.SelectSingleNode("demodata/slideguid").InnerText)
+            Return oDemo
+        End Function
     End Class
 
     Public Sub New()
         MyBase.New()
+    End Sub
+
+    ''' <summary>
+    ''' Reads back the source slide and the demographic that SaveSlide stored in the tags.
+    ''' </summary>
+    Public Overrides Sub LoadSlide(ByRef oSlide As Microsoft.Office.Interop.PowerPoint.Slide)
+        MyBase.LoadSlide(oSlide)
+        If oSlide.Tags("SourceGUID") <> "" Then _Source = New Guid(oSlide.Tags("SourceGUID"))
+        If oSlide.Tags("DemoData") <> "" Then _Demo = DemoData.Load(oSlide.Tags("DemoData"))
     End Sub
 
     ''' <summary>

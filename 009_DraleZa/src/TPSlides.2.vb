@@ -178,7 +178,17 @@ Friend Module TPSlides
     End Function
 
     Public Function InsertMatching() As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType = GetDefaultChartType()
+        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
+        Dim oMQ As Lorvonia.TTSessionLibrary.MatchingQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.Matching), Lorvonia.TTSessionLibrary.MatchingQuestion)
+        QuestionSettings(oMQ)
 
+        oMQ.Text = "Enter Question Text"
+        oMQ.AddAnswer("Enter Answer Text")
+        ' One match to pair with the answer; setting the limit creates the match list.
+        oMQ.ResponseLimit = 1
+
+        Return CreatePollingSlide(oMQ, iTPChartType)
     End Function
 
     Public Function InsertPriorityRanking(Optional ByVal bFromImport As Boolean = False) As ITPSlide
@@ -886,7 +896,7 @@ Friend Module TPSlides
         ' Wager and priority questions get the multiple choice slide type here. InsertWager goes
         ' through CreateSpecialPollingSlide instead.
         Select Case oQuestion.TPQuestionType
-            Case Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse, Lorvonia.TTSessionLibrary.eQuestionType.MultiResponse, Lorvonia.TTSessionLibrary.eQuestionType.PriorityRanking
+            Case Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse, Lorvonia.TTSessionLibrary.eQuestionType.MultiResponse, Lorvonia.TTSessionLibrary.eQuestionType.PriorityRanking, Lorvonia.TTSessionLibrary.eQuestionType.Matching
                 oTPPollingSlide = New TPMultichoiceSlide : iTPSlideType = ITPSlide.TPSlideType.MultiChoiceSlide
 
             Case Lorvonia.TTSessionLibrary.eQuestionType.ShortAnswer

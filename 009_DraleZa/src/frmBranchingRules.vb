@@ -626,6 +626,128 @@ Public Class frmBranchingRules
         m_lbAdd.SelectedItem = Nothing
     End Sub
 
+    '//////////////////////////////////////////////////////////////
+    'Adds a rule "If <condition> go to <slide selection>" to the slide chosen in the combo box. The rule is
+    'named after the kind of condition picked in m_frmAdd; its parts are then set through the links of its
+    'description.
+    '//////////////////////////////////////////////////////////////
+    Private Sub bAddRule_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bAddRule.Click
+        If cboSlides.SelectedItem Is Nothing Then Return
+        ' The gap row stands for "no rules" and gives way to the first one.
+        Dim bFirst As Boolean = m_acrtCurrent Is Nothing OrElse lvCBRules.Items.Count = 0 OrElse lvCBRules.Items(0).Text = " "
+        If bFirst Then
+            lvCBRules.Items.Clear()
+            ReDim m_acrtCurrent(0)
+        Else
+            ReDim Preserve m_acrtCurrent(lvCBRules.Items.Count)
+        End If
+        Dim iRule As Integer = m_acrtCurrent.Length - 1
+
+        ' The row exists while m_frmAdd is open: m_bAddOK_Click writes its slide column.
+        Dim oRow As New ListViewItem(" ")
+        For i As Integer = 1 To 9
+            oRow.SubItems.Add(If(i = 2 OrElse i = 3, "0", " "))
+        Next
+        lvCBRules.Items.Add(oRow)
+
+        m_frmAdd = New Form()
+        m_frmAdd.Width = 260
+        m_frmAdd.Height = 190
+        m_frmAdd.Text = My.Resources.Branching.Branch_AddRule
+        m_frmAdd.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
+        m_frmAdd.StartPosition = FormStartPosition.CenterParent
+        m_frmAdd.MinimizeBox = False
+        m_frmAdd.MaximizeBox = False
+        m_frmAdd.ShowInTaskbar = False
+
+        m_lAdd = New Label()
+        m_lAdd.Text = My.Resources.Branching.Branch_ChooseRule
+        m_lAdd.SetBounds(10, 10, 230, 20)
+
+        m_lbAdd = New ListBox()
+        For i As Integer = 0 To Templates.Length - 1
+            m_lbAdd.Items.Add(Templates(i).sName)
+        Next
+        m_lbAdd.SetBounds(10, 35, 230, 70)
+        AddHandler m_lbAdd.DoubleClick, AddressOf m_lbAdd_DoubleClick
+
+        m_bAddOK = New Button()
+        m_bAddOK.Text = "Ok"
+        m_bAddOK.SetBounds(75, 115, 80, 24)
+        AddHandler m_bAddOK.Click, AddressOf m_bAddOK_Click
+        m_bAddCancel = New Button()
+        m_bAddCancel.Text = "Cancel"
+        m_bAddCancel.DialogResult = DialogResult.Cancel
+        m_bAddCancel.SetBounds(160, 115, 80, 24)
+        AddHandler m_bAddCancel.Click, AddressOf m_bAddCancel_Click
+
+        m_frmAdd.Controls.Add(m_lAdd)
+        m_frmAdd.Controls.Add(m_lbAdd)
+        m_frmAdd.Controls.Add(m_bAddOK)
+        m_frmAdd.Controls.Add(m_bAddCancel)
+        m_frmAdd.AcceptButton = m_bAddOK
+        m_frmAdd.CancelButton = m_bAddCancel
+
+        RTLAlignForm(m_frmAdd)
+
+        m_frmAdd.ShowDialog()
+        Dim iTemplate As Integer = m_lbAdd.SelectedIndex
+        m_frmAdd.Dispose()
+
+        If iTemplate = -1 Then
+            lvCBRules.Items.Remove(oRow)
+            If bFirst Then
+                emptyRules()
+            Else
+                ReDim Preserve m_acrtCurrent(iRule - 1)
+            End If
+            Return
+        End If
+
+        With m_acrtCurrent(iRule)
+            .sName = Templates(iTemplate).sName
+            .iConditionalSlideID = CInt(Split(cboSlides.SelectedItem.ToString, " ")(0))
+            .sTemplate = My.Resources.Branching.Branch_If & " " & Chr(34) & Chr(94) & My.Resources.Branching.Branch_lblCond & Chr(34) & " " & My.Resources.Branching.Branch_GoTo & " " & Chr(34) & Chr(94) & My.Resources.Branching.Branch_SlideSelection & Chr(34)
+            .iCount = 1
+            ReDim .oRule(0)
+            ' As getRule makes it: the majority's comparison is fixed at equal.
+            .oRule(0) = New CompoundRule(Templates(iTemplate).sTemplate, iTemplate, "", -1, If(iTemplate = 2, "3", ""), 0)
+            oRow.Text = .sName
+            oRow.SubItems(1).Text = CStr(.iConditionalSlideID)
+            oRow.SubItems(4).Text = .sTemplate
+            oRow.SubItems(8).Text = CStr(iTemplate)
+        End With
+        m_iLastRule = iRule
+        oRow.Selected = True
+        createLabel()
+    End Sub
+
+    Private Sub bAndRule_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bAndRule.Click
+        AddCondition("and", 1)
+    End Sub
+
+    Private Sub bOrRule_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bOrRule.Click
+        AddCondition("or", 2)
+    End Sub
+
+    '//////////////////////////////////////////////////////////////
+    'Joins one more condition to the selected rule with "and" (1) or "or" (2), as the loader widens the
+    'template of a compound rule (saveData reads the joining word back from it). The new condition is still
+    'unset; its link asks for its kind.
+    '//////////////////////////////////////////////////////////////
+    Private Sub AddCondition(ByVal sJoin As String, ByVal iLogOp As Integer)
+        If m_acrtCurrent Is Nothing OrElse isEmptyRule() OrElse m_iLastRule >= m_acrtCurrent.Length Then Return
+        Dim sCond As String = Chr(34) & Chr(94) & My.Resources.Branching.Branch_lblCond & Chr(34)
+        With m_acrtCurrent(m_iLastRule)
+            If .sTemplate Is Nothing Then Return
+            .sTemplate = .sTemplate.Insert(.sTemplate.LastIndexOf(sCond) + sCond.Length, " " & sJoin & " " & sCond)
+            ReDim Preserve .oRule(.iCount)
+            .oRule(.iCount) = New CompoundRule("", -1, "", -1, "", iLogOp)
+            .iCount += 1
+        End With
+        createLabel()
+    End Sub
+
     Public m_bValueOK As System.Windows.Forms.Button
     Public m_bValueCancel As System.Windows.Forms.Button
     Public m_lValue As System.Windows.Forms.Label

@@ -190,10 +190,14 @@ Public Class frmImport
                         Dim oImportTQZ As New Lorvonia.TTCore.TTImport.TTImportTQZ
 
                         ' The decrypted text replaces the wrapper document, so the list is loaded
-                        ' from the inner XML.
-                        oXMLDoc.LoadXml(oImportTQZ.DecryptSecureFile(oSecureFileNode.InnerText))
+                        ' from the inner XML. Without a key (018 refuses) the list stays unloaded
+                        ' and the caller reports incompatible data.
+                        Try
+                            oXMLDoc.LoadXml(oImportTQZ.DecryptSecureFile(oSecureFileNode.InnerText))
 
-                        oSession = oImportTQZ.LoadQuestionListXML(oXMLDoc)
+                            oSession = oImportTQZ.LoadQuestionListXML(oXMLDoc)
+                        Catch ex As NotSupportedException
+                        End Try
 
                 End Select
             End If

@@ -98,6 +98,7 @@ Public Class TTNumericBox
                 MyBase.Text = sPlaceholder
                 MyBase.ForeColor = Color.Gray
             Else
+                bPlaceholderValue = False
                 MyBase.ForeColor = Color.Black
             End If
         End Set

@@ -32,7 +32,7 @@ Friend Module SettingsIO
         oRoot.AppendChild(node)
     End Sub
 
-    Private Sub ReflectionSaveProperties(ByVal oPropertyInfo() As System.Reflection.PropertyInfo, ByVal oRoot As XmlNode, ByVal oSettings As iTTTPSettings)
+    Friend Sub ReflectionSaveProperties(ByVal oPropertyInfo() As System.Reflection.PropertyInfo, ByVal oRoot As XmlNode, ByVal oSettings As iTTTPSettings)
         ' Fonts and colours are written in their TypeConverter string form so the same converters
         ' can read them back.
         Dim ToFont As TypeConverter = TypeDescriptor.GetConverter((New Font("Tahoma", 16)).GetType)

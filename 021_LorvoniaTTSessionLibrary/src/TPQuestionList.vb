@@ -86,6 +86,21 @@ Public Enum eQuestionType
     Keyword = 14
     QP = 15
     e_SemanticDifferential = 16
+    ' Kinds that 002's polling bar and results window test for; no question class has them.
+    TrueFalse = 17
+    YesNo = 18
+    Polling_True_False = 19
+    Polling_Group = 20
+    Discrete_Data = 21
+    Poll = 22
+    Activity = 23
+    Scale = 24
+    FIBAlphanumeric = 25
+    OpenEnded = 26
+    Survey = 27
+    Summary = 28
+    eventIDCommand = 29
+    DemographicQuestionWithText = 30
 End Enum
 
 Public Enum eBulletStyle

@@ -1998,9 +1998,10 @@ Partial Public Class TTSession
     ''' <value>File name without path or extension</value>
     Public Property PlainFileName() As String
         Get
-            Dim iStart As Integer = FileName.LastIndexOf("\") + 1
-            ' FileName must have a "." after its last "\", or the length comes out negative and
-            ' Substring throws.
+            ' After the last "\" or "/" (a path of this system under Mono).
+            Dim iStart As Integer = FileName.LastIndexOfAny({"\"c, "/"c}) + 1
+            ' FileName must have a "." after its last separator, or the length comes out negative
+            ' and Substring throws.
             Return FileName.Substring(iStart, FileName.LastIndexOf(".") - iStart)
         End Get
         Set(value As String)

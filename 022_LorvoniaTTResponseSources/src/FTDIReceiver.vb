@@ -1078,7 +1078,7 @@ Class FTDIReceiver
                                         '[2][c]00040000000000[ETX]
                                         '[2][d]00040000000000D[ETX]
 
-                                        MsgNum = bReadBuffer(iStartPos + 9) * 100 + bReadBuffer(iStartPos + 10)
+                                        MsgNum = bReadBuffer(iStartPos + 9) * 256 + bReadBuffer(iStartPos + 10)
                                         oPacket = GetPacket(sDeviceID)
                                         If MsgNum = 0 Then
                                             oPacket.DeviceID = sDeviceID
@@ -1121,7 +1121,7 @@ Class FTDIReceiver
                                         GoTo Nxt
                                     Case Else
 
-                                        MsgNum = bReadBuffer(iStartPos + 9) * 100 + bReadBuffer(iStartPos + 10)
+                                        MsgNum = bReadBuffer(iStartPos + 9) * 256 + bReadBuffer(iStartPos + 10)
                                         oPacket = GetPacket(sDeviceID)
                                         If MsgNum = 0 Then
                                             oPacket.DeviceID = sDeviceID

@@ -5,6 +5,7 @@
 Public NotInheritable Class FTDIStandIn
     Private Declare Function FTStandIn_Attach Lib "FTD2XX.DLL" (ByVal attached As Integer) As Integer
     Private Declare Function FTStandIn_PressKey Lib "FTD2XX.DLL" (ByVal deviceId As String, ByVal keys As String) As Integer
+    Private Declare Function FTStandIn_SendTest Lib "FTD2XX.DLL" (ByVal deviceId As String, ByVal control As String, ByVal answers As String) As Integer
 
     Private Sub New()
     End Sub
@@ -18,5 +19,12 @@ Public NotInheritable Class FTDIStandIn
     ''' presses the receiver passed on: none while it is not receiving (not open, or not polling).</summary>
     Public Shared Function PressKey(ByVal DeviceID As String, ByVal Keys As String) As Integer
         Return FTStandIn_PressKey(DeviceID, Keys)
+    End Function
+
+    ''' <summary>The keypad with the 6-character DeviceID sends its test in the self-paced test mode: the
+    ''' Answers (tab-separated) under the Control code of its version. Returns the packets passed on: none
+    ''' while the receiver is not taking tests.</summary>
+    Public Shared Function SendTest(ByVal DeviceID As String, ByVal Control As String, ByVal Answers As String) As Integer
+        Return FTStandIn_SendTest(DeviceID, Control, Answers)
     End Function
 End Class

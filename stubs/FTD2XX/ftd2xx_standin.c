@@ -10,7 +10,8 @@
  * passes them on as the packets that FTDIReceiver's parser reads: with an answer mode on (single
  * or multiple numeric/alpha, true/false, numeric, alpha, multi-digit) one packet of that type,
  * STX type length device-ID(6 characters) 2 message bytes keys ETX; otherwise one key-data packet
- * per key, STX 'k' length(11) device-ID key ETX.
+ * per key, STX 'k' length(11) device-ID key ETX. In the test mode a keypad sends its whole test
+ * (FTStandIn_SendTest).
  */
 #include <pthread.h>
 #include <stdint.h>
@@ -92,6 +93,46 @@ int FTStandIn_PressKey(const char *device_id, const char *keys)
                 rx_put(p, 11);
             }
         }
+    }
+    pthread_mutex_unlock(&lock);
+    return sent;
+}
+
+/* Control: the keypad with the 6-character ID sends its test (the self-paced test mode, 't' on): the
+ * answers (tab-separated) under the control code of its version, as one message of several packets,
+ * STX 't' length device-ID counter(2) data ETX: a header (counter 0, the data length in four digits,
+ * the control code in eight characters), 16 data bytes per packet (counter 1, 2, ...) and an end packet
+ * (counter 0x64AB) with the sum of the data bytes mod 256. Returns the number of packets (0 when the
+ * receiver is not taking tests). */
+int FTStandIn_SendTest(const char *device_id, const char *control, const char *answers)
+{
+    int sent = 0, n = (int)strlen(answers), sum = 0;
+    pthread_mutex_lock(&lock);
+    if (attached && opened && data_mode && modes[0x74] && strlen(device_id) == 6 && strlen(control) <= 8 && n < 10000) {
+        unsigned char p[32] = {STX, 0x74, 24};
+        memcpy(p + 3, device_id, 6);
+        p[9] = p[10] = 0;
+        p[11] = (unsigned char)('0' + n / 1000); p[12] = (unsigned char)('0' + n / 100 % 10);
+        p[13] = (unsigned char)('0' + n / 10 % 10); p[14] = (unsigned char)('0' + n % 10);
+        memset(p + 15, ' ', 8);
+        memcpy(p + 15, control, strlen(control));
+        p[23] = ETX;
+        rx_put(p, 24);
+        for (int k = 0; k * 16 < n; k++) {
+            int len = n - k * 16 < 16 ? n - k * 16 : 16;
+            p[2] = (unsigned char)(12 + len);
+            p[9] = (unsigned char)((k + 1) >> 8); p[10] = (unsigned char)((k + 1) & 0xFF);
+            memcpy(p + 11, answers + k * 16, len);
+            for (int i = 0; i < len; i++) sum += (unsigned char)answers[k * 16 + i];
+            p[11 + len] = ETX;
+            rx_put(p, 12 + len);
+        }
+        p[2] = 16; p[9] = 0x64; p[10] = 0xAB;
+        memset(p + 11, ' ', 3);
+        p[14] = (unsigned char)(sum % 256);
+        p[15] = ETX;
+        rx_put(p, 16);
+        sent = 2 + (n + 15) / 16;
     }
     pthread_mutex_unlock(&lock);
     return sent;

@@ -248,6 +248,8 @@ Namespace Microsoft.Office.Interop.PowerPoint
         ''' <summary>Start = -1 gives all; Length = -1 gives one item. A start past the end gives an empty range at the end.</summary>
         Private Function Part(ByVal iFrom As Integer, ByVal iCount As Integer, ByVal eKind As Unit) As TextRange
             If iFrom = -1 Then
+                ' All the characters of the whole text count as characters (Characters.Count), not as paragraphs.
+                If eUnit = Unit.Whole AndAlso eKind = Unit.Characters Then Return New TextRange(oFrame, 0, oFrame.sText.Length, eKind)
                 If eUnit = Unit.Whole Then Return New TextRange(oFrame, 0, 0, Unit.Whole)
                 Return New TextRange(oFrame, S, L, eKind)
             End If

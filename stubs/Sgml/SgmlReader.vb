@@ -31,6 +31,16 @@ Public Class SgmlReader
                     oDoc.Save(oWriter)
                     sXml = oWriter.ToString()
                 End Using
+                ' An HTML document's root is html: a fragment gets that element around it, as the HTML DTD implies.
+                If String.Equals(DocType, "HTML", StringComparison.OrdinalIgnoreCase) Then
+                    Dim oXml As New XmlDocument
+                    oXml.LoadXml(sXml)
+                    If Not String.Equals(oXml.DocumentElement.LocalName, "html", StringComparison.OrdinalIgnoreCase) Then
+                        Dim oRoot As XmlElement = oXml.CreateElement("html")
+                        oRoot.AppendChild(oXml.ReplaceChild(oRoot, oXml.DocumentElement))
+                        sXml = oXml.OuterXml
+                    End If
+                End If
                 If CaseFolding = CaseFolding.ToUpper Then sXml = Text.RegularExpressions.Regex.Replace(sXml, "</?[\w:]+", Function(m) m.Value.ToUpperInvariant())
                 Dim oSettings As New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Ignore, .XmlResolver = Nothing,
                     .IgnoreWhitespace = (WhitespaceHandling = WhitespaceHandling.None)}

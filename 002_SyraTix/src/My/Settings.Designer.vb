@@ -187,17 +187,7 @@ Namespace My
                 Me("RemotePresentationCardSingleDeviceID") = value
             End Set
         End Property
-        
-        <Global.System.Configuration.UserScopedSettingAttribute(),  _
-         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
-        Public Property SyraTix_WSStandards_StandardsDownload() As String
-            Get
-                Return CType(Me("SyraTix_WSStandards_StandardsDownload"),String)
-            End Get
-            Set
-                Me("SyraTix_WSStandards_StandardsDownload") = value
-            End Set
-        End Property
+
     End Class
 End Namespace
 

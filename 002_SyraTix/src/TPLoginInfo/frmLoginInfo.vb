@@ -494,10 +494,10 @@ Public Class frmLoginInfo
 
         Dim fontSize As SizeF = e.Graphics.MeasureString(sMessage, oFont, New PointF(10, 10), stringFormat)
 
-        Dim bDrawSimulated As Object = Lorvonia.TTResponseSources.ResponseDevices.Simulated
+        Dim bDrawSimulated As Object = ResponseDevices.Simulated
         Dim bDrawSession As Object = Not (m_SessionID Is Nothing) AndAlso m_SessionID IsNot ""
         Dim bDrawChannels As Object = Not (m_ChannelIDs Is Nothing) AndAlso m_ChannelIDs IsNot ""
-        Dim bDrawIR As Object = Lorvonia.TTResponseSources.ResponseDevices.UsingIR
+        Dim bDrawIR As Object = ResponseDevices.UsingIR
 
         Dim text As String
         Dim lX, lY As Object

@@ -75,7 +75,7 @@ Public Module QuestionInfo
 
     Public Sub RefreshQuestions()
         If Not m_oTest Is Nothing Then
-            m_Questions = m_oTest.Questions
+            m_Questions = m_oTest.Questions.ToList()
             ' Clamps after the list shrinks. Position 7 with 5 questions left moves to 4, the last
             ' one.
             If m_Index >= m_Questions.Count Then m_Index = m_Questions.Count - 1
@@ -96,7 +96,7 @@ Public Module QuestionInfo
 
     Public Sub InitializeQuestionInfo()
         If Not m_oTest Is Nothing Then
-            m_Questions = m_oTest.Questions
+            m_Questions = m_oTest.Questions.ToList()
             m_Index = 0
             m_CurrentQuestion = m_oTest.Question(0).Text
             m_ofrmMain.populateQuestionListCombo()

@@ -178,9 +178,9 @@ Namespace My
          Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
          Global.System.Configuration.DefaultSettingValueAttribute("https://uat.partner3.example:443/WebServices/Clicker")>  _
-        Public ReadOnly Property TorleVia_com_ctb_acuityuat_ClickerService() As String
+        Public ReadOnly Property TorleVia_com_lorriria_acuityuat_ClickerService() As String
             Get
-                Return CType(Me("TorleVia_com_ctb_acuityuat_ClickerService"),String)
+                Return CType(Me("TorleVia_com_lorriria_acuityuat_ClickerService"),String)
             End Get
         End Property
         

@@ -1,0 +1,189 @@
+Imports System.IO
+Imports System.Threading
+Imports System.Windows.Forms
+Imports Lorvonia.Repository
+Imports Lorvonia.TTSessionLibrary
+Imports FTD2XXStandIn
+Imports Xunit
+
+' One polling bar for the process (the program's modules are shared): the tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Anywhere polling as "DraleZa.exe anywhere" starts it (Program.Main on a thread of its own), with
+''' the stand-in RF receiver plugged in; the tests work its bar as a user does, through its menus.
+''' </summary>
+Public Class AnywhereFixture
+    Implements IDisposable
+
+    Private ReadOnly oThread As Thread
+    Public ReadOnly Devices() As String = {"1A2B3C", "00FF07", "123456"}
+
+    Public Sub New()
+        ' The program's folder is this one (the runner, started with -noappdomain, has its own).
+        Dim oSetup As Reflection.PropertyInfo = GetType(AppDomain).GetProperty("SetupInformationNoCopy", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        CType(oSetup.GetValue(AppDomain.CurrentDomain), AppDomainSetup).ApplicationBase = Path.GetDirectoryName(GetType(AnywhereFixture).Assembly.Location) & Path.DirectorySeparatorChar
+        FTDIStandIn.Attach(True)
+        Dim oMain As Reflection.MethodInfo = GetType(FendeTec.TTSettings).Assembly.GetType("FendeTec.Program").GetMethod("Main")
+        oThread = New Thread(Sub() oMain.Invoke(Nothing, {New String() {"anywhere"}}))
+        oThread.SetApartmentState(ApartmentState.STA)
+        oThread.IsBackground = True
+        oThread.Start()
+        Assert.True(WaitFor(Function() SyraTix.ControlModule.m_ofrmMain IsNot Nothing AndAlso SyraTix.ControlModule.m_ofrmMain.Visible, 30000), "no polling bar")
+        Assert.True(WaitFor(Function() OnUI(Function() SyraTix.ResponseDevices.m_oResponseSource IsNot Nothing AndAlso SyraTix.ResponseDevices.PollingAvailable AndAlso SyraTix.ResponseDevices.Capacity > 0), 20000), "no receiver")
+    End Sub
+
+    Public ReadOnly Property Bar As SyraTix.frmMain
+        Get
+            Return SyraTix.ControlModule.m_ofrmMain
+        End Get
+    End Property
+
+    Public Function OnUI(Of T)(ByVal fn As Func(Of T)) As T
+        Return CType(Bar.Invoke(fn), T)
+    End Function
+
+    Public Shared Function WaitFor(ByVal Condition As Func(Of Boolean), ByVal Milliseconds As Integer) As Boolean
+        Dim oWatch As Stopwatch = Stopwatch.StartNew()
+        While Not Condition()
+            If oWatch.ElapsedMilliseconds > Milliseconds Then Return False
+            Thread.Sleep(50)
+        End While
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Runs a menu action on the bar's thread; a dialog it opens gets Answer (none may open when
+    ''' Answer is Nothing).
+    ''' </summary>
+    Public Sub Run(ByVal Action As Action, Optional ByVal Answer As Action(Of Form) = Nothing)
+        Dim bDone As Boolean = False
+        Dim oError As Exception = Nothing
+        Bar.BeginInvoke(Sub()
+                            Try
+                                Action()
+                            Catch ex As Exception
+                                oError = ex
+                            End Try
+                            bDone = True
+                        End Sub)
+        Dim oDialog As Form = Nothing
+        Assert.True(WaitFor(Function() bDone OrElse Not Bar.IsHandleCreated OrElse TryGet(oDialog), 10000), "the action hung")
+        If oDialog IsNot Nothing Then
+            Assert.True(Answer IsNot Nothing, "unexpected dialog " & oDialog.Text)
+            oDialog.Invoke(Sub() Answer(oDialog))
+            Assert.True(WaitFor(Function() bDone, 10000), "the dialog didn't close")
+        End If
+        If oError IsNot Nothing Then Throw oError
+    End Sub
+
+    Private Function TryGet(ByRef oDialog As Form) As Boolean
+        Try
+            oDialog = OnUI(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Modal AndAlso x.Visible AndAlso x IsNot Bar))
+        Catch ex As InvalidOperationException
+            ' The bar has closed.
+        End Try
+        Return oDialog IsNot Nothing
+    End Function
+
+    ''' <summary>A file dialog: the file name typed in, then its accept button.</summary>
+    Public Shared Sub ChooseFile(ByVal oDialog As Form, ByVal sFile As String)
+        AllControls(oDialog).OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = sFile
+        AllControls(oDialog).OfType(Of Button).First(Function(b) {"Open", "Save"}.Contains(b.Text.Replace("&", ""))).PerformClick()
+    End Sub
+
+    Private Shared Iterator Function AllControls(ByVal oParent As Control) As IEnumerable(Of Control)
+        For Each oControl As Control In oParent.Controls
+            Yield oControl
+            For Each oChild As Control In AllControls(oControl)
+                Yield oChild
+            Next
+        Next
+    End Function
+
+    ''' <summary>
+    ''' Opens polling with a menu action, the keypads press Keys (one each), and polling is closed
+    ''' with the poll button; returns the question polled.
+    ''' </summary>
+    Public Function Poll(ByVal Open As Action, ByVal ParamArray Keys() As String) As TTQuestion
+        Run(Open)
+        Assert.True(OnUI(Function() SyraTix.ResponseDevices.IsPolling))
+        Dim oQuestion As TTQuestion = OnUI(Function() SyraTix.ControlModule.m_oSession.CurrentQuestion)
+        ' The receiver passes presses on once the response source has switched it to polling.
+        Assert.True(WaitFor(Function() FTDIStandIn.PressKey(Devices(0), Keys(0)) > 0, 10000))
+        For i As Integer = 1 To Keys.Length - 1
+            FTDIStandIn.PressKey(Devices(i), Keys(i))
+        Next
+        Assert.True(WaitFor(Function() OnUI(Function() oQuestion.ResponseCount) = Keys.Length, 5000), "responses missing")
+        Run(Sub() Bar.btnPoll.PerformClick())
+        Assert.False(OnUI(Function() SyraTix.ResponseDevices.IsPolling))
+        Return oQuestion
+    End Function
+
+    ''' <summary>Exit from the menu, the session's results not kept.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Run(Sub() Bar.mnuExit.PerformClick(), Sub(oDialog) oDialog.DialogResult = DialogResult.No)
+        oThread.Join(20000)
+        FTDIStandIn.Attach(False)
+    End Sub
+End Class
+
+<CollectionDefinition("Anywhere")>
+Public Class AnywhereCollection
+    Implements ICollectionFixture(Of AnywhereFixture)
+End Class
+
+<Collection("Anywhere")>
+Public Class AnywhereTests
+
+    Private ReadOnly F As AnywhereFixture
+
+    Public Sub New(ByVal Fixture As AnywhereFixture)
+        F = Fixture
+    End Sub
+
+    <Fact>
+    Public Sub AMultipleChoicePollCountsTheKeypadsInTheSessionAndTheResultsWindow()
+        Dim oQuestion As TTQuestion = F.Poll(Sub() F.Bar.mnu4Answer.PerformClick(), "2", "2", "4")
+
+        Assert.Equal(New Double() {0, 2, 0, 1}, F.OnUI(Function() oQuestion.GetResults().GetCounts()))
+        Assert.Same(oQuestion, F.OnUI(Function() SyraTix.ControlModule.m_oSession.CurrentQuestion))
+        Assert.True(File.Exists(F.OnUI(Function() SyraTix.ControlModule.m_oSession.WorkingDirectory) & "TTSession.xml"))
+
+        F.Run(Sub() F.Bar.ToggleChart(True))
+        Dim oResults As SyraTix.frmResults = SyraTix.ControlModule.oResultsForm
+        Assert.True(F.OnUI(Function() oResults.Visible))
+        Assert.Contains(oQuestion.Text, F.OnUI(Function() oResults.Text))
+        Dim oBars As Reflection.FieldInfo = GetType(SyraTix.frmResults).GetField("m_oElements", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Assert.Equal(New Double() {0, 2, 0, 1}, F.OnUI(Function() CType(oBars.GetValue(oResults), Double())))
+    End Sub
+
+    <Fact>
+    Public Sub ASavedSessionIsContinuedAfterAReset()
+        F.Poll(Sub() F.Bar.mnu3Answer.PerformClick(), "1", "3", "3")
+        Dim iQuestions As Integer = F.OnUI(Function() SyraTix.ControlModule.m_oSession.QuestionCount)
+        Dim sFolder As String = Path.Combine(Path.GetTempPath(), "syratix-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(sFolder)
+        Dim sFile As String = Path.Combine(sFolder, "class.tpzx")
+        Try
+            F.Run(Sub() F.Bar.mnuSaveSession.PerformClick(), Sub(oDialog) AnywhereFixture.ChooseFile(oDialog, sFile))
+            Assert.True(File.Exists(sFile))
+
+            F.Run(Sub() F.Bar.mnuResetSession.PerformClick())
+            Assert.Equal(0, F.OnUI(Function() SyraTix.ControlModule.m_oSession.QuestionCount))
+
+            F.Run(Sub() F.Bar.mnuContinueSession.PerformClick(), Sub(oDialog) AnywhereFixture.ChooseFile(oDialog, sFile))
+            Assert.Equal(iQuestions, F.OnUI(Function() SyraTix.ControlModule.m_oSession.QuestionCount))
+            Assert.Equal(New Double() {1, 0, 2}, F.OnUI(Function() SyraTix.ControlModule.m_oSession.Question(iQuestions - 1).GetResults().GetCounts()))
+
+            ' Polling goes on in the continued session, which is saved under its own name.
+            F.Poll(Sub() F.Bar.mnu2Answer.PerformClick(), "2", "2")
+            F.Run(Sub() F.Bar.mnuSaveSession.PerformClick())
+            Dim oSaved As TTSession = Repository.LoadSessionFile(sFile, Path.Combine(sFolder, "work") & Path.DirectorySeparatorChar, Nothing)
+            Assert.Equal(iQuestions + 1, oSaved.QuestionCount)
+            Assert.Equal(New Double() {0, 2}, oSaved.Question(iQuestions).GetResults().GetCounts())
+        Finally
+            Directory.Delete(sFolder, True)
+        End Try
+    End Sub
+End Class
