@@ -2260,6 +2260,9 @@ Module ControlModule
                     Dim frm As CYVIRO.frmProgress = CYVIRO.frmProgress.GetForm()
                     frm.StopProgress(1)
 
+                Case Lorvonia.TTNamedPipe.Messages.ClientMessages.PresenterWareChart
+                    ' The add-in reports a chart it showed; nothing is due here.
+
                 Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowHelp
                     SolveTor.frmHelp.DisplayHelp(SolveTor.frmHelp.eHelpType.PowerPoint)
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage

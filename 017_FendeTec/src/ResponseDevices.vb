@@ -537,10 +537,15 @@ Friend Module ResponseDevices
         oValidDevices.Clear()
         m_oPresenterware = m_oResponseSource.PresenterWare
         m_oPresenterware.PollingApp = TTPresenterWare.ePollingApp.TPADDIN
+        m_oPresenterware.LocalPort = g_oSettings.IpadPresenterPort
+        m_oPresenterware.BonjourName = g_oSettings.BonjourName
         m_oPresenterware.AcceptData = g_oSettings.EnableiPadPresenter
+        If g_oSettings.EnableRemotePoll Then InitializeRP(True)
+        If g_oSettings.EnableRemotePollMonitor Then InitializeRPMonitor(True)
     End Sub
 
     Public Sub Terminate()
+        Dispose()
         m_oResponseSource.UseSimulated = False
         m_oResponseSource = Nothing
         m_oChannelManager = Nothing
@@ -1047,6 +1052,47 @@ Friend Module ResponseDevices
 #Region "Remote Poll"
 
     Public Sub InitializeRP(Optional ByVal ForceListen As Boolean = False, Optional ByVal Reset As Boolean = False)
+        'Initialize the remote poll objects - server, lists, timers and the secure channel.
+
+        Dim bListenerWasRunning As Boolean = False
+
+        'start with new timers
+        tmrProcessRPData = New System.Windows.Forms.Timer
+        tmrProcessRPData.Interval = 100
+        tmrManageRPInfo = New System.Windows.Forms.Timer
+        tmrManageRPInfo.Interval = 1000
+
+        'initialize the device list and the secure channel
+        m_oRPs.Initialize()
+        If DES Is Nothing Then DES = New DESEncryption(bKey, bIV)
+
+        'If reset, shutdown the server and clear the list
+        If Reset AndAlso m_oRPHost IsNot Nothing Then
+            m_oRPHost.Shutdown(False)
+            m_oRPs.Clear()
+        End If
+
+        'create the RP object if it isn't already created
+        If m_oRPHost Is Nothing Then
+            m_oRPHost = New Lorvonia.TTResponseSources.RemotePoll
+            m_oRPHost.ConnectionBacklog = 100
+            m_oRPHost.KeepAlive = True
+            m_oRPHost.Linger = False
+        End If
+
+        'check for a changed port and set the property accordingly
+        If m_oRPHost.LocalPort <> g_oSettings.RemotePollPort Then
+            'shutdown the server if it is running.
+            If m_oRPHost.Listening = True Then
+                m_oRPHost.Listening = False
+                bListenerWasRunning = True
+            End If
+
+            m_oRPHost.LocalPort = g_oSettings.RemotePollPort
+        End If
+
+        'start listening if it was listening when this sub was called.
+        If bListenerWasRunning Or ForceListen Then StartListeningRP()
 
     End Sub
 
@@ -1430,9 +1476,16 @@ Friend Module ResponseDevices
         'should be in secure mode after protocol version exchange.
         Dim iLoop As Integer
 
-        If ForceOpen = False Then Data = kVPadSecure & kVPadParameterDelimiter & _
+        If ForceOpen = False Then
+            Try
+                Data = kVPadSecure & kVPadParameterDelimiter & _
                                         DES.Encrypt(Date.Now.Ticks.ToString & _
                                         kVPadCommandDelimiter & Data) & kVPadCommandDelimiter
+            Catch ex As Security.Cryptography.CryptographicException
+                ' DES refuses the key (a known weak key): the secure command is not sent.
+                Exit Sub
+            End Try
+        End If
 
         'check for "all clients".  Then start with the first connected socket and send the data to every connected socket.
         If CID = -1 Then
@@ -1978,13 +2031,17 @@ Friend Module ResponseDevices
 
             'get the MotherBoard Serial Number and add that to the PresenterID
             oSearch = New ManagementObjectSearcher("Select * From Win32_BaseBoard")
-            oReceivers = oSearch.Get()
-            For Each oReceiver In oReceivers
-                sPresenterID = CStr(oReceiver.Item("SerialNumber"))
-                'remove periods from the computer id.
-                sPresenterID = Replace(sPresenterID, ".", "")
-                Exit For
-            Next
+            Try
+                oReceivers = oSearch.Get()
+                For Each oReceiver In oReceivers
+                    sPresenterID = CStr(oReceiver.Item("SerialNumber"))
+                    'remove periods from the computer id.
+                    sPresenterID = Replace(sPresenterID, ".", "")
+                    Exit For
+                Next
+            Catch ex As NotImplementedException
+                ' No WMI (Mono): the id is the user name alone.
+            End Try
 
             'make sure there is still an Id
             sPresenterID = System.Environment.UserName & sPresenterID
@@ -2326,8 +2383,9 @@ Friend Module ResponseDevices
 #Region "New Presenterware"
 
     Private Sub m_oPresenterware_ToggleNonResponseGrid() Handles m_oPresenterware.ToggleNonResponseGrid
-        If m_oPresenterware.oClient.Authenticated Then
-            m_ofrmMain.ToggleGrids()
+        ' Raised on the PresenterWare timer's thread: the grids are toggled on the show bar's thread.
+        If m_oPresenterware.oClient.Authenticated AndAlso m_ofrmMain.IsHandleCreated Then
+            m_ofrmMain.Invoke(New MethodInvoker(AddressOf m_ofrmMain.ToggleGrids))
 
         End If
         'NOTE: We leave no break in lieu of an explicit ACK
@@ -2335,11 +2393,21 @@ Friend Module ResponseDevices
     End Sub
 
     Private Sub m_oPresenterware_ToggleResponseGrid() Handles m_oPresenterware.ToggleResponseGrid
-        If (m_oPresenterware.oClient.Authenticated) Then
-            m_ofrmMain.ToggleGrids()
+        If (m_oPresenterware.oClient.Authenticated) AndAlso m_ofrmMain.IsHandleCreated Then
+            m_ofrmMain.Invoke(New MethodInvoker(AddressOf m_ofrmMain.ToggleGrids))
 
         End If
         'NOTE: We leave no break in lieu of an explicit ACK
+
+    End Sub
+
+    Private Sub m_oPresenterware_BeginAnonymous() Handles m_oPresenterware.BeginAnonymous
+        ' Raised on the PresenterWare timer's thread: the show bar, once it has shown on a slide, makes
+        ' the question anonymous on its own thread.
+        If m_oPresenterware.oClient.Authenticated AndAlso m_ofrmMain.IsHandleCreated Then
+            m_ofrmMain.Invoke(New MakeAnonymous(AddressOf m_ofrmMain.MakeAnonymous))
+        End If
+        m_oPresenterware.SendACK()
 
     End Sub
 

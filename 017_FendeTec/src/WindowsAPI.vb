@@ -22,8 +22,19 @@ Module WindowsAPI
     Friend Function GetWindowRect(ByVal hwnd As Integer, ByRef lpRect As RECT) As Integer
     End Function
 
-    <DllImport("user32.dll", SetLastError:=True, CharSet:=CharSet.Auto)> _
+    <DllImport("user32.dll", EntryPoint:="SetForegroundWindow", SetLastError:=True, CharSet:=CharSet.Auto)> _
+    Private Function User32SetForegroundWindow(ByVal hWnd As IntPtr) As Long
+    End Function
+
+    ''' <summary>
+    ''' Without user32 (Mono) no window is brought forward, and the caller goes on.
+    ''' </summary>
     Friend Function SetForegroundWindow(ByVal hWnd As IntPtr) As Long
+        Try
+            Return User32SetForegroundWindow(hWnd)
+        Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+            Return 0
+        End Try
     End Function
 
     <DllImport("user32.dll", SetLastError:=True, CharSet:=CharSet.Auto)> _
@@ -34,8 +45,19 @@ Module WindowsAPI
     Friend Function GetActiveWindow() As IntPtr
     End Function
 
-    <DllImport("user32.dll", SetLastError:=True, CharSet:=CharSet.Auto)> _
+    <DllImport("user32.dll", EntryPoint:="GetForegroundWindow", SetLastError:=True, CharSet:=CharSet.Auto)> _
+    Private Function User32GetForegroundWindow() As IntPtr
+    End Function
+
+    ''' <summary>
+    ''' Without user32 (Mono) there is no foreground window to give: IntPtr.Zero.
+    ''' </summary>
     Friend Function GetForegroundWindow() As IntPtr
+        Try
+            Return User32GetForegroundWindow()
+        Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+            Return IntPtr.Zero
+        End Try
     End Function
 
     ''' <summary>

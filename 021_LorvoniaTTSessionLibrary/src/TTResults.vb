@@ -49,9 +49,10 @@ Public Class TTResults
         Dim sTokens() As String
         Dim sName As String
         Dim oResult As TTResult
-        ' Needs at least three lines, or the indexing below throws. Numbers are parsed with the
+        ' Needs at least three lines, or the indexing below throws. Lines end as Save's AppendLine
+        ' ended them (CR LF on Windows, LF under Mono). Numbers are parsed with the
         ' current culture, as Save wrote them.
-        sLines = Split(sData, vbCrLf)
+        sLines = Split(sData.Replace(vbCrLf, vbLf), vbLf)
         Title = sLines(0)
         sTokens = Split(sLines(1), "[;]")
         Responders = sTokens(0)
