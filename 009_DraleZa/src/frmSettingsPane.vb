@@ -149,6 +149,9 @@ Public Class frmSettingsPane
         TtQuestionSettings.QuestionOptionsExpanded = ControlModule.g_oSettings.QuestionOptionsExpanded
         'None of the constructors allows setting the MaximumSize on the form, so do it the hard way.
         Me.MaximumSize = New Size(Me.Width, 1000)
+        ' The question settings size themselves to their contents; under Mono their panels, anchored to
+        ' its width, widen it a little at each layout until it can't be drawn. It keeps its designed width.
+        TtQuestionSettings.MaximumSize = New Size(TtQuestionSettings.Width, 0)
         ' The timer is replaced here with an infinite due time and period, so the window-state
         ' check cannot fire before the form exists. Polling starts in the Load handler.
         tmrPPTWindowState = New System.Threading.Timer(PPTWindowStateDelegate, Nothing, System.Threading.Timeout.Infinite, System.Threading.Timeout.Infinite)

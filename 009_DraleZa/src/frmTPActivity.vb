@@ -103,9 +103,13 @@ Public Class frmTPActivity
 
         ' The helper is asked to come to the front whenever this thread's active window is the
         ' foreground one.
-        If GetForegroundWindow() = GetActiveWindow() Then
-            ControlModule.g_oPipeClient.SendMessage(ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.Focus))
-        End If
+        Try
+            If GetForegroundWindow() = GetActiveWindow() Then
+                ControlModule.g_oPipeClient.SendMessage(ControlModule.g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.Focus))
+            End If
+        Catch ex As EntryPointNotFoundException
+            ' No user32 (Mono): the helper is not asked to come forward.
+        End Try
     End Sub
 
     Private Sub frmTPActivity_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated

@@ -8,6 +8,7 @@
 '   show              starts the slide show (SlideShowBegin, SlideShowNextSlide)
 '   next              clicks on in the slide show (SlideShowNextClick/OnNext/NextBuild or SlideShowNextSlide)
 '   end               ends the slide show (SlideShowEnd)
+'   wait:N            lets the message loop run N seconds (the core's responses arrive meanwhile)
 '   save:FILE         saves the presentation as FILE (PresentationBeforeSave, PresentationSave)
 '   print             prints the presentation's slides, shapes, text and tags
 Imports System.Reflection
@@ -19,6 +20,8 @@ Module Program
 
     <STAThread()>
     Function Main(ByVal args() As String) As Integer
+        ' PowerPoint's message loop outlives an exception in a window's message (Mono's would end it and close every window).
+        AddHandler Application.ThreadException, Sub(s, e) Console.Error.WriteLine("Window message: " & e.Exception.Message)
         Dim oApp As New PowerPoint.Application
         oApp.Presentations.Add(MsoTriState.msoTrue)
 
@@ -47,6 +50,7 @@ Module Program
                 Case "show" : oApp.ActivePresentation.SlideShowSettings.Run()
                 Case "next" : oApp.SlideShowWindows(1).View.Next()
                 Case "end" : oApp.SlideShowWindows(1).View.Exit()
+                Case "wait" : Pump(CInt(sValue) * 1000)
                 Case "save"
                     oApp.ActivePresentation.FullName = IO.Path.GetFullPath(sValue)
                     oApp.ActivePresentation.Save()
@@ -62,8 +66,8 @@ Module Program
     End Function
 
     ''' <summary>Lets the add-in's windows, timers and pipe messages run for a moment, as PowerPoint's message loop would.</summary>
-    Private Sub Pump()
-        Dim dEnd As Date = Now.AddMilliseconds(300)
+    Private Sub Pump(Optional ByVal iMs As Integer = 300)
+        Dim dEnd As Date = Now.AddMilliseconds(iMs)
         Do While Now < dEnd
             Application.DoEvents()
             Threading.Thread.Sleep(10)

@@ -35,6 +35,9 @@ Public Class LoadedAddIn
 
         Dim oReady As New ManualResetEvent(False)
         oThread = New Thread(Sub()
+                                 ' PowerPoint's message loop outlives an exception in a window's message (Mono's
+                                 ' would end the thread's loop and close every window).
+                                 AddHandler Application.ThreadException, Sub(s, e) Console.Error.WriteLine("Window message: " & e.Exception.ToString())
                                  oInvoker = New Control
                                  oInvoker.CreateControl()
                                  Dim h As IntPtr = oInvoker.Handle
