@@ -1,10 +1,13 @@
 #!/usr/bin/env bash
-# Builds every project of DraleZa.sln, then runs every test project of it (under tests/) with xunit's console runner under Mono
-# (windows under Xvfb). Exits non-zero on any failure.
+# Builds every project of DraleZa.sln, then runs every test project of it (under tests/) with xunit's console runner under
+# Mono, all on one Xvfb display (test classes one at a time). Exits non-zero on any failure.
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
-dotnet build DraleZa.sln -nologo -v minimal -clp:ErrorsOnly
+if [ "${1:-}" != "--tests" ]; then
+  dotnet build DraleZa.sln -nologo -v minimal -clp:ErrorsOnly
+  exec xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" bash "$0" --tests
+fi
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 fail=0
@@ -12,6 +15,6 @@ for proj in $(dotnet sln DraleZa.sln list | tr '\\' / | grep '^tests/'); do
   name=$(basename "${proj%.*}")
   if [ -n "${TT_BUILD_DIR:-}" ]; then out="$TT_BUILD_DIR/bin/$name/Debug/net48"; else out="$(dirname "$proj")/bin/Debug/net48"; fi
   echo "== $name"
-  (cd "$out" && timeout 1200 xvfb-run -a mono "$runner" "$name.dll" -noshadow -noappdomain -parallel none) || fail=1
+  (cd "$out" && timeout 1200 mono "$runner" "$name.dll" -noshadow -noappdomain -parallel none) || fail=1
 done
 exit $fail

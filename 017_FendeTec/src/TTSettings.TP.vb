@@ -14,6 +14,29 @@ Partial Public Class TTSettings
     Public Event ShortcutKeyChanged() Implements iTTTPSettings.ShortcutKeyChanged
     Public Event PW_PropertyChanged(ByVal PropertyName As String, ByVal PropertyValue As String) Implements iTTTPSettings.PW_PropertyChanged
 
+    ''' <summary>
+    ''' The per-slide settings, by the names that the add-in's slides apply them under (ApplySetting).
+    ''' </summary>
+    Private Shared ReadOnly saSlideSettings() As String = {"TPChartLabelFormat", "TPChartValueFormat", "TPShowResults", "AutoOpenPolling",
+        "TPDefaultCountdownTime", "CountdownSound", "PromptMessage", "TPAcceptFirstResponseOnly", "TPDefaultCorrectPointValue",
+        "TPDefaultIncorrectPointValue", "TPDefaultBulletStyle", "TPParticipantCount_FastestResponders", "TPParticipantInfo_FastestResponders",
+        "TPDisplayCorrectRespondersOnly", "TPParticipantCount_ParticipantScores", "TPParticipantInfo_ParticipantScores",
+        "TPScoreCalculation_ParticipantScores", "TPTeamDisplayCount", "TPIncludeTeamsWithNegativePoints", "TPScoreCalculation_TeamScores", "TPAnimatedImage"}
+
+    ''' <summary>
+    ''' The add-in's name of the property's per-slide setting; Nothing when it is not one.
+    ''' </summary>
+    Friend Shared Function SlideSetting(ByVal sProperty As String) As String
+        Return saSlideSettings.FirstOrDefault(Function(s) s = sProperty OrElse s = "TP" & sProperty)
+    End Function
+
+    ''' <summary>
+    ''' Raises ApplyAll: the add-in applies the value to that setting of every slide.
+    ''' </summary>
+    Friend Sub ApplyToAllSlides(ByVal sProperty As String, ByVal sValue As String)
+        RaiseEvent ApplyAll(SlideSetting(sProperty), sValue)
+    End Sub
+
 #Region "ITTResponseSourceSettings"
     Public ReadOnly Property ProductName As String Implements ITTResponseSourceSettings.ProductName
         Get

@@ -1,10 +1,12 @@
 ' Stand-in for an RF receiver on the FTDI driver: plugs the receiver of ftd2xx_standin.c in or out and
-' presses keys on keypads, for a caller or a test. 022 reaches the same receiver through FTD2XX.DLL.
+' presses keys on keypads and presenter cards, for a caller or a test. 022 reaches the same receiver
+' through FTD2XX.DLL.
 
 ''' <summary>The receiver of the FTD2XX.DLL stand-in.</summary>
 Public NotInheritable Class FTDIStandIn
     Private Declare Function FTStandIn_Attach Lib "FTD2XX.DLL" (ByVal attached As Integer) As Integer
     Private Declare Function FTStandIn_PressKey Lib "FTD2XX.DLL" (ByVal deviceId As String, ByVal keys As String) As Integer
+    Private Declare Function FTStandIn_PressPresenterKey Lib "FTD2XX.DLL" (ByVal deviceId As String, ByVal keys As String) As Integer
     Private Declare Function FTStandIn_SendTest Lib "FTD2XX.DLL" (ByVal deviceId As String, ByVal control As String, ByVal answers As String) As Integer
 
     Private Sub New()
@@ -19,6 +21,12 @@ Public NotInheritable Class FTDIStandIn
     ''' presses the receiver passed on: none while it is not receiving (not open, or not polling).</summary>
     Public Shared Function PressKey(ByVal DeviceID As String, ByVal Keys As String) As Integer
         Return FTStandIn_PressKey(DeviceID, Keys)
+    End Function
+
+    ''' <summary>The presenter card with the 6-character DeviceID presses Keys. Returns the packets the
+    ''' receiver passed on: none while it is not receiving presentation data.</summary>
+    Public Shared Function PressPresenterKey(ByVal DeviceID As String, ByVal Keys As String) As Integer
+        Return FTStandIn_PressPresenterKey(DeviceID, Keys)
     End Function
 
     ''' <summary>The keypad with the 6-character DeviceID sends its test in the self-paced test mode: the

@@ -10,8 +10,8 @@
  * passes them on as the packets that FTDIReceiver's parser reads: with an answer mode on (single
  * or multiple numeric/alpha, true/false, numeric, alpha, multi-digit) one packet of that type,
  * STX type length device-ID(6 characters) 2 message bytes keys ETX; otherwise one key-data packet
- * per key, STX 'k' length(11) device-ID key ETX. In the test mode a keypad sends its whole test
- * (FTStandIn_SendTest).
+ * per key, STX 'k' length(11) device-ID key ETX. A presenter card's keys (FTStandIn_PressPresenterKey)
+ * go as a presentation packet. In the test mode a keypad sends its whole test (FTStandIn_SendTest).
  */
 #include <pthread.h>
 #include <stdint.h>
@@ -93,6 +93,25 @@ int FTStandIn_PressKey(const char *device_id, const char *keys)
                 rx_put(p, 11);
             }
         }
+    }
+    pthread_mutex_unlock(&lock);
+    return sent;
+}
+
+/* Control: the presenter card with the 6-character ID presses the keys. While the receiver is in data
+ * mode with the presentation mode on, it passes them on as one presentation packet, STX 'p' length
+ * device-ID 2 message bytes keys ETX. Returns the number of packets (0 when it is not receiving). */
+int FTStandIn_PressPresenterKey(const char *device_id, const char *keys)
+{
+    int sent = 0, n = (int)strlen(keys);
+    pthread_mutex_lock(&lock);
+    if (attached && opened && data_mode && modes[0x70] && strlen(device_id) == 6 && n > 0 && n < 200) {
+        unsigned char p[256] = {STX, 0x70, (unsigned char)(12 + n)};
+        memcpy(p + 3, device_id, 6);
+        memcpy(p + 11, keys, n);
+        p[11 + n] = ETX;
+        rx_put(p, 12 + n);
+        sent = 1;
     }
     pthread_mutex_unlock(&lock);
     return sent;

@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Net.Sockets
 Imports System.Windows.Forms
 Imports FendeTec
+Imports FTD2XXStandIn
 Imports Lorvonia.TTNamedPipe
 Imports Lorvonia.TTNamedPipe.Messages
 Imports Lorvonia.TTSessionLibrary
@@ -343,7 +344,18 @@ Public Class CoreTests
                           Return Text.Encoding.ASCII.GetString(oBuffer, 0, oStream.Read(oBuffer, 0, oBuffer.Length))
                       End Function
             Assert.StartsWith("<accept type=""1""", Say("<connect version=""1"" />"))
-            Assert.Equal("<acknowledge />", Say("<continue />"))
+            ' A new iPad is paired: its challenge code entered under PresenterWare in the settings.
+            Assert.StartsWith("<challengeaccepted", Say("<challenge code=""4071"" />"))
+            F.Dialogs(Sub() F.Ask(ClientMessages.ShowSettings),
+                      Sub(d) d.BeginInvoke(New Action(Sub() CoreFixture.Click(d, "btnPresenterWare"))),
+                      Sub(a)
+                          For i As Integer = 1 To 4
+                              CoreFixture.Find(Of ComboBox)(a, "cmbCode" & i).SelectedIndex = CInt("4071".Substring(i - 1, 1))
+                          Next
+                          CoreFixture.Click(a, "btnAccept")
+                      End Sub,
+                      Sub(d) d.Close())
+            Assert.Equal("<challengemet />", Say("<challengestatus />"))
             iSince = F.SentCount
             Assert.Equal("<acknowledge />", Say("<moveforward />"))
             Assert.Equal("FORWARD", F.NextSent(ServerMessages.PresenterCommand, iSince).Value("Command"))
@@ -360,6 +372,51 @@ Public Class CoreTests
             Assert.True(CoreFixture.WaitFor(Function() F.OnUI(Function() ResponseGrids.IsResponseGridVisible()), 5000))
             F.Post(ClientMessages.ClosePolling)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub APresenterCardPairedInTheHardwareSettingsMovesTheShow()
+        Dim oOpen As Threading.Tasks.Task = Threading.Tasks.Task.Run(Sub() F.Ask(ClientMessages.ShowReceivers))
+        Assert.True(CoreFixture.WaitFor(Function() F.OpenForm(Of frmTTSettings)() IsNot Nothing, 20000), "no settings")
+        Dim oSettings As frmTTSettings = F.OpenForm(Of frmTTSettings)()
+        F.OnUI(Sub() oSettings.BeginInvoke(New Action(Sub() CoreFixture.Click(oSettings, "btnPresenterCard"))))
+        Assert.True(CoreFixture.WaitFor(Function() F.OpenForm(Of PresenterCardPair)() IsNot Nothing, 20000), "no pairing")
+        Dim oPair As PresenterCardPair = F.OpenForm(Of PresenterCardPair)()
+        ' The card presses a key until it is seen (the receiver may be starting up).
+        Dim Press = Function(sKey As String, Seen As Func(Of Boolean)) CoreFixture.WaitFor(Function() FTDIStandIn.PressPresenterKey("AG4001", sKey) > 0 AndAlso CoreFixture.WaitFor(Seen, 1000), 10000)
+        ' Its key reaches the open pairing dialog, which takes the card's ID.
+        Assert.True(Press("2", Function() F.OnUI(Function() oPair.sCurrentDeviceId = "AG4001")), "not paired")
+        F.OnUI(Sub() CoreFixture.Click(oPair, "btnPresPair"))
+        F.OnUI(Sub() oSettings.AcceptButton.PerformClick())
+        Assert.True(oOpen.Wait(20000))
+        Assert.Equal("AG4001", F.OnUI(Function() ControlModule.g_oSettings.PresentationCardPairedDeviceId))
+
+        ' The paired card moves the show on.
+        Dim iSince As Integer = F.SentCount
+        Assert.True(Press("6", Function() F.Sent(ServerMessages.PresenterCommand, iSince).Any()), "no command")
+        Assert.Equal("Forward", F.Sent(ServerMessages.PresenterCommand, iSince)(0).Value("Command"))
+    End Sub
+
+    <Fact>
+    Public Sub APerSlideSettingIsAppliedToAllSlidesFromTheSettings()
+        Dim iSince As Integer = F.SentCount
+        F.Dialogs(Sub() F.Ask(ClientMessages.ShowSettings),
+                  Sub(d)
+                      Dim g As PropertyGrid = d.Controls.OfType(Of PropertyGrid).First()
+                      Dim oItem As GridItem = g.SelectedGridItem
+                      While oItem.Parent IsNot Nothing
+                          oItem = oItem.Parent
+                      End While
+                      Dim Walk As Func(Of GridItem, IEnumerable(Of GridItem)) = Nothing
+                      Walk = Function(i) {i}.Concat(i.GridItems.Cast(Of GridItem).SelectMany(Walk))
+                      oItem = Walk(oItem).First(Function(i) i.PropertyDescriptor IsNot Nothing AndAlso i.PropertyDescriptor.Name = "DefaultCountdownTime")
+                      oItem.PropertyDescriptor.SetValue(g.SelectedObject, 45)
+                      g.SelectedGridItem = oItem
+                      CoreFixture.Click(d, "btnApplyAll")
+                      d.Close()
+                  End Sub)
+        Dim oApply As TTMessage = F.NextSent(ServerMessages.ApplySetting, iSince)
+        Assert.Equal({"TPDefaultCountdownTime", "45"}, {oApply.Value("Setting"), oApply.Value("Value")})
     End Sub
 
     <Fact>

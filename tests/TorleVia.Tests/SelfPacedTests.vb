@@ -167,9 +167,10 @@ Public Class SelfPacedTests
                 Assert.True(SelfPacedFixture.WaitFor(Function() F.Run(Function() Not oWizard.Visible), 10000))
                 Assert.Contains("The data has been imported successfully.", F.Messages)
 
-                ' The main window took the test: one question per item (the open item holds its place), one version ...
+                ' The main window takes the test once the wizard's dialog has returned: one question per item (the
+                ' open item holds its place), one version ...
+                Assert.True(SelfPacedFixture.WaitFor(Function() F.Run(Function() ControlModule.m_oSession.QuestionListSource("testid") = "T-500"), 10000))
                 Dim oTest As TTSession = F.Run(Function() ControlModule.m_oSession)
-                Assert.Equal("T-500", oTest.QuestionListSource("testid"))
                 Assert.Equal({4, 4, 5}, oTest.Questions.Take(3).Select(Function(q) CType(q, MultiChoiceQuestion).AnswerCount))
                 Assert.Equal(eQuestionType.Unknown, oTest.Question(3).TPQuestionType)
                 Assert.Equal(4, oTest.Version("1").QuestionCount)
