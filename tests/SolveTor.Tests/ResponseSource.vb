@@ -12,34 +12,6 @@ Imports Xunit
 Public Class ResponseSource
     Implements IDisposable
 
-    Private Class Settings
-        Implements ITTResponseSourceSettings
-        Private ReadOnly iaChannels() As Integer = {21, 26, 31, 36, 41, 46, 51, 56, 61, 66}
-        Public ReadOnly Property ProductName As String = "DraleZa" Implements ITTResponseSourceSettings.ProductName
-        Public ReadOnly Property LanguageCode As String = "en" Implements ITTResponseSourceSettings.LanguageCode
-        Public ReadOnly Property ProxyInfo As New ProxyInfo Implements ITTResponseSourceSettings.ProxyInfo
-        Default Public Property ReceiverChannels(ByVal index As Integer) As Integer Implements ITTResponseSourceSettings.ReceiverChannels
-            Get
-                Return iaChannels(index)
-            End Get
-            Set(ByVal value As Integer)
-                iaChannels(index) = value
-            End Set
-        End Property
-        Public Property ForceChannelChange As Boolean Implements ITTResponseSourceSettings.ForceChannelChange
-        Public Property AllowMessaging As Boolean = True Implements ITTResponseSourceSettings.AllowMessaging
-        Public Property EnableRemotePoll As Boolean Implements ITTResponseSourceSettings.EnableRemotePoll
-        Public Property EnableRemotePollMonitor As Boolean Implements ITTResponseSourceSettings.EnableRemotePollMonitor
-        Public Property RemotePollPort As Integer Implements ITTResponseSourceSettings.RemotePollPort
-        Public Property RemotePollMonitorPort As Integer Implements ITTResponseSourceSettings.RemotePollMonitorPort
-        Public Property RWWUsername As String = "" Implements ITTResponseSourceSettings.RWWUsername
-        Public Property RWWPassword As String = "" Implements ITTResponseSourceSettings.RWWPassword
-        Public Property RWWURL As String = "" Implements ITTResponseSourceSettings.RWWURL
-        Public Property RWWSessionID As String = "" Implements ITTResponseSourceSettings.RWWSessionID
-        Public Property Agreement As String = "" Implements ITTResponseSourceSettings.Agreement
-        Public Property GuestAccounts As ITTResponseSourceSettings.GuestAccountType Implements ITTResponseSourceSettings.GuestAccounts
-    End Class
-
     Public RS As TTResponseSource
     Private oWindow As Form
 
@@ -48,7 +20,7 @@ Public Class ResponseSource
         Dim oThread As New Thread(Sub()
                                       oWindow = New Form
                                       Dim h As IntPtr = oWindow.Handle
-                                      RS = TTResponseSource.Create("", New Settings, oWindow, New SortedList(Of String, String))
+                                      RS = TTResponseSource.Create("", New ResponseSourceSettings With {.AllowMessaging = True}, oWindow, New SortedList(Of String, String))
                                       oReady.Set()
                                       Application.Run()
                                   End Sub)

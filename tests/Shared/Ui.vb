@@ -1,3 +1,4 @@
+' Shared by the test projects that drive windows (CYVIRO.Tests, RENRENO.Tests, TTParticipantEditor.Tests).
 Imports System.Runtime.ExceptionServices
 Imports System.Threading
 Imports Xunit
