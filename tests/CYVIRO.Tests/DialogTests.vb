@@ -105,4 +105,118 @@ Public Class DialogTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub TTPrompt_TTExceptionForm_AndEULA_AnswerWithTheChoiceMade()
+        RunSta(Sub()
+                   WhenShown(Of TTPrompt)(Sub(f) Click(f, "btnThree"))
+                   Assert.Equal(TTPrompt.ePromptResults.Button3, TTPrompt.ShowForm("Keep the responses?", "DraleZa", "Keep", "Discard", "Ask later"))
+                   ' Without a third button; closed without a choice it reports the second.
+                   WhenShown(Of TTPrompt)(Sub(f)
+                                              Assert.False(Find(Of Button)(f, "btnThree").Visible)
+                                              f.Close()
+                                          End Sub)
+                   Assert.Equal(TTPrompt.ePromptResults.Button2, TTPrompt.ShowForm("Continue?"))
+
+                   ' The exception dialog: Details shows the error and where it occurred; Quit answers OK, Continue Cancel.
+                   Dim oEx As Exception = Nothing
+                   Try
+                       Throw New InvalidOperationException("disk full")
+                   Catch ex As Exception
+                       oEx = ex
+                   End Try
+                   WhenShown(Of TTExceptionForm)(Sub(f)
+                                                     Assert.Equal("TPShowBar.Show", Find(Of Control)(f, "lblError").Text)
+                                                     Click(f, "btnDetails")
+                                                     Dim details As TextBox = Find(Of TextBox)(f, "txtDetails")
+                                                     Assert.True(details.Visible)
+                                                     Assert.StartsWith("disk full" & vbCrLf & "Occurred at : ", details.Text)
+                                                     Click(f, "btnExit")
+                                                 End Sub)
+                   Assert.Equal(DialogResult.OK, TTExceptionForm.Display(oEx, "TPShowBar.Show"))
+                   WhenShown(Of TTExceptionForm)(Sub(f) Click(f, "btnContinue"))
+                   Assert.Equal(DialogResult.Cancel, TTExceptionForm.Display(oEx))
+
+                   ' The EULA the first time: Accept only once the box is checked.
+                   Using eula As New frmEULA(True)
+                       WhenShown(Of frmEULA)(Sub(f)
+                                                 Assert.False(Find(Of Control)(f, "btnAcceptClose").Enabled)
+                                                 Find(Of CheckBox)(f, "chkAccept").Checked = True
+                                                 Assert.True(Find(Of Control)(f, "btnAcceptClose").Enabled)
+                                                 Click(f, "btnAcceptClose")
+                                             End Sub)
+                       Assert.Equal(DialogResult.OK, eula.ShowDialog())
+                   End Using
+                   Using eula As New frmEULA(True)
+                       WhenShown(Of frmEULA)(Sub(f) Click(f, "btnDecline"))
+                       Assert.Equal(DialogResult.Cancel, eula.ShowDialog())
+                   End Using
+                   ' Later it only shows the text, with Close.
+                   Using eula As New frmEULA(False)
+                       WhenShown(Of frmEULA)(Sub(f)
+                                                 Assert.False(Find(Of Control)(f, "btnDecline").Visible)
+                                                 Click(f, "btnAcceptClose")
+                                             End Sub)
+                       Assert.Equal(DialogResult.OK, eula.ShowDialog())
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The progress window as the reports, standards and show bar use it: one run at a time, stopped only with its
+    ''' own lock; with the delay, work that ends within a second never shows it.
+    ''' </summary>
+    <Fact>
+    Public Sub FrmProgress_ShowsOneRunAtATime_AndOnlyItsLockStopsIt()
+        RunSta(Sub()
+                   Dim progress As frmProgress = frmProgress.GetForm()
+                   Dim lock As Integer = progress.StartProgress("Loading Report...", False)
+                   Assert.True(progress.Visible)
+                   Assert.Equal(2, progress.StartProgress("Other work", False))
+                   progress.StopProgress(2)
+                   Assert.True(progress.Visible)
+                   progress.UpdateProgressText("Almost done")
+                   Assert.Equal("Almost done", Find(Of Control)(progress, "lblProgressText").Text)
+                   frmProgress.HideProgress()
+                   Assert.False(progress.Visible)
+                   frmProgress.RestoreProgress()
+                   Assert.True(progress.Visible)
+                   progress.StopProgress(lock)
+                   Assert.False(progress.Visible)
+
+                   lock = progress.StartProgress("Quick work", True)
+                   Assert.False(progress.Visible)
+                   progress.StopProgress(lock)
+                   Dim waited As Date = Now.AddMilliseconds(1300)
+                   Do While Now < waited
+                       Application.DoEvents()
+                       Threading.Thread.Sleep(50)
+                   Loop
+                   Assert.False(progress.Visible)
+                   ' A new run may start once the last one stopped.
+                   lock = progress.StartProgress("Again", False)
+                   Assert.Equal(1, lock)
+                   progress.StopProgress(lock)
+               End Sub)
+    End Sub
+
+    ''' <summary>The limited colour picker of the slide settings: an index gives its palette colour, and a click opens
+    ''' the palette, where the swatch clicked becomes the colour and index.</summary>
+    <Fact>
+    Public Sub TTColorPicker_LimitedPalette_TakesTheSwatchClicked()
+        RunSta(Sub()
+                   Dim onClick As Reflection.MethodInfo = GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                   Using picker As New TTColorPicker With {.UseLimitedColors = True}
+                       picker.ColorIndex = 35
+                       Assert.Equal(Color.FromArgb(204, 255, 204).ToArgb(), picker.Color.ToArgb())
+                       Dim changed As Integer = 0
+                       AddHandler picker.ColorChanged, Sub() changed += 1
+                       WhenShown(Of frmColors)(Sub(f) onClick.Invoke(Find(Of Label)(f, "lblPalette1"), {EventArgs.Empty}))
+                       onClick.Invoke(picker, {EventArgs.Empty})
+                       Assert.Equal(1, picker.ColorIndex)
+                       Assert.Equal(Color.Black.ToArgb(), picker.Color.ToArgb())
+                       Assert.Equal(1, changed)
+                   End Using
+               End Sub)
+    End Sub
+
 End Class

@@ -270,4 +270,24 @@ Public Class RepositoryTests
             oShortcut.Remove()
         End Try
     End Sub
+
+    ''' <summary>The core and the polling programs write a backup when the user closes without saving: each backup is
+    ''' a file of its own (a second one in the same minute gets "_2") that loads back; old backups can be removed.</summary>
+    <Fact>
+    Public Sub BackupSessionFile_KeepsEachBackupAndLoadsBack_OldOnesAreDeleted()
+        Dim s = BuildSession(Nothing, "Live")
+        Assert.True(Repository.SaveBackupSessionFile(s, Nothing))
+        Assert.True(Repository.SaveBackupSessionFile(s, Nothing))
+        Dim backups As String() = Directory.GetFiles(Repository.RepositoryBackupDirectory, "Backup Session *.tpzx")
+        Assert.Equal(2, backups.Length)
+        For Each sFile In backups
+            Dim oLoaded As TTSession = Repository.LoadSessionFile(sFile, sRoot & "b-" & Path.GetFileNameWithoutExtension(sFile) & Path.DirectorySeparatorChar)
+            Assert.Equal(2.5, CType(oLoaded.Questions(0), MultiChoiceQuestion).Responses("7").Points)
+        Next
+
+        Repository.DeleteBackupData(Now.AddDays(-1))
+        Assert.Equal(2, Directory.GetFiles(Repository.RepositoryBackupDirectory).Length)
+        Repository.DeleteBackupData(Now.AddMinutes(1))
+        Assert.Empty(Directory.GetFiles(Repository.RepositoryBackupDirectory))
+    End Sub
 End Class

@@ -136,4 +136,28 @@ Public Class SessionXmlTests
         End Try
     End Sub
 
+    ''' <summary>The question as the presentation window shows it: the question's and answers' HTML with their images
+    ''' under the session's folder, the correct answer ticked only when asked.</summary>
+    <Fact>
+    Public Sub GetQuestionHTML_ShowsTheTextsWithFullImagePaths_AndTicksTheCorrectAnswer()
+        Dim s As New TTSession(TTSessionType.DraleZa)
+        s.WorkingDirectory = IO.Path.Combine(IO.Path.GetTempPath(), "work") & IO.Path.DirectorySeparatorChar
+        Dim q = ScoringTests.MakeMC(s, "Color?")
+        q.HTML = "<p>Which leaf? <img src=""images\leaf.png"" /></p>"
+        q.Answers(2).HTML = "<b>Blue</b>"
+        Dim sImage As String = New Uri(s.WorkingDirectory & "images/leaf.png").AbsoluteUri
+
+        Dim sShown As String = q.GetQuestionHTML(True)
+        Assert.Contains("<p>Which leaf? <img src=""" & sImage & """ /></p>", sShown)
+        Assert.Matches("TPCorrectAnswerIndicator"">&#x2713;</td>\s*<td class=""TPAnswerBullet"">2\. </td>\s*<td>Green</td>", sShown)
+        Assert.Single(Text.RegularExpressions.Regex.Matches(sShown, "&#x2713;"))
+        Assert.Contains("<td><b>Blue</b></td>", sShown)
+        Assert.DoesNotContain("&#x2713;", q.GetQuestionHTML(False))
+
+        ' A question of another type without HTML shows its text.
+        Dim sa = s.AddQuestion(eQuestionType.ShortAnswer)
+        sa.Text = "Capital of France?"
+        Assert.Contains("Capital of France?", sa.GetQuestionHTML())
+    End Sub
+
 End Class

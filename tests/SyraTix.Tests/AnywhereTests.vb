@@ -186,4 +186,53 @@ Public Class AnywhereTests
             Directory.Delete(sFolder, True)
         End Try
     End Sub
+
+    ''' <summary>A bar button clicked as the mouse does: only while it is enabled.</summary>
+    Private Sub Click(ByVal oButton As CYVIRO.TTButton)
+        F.Run(Sub() If oButton.Enabled Then oButton.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub AnOpenPollShowsInTheResponseGridAndThePresentationWindow()
+        Click(F.Bar.btnPresentation)
+        F.Run(Sub() F.Bar.mnu2Answer.PerformClick())
+        Click(F.Bar.btnResponseGrid)
+        Dim oQuestion As TTQuestion = F.OnUI(Function() SyraTix.ControlModule.m_oSession.CurrentQuestion)
+        Assert.True(AnywhereFixture.WaitFor(Function() FTDIStandIn.PressKey(F.Devices(0), "2") > 0, 10000))
+
+        ' The grid lights the one keypad that answered.
+        Dim oGrid As VelmeNix.frmResponseGrid = SyraTix.ControlModule.m_oGrid
+        Dim oCells As IList = CType(GetType(VelmeNix.frmResponseGrid).GetField("oList", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oGrid), IList)
+        Dim Lit As Func(Of String()) = Function() oCells.Cast(Of Object).Where(Function(c) CInt(c.GetType().GetField("State").GetValue(c)) > 0).Select(Function(c) CType(c.GetType().GetField("Participant").GetValue(c), TTParticipant).AssignedDeviceID).ToArray()
+        Assert.True(AnywhereFixture.WaitFor(Function() F.OnUI(Function() Lit().Length) > 0, 5000), "no responder in the grid")
+        Assert.Equal({F.Devices(0)}, F.OnUI(Lit))
+        Assert.True(F.OnUI(Function() oGrid.Visible))
+        ' The presentation window shows the polled question (its text in place of the browser under Mono).
+        Assert.StartsWith(oQuestion.Text, F.OnUI(Function() SyraTix.ControlModule.m_ofrmPresentation.Controls.OfType(Of Label).Single().Text))
+
+        Click(F.Bar.btnPoll)
+        Assert.False(F.OnUI(Function() oGrid.Visible))
+        Click(F.Bar.btnPresentation)
+        Assert.False(F.OnUI(Function() SyraTix.frmPresentation.IsVisible()))
+    End Sub
+
+    <Fact>
+    Public Sub TheCountdownSetInThePreferencesClosesPollingWhenItRunsOut()
+        Dim iBefore As Integer = F.OnUI(Function() SyraTix.ControlModule.g_oSettings.DefaultCountdownTime)
+        Try
+            F.Run(Sub() F.Bar.mnuSettings.PerformClick(), Sub(oDialog)
+                                                              CType(oDialog, SyraTix.frmSettings).tbCountdownTime.Text = "3"
+                                                              CType(oDialog, SyraTix.frmSettings).btnSave.PerformClick()
+                                                          End Sub)
+            Assert.Equal(3, F.OnUI(Function() SyraTix.ControlModule.g_oSettings.DefaultCountdownTime))
+
+            F.Run(Sub() F.Bar.mnu2Answer.PerformClick())
+            Click(F.Bar.btnTimer)
+            Assert.True(F.OnUI(Function() SyraTix.ControlModule.m_ofrmCountdown.Visible))
+            ' Three seconds, not the default 30.
+            Assert.True(AnywhereFixture.WaitFor(Function() F.OnUI(Function() Not SyraTix.ResponseDevices.IsPolling AndAlso SyraTix.ControlModule.m_ofrmCountdown Is Nothing), 10000), "polling still open")
+        Finally
+            F.Run(Sub() SyraTix.ControlModule.g_oSettings.DefaultCountdownTime = iBefore)
+        End Try
+    End Sub
 End Class

@@ -290,4 +290,33 @@ Public Class EditorTests
                End Sub)
     End Sub
 
+    ''' <summary>Rows > Duplicate List: asks for a name (a blank one is refused) and makes the list a new one, which
+    ''' Save hands to the core as a new course under that name.</summary>
+    <Fact>
+    Public Sub DuplicateList_SavesTheRowsAsANewListUnderTheGivenName()
+        RunSta(Sub()
+                   Dim handed As TTParticipantList = Nothing, handedAsNew As Boolean
+                   Dim frm As frmParticipantEditor = OpenEditor(Sub(isNew, l)
+                                                                    handedAsNew = isNew
+                                                                    handed = l
+                                                                End Sub)
+                   Dim ed As Global.TTParticipantEditor.TTParticipantEditor = frm.oTTParticipantEditor
+                   Dim said As New List(Of String)
+                   WhenShown(Of frmDuplicateName)(Sub(f)
+                                                      Answer("btnOK", said)
+                                                      Click(f, "btnOK")
+                                                      Find(Of TextBox)(f, "txtName").Text = " Period 1 copy "
+                                                      Click(f, "btnOK")
+                                                  End Sub)
+                   MenuItem(ed, "btnRows", "mnuDuplicateList").PerformClick()
+                   Assert.Equal({"Please enter a list name."}, said)
+                   Assert.True(ed.IsDirty)
+
+                   Click(ed, "btnSave")
+                   Assert.True(handedAsNew)
+                   Assert.Equal("Period 1 copy", handed.Name)
+                   Assert.Equal({"Smith", "Jones"}, handed.Participants.Select(Function(p) p.LastName).ToArray())
+               End Sub)
+    End Sub
+
 End Class

@@ -36,7 +36,10 @@ Public Class TestSettings
     End Sub
     Public Sub LoadFormLocation(ByVal oForm As Form) Implements TorleVia.ITTTKSettings.LoadFormLocation
     End Sub
+    ''' <summary>How often the host's preferences were asked for.</summary>
+    Public SettingsShown As Integer
     Public Sub DisplaySettings() Implements TorleVia.ITTTKSettings.DisplaySettings
+        SettingsShown += 1
     End Sub
 
     Private ReadOnly iaChannels() As Integer = {21, 26, 31, 36, 41, 46, 51, 56, 61, 66}
@@ -75,6 +78,8 @@ Public Class SelfPacedFixture
     Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "TorleViaTests-" & Guid.NewGuid.ToString("N"))
     Public ReadOnly Settings As New TestSettings
     Public ReadOnly Messages As New List(Of String)
+    ''' <summary>The file a save or open dialog picks when it shows.</summary>
+    Public ChooseFile As String
     Public RS As TTResponseSource
     Private oUI As Form
     Private ReadOnly oThread As Thread
@@ -113,7 +118,14 @@ Public Class SelfPacedFixture
     Private Sub AnswerMessages(ByVal sender As Object, ByVal e As EventArgs)
         For Each f In Application.OpenForms.OfType(Of Form).Where(Function(x) x.Visible).ToList()
             Dim sText As String
-            If TypeOf f Is CYVIRO.DradaVan Then
+            If f.GetType().Name = "DialogForm" Then
+                ' Mono's file dialog: type the chosen name and press its Open/Save button.
+                Dim oDialog As Object = GetType(CommonDialog).GetNestedType("DialogForm", Reflection.BindingFlags.NonPublic).GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+                Dim Field = Function(sName As String) GetType(FileDialog).GetField(sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oDialog)
+                CType(Field("fileNameComboBox"), ComboBox).Text = ChooseFile
+                CType(Field("openSaveButton"), Button).PerformClick()
+                Continue For
+            ElseIf TypeOf f Is CYVIRO.DradaVan Then
                 sText = f.Controls.Find("lblPrompt", True).Single().Text
             ElseIf f.GetType().Name = "MessageBoxForm" Then
                 ' Mono's MessageBox.Show

@@ -22,7 +22,7 @@ Public Class SelfPacedTests
     ''' <summary>
     ''' Three questions (correct answers A, B, C); version 1 asks them in order, version 2 as 3, 1, 2.
     ''' </summary>
-    Private Function QuestionList() As String
+    Private Function QuestionList(Optional ByVal Versions As Boolean = True, Optional ByVal sName As String = "Three Questions") As String
         Dim oList As New TTSession(TTSessionType.QuestionList)
         oList.WorkingDirectory = Path.Combine(F.Root, "list" & Guid.NewGuid.ToString("N")) & Path.DirectorySeparatorChar
         Dim aQuestions As New List(Of TTQuestion)
@@ -34,13 +34,13 @@ Public Class SelfPacedTests
             Next
             aQuestions.Add(oQ)
         Next
-        For Each iOrder In {New Integer() {0, 1, 2}, New Integer() {2, 0, 1}}
+        For Each iOrder In {New Integer() {0, 1, 2}, New Integer() {2, 0, 1}}.Take(If(Versions, 2, 0))
             Dim oVersion As TTVersion = oList.AddVersion(CStr(oList.VersionCount + 1))
             For Each i In iOrder
                 oVersion.AddQuestion(aQuestions(i))
             Next
         Next
-        Dim sFile As String = Path.Combine(F.Root, "Three Questions.tpqx")
+        Dim sFile As String = Path.Combine(F.Root, sName & ".tpqx")
         Assert.True(Repository.SaveQuestionListFile(oList, sFile))
         Return sFile
     End Function
@@ -197,6 +197,105 @@ Public Class SelfPacedTests
                 F.Close(oMain)
             End Try
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub LiveResults_ShowTheScores_AndAParticipantsMessageArrives()
+        Dim oMain As frmMain = F.Show(QuestionList(sName:="Live Results"))
+        Try
+            F.Click(oMain, "TogglePolling")
+            F.Click(oMain, "TogglePolling")
+            Assert.Equal(TTPollingState.PollingOpen, State())
+            ' Live Results, overall panel: the version's average score once the test is in.
+            F.Click(oMain, "btnLiveResults_Click")
+            Dim oMonitor As frmProgressMonitor = F.Run(Function() ControlModule.m_ofrmProgress)
+            F.Click(oMonitor, "btnOverall_ButtonClicked")
+            SendTest("00A001", "V1", "1", "2", "4")
+            Assert.True(SelfPacedFixture.WaitFor(Function() F.Run(Function() CStr(oMonitor.dgvOverall.Rows(0).Cells(2).Value)) = "66.67%", 10000))
+            ' The participant raises a hand (the ? key); Messaging shows it.
+            Assert.True(FTD2XXStandIn.FTDIStandIn.PressKey("00A001", "?") > 0)
+            F.Click(oMain, "btnMessages_ButtonClicked")
+            Assert.True(SelfPacedFixture.WaitFor(Function() F.Run(Function() oMonitor.txtFeedback.Text).Contains("A001 has a question or comment."), 5000), F.Run(Function() oMonitor.txtFeedback.Text))
+            Assert.True(F.Run(Function() oMonitor.pnlFeedback.Visible))
+        Finally
+            F.Close(oMain)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SessionFiles_SaveResetAndContinueThePriorSession()
+        F.ChooseFile = Path.Combine(F.Root, "Saved " & Guid.NewGuid.ToString("N") & ".tpzx")
+        Dim oMain As frmMain = F.Show(QuestionList(sName:="Session Files"))
+        Dim Correct = Function() F.Run(Function() ControlModule.m_oSession.Participants.Sum(Function(p) p.TotalCorrect))
+        Try
+            F.Click(oMain, "TogglePolling")
+            F.Click(oMain, "TogglePolling")
+            SendTest("00A004", "V1", "1", "2", "4")
+            Assert.True(SelfPacedFixture.WaitFor(Function() F.Run(Function() ControlModule.m_oSession.CompletedTests = 1), 10000))
+            F.Click(oMain, "TogglePolling")
+            ' Session > Save asks for the file (the session has none yet) and writes it.
+            F.Click(oMain, "mnuSession_DropDownOpened", Nothing, Nothing)
+            Assert.True(F.Run(Function() oMain.mnuSaveAnsKeySession.Enabled AndAlso oMain.mnuResetAnsKeySession.Enabled))
+            F.Run(Sub() oMain.BeginInvoke(Sub() oMain.mnuSaveAnsKeySession.PerformClick()))
+            Assert.True(SelfPacedFixture.WaitFor(Function() File.Exists(F.ChooseFile), 10000))
+            ' Session > Reset clears the responses ...
+            F.Run(Sub() oMain.mnuResetAnsKeySession.PerformClick())
+            Assert.Equal(0, F.Run(Function() ControlModule.m_oSession.ResponderCount))
+            ' ... and Continue Prior Session brings them back from the file.
+            F.Click(oMain, "mnuSession_DropDownOpened", Nothing, Nothing)
+            F.Run(Sub() oMain.BeginInvoke(Sub() oMain.mnuContinuePriorSession.PerformClick()))
+            Assert.True(SelfPacedFixture.WaitFor(Function() F.Run(Function() ControlModule.m_oSession.ResponderCount) = 1, 10000))
+            Assert.Equal(2, Correct())
+        Finally
+            F.ChooseFile = Nothing
+            F.Close(oMain)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CompactViewHelpPreferences_AndTheHiddenLoadTest()
+        Dim oMain As frmMain = F.Show(QuestionList(False, "Load Test"))
+        Try
+            ' View Compact shrinks the window to its compact panel; View Full gives the old size back.
+            Dim oFull As Drawing.Size = F.Run(Function() oMain.Size)
+            F.Run(Sub() oMain.mnuChangeSize.PerformClick())
+            Assert.True(F.Run(Function() oMain.pnlCompact.Visible AndAlso oMain.Height < oFull.Height))
+            F.Run(Sub() oMain.mnuChangeSize.PerformClick())
+            Assert.False(F.Run(Function() oMain.pnlCompact.Visible))
+            Assert.Equal(oFull, F.Run(Function() oMain.Size))
+
+            ' Help opens the user guide (the viewer shows it once it has loaded it).
+            F.Run(Sub() oMain.mnuHelpContents.PerformClick())
+            Dim oHelp As Form = F.Run(Function() Application.OpenForms.OfType(Of SolveTor.frmHelp).Single(Function(x) x.Visible))
+            Assert.True(F.Run(Function() oHelp.Controls.Find("pdfViewer", True).Single().Controls.OfType(Of PdfViewer4WinNet.PdfViewer).Single().Visible))
+            F.Run(Sub() oHelp.Close())
+
+            ' Tools > Settings shows the preferences of the settings it was handed.
+            F.Settings.SettingsShown = 0
+            F.Run(Sub() oMain.mnuSettings.PerformClick())
+            Assert.Equal(1, F.Settings.SettingsShown)
+
+            ' The hidden load test: simulated participants, then (polling open) their answers and messages.
+            F.Click(oMain, "mnuUILoadTest_Click", Nothing, Nothing)
+            Dim oLoad As frmLoadTest = F.Run(Function() Application.OpenForms.OfType(Of frmLoadTest).Single(Function(x) x.Visible))
+            F.Run(Sub()
+                      oLoad.nudParticipants.Value = 50
+                      oLoad.btnAddParticipants.PerformClick()
+                  End Sub)
+            Assert.Equal(50, F.Run(Function() ControlModule.m_oSession.ParticipantCount))
+            F.Click(oMain, "TogglePolling")
+            F.Click(oMain, "TogglePolling")
+            Assert.Equal(TTPollingState.PollingOpen, State())
+            F.Run(Sub()
+                      oLoad.btnAddResponses.PerformClick()
+                      oLoad.nudFeedback.Value = 25
+                      oLoad.btnAddFeedback.PerformClick()
+                  End Sub)
+            Assert.Equal(50, F.Run(Function() ControlModule.m_oSession.Question(0).ResponseCount))
+            Assert.Equal(25, F.Run(Function() ControlModule.m_oSession.UserSubmittedFeedbackCount))
+        Finally
+            F.Close(oMain)
+        End Try
     End Sub
 
 End Class
