@@ -3,6 +3,7 @@ Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
 Imports System.Threading
+Imports System.Windows.Forms
 Imports System.Xml
 Imports Lorvonia.TTResponseSources
 Imports Xunit
@@ -66,6 +67,78 @@ Public Class ResponseWareTests
             Assert.Equal("CLOSED", Device("answer", sSession, "device=" & sDevice, "answer=1"))
         Finally
             oRS.RWWStop()
+        End Try
+    End Sub
+
+    ''' <summary>Runs Action on the response source's UI thread, as the program's own code does.</summary>
+    Private Function OnUi(Of T)(ByVal Action As Func(Of T)) As T
+        Return DirectCast(F.oForm.Invoke(Action), T)
+    End Function
+
+    Private Function Shown(ByVal sType As String) As Form
+        Dim oShown As Form = Nothing
+        Assert.True(ResponseSourceFixture.WaitFor(Function()
+                                                      oShown = OnUi(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = sType AndAlso x.Visible))
+                                                      Return oShown IsNot Nothing
+                                                  End Function, 10000), sType & " not shown")
+        Return oShown
+    End Function
+
+    Private Shared Function Ctl(Of T As Control)(ByVal oParent As Control, ByVal sName As String) As T
+        Return DirectCast(oParent.Controls.Find(sName, True).Single(), T)
+    End Function
+
+    <Fact>
+    Public Sub LoginFormAcceptsTheTermsAndStartsTheWebSession()
+        F.Settings.Agreement = ""
+        F.oForm.Invoke(Sub() oRS.ShowResponseWareForm(False))
+        Dim oWeb As Form = Shown("frmResponseWareWeb")
+        Try
+            F.oForm.Invoke(Sub()
+                               Ctl(Of TextBox)(oWeb, "txtUserName").Text = "demo"
+                               Ctl(Of TextBox)(oWeb, "txtPassword").Text = "wrong"
+                               Ctl(Of RadioButton)(oWeb, "optAllowGuests").PerformClick()
+                           End Sub)
+            ' A wrong password: the server's reason in a message box, and no session.
+            F.oForm.BeginInvoke(Sub() Ctl(Of Button)(oWeb, "btnLogin").PerformClick())
+            Dim oBox As Form = Shown("DradaVan")
+            Assert.Equal("The username or password is not valid.", OnUi(Function() Ctl(Of Control)(oBox, "lblPrompt").Text))
+            F.oForm.Invoke(Sub() DirectCast(Ctl(Of Control)(oBox, "btnOK"), IButtonControl).PerformClick())
+            Assert.False(oRS.RWWConnected)
+
+            ' The right one: the licence agreement, with the server's privacy statement and terms, then the session.
+            F.oForm.Invoke(Sub() Ctl(Of TextBox)(oWeb, "txtPassword").Text = "demo123")
+            F.oForm.BeginInvoke(Sub() Ctl(Of Button)(oWeb, "btnLogin").PerformClick())
+            Dim oLicense As Form = Shown("frmRWWLicense")
+            For Each oPage In New Dictionary(Of String, String) From {{"chkPrivacy", "names and answers that participants send"}, {"chkTerms", "classroom polling only"}}
+                Assert.Contains(oPage.Value, OnUi(Function()
+                                                      Ctl(Of CheckBox)(oLicense, oPage.Key).Checked = True
+                                                      Return String.Join(" ", Ctl(Of Panel)(oLicense, "pnlBrowser").Controls.OfType(Of TextBox)().Where(Function(x) x.Visible).Select(Function(x) x.Text))
+                                                  End Function))
+            Next
+            F.oForm.Invoke(Sub()
+                               Ctl(Of CheckBox)(oLicense, "chkAgree").Checked = True
+                               Ctl(Of Button)(oLicense, "btnAccept").PerformClick()
+                           End Sub)
+            Assert.True(ResponseSourceFixture.WaitFor(Function() OnUi(Function() Ctl(Of Panel)(oWeb, "pnlWelcome").Visible), 10000))
+            Assert.Equal(oRS.SessionID, OnUi(Function() Ctl(Of Label)(oWeb, "lblSessionID").Text))
+            Assert.Equal("demo", F.Settings.Agreement)
+
+            ' A web device's answer arrives as a ResponseWare response.
+            Dim sSession As String = "session=" & oRS.SessionID
+            Dim sDevice As String = Device("join", sSession, "first=Ann", "last=Lee", "userid=A1")
+            oRS.UseSimulated = False
+            oRS.StartPolling(TTResponseSource.TPPollingMode.SingleResponse, "Q1", {"A", "B", "C", "D"})
+            Assert.True(ResponseSourceFixture.WaitFor(Function() Device("answer", sSession, "device=" & sDevice, "answer=3") = "OK", 10000))
+            Assert.True(ResponseSourceFixture.WaitFor(Function()
+                                                          SyncLock F.Responses
+                                                              Return F.Responses.Any(Function(r) r(0) = "ResponseWare" AndAlso r(1) = sDevice AndAlso r(2) = "3")
+                                                          End SyncLock
+                                                      End Function, 5000))
+            oRS.EndPolling()
+        Finally
+            oRS.RWWStop()
+            F.oForm.Invoke(Sub() oRS.HideResponseWareForm())
         End Try
     End Sub
 

@@ -19,7 +19,7 @@ Public Class ResponseSourceFixture
     Public ReadOnly Responses As New List(Of String())
     Public ReadOnly Errors As New List(Of TTResponseSourceCodes)
     Public Scans As Integer = 0
-    Private oForm As Form
+    Friend oForm As Form
 
     Public Sub New()
         Dim oReady As New ManualResetEvent(False)
