@@ -849,15 +849,17 @@ Module ControlModule
     ''' Blocks until the next tick clears _KillTimer, pumping messages so that a tick marshalled to
     ''' the UI thread can run. Only then is the timer stopped and disposed, so no tick is still
     ''' running when tmrPeriodic becomes Nothing. InitTimer must have run first, because the loop
-    ''' ends only from inside the Elapsed handler.
+    ''' ends only from inside the Elapsed handler (or once the main form, through which ticks come, is gone).
     ''' </summary>
     Public Sub TermTimer()
 
         _KillTimer = True
-        Do While _KillTimer
+        ' Losing the add-in (LostClient) may already have closed the main form, the timer's synchronizing object.
+        Do While _KillTimer AndAlso Not m_ofrmMain.IsDisposed
             Application.DoEvents()
             Threading.Thread.Sleep(5)
         Loop
+        _KillTimer = False
         tmrPeriodic.Stop()
         tmrPeriodic.Dispose()
         tmrPeriodic = Nothing

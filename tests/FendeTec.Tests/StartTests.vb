@@ -2,7 +2,6 @@ Imports System.Diagnostics
 Imports System.IO
 Imports System.Reflection
 Imports System.Threading
-Imports System.Windows.Forms
 Imports System.Xml.Linq
 Imports FendeTec
 Imports Lorvonia.TTNamedPipe
@@ -11,7 +10,8 @@ Imports Xunit
 ''' <summary>
 ''' DraleZa.exe as the add-in starts it: "servermode" in a child process with a home folder of its own
 ''' (the settings file under HOME/.config, as 010's registration writes it) and a pipe name of its own
-''' (TT_PIPE_NAME). The test holds the add-in's end, a TTPipeClient on a form with a message loop.
+''' (TT_PIPE_NAME). The test holds the add-in's end, a TTPipeClient whose events come on the pipe's thread (no second
+''' window thread beside the core's: Mono's windows want one).
 ''' </summary>
 Public Class StartTests
 
@@ -34,19 +34,6 @@ Public Class StartTests
         Dim sPipe As String = "tt-017-" & Guid.NewGuid.ToString("N")
         Environment.SetEnvironmentVariable("TT_PIPE_NAME", sPipe)
 
-        Dim oReady As New ManualResetEventSlim()
-        Dim oForm As Form = Nothing
-        Dim oThread As New Thread(Sub()
-                                      oForm = New Form()
-                                      Dim h As IntPtr = oForm.Handle
-                                      oReady.Set()
-                                      Application.Run()
-                                  End Sub)
-        oThread.SetApartmentState(ApartmentState.STA)
-        oThread.IsBackground = True
-        oThread.Start()
-        oReady.Wait()
-
         Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(Path.GetDirectoryName(GetType(TTSettings).Assembly.Location), "DraleZa.exe") & """ servermode")
         psi.UseShellExecute = False
         psi.EnvironmentVariables("HOME") = sHome
@@ -56,7 +43,7 @@ Public Class StartTests
         Dim oServer As Process = Process.Start(psi)
         Try
             Dim oConnected As New ManualResetEventSlim()
-            Dim oClient As New TTPipeClient(oForm)
+            Dim oClient As New TTPipeClient(Nothing)
             AddHandler oClient.ServerConnected, Sub() oConnected.Set()
             Assert.True(oConnected.Wait(60000), "no server pipe")
 
@@ -77,7 +64,6 @@ Public Class StartTests
             Assert.NotNull(XElement.Load(sSettings).Element("ShowQuestionStats"))
         Finally
             If Not oServer.HasExited Then oServer.Kill()
-            oForm.BeginInvoke(New MethodInvoker(AddressOf Application.ExitThread))
             Try
                 Directory.Delete(sHome, True)
             Catch
