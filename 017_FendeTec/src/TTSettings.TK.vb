@@ -4,7 +4,7 @@ Imports TorleVia
 ''' <summary>
 ''' ITTTKSettings: the self-paced test defaults (003, "DraleZa.exe selfpaced"). Members that
 ''' iTTTPSettings already has (auto-save, the countdown shortcut, the iPad presenter, form
-''' locations, the settings dialog) are the same settings, reached through the TK_ members.
+''' locations, the settings dialog) are the same members, which implement both interfaces.
 ''' </summary>
 Partial Public Class TTSettings
     Implements ITTTKSettings
@@ -47,62 +47,5 @@ Partial Public Class TTSettings
     Public Property RememberUsername As String = "" Implements ITTTKSettings.RememberUsername
     <Browsable(False)>
     Public Property RememberServer As String = "" Implements ITTTKSettings.RememberServer
-
-    Private Property TK_AutoSaveSessions As Boolean Implements ITTTKSettings.AutoSaveSessions
-        Get
-            Return AutoSaveSessions
-        End Get
-        Set(ByVal value As Boolean)
-            AutoSaveSessions = value
-        End Set
-    End Property
-
-    Private Property TK_ShortcutKey_PlayPauseCountdownTimer As String Implements ITTTKSettings.ShortcutKey_PlayPauseCountdownTimer
-        Get
-            Return ShortcutKey_PlayPauseCountdownTimer
-        End Get
-        Set(ByVal value As String)
-            ShortcutKey_PlayPauseCountdownTimer = value
-        End Set
-    End Property
-
-    Private Property TK_EnableiPadPresenter As Boolean Implements ITTTKSettings.EnableiPadPresenter
-        Get
-            Return EnableiPadPresenter
-        End Get
-        Set(ByVal value As Boolean)
-            EnableiPadPresenter = value
-        End Set
-    End Property
-
-    Private Property TK_IpadPresenterPort As Integer Implements ITTTKSettings.IpadPresenterPort
-        Get
-            Return IpadPresenterPort
-        End Get
-        Set(ByVal value As Integer)
-            IpadPresenterPort = value
-        End Set
-    End Property
-
-    Private Property TK_BonjourName As String Implements ITTTKSettings.BonjourName
-        Get
-            Return BonjourName
-        End Get
-        Set(ByVal value As String)
-            BonjourName = value
-        End Set
-    End Property
-
-    Private Sub TK_SaveFormLocation(ByVal oForm As Form) Implements ITTTKSettings.SaveFormLocation
-        SaveFormLocation(oForm)
-    End Sub
-
-    Private Sub TK_LoadFormLocation(ByVal oForm As Form) Implements ITTTKSettings.LoadFormLocation
-        LoadFormLocation(oForm)
-    End Sub
-
-    Private Sub TK_DisplaySettings() Implements ITTTKSettings.DisplaySettings
-        DisplaySettings()
-    End Sub
 
 End Class

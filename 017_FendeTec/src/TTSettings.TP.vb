@@ -71,7 +71,7 @@ Partial Public Class TTSettings
     End Property
 
     <Category("Hardware")> Public Property ForceChannelChange As Boolean = False Implements ITTResponseSourceSettings.ForceChannelChange
-    Public Property AllowMessaging As Boolean = True Implements ITTResponseSourceSettings.AllowMessaging, iTTTPSettings.AllowMessaging
+    Public Property AllowMessaging As Boolean = True Implements ITTResponseSourceSettings.AllowMessaging, iTTTPSettings.AllowMessaging, SyraTix.iTTTPAWSettings.AllowMessaging
     <Category("Hardware")> Public Property EnableRemotePoll As Boolean = False Implements ITTResponseSourceSettings.EnableRemotePoll
     <Category("Hardware")> Public Property EnableRemotePollMonitor As Boolean = False Implements ITTResponseSourceSettings.EnableRemotePollMonitor
     <Category("Hardware")> Public Property RemotePollPort As Integer = 2010 Implements ITTResponseSourceSettings.RemotePollPort
@@ -152,24 +152,24 @@ Partial Public Class TTSettings
 #End Region
 
 #Region "iTTTPSettings"
-    Public Property AutoSaveSessions As Boolean = False Implements iTTTPSettings.AutoSaveSessions
-    Public Property EnforceParticipantList As Boolean = False Implements iTTTPSettings.EnforceParticipantList
-    Public Property InvalidResponseNotification As Boolean = False Implements iTTTPSettings.InvalidResponseNotification
+    Public Property AutoSaveSessions As Boolean = False Implements iTTTPSettings.AutoSaveSessions, SyraTix.iTTTPAWSettings.AutoSaveSessions, TorleVia.ITTTKSettings.AutoSaveSessions
+    Public Property EnforceParticipantList As Boolean = False Implements iTTTPSettings.EnforceParticipantList, SyraTix.iTTTPAWSettings.EnforceParticipantList
+    Public Property InvalidResponseNotification As Boolean = False Implements iTTTPSettings.InvalidResponseNotification, SyraTix.iTTTPAWSettings.InvalidResponseNotification
 
-    Public Property DefaultCountdownTime As Integer = 30 Implements iTTTPSettings.DefaultCountdownTime
-    Public Property DefaultCorrectPointValue As Double = 100 Implements iTTTPSettings.DefaultCorrectPointValue
-    Public Property DefaultIncorrectPointValue As Double = 0 Implements iTTTPSettings.DefaultIncorrectPointValue
+    Public Property DefaultCountdownTime As Integer = 30 Implements iTTTPSettings.DefaultCountdownTime, SyraTix.iTTTPAWSettings.DefaultCountdownTime
+    Public Property DefaultCorrectPointValue As Double = 100 Implements iTTTPSettings.DefaultCorrectPointValue, SyraTix.iTTTPAWSettings.DefaultCorrectPointValue
+    Public Property DefaultIncorrectPointValue As Double = 0 Implements iTTTPSettings.DefaultIncorrectPointValue, SyraTix.iTTTPAWSettings.DefaultIncorrectPointValue
 
-    Public Property PresentationCardPairedDeviceId As String = "" Implements iTTTPSettings.PresentationCardPairedDeviceId
-    Public Property PresentationCardProg1 As TPPresentationCardProgOptions = TPPresentationCardProgOptions.None Implements iTTTPSettings.PresentationCardProg1
-    Public Property PresentationCardProg2 As TPPresentationCardProgOptions = TPPresentationCardProgOptions.None Implements iTTTPSettings.PresentationCardProg2
-    Public Property PresentationCardProg3 As TPPresentationCardProgOptions = TPPresentationCardProgOptions.None Implements iTTTPSettings.PresentationCardProg3
+    Public Property PresentationCardPairedDeviceId As String = "" Implements iTTTPSettings.PresentationCardPairedDeviceId, SyraTix.iTTTPAWSettings.PresentationCardPairedDeviceId
+    Public Property PresentationCardProg1 As TPPresentationCardProgOptions = TPPresentationCardProgOptions.None Implements iTTTPSettings.PresentationCardProg1, SyraTix.iTTTPAWSettings.PresentationCardProg1
+    Public Property PresentationCardProg2 As TPPresentationCardProgOptions = TPPresentationCardProgOptions.None Implements iTTTPSettings.PresentationCardProg2, SyraTix.iTTTPAWSettings.PresentationCardProg2
+    Public Property PresentationCardProg3 As TPPresentationCardProgOptions = TPPresentationCardProgOptions.None Implements iTTTPSettings.PresentationCardProg3, SyraTix.iTTTPAWSettings.PresentationCardProg3
 
     ''' <summary>
     ''' The three iPad presenter settings raise PW_PropertyChanged when they change.
     ''' </summary>
     Private _EnableiPadPresenter As Boolean = False
-    Public Property EnableiPadPresenter As Boolean Implements iTTTPSettings.EnableiPadPresenter
+    Public Property EnableiPadPresenter As Boolean Implements iTTTPSettings.EnableiPadPresenter, SyraTix.iTTTPAWSettings.EnableiPadPresenter, TorleVia.ITTTKSettings.EnableiPadPresenter
         Get
             Return _EnableiPadPresenter
         End Get
@@ -180,7 +180,7 @@ Partial Public Class TTSettings
         End Set
     End Property
     Private _IpadPresenterPort As Integer = 6090
-    Public Property IpadPresenterPort As Integer Implements iTTTPSettings.IpadPresenterPort
+    Public Property IpadPresenterPort As Integer Implements iTTTPSettings.IpadPresenterPort, SyraTix.iTTTPAWSettings.IpadPresenterPort, TorleVia.ITTTKSettings.IpadPresenterPort
         Get
             Return _IpadPresenterPort
         End Get
@@ -191,7 +191,7 @@ Partial Public Class TTSettings
         End Set
     End Property
     Private _BonjourName As String = Environment.UserName
-    Public Property BonjourName As String Implements iTTTPSettings.BonjourName
+    Public Property BonjourName As String Implements iTTTPSettings.BonjourName, SyraTix.iTTTPAWSettings.BonjourName, TorleVia.ITTTKSettings.BonjourName
         Get
             Return _BonjourName
         End Get
@@ -201,13 +201,13 @@ Partial Public Class TTSettings
             RaisePropertyChanged("BonjourName", value)
         End Set
     End Property
-    Public Property BonjourInstalled As Boolean = False Implements iTTTPSettings.BonjourInstalled
+    Public Property BonjourInstalled As Boolean = False Implements iTTTPSettings.BonjourInstalled, SyraTix.iTTTPAWSettings.BonjourInstalled
 
     Public Property ChartColorType As iTTTPSettings.TPChartColorType = iTTTPSettings.TPChartColorType.PowerPointScheme Implements iTTTPSettings.ChartColorType
     Public Property DefinedLabelColor As Integer = 0 Implements iTTTPSettings.DefinedLabelColor
 
-    Public Property AcceptFirstResponseOnly As Boolean = False Implements iTTTPSettings.AcceptFirstResponseOnly
-    Public Property DefaultBulletStyle As eBulletStyle = eBulletStyle.Normal Implements iTTTPSettings.DefaultBulletStyle
+    Public Property AcceptFirstResponseOnly As Boolean = False Implements iTTTPSettings.AcceptFirstResponseOnly, SyraTix.iTTTPAWSettings.AcceptFirstResponseOnly
+    Public Property DefaultBulletStyle As eBulletStyle = eBulletStyle.Normal Implements iTTTPSettings.DefaultBulletStyle, SyraTix.iTTTPAWSettings.DefaultBulletStyle
     Public Property AutoAdvanceAfterObjects As Boolean = False Implements iTTTPSettings.AutoAdvanceAfterObjects
     Public Property AutoOpenPolling As Boolean = False Implements iTTTPSettings.AutoOpenPolling
 
@@ -221,19 +221,19 @@ Partial Public Class TTSettings
     Public Property ResponseLimit As Integer = 1 Implements iTTTPSettings.ResponseLimit
     Public Property AllowDuplicates As Boolean = False Implements iTTTPSettings.AllowDuplicates
 
-    Public Property AllOrNothingScoring As Boolean = False Implements iTTTPSettings.AllOrNothingScoring
+    Public Property AllOrNothingScoring As Boolean = False Implements iTTTPSettings.AllOrNothingScoring, SyraTix.iTTTPAWSettings.AllOrNothingScoring
     Public Property PromptType As iTTTPSettings.PromptTypes = iTTTPSettings.PromptTypes.None Implements iTTTPSettings.PromptType
     Public Property PromptMessage As String = "" Implements iTTTPSettings.PromptMessage
 
-    Public Property DisplayCorrectRespondersOnly As Boolean = False Implements iTTTPSettings.DisplayCorrectRespondersOnly
+    Public Property DisplayCorrectRespondersOnly As Boolean = False Implements iTTTPSettings.DisplayCorrectRespondersOnly, SyraTix.iTTTPAWSettings.DisplayCorrectRespondersOnly
 
     Public Property ParticipantInfo_FastestResponders As iTTTPSettings.TTParticipantInfo = iTTTPSettings.TTParticipantInfo.Name Implements iTTTPSettings.ParticipantInfo_FastestResponders
-    Public Property ParticipantCount_FastestResponders As Integer = 5 Implements iTTTPSettings.ParticipantCount_FastestResponders
+    Public Property ParticipantCount_FastestResponders As Integer = 5 Implements iTTTPSettings.ParticipantCount_FastestResponders, SyraTix.iTTTPAWSettings.ParticipantCount_FastestResponders
     Public Property ParticipantInfo_ParticipantScores As iTTTPSettings.TTParticipantInfo = iTTTPSettings.TTParticipantInfo.Name Implements iTTTPSettings.ParticipantInfo_ParticipantScores
-    Public Property ParticipantCount_ParticipantScores As Integer = 5 Implements iTTTPSettings.ParticipantCount_ParticipantScores
+    Public Property ParticipantCount_ParticipantScores As Integer = 5 Implements iTTTPSettings.ParticipantCount_ParticipantScores, SyraTix.iTTTPAWSettings.ParticipantCount_ParticipantScores
 
     Public Property ScoreCalculation_ParticipantScores As iTTTPSettings.TTScoreCalculation = iTTTPSettings.TTScoreCalculation.Cumulative Implements iTTTPSettings.ScoreCalculation_ParticipantScores
-    Public Property TeamDisplayCount As Integer = 5 Implements iTTTPSettings.TeamDisplayCount
+    Public Property TeamDisplayCount As Integer = 5 Implements iTTTPSettings.TeamDisplayCount, SyraTix.iTTTPAWSettings.TeamDisplayCount
     Public Property IncludeTeamsWithNegativePoints As Boolean = False Implements iTTTPSettings.IncludeTeamsWithNegativePoints
     Public Property ScoreCalculation_TeamScores As iTTTPSettings.TTScoreCalculation = iTTTPSettings.TTScoreCalculation.Cumulative Implements iTTTPSettings.ScoreCalculation_TeamScores
     Public Property RacingWinnerBoard As Boolean = False Implements iTTTPSettings.RacingWinnerBoard
@@ -246,7 +246,7 @@ Partial Public Class TTSettings
     Public Property UseSecondaryMonitor As Boolean = False Implements iTTTPSettings.UseSecondaryMonitor
 
     Public Property AddInAlwaysLoaded As Boolean = False Implements iTTTPSettings.AddInAlwaysLoaded
-    Public Property BackupSessions As Boolean = True Implements iTTTPSettings.BackupSessions
+    Public Property BackupSessions As Boolean = True Implements iTTTPSettings.BackupSessions, SyraTix.iTTTPAWSettings.BackupSessions
 
     ''' <summary>
     ''' Shortcut keys as TPKeyShortCuts reads them ("CTRL+F5"); empty is no key. A change raises
@@ -258,7 +258,7 @@ Partial Public Class TTSettings
         RaiseShortcutKeyChanged()
     End Sub
     Private _ShortcutKey_RepollSlide As String = ""
-    Public Property ShortcutKey_RepollSlide As String Implements iTTTPSettings.ShortcutKey_RepollSlide
+    Public Property ShortcutKey_RepollSlide As String Implements iTTTPSettings.ShortcutKey_RepollSlide, SyraTix.iTTTPAWSettings.ShortcutKey_RepollSlide
         Get
             Return _ShortcutKey_RepollSlide
         End Get
@@ -267,7 +267,7 @@ Partial Public Class TTSettings
         End Set
     End Property
     Private _ShortcutKey_ShowHideCountdownTimer As String = ""
-    Public Property ShortcutKey_ShowHideCountdownTimer As String Implements iTTTPSettings.ShortcutKey_ShowHideCountdownTimer
+    Public Property ShortcutKey_ShowHideCountdownTimer As String Implements iTTTPSettings.ShortcutKey_ShowHideCountdownTimer, SyraTix.iTTTPAWSettings.ShortcutKey_ShowHideCountdownTimer
         Get
             Return _ShortcutKey_ShowHideCountdownTimer
         End Get
@@ -276,7 +276,7 @@ Partial Public Class TTSettings
         End Set
     End Property
     Private _ShortcutKey_PlayPauseCountdownTimer As String = ""
-    Public Property ShortcutKey_PlayPauseCountdownTimer As String Implements iTTTPSettings.ShortcutKey_PlayPauseCountdownTimer
+    Public Property ShortcutKey_PlayPauseCountdownTimer As String Implements iTTTPSettings.ShortcutKey_PlayPauseCountdownTimer, SyraTix.iTTTPAWSettings.ShortcutKey_PlayPauseCountdownTimer, TorleVia.ITTTKSettings.ShortcutKey_PlayPauseCountdownTimer
         Get
             Return _ShortcutKey_PlayPauseCountdownTimer
         End Get
@@ -285,7 +285,7 @@ Partial Public Class TTSettings
         End Set
     End Property
     Private _ShortcutKey_ShowHideResponseGrid As String = ""
-    Public Property ShortcutKey_ShowHideResponseGrid As String Implements iTTTPSettings.ShortcutKey_ShowHideResponseGrid
+    Public Property ShortcutKey_ShowHideResponseGrid As String Implements iTTTPSettings.ShortcutKey_ShowHideResponseGrid, SyraTix.iTTTPAWSettings.ShortcutKey_ShowHideResponseGrid
         Get
             Return _ShortcutKey_ShowHideResponseGrid
         End Get
@@ -294,7 +294,7 @@ Partial Public Class TTSettings
         End Set
     End Property
     Private _ShortcutKey_ShowHideConnectionInfo As String = ""
-    Public Property ShortcutKey_ShowHideConnectionInfo As String Implements iTTTPSettings.ShortcutKey_ShowHideConnectionInfo
+    Public Property ShortcutKey_ShowHideConnectionInfo As String Implements iTTTPSettings.ShortcutKey_ShowHideConnectionInfo, SyraTix.iTTTPAWSettings.ShortcutKey_ShowHideConnectionInfo
         Get
             Return _ShortcutKey_ShowHideConnectionInfo
         End Get
@@ -303,7 +303,7 @@ Partial Public Class TTSettings
         End Set
     End Property
     Private _ShortcutKey_ShowHideChart As String = ""
-    Public Property ShortcutKey_ShowHideChart As String Implements iTTTPSettings.ShortcutKey_ShowHideChart
+    Public Property ShortcutKey_ShowHideChart As String Implements iTTTPSettings.ShortcutKey_ShowHideChart, SyraTix.iTTTPAWSettings.ShortcutKey_ShowHideChart
         Get
             Return _ShortcutKey_ShowHideChart
         End Get
@@ -312,7 +312,7 @@ Partial Public Class TTSettings
         End Set
     End Property
     Private _ShortcutKey_ShowHidePresentationWindow As String = ""
-    Public Property ShortcutKey_ShowHidePresentationWindow As String Implements iTTTPSettings.ShortcutKey_ShowHidePresentationWindow
+    Public Property ShortcutKey_ShowHidePresentationWindow As String Implements iTTTPSettings.ShortcutKey_ShowHidePresentationWindow, SyraTix.iTTTPAWSettings.ShortcutKey_ShowHidePresentationWindow
         Get
             Return _ShortcutKey_ShowHidePresentationWindow
         End Get
@@ -321,7 +321,7 @@ Partial Public Class TTSettings
         End Set
     End Property
     Private _ShortcutKey_ShowHideShowbar As String = ""
-    Public Property ShortcutKey_ShowHideShowbar As String Implements iTTTPSettings.ShortcutKey_ShowHideShowbar
+    Public Property ShortcutKey_ShowHideShowbar As String Implements iTTTPSettings.ShortcutKey_ShowHideShowbar, SyraTix.iTTTPAWSettings.ShortcutKey_ShowHideShowbar
         Get
             Return _ShortcutKey_ShowHideShowbar
         End Get
@@ -330,7 +330,7 @@ Partial Public Class TTSettings
         End Set
     End Property
     Private _ShortcutKey_StartStopPolling As String = ""
-    Public Property ShortcutKey_StartStopPolling As String Implements iTTTPSettings.ShortcutKey_StartStopPolling
+    Public Property ShortcutKey_StartStopPolling As String Implements iTTTPSettings.ShortcutKey_StartStopPolling, SyraTix.iTTTPAWSettings.ShortcutKey_StartStopPolling
         Get
             Return _ShortcutKey_StartStopPolling
         End Get
@@ -339,7 +339,7 @@ Partial Public Class TTSettings
         End Set
     End Property
     Private _ShortcutKey_ToggleResponses As String = ""
-    Public Property ShortcutKey_ToggleResponses As String Implements iTTTPSettings.ShortcutKey_ToggleResponses
+    Public Property ShortcutKey_ToggleResponses As String Implements iTTTPSettings.ShortcutKey_ToggleResponses, SyraTix.iTTTPAWSettings.ShortcutKey_ToggleResponses
         Get
             Return _ShortcutKey_ToggleResponses
         End Get

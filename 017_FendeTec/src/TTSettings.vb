@@ -32,7 +32,7 @@ Partial Public Class TTSettings
         End Get
     End Property
 
-    Public Function EXECPATH() As String Implements iTTTPSettings.EXECPATH
+    Public Function EXECPATH() As String Implements iTTTPSettings.EXECPATH, SyraTix.iTTTPAWSettings.EXECPATH
         Return Application.StartupPath
     End Function
 
@@ -123,7 +123,7 @@ Partial Public Class TTSettings
     End Sub
 
 #Region "Dialogs and form locations"
-    Public Sub DisplaySettings() Implements iTTTPSettings.DisplaySettings
+    Public Sub DisplaySettings() Implements iTTTPSettings.DisplaySettings, TorleVia.ITTTKSettings.DisplaySettings
         ShowSettingsForm(False)
     End Sub
 
@@ -160,7 +160,7 @@ Partial Public Class TTSettings
         Return oLocations
     End Function
 
-    Public Sub SaveFormLocation(ByVal oForm As Form) Implements iTTTPSettings.SaveFormLocation, VelmeNix.iTTGridSettings.SaveFormLocation
+    Public Sub SaveFormLocation(ByVal oForm As Form) Implements iTTTPSettings.SaveFormLocation, VelmeNix.iTTGridSettings.SaveFormLocation, SyraTix.iTTTPAWSettings.SaveFormLocation, TorleVia.ITTTKSettings.SaveFormLocation
         If oForm.WindowState <> FormWindowState.Normal Then Exit Sub
         Dim oLocations As Dictionary(Of String, Rectangle) = ReadFormLocations()
         oLocations(oForm.Name) = oForm.Bounds
@@ -170,7 +170,7 @@ Partial Public Class TTSettings
     ''' <summary>
     ''' Only a place that is still on a screen is restored; the size only for a sizable form.
     ''' </summary>
-    Public Sub LoadFormLocation(ByVal oForm As Form) Implements iTTTPSettings.LoadFormLocation, VelmeNix.iTTGridSettings.LoadFormLocation
+    Public Sub LoadFormLocation(ByVal oForm As Form) Implements iTTTPSettings.LoadFormLocation, VelmeNix.iTTGridSettings.LoadFormLocation, SyraTix.iTTTPAWSettings.LoadFormLocation, TorleVia.ITTTKSettings.LoadFormLocation
         Dim r As Rectangle
         If Not ReadFormLocations().TryGetValue(oForm.Name, r) Then Exit Sub
         If Not Screen.AllScreens.Any(Function(s) s.WorkingArea.IntersectsWith(r)) Then Exit Sub
