@@ -236,10 +236,7 @@ Public Class AuthoringTests
         If bThroughRibbon Then
             ' The ribbon's Import button asks for the file.
             Dim oDone As Action = oHost.Start(Sub() oHost.Press("Import"))
-            oHost.Dialog("Open", Sub(f)
-                                     f.Controls.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.Text = "").Text = sFile
-                                     LoadedAddIn.Button(f, "Open").PerformClick()
-                                 End Sub)
+            oHost.Dialog("Open", Sub(f) FileDialogs.ChooseFile(f, sFile))
             oDone()
         Else
             ' What the button does with the chosen file.

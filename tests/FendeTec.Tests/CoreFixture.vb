@@ -241,21 +241,6 @@ Public Class CoreFixture
         CType(Find(Of Control)(oParent, sName), IButtonControl).PerformClick()
     End Sub
 
-    ''' <summary>A file dialog: the file name typed in, then its accept button.</summary>
-    Public Shared Sub ChooseFile(ByVal oDialog As Form, ByVal sFile As String)
-        AllControls(oDialog).OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = sFile
-        AllControls(oDialog).OfType(Of Button).First(Function(b) {"Open", "Save"}.Contains(b.Text.Replace("&", ""))).PerformClick()
-    End Sub
-
-    Private Shared Iterator Function AllControls(ByVal oParent As Control) As IEnumerable(Of Control)
-        For Each oControl As Control In oParent.Controls
-            Yield oControl
-            For Each oChild As Control In AllControls(oControl)
-                Yield oChild
-            Next
-        Next
-    End Function
-
     ''' <summary>The add-in goes: its pipe closes; the core ends, the session not saved.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         Dim t As Type = GetType(TTPipeClient)

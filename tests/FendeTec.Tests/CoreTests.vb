@@ -271,7 +271,7 @@ Public Class CoreTests
         Dim oPart As TTParticipant = oList.AddParticipant()
         oPart.SetHeader("deviceid", "AC9003") : oPart.LastName = "Brown"
         oList.SaveFile(sFile)
-        F.Dialogs(Sub() oReply = F.Ask(ClientMessages.ParticipantListBrowse), Sub(d) CoreFixture.ChooseFile(d, sFile))
+        F.Dialogs(Sub() oReply = F.Ask(ClientMessages.ParticipantListBrowse), Sub(d) FileDialogs.ChooseFile(d, sFile))
         Assert.Equal("Browsed", oReply.Value("participantlist"))
         Assert.Contains("Brown", F.OnUI(Function() ControlModule.m_oSession.ParticipantList.Participants.Select(Function(p) p.LastName).ToArray()))
         Assert.Equal("auto", F.Ask(ClientMessages.ParticipantListChange, "id", "auto").Value("participantlisttype"))
@@ -282,13 +282,13 @@ Public Class CoreTests
         F.PollSlide(NewSlide, CoreFixture.Question(eQuestionType.SingleResponse, "Kept?", "Yes", "No"), {"AD1001", "AD1002"}, "2", "2")
         Dim iQuestions As Integer = F.OnUI(Function() ControlModule.m_oSession.QuestionCount)
         Dim sFile As String = Path.Combine(F.Home, "class.tpzx")
-        F.Dialogs(Sub() F.Ask(ClientMessages.SaveSession, "SaveAs", "True", "Files", ""), Sub(d) CoreFixture.ChooseFile(d, sFile))
+        F.Dialogs(Sub() F.Ask(ClientMessages.SaveSession, "SaveAs", "True", "Files", ""), Sub(d) FileDialogs.ChooseFile(d, sFile))
         Assert.True(File.Exists(sFile))
 
         Assert.Equal("True", F.Ask(ClientMessages.ResetSession, "Files", "").Value("Reset"))
         Assert.Equal(0, F.OnUI(Function() ControlModule.m_oSession.QuestionCount))
 
-        F.Dialogs(Sub() F.Ask(ClientMessages.ContinueSession, "Files", ""), Sub(d) CoreFixture.ChooseFile(d, sFile))
+        F.Dialogs(Sub() F.Ask(ClientMessages.ContinueSession, "Files", ""), Sub(d) FileDialogs.ChooseFile(d, sFile))
         Assert.Equal(iQuestions, F.OnUI(Function() ControlModule.m_oSession.QuestionCount))
         Assert.Equal(New Double() {0, 2}, F.OnUI(Function() ControlModule.m_oSession.LastQuestion.GetResults().GetCounts()))
         ' A resumed session brings its source (simulated or live) back; the keypads go on.

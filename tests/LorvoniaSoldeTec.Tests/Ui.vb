@@ -46,15 +46,8 @@ Friend Module Ui
     ''' </summary>
     Friend Sub WhenSaveDialogShown(ByVal path As String)
         WhenShown(Function(f) f.GetType().Name = "DialogForm",
-                  Sub(f)
-                      Descendants(f).OfType(Of ComboBox)().First(Function(x) x.GetType() Is GetType(ComboBox) AndAlso x.DropDownStyle = ComboBoxStyle.DropDown).Text = path
-                      Descendants(f).OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
-                  End Sub)
+                  Sub(f) FileDialogs.ChooseFile(f, path))
     End Sub
-
-    Friend Function Descendants(ByVal parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
-    End Function
 
     Friend Function Find(Of C As Control)(ByVal parent As Control, ByVal name As String) As C
         Return DirectCast(parent.Controls.Find(name, True).Single(), C)

@@ -86,21 +86,6 @@ Public Class AnywhereFixture
         Return oDialog IsNot Nothing
     End Function
 
-    ''' <summary>A file dialog: the file name typed in, then its accept button.</summary>
-    Public Shared Sub ChooseFile(ByVal oDialog As Form, ByVal sFile As String)
-        AllControls(oDialog).OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = sFile
-        AllControls(oDialog).OfType(Of Button).First(Function(b) {"Open", "Save"}.Contains(b.Text.Replace("&", ""))).PerformClick()
-    End Sub
-
-    Private Shared Iterator Function AllControls(ByVal oParent As Control) As IEnumerable(Of Control)
-        For Each oControl As Control In oParent.Controls
-            Yield oControl
-            For Each oChild As Control In AllControls(oControl)
-                Yield oChild
-            Next
-        Next
-    End Function
-
     ''' <summary>
     ''' Opens polling with a menu action, the keypads press Keys (one each), and polling is closed
     ''' with the poll button; returns the question polled.
@@ -166,13 +151,13 @@ Public Class AnywhereTests
         Directory.CreateDirectory(sFolder)
         Dim sFile As String = Path.Combine(sFolder, "class.tpzx")
         Try
-            F.Run(Sub() F.Bar.mnuSaveSession.PerformClick(), Sub(oDialog) AnywhereFixture.ChooseFile(oDialog, sFile))
+            F.Run(Sub() F.Bar.mnuSaveSession.PerformClick(), Sub(oDialog) FileDialogs.ChooseFile(oDialog, sFile))
             Assert.True(File.Exists(sFile))
 
             F.Run(Sub() F.Bar.mnuResetSession.PerformClick())
             Assert.Equal(0, F.OnUI(Function() SyraTix.ControlModule.m_oSession.QuestionCount))
 
-            F.Run(Sub() F.Bar.mnuContinueSession.PerformClick(), Sub(oDialog) AnywhereFixture.ChooseFile(oDialog, sFile))
+            F.Run(Sub() F.Bar.mnuContinueSession.PerformClick(), Sub(oDialog) FileDialogs.ChooseFile(oDialog, sFile))
             Assert.Equal(iQuestions, F.OnUI(Function() SyraTix.ControlModule.m_oSession.QuestionCount))
             Assert.Equal(New Double() {1, 0, 2}, F.OnUI(Function() SyraTix.ControlModule.m_oSession.Question(iQuestions - 1).GetResults().GetCounts()))
 

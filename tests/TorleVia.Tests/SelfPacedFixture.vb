@@ -120,10 +120,7 @@ Public Class SelfPacedFixture
             Dim sText As String
             If f.GetType().Name = "DialogForm" Then
                 ' Mono's file dialog: type the chosen name and press its Open/Save button.
-                Dim oDialog As Object = GetType(CommonDialog).GetNestedType("DialogForm", Reflection.BindingFlags.NonPublic).GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
-                Dim Field = Function(sName As String) GetType(FileDialog).GetField(sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oDialog)
-                CType(Field("fileNameComboBox"), ComboBox).Text = ChooseFile
-                CType(Field("openSaveButton"), Button).PerformClick()
+                FileDialogs.ChooseFile(f, ChooseFile)
                 Continue For
             ElseIf TypeOf f Is CYVIRO.DradaVan Then
                 sText = f.Controls.Find("lblPrompt", True).Single().Text
