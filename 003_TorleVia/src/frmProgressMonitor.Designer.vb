@@ -54,6 +54,7 @@
         Me.lblAvgScore = New System.Windows.Forms.Label
         Me.lblAvgAnswered = New System.Windows.Forms.Label
         Me.lblEntireTest = New System.Windows.Forms.Label
+        Me.OrgUnitManagementServicev1_01 = New TorleVia.D2LCourseWS.OrgUnitManagementServicev1_0
         Me.pnlToolbar.SuspendLayout()
         Me.pnlIndividual.SuspendLayout()
         Me.TtPnlIndivGrid.SuspendLayout()
@@ -554,6 +555,14 @@
         Me.lblEntireTest.Text = "Entire Session:"
         Me.lblEntireTest.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
+        'OrgUnitManagementServicev1_01
+        '
+        Me.OrgUnitManagementServicev1_01.Credentials = Nothing
+        Me.OrgUnitManagementServicev1_01.RequestHeader = Nothing
+        Me.OrgUnitManagementServicev1_01.ResponseHeader = Nothing
+        Me.OrgUnitManagementServicev1_01.Url = "http://localhost/D2LWS/OrgUnitManagementService-v1.asmx"
+        Me.OrgUnitManagementServicev1_01.UseDefaultCredentials = False
+        '
         'frmProgressMonitor
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
@@ -617,4 +626,5 @@
     Friend WithEvents colVersion As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents colAvgAns As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents colAvgScore As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents OrgUnitManagementServicev1_01 As TorleVia.D2LCourseWS.OrgUnitManagementServicev1_0
 End Class

@@ -1,0 +1,21 @@
+Option Strict Off
+Option Explicit On
+
+Imports System
+Imports System.Web.Services
+Imports System.Web.Services.Protocols
+Imports System.Xml.Serialization
+
+' The completion delegates that this proxy's events name and no generated file beside it holds.
+
+Namespace SakaiFunctionalCapabilitiesWS
+    
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.1")>  _
+    Public Delegate Sub getAlternateLoginUrlCompletedEventHandler(ByVal sender As Object, ByVal e As getAlternateLoginUrlCompletedEventArgs)
+    
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.1")>  _
+    Public Delegate Sub getAlternateLogoutUrlCompletedEventHandler(ByVal sender As Object, ByVal e As getAlternateLogoutUrlCompletedEventArgs)
+    
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.1")>  _
+    Public Delegate Sub getFunctionalCapabilitiesCompletedEventHandler(ByVal sender As Object, ByVal e As getFunctionalCapabilitiesCompletedEventArgs)
+End Namespace
