@@ -1948,6 +1948,7 @@ Module ControlModule
                     Dim oMsg2 As Lorvonia.TTNamedPipe.TTMessage
 
                     Recovery.CheckForRecoveryData()
+                    TTDirectory.ClearFolder(m_oSession.WorkingDirectory)
 
                     oMsg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.Done, oMsg.ID)
                     g_oPipeServer.SendMessage(oMsg2)

@@ -30,17 +30,17 @@ Friend Module Program
                 Finish()
                 Return 0
             Case "selfpaced"
-                ' Self-paced testing (003) of the question list (.tpqx) named next, with the auto
-                ' participant list.
+                ' Self-paced testing (003) of the question list (.tpqx) named next, with the
+                ' participant list named after it (CourseOf).
                 Start()
-                TorleVia.TKShowBar.Show(If(args.Length > 1, args(1), ""), Repository.Auto, m_oSettings, m_oResponseSource)
+                TorleVia.TKShowBar.Show(If(args.Length > 1, args(1), ""), CourseOf(args), m_oSettings, m_oResponseSource)
                 Finish()
                 Return 0
             Case "anywhere"
-                ' Anywhere polling (002), the polling bar over any program, with the auto
-                ' participant list and the question list (.tpqx) named next, if any.
+                ' Anywhere polling (002), the polling bar over any program, with the question list
+                ' (.tpqx) named next, if any, and the participant list named after it (CourseOf).
                 Start()
-                SyraTix.ZENRODORShowBar.Show(If(args.Length > 1, args(1), ""), Repository.Auto, m_oSettings, m_oResponseSource)
+                SyraTix.ZENRODORShowBar.Show(If(args.Length > 1, args(1), ""), CourseOf(args), m_oSettings, m_oResponseSource)
                 Finish()
                 Return 0
         End Select
@@ -64,6 +64,25 @@ Friend Module Program
 
         m_oResponseSource = TTResponseSource.Create(TTResponseSource.ObtainKey, m_oSettings, m_oSyncForm, Nothing)
     End Sub
+
+    ''' <summary>
+    ''' The course that anywhere polling and self-paced testing poll with: the participant list named
+    ''' after the question list, a .tplx file (the repository's course of that list, made from it the
+    ''' first time) or a course of the repository by name; with none named, the automatic list.
+    ''' </summary>
+    Private Function CourseOf(ByVal args() As String) As TTCourseInfo
+        If args.Length < 3 Then Return Repository.Auto
+        If Not IO.File.Exists(args(2)) Then
+            Dim oCourse As TTCourseInfo = Repository.Courses.FirstOrDefault(Function(c) c.Name = args(2))
+            If oCourse Is Nothing Then Console.Error.WriteLine("No participant list or course named " & args(2) & "; the automatic list is used.")
+            Return If(oCourse, Repository.Auto)
+        End If
+        Dim oList As New Lorvonia.TTSessionLibrary.TTParticipantList
+        Using oStream As New IO.FileStream(args(2), IO.FileMode.Open, IO.FileAccess.Read)
+            oList.Load(oStream)
+        End Using
+        Return If(Repository.FindCourse(oList.GUID), Repository.CreateCourse(oList).Info)
+    End Function
 
     Private Sub Finish()
         m_oSettings.SaveFile()

@@ -95,8 +95,9 @@ Public Module TPShowBar
             ControlModule.m_oSession.ProductName = "DraleZa"
             ControlModule.m_oSession.ProductVersion = Application.ProductVersion
 
-            '' Clear the working directory.
-            TTDirectory.ClearFolder(ControlModule.m_oSession.WorkingDirectory)
+            '' Clear the working directory, but for a crashed session's data, which the add-in is
+            '' offered first (StartingContent, RecoverBackupData).
+            If Not Recovery.HasRecoveryData Then TTDirectory.ClearFolder(ControlModule.m_oSession.WorkingDirectory)
 
             ControlModule.g_oPipeServer = oServer
 

@@ -31,6 +31,9 @@ Public Class StartTests
         Dim sSettings As String = Path.Combine(sHome, ".config", "TTRepository", ".settings")
         Directory.CreateDirectory(Path.GetDirectoryName(sSettings))
         File.WriteAllText(sSettings, "<ttsettings><AddInAlwaysLoaded datatype=""Boolean"">True</AddInAlwaysLoaded></ttsettings>")
+        ' A session that a crashed core left in its working folder, which the add-in is to be offered.
+        Directory.CreateDirectory(Path.Combine(sHome, ".config", "TTRepository", "ActiveSession"))
+        File.WriteAllText(Path.Combine(sHome, ".config", "TTRepository", "ActiveSession", "TTSession.xml"), "<session/>")
         Dim sPipe As String = "tt-017-" & Guid.NewGuid.ToString("N")
         Environment.SetEnvironmentVariable("TT_PIPE_NAME", sPipe)
 
@@ -55,6 +58,7 @@ Public Class StartTests
             Assert.Equal("Int32", oXml.Element("DefaultCountdownTime").@datatype)
             Assert.NotNull(oXml.Element("TPChartColors.9"))
             Assert.NotNull(oXml.Element("TPCellText"))
+            Assert.Equal("True", oClient.GetData(oClient.CreateMessage(Messages.ClientMessages.StartingContent), 30000).Value("HasBackupData"))
 
             CloseClient(oClient)
             Assert.True(oServer.WaitForExit(60000), "the core did not end with the add-in")

@@ -10,8 +10,9 @@ Imports Xunit
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Anywhere polling as "DraleZa.exe anywhere" starts it (Program.Main on a thread of its own), with
-''' the stand-in RF receiver plugged in; the tests work its bar as a user does, through its menus.
+''' Anywhere polling as "DraleZa.exe anywhere" starts it (Program.Main on a thread of its own), with no
+''' question list and a participant list file of the keypads' owners, and with the stand-in RF receiver
+''' plugged in; the tests work its bar as a user does, through its menus.
 ''' </summary>
 Public Class AnywhereFixture
     Implements IDisposable
@@ -24,8 +25,18 @@ Public Class AnywhereFixture
         Dim oSetup As Reflection.PropertyInfo = GetType(AppDomain).GetProperty("SetupInformationNoCopy", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         CType(oSetup.GetValue(AppDomain.CurrentDomain), AppDomainSetup).ApplicationBase = Path.GetDirectoryName(GetType(AnywhereFixture).Assembly.Location) & Path.DirectorySeparatorChar
         FTDIStandIn.Attach(True)
+        Dim oList As New TTParticipantList With {.Name = "Period 3"}
+        oList.AddHeader(TTParticipantList.kFirstName)
+        For Each sDevice As String In Devices
+            With oList.AddParticipant()
+                .FirstName = "Owner of " & sDevice
+                .AssignDeviceID(sDevice)
+            End With
+        Next
+        Dim sList As String = Path.Combine(Path.GetTempPath(), "syratix-" & Guid.NewGuid().ToString("N") & ".tplx")
+        oList.SaveFile(sList)
         Dim oMain As Reflection.MethodInfo = GetType(FendeTec.TTSettings).Assembly.GetType("FendeTec.Program").GetMethod("Main")
-        oThread = New Thread(Sub() oMain.Invoke(Nothing, {New String() {"anywhere"}}))
+        oThread = New Thread(Sub() oMain.Invoke(Nothing, {New String() {"anywhere", "", sList}}))
         oThread.SetApartmentState(ApartmentState.STA)
         oThread.IsBackground = True
         oThread.Start()
@@ -170,6 +181,17 @@ Public Class AnywhereTests
         Finally
             Directory.Delete(sFolder, True)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub RealTimeRegistrationOpensOnTheParticipantListNamedAtTheStart()
+        Assert.Equal("Period 3", F.OnUI(Function() SyraTix.ControlModule.m_oSession.ParticipantList.Name))
+        Dim oDialog As Form = Nothing
+        F.Run(Sub() F.Bar.mnuRegistrationTool.PerformClick(), Sub(d)
+                                                                   oDialog = d
+                                                                   d.Close()
+                                                               End Sub)
+        Assert.IsType(Of SolveTor.frmRegistration)(oDialog)
     End Sub
 
     ''' <summary>A bar button clicked as the mouse does: only while it is enabled.</summary>
