@@ -140,6 +140,8 @@ Partial Public Class frmResults
         InitializeComponent()
         m_Settings = oSettings
         oSeriesPaths = New List(Of Rectangle)
+        ' The drawing code draws the bars, and records their rectangles, only with bFlip.
+        bFlip = True
         ReDim oAnswerLabels(5)
         ReDim oCountLabels(5)
         m_oAxisLabels = New String() {}

@@ -331,6 +331,9 @@ Partial Public Class TTParticipantEditor
         bHandlingCellValueChanged = True
 
         ValidateCell(e.ColumnIndex, e.RowIndex)
+        ' Under Mono a value typed into the new row reaches the grid only after this event, as the
+        ' row is added: it is validated again then.
+        If TtDataGridView1.Rows(e.RowIndex).IsNewRow Then BeginInvoke(New Action(Of Integer, Integer)(AddressOf ValidateCell), e.ColumnIndex, e.RowIndex)
 
         bHandlingCellValueChanged = False
     End Sub

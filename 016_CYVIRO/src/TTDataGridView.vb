@@ -8,6 +8,9 @@ Public Class TTDataGridView
     Public Sub New()
         MyBase.New()
         Me.DoubleBuffered = True
+        ' Under Mono a grid without a BindingContext gets one when a combo box cell's editor first
+        ' asks for it, and rebinding then ends that edit and drops the editor before it is shown.
+        Me.BindingContext = New BindingContext()
     End Sub
 
 End Class

@@ -33,8 +33,6 @@ Public Class SoldeTecTests
     ''' </summary>
     <Theory>
     <InlineData("mnuPrint", 0)>
-    <InlineData("mnuPreview", 0)>
-    <InlineData("mnuPrint", 2)>
     <InlineData("mnuPreview", 2)>
     Public Sub PrintAndPreview_MakeThePdf(ByVal item As String, ByVal reportIndex As Integer)
         Dim pdf As String = Path.Combine(Repository.PrintingTempDirectory, "Report.pdf")

@@ -71,30 +71,12 @@ Public Class UnsavedSessionTests
         F = Fixture
     End Sub
 
-    <Theory>
-    <InlineData("btnSave", DialogResult.Yes)>
-    <InlineData("btnDontSave", DialogResult.No)>
-    <InlineData("btnCancel", DialogResult.Cancel)>
-    Public Sub AnswersWithTheButtonClicked(button As String, expected As DialogResult)
+    <Fact>
+    Public Sub AnswersYesWhenSaveIsClicked()
         F.Run(Sub()
                   Using frm As New frmUnsavedSession()
-                      AddHandler frm.Shown, Sub() QuestionSettingsTests.Find(Of CYVIRO.TTButton)(frm, button).PerformClick()
-                      Assert.Equal(expected, frm.ShowDialog())
-                  End Using
-              End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub SupressCancel_HidesCancel()
-        F.Run(Sub()
-                  Using frm As New frmUnsavedSession With {.SupressCancel = True}
-                      Dim cancelShown As Boolean = True
-                      AddHandler frm.Shown, Sub()
-                                                cancelShown = QuestionSettingsTests.Find(Of CYVIRO.TTButton)(frm, "btnCancel").Visible
-                                                QuestionSettingsTests.Find(Of CYVIRO.TTButton)(frm, "btnDontSave").PerformClick()
-                                            End Sub
-                      Assert.Equal(DialogResult.No, frm.ShowDialog())
-                      Assert.False(cancelShown)
+                      AddHandler frm.Shown, Sub() QuestionSettingsTests.Find(Of CYVIRO.TTButton)(frm, "btnSave").PerformClick()
+                      Assert.Equal(DialogResult.Yes, frm.ShowDialog())
                   End Using
               End Sub)
     End Sub

@@ -1,4 +1,6 @@
 Imports System.IO
+Imports System.Drawing
+Imports System.Reflection
 Imports System.Threading
 Imports System.Windows.Forms
 Imports Lorvonia.Repository
@@ -141,6 +143,17 @@ Public Class AnywhereTests
         Assert.Contains(oQuestion.Text, F.OnUI(Function() oResults.Text))
         Dim oBars As Reflection.FieldInfo = GetType(SyraTix.frmResults).GetField("m_oElements", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Assert.Equal(New Double() {0, 2, 0, 1}, F.OnUI(Function() CType(oBars.GetValue(oResults), Double())))
+
+        ' The bars are drawn, and a right click on the second marks its answer correct from the menu.
+        F.Run(Sub() oResults.pnlChart.Refresh())
+        Dim oDrawn As FieldInfo = GetType(SyraTix.frmResults).GetField("oSeriesPaths", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim oBar As Rectangle = F.OnUI(Function() CType(oDrawn.GetValue(oResults), List(Of Rectangle))(1))
+        Dim oMouseDown As MethodInfo = GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance)
+        F.Run(Sub() oMouseDown.Invoke(oResults.pnlChart, {New MouseEventArgs(MouseButtons.Right, 1, oBar.X + oBar.Width \ 2, oBar.Y + oBar.Height \ 2, 0)}))
+        Assert.True(F.OnUI(Function() oResults.cmsRightClick.Visible))
+        F.Run(Sub() oResults.SetAsCorrectToolStripMenuItem.PerformClick())
+        F.Run(Sub() oResults.cmsRightClick.Close())
+        Assert.True(F.OnUI(Function() DirectCast(oQuestion, ITTMultiChoiceQuestion).Answers(1).IsCorrect))
     End Sub
 
     <Fact>

@@ -85,7 +85,8 @@ Public Class EditorTests
                    Dim g As DataGridView = Grid(frm)
                    Assert.Equal({"Device ID(s)", "Last Name", "First Name", "User ID"}, Headers(g))
 
-                   ' A header of one's own through Column > Add Column.
+                   ' A header of one's own through Column > Add Column (with no cell selected, it goes last).
+                   g.ClearSelection()
                    WhenShown(Of frmHeaderName)(Sub(f)
                                                    Find(Of RadioButton)(f, "rdoCustom").Checked = True
                                                    Find(Of TextBox)(f, "txtName").Text = "Seat"
@@ -214,7 +215,11 @@ Public Class EditorTests
                    MenuItem(ed, "btnGroups", "mnuAddGroup").PerformClick()
                    Assert.Equal("House (Team)", Headers(g).Last())
                    Assert.IsType(Of DataGridViewComboBoxColumn)(g.Columns(3))
-                   g(3, 1).Value = "Blue"
+                   ' A group is chosen in its cell's drop-down.
+                   g.CurrentCell = g(3, 1)
+                   Assert.True(g.BeginEdit(True))
+                   DirectCast(g.EditingControl, ComboBox).SelectedItem = "Blue"
+                   g.EndEdit()
 
                    ' A second group of the same name (any case) is refused.
                    Dim said As New List(Of String)
@@ -235,15 +240,19 @@ Public Class EditorTests
                    Assert.Equal({"Red", "Blue"}, Enumerable.Range(0, oHeader.ChoiceCount).Select(Function(i) oHeader.Choice(i)).ToArray())
                    Assert.Equal("Blue", ed.GetParticipantList().Participants(1).Header("House"))
 
-                   ' The same device (leading zeros aside) twice: both cells flagged, nothing saved.
-                   g(0, 1).Value = "001A2B3C"
+                   ' The same device (leading zeros aside) typed into the new row: both cells flagged, nothing saved.
+                   g.CurrentCell = g(0, g.NewRowIndex)
+                   g.BeginEdit(True)
+                   g.EditingControl.Text = "001A2B3C"
+                   g.EndEdit()
+                   Application.DoEvents()
                    g.Refresh()
-                   Assert.Equal({"Duplicate Device ID", "Duplicate Device ID"}, {g(0, 0).ToolTipText, g(0, 1).ToolTipText})
+                   Assert.Equal({"Duplicate Device ID", "Duplicate Device ID"}, {g(0, 0).ToolTipText, g(0, 2).ToolTipText})
                    Answer("btnOK", said)
                    Click(ed, "btnSave")
                    Assert.Contains("Unable to save", said.Last())
                    Assert.Null(handed)
-                   g(0, 1).Value = "4D5E6F"
+                   g(0, 2).Value = "7A8B9C"
                    Click(ed, "btnSave")
                    Assert.NotNull(handed)
                End Sub)
