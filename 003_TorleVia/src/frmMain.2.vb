@@ -306,7 +306,7 @@ Partial Public Class frmMain
             ' The ID is trimmed of leading zeros and upper-cased before lookup. The validation
             ' dialog opens only when polling is off and the participant has responses with an
             ' Invalid test. The grid is rebuilt afterwards to show the new status.
-            Dim partID As String = Lorvonia.TTSessionLibrary.PublicMethods.LTrimZeros(dgvParticipants.Rows(e.RowIndex).Cells(0).Value.ToString()).ToUpper()
+            Dim partID As String = Lorvonia.TTSessionLibrary.PublicMethods.LTrimZeros(dgvParticipants.Rows(e.RowIndex).Cells(1).Value.ToString()).ToUpper()
             If partID <> "" Then
                 Dim oPart As TTParticipant = m_oSession.ParticipantList.CheckAddParticipant(partID)
 

@@ -197,7 +197,7 @@ Public Class frmProgressMonitor
         dgvIndividual.Columns(8).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
 
 
-        dgvIndividual.Columns(9).Width = 0
+        dgvIndividual.Columns(9).Width = dgvIndividual.Columns(9).MinimumWidth
         dgvIndividual.Columns(9).Frozen = True
         dgvIndividual.Columns(9).Visible = False 'Used for tooltips.
 

@@ -81,6 +81,8 @@ Public Class SelfPacedFixture
     ''' <summary>The file a save or open dialog picks when it shows.</summary>
     Public ChooseFile As String
     Public RS As TTResponseSource
+    ''' <summary>What ended TKShowBar.Show early, as it ends the program.</summary>
+    Public ShowError As Exception
     Private oUI As Form
     Private ReadOnly oThread As Thread
 
@@ -148,7 +150,14 @@ Public Class SelfPacedFixture
 
     ''' <summary>Starts self-paced testing of the question list, as the start does, and waits for its window.</summary>
     Public Function Show(ByVal sFile As String) As TorleVia.frmMain
-        oUI.BeginInvoke(Sub() TorleVia.TKShowBar.Show(sFile, Repository.Auto, Settings, RS))
+        ShowError = Nothing
+        oUI.BeginInvoke(Sub()
+                            Try
+                                TorleVia.TKShowBar.Show(sFile, Repository.Auto, Settings, RS)
+                            Catch ex As Exception
+                                ShowError = ex
+                            End Try
+                        End Sub)
         Assert.True(WaitFor(Function() Run(Function() TorleVia.ControlModule.m_ofrmMain IsNot Nothing AndAlso TorleVia.ControlModule.m_ofrmMain.Visible), 20000))
         ' The window started the receivers (RIDeviceStart); their scan finds the stand-in.
         Assert.True(WaitFor(Function() RS.ChannelManager.RFReceivers.Count > 0, 20000), "no RF receiver")
@@ -165,6 +174,7 @@ Public Class SelfPacedFixture
         Run(Sub() oMain.Close())
         Assert.True(WaitFor(Function() Run(Function() Not oMain.Visible), 10000))
         TorleVia.ControlModule.m_ofrmMain = Nothing
+        Assert.Null(ShowError)
     End Sub
 
     ''' <summary>Calls a method of a window that a button of it calls.</summary>

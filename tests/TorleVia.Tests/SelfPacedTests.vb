@@ -86,15 +86,17 @@ Public Class SelfPacedTests
             Assert.True(F.Run(Function() Application.OpenForms.OfType(Of frmInvalidVersion).Any(Function(x) x.Visible)))
             Assert.Equal(TTSubmitStatus.SubmitInvalid, F.Run(Function() Part("A003").TestSubmitStatus))
 
-            ' ... until it is scored under the version the presenter picks: version 1 gives 2 of 3.
+            ' ... until it is scored under the version the presenter picks, from a click on its User ID cell:
+            ' version 1 gives 2 of 3.
+            Dim iRow As Integer = F.Run(Function() oMain.dgvParticipants.Rows.Cast(Of DataGridViewRow).Single(Function(r) "A003".Equals(r.Cells(1).Value)).Index)
+            F.Run(Sub() oMain.BeginInvoke(Sub() F.Click(oMain, "dgvParticipants_CellMouseClick", Nothing, New DataGridViewCellMouseEventArgs(4, iRow, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))))
+            Assert.True(SelfPacedFixture.WaitFor(Function() F.Run(Function() Application.OpenForms.OfType(Of frmValidateVersion).Any(Function(x) x.Visible)), 5000))
             F.Run(Sub()
-                      Using oValidate As New frmValidateVersion(Part("A003"))
-                          oValidate.Show()
-                          oValidate.cboVersions.SelectedIndex = 0
-                          Assert.Equal("66.67%", oValidate.lblPercentageData.Text)
-                          Assert.Equal(TTSubmitStatus.SubmitInvalid, Part("A003").TestSubmitStatus)
-                          oValidate.btnOK.PerformClick()
-                      End Using
+                      Dim oValidate As frmValidateVersion = Application.OpenForms.OfType(Of frmValidateVersion).Single(Function(x) x.Visible)
+                      oValidate.cboVersions.SelectedIndex = 0
+                      Assert.Equal("66.67%", oValidate.lblPercentageData.Text)
+                      Assert.Equal(TTSubmitStatus.SubmitInvalid, Part("A003").TestSubmitStatus)
+                      oValidate.btnOK.PerformClick()
                   End Sub)
             Assert.Equal(TTSubmitStatus.SubmitValid, F.Run(Function() Part("A003").TestSubmitStatus))
             Assert.Equal(2, F.Run(Function() Part("A003").TotalCorrect))
