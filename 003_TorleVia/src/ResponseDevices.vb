@@ -463,8 +463,9 @@ Friend Module ResponseDevices
                                                 ByVal DeviceID As String, _
                                                 ByVal FirstName As String, _
                                                 ByVal LastName As String, _
-                                                ByVal UserInfo As String) Handles m_oResponseSource.NewUserData
-
+                                                ByVal UserInfo As String) Handles m_oResponseSource.UserData
+        ' A keypad's login: its responder takes the name and user ID, which match it to the participant of the list.
+        If m_oSession IsNot Nothing Then m_oSession.AddResponder(DeviceID, FirstName, LastName, UserInfo)
     End Sub
 
     Private Sub m_oResponseSource_TestResponseReceived(ByRef Response As Lorvonia.TTSessionLibrary.TTResponse, ByVal QuestionIndex As Integer) Handles m_oResponseSource.NewTestResponse

@@ -50,6 +50,18 @@ Public Class SelfPacedTests
         Assert.True(FTD2XXStandIn.FTDIStandIn.SendTest(sDevice, sControl, String.Join(vbTab, aAnswers)) > 0)
     End Sub
 
+    ''' <summary>
+    ''' The keypad logs in with its name and user ID: the receiver's UserData event, raised on a thread of its own as the
+    ''' receiver's poll thread does (the stand-in receiver sends no login packet yet).
+    ''' </summary>
+    Private Sub Login(ByVal sDevice As String, ByVal sFirst As String, ByVal sLast As String, ByVal sUserID As String)
+        Dim Field = Function(o As Object, sName As String) o.GetType().GetField(sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(o)
+        Dim oReceiver As Object = CType(Field(Field(F.RS, "_oRIDevice"), "_Receivers"), IEnumerable).Cast(Of Object).Single()
+        Dim oThread As New Threading.Thread(Sub() CType(Field(oReceiver, "UserDataEvent"), [Delegate]).DynamicInvoke(oReceiver, sDevice, "", sFirst, sLast, sUserID))
+        oThread.Start()
+        oThread.Join()
+    End Sub
+
     Private Function State() As TTPollingState
         Return F.Run(Function() ResponseDevices.PollingState)
     End Function
@@ -180,12 +192,13 @@ Public Class SelfPacedTests
                 Assert.Equal({"Ada Lovelace S-1001 7001", "Alan Turing S-1002 7002", "Grace Hopper S-1003 7003"},
                              oTest.ParticipantList.Participants.Select(Function(p) p.FirstName & " " & p.LastName & " " & p.Userinfo & " " & p.Header("Acuity ID")).OrderBy(Function(x) x))
 
-                ' The export: a student who logged in with her ID answered two questions.
-                F.Run(Sub()
-                          oTest.AddResponder("00A001", "Ada", "Lovelace", "S-1001")
-                          oTest.Question(0).AddResponse("00A001", "2", Now)
-                          oTest.Question(2).AddResponse("00A001", "1", Now)
-                      End Sub)
+                ' The export: a student logs in on her keypad with her ID and sends her test, two questions answered.
+                F.Click(oMain, "TogglePolling")
+                Login("00A001", "Ada", "Lovelace", "S-1001")
+                F.Click(oMain, "TogglePolling")
+                SendTest("00A001", "V1", "2", "", "1", "")
+                Assert.True(SelfPacedFixture.WaitFor(Function() F.Run(Function() oTest.CompletedTests = 1), 10000))
+                F.Click(oMain, "TogglePolling")
                 oWizard = SignIn(oMain)
                 F.Run(Sub()
                           oWizard.rdoExportTest.Checked = True
