@@ -50,6 +50,9 @@ Public Class frmShowbar
 
     Public Sub New()
         InitializeComponent()
+        ' Windows shows no title bar on a tool window with no text and no control box; Mono draws one
+        ' inside the 34-px bar, so there the bar has no border.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then FormBorderStyle = FormBorderStyle.None
         pnlResponseCount.Invalidate()
         pnlPollingStatus.Invalidate()
     End Sub
@@ -97,6 +100,9 @@ Public Class frmShowbar
         ' is written over it.
         DockShowbar(GetScreen, eShowbarDock.TopRight, False)
         LoadWindowInformation()
+        ' Before the handle exists Mono measures the buttons wider and moves the last two to the
+        ' overflow; they come back without a place of their own until the strip is laid out again.
+        tspToolStripMain.PerformLayout()
         ToolTip1.Active = True
         ToolTip1.SetToolTip(pnlLeft, "Move Showbar")
     End Sub

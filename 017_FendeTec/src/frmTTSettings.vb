@@ -35,7 +35,8 @@ Friend Class frmTTSettings
         pnlButtons.Controls.AddRange(New Control() {btnCancel, btnOK, btnApplyAll, btnPresenterWare, btnPresenterCard})
 
         pgSettings.Dock = DockStyle.Fill
-        If bHardware Then pgSettings.BrowsableAttributes = New AttributeCollection(New CategoryAttribute("Hardware"))
+        ' Mono's grid keeps new BrowsableAttributes only once its getter has made the default ones.
+        If bHardware AndAlso pgSettings.BrowsableAttributes IsNot Nothing Then pgSettings.BrowsableAttributes = New AttributeCollection(New CategoryAttribute("Hardware"))
         pgSettings.SelectedObject = oSettings
 
         Controls.Add(pgSettings)

@@ -143,6 +143,10 @@ Public Class CoreTests
         F.ShowSlide(sSlide)
         Dim oBar As frmShowbar = F.OnUI(Function() ControlModule.m_ofrmMain)
         Assert.True(F.OnUI(Function() oBar.Visible))
+        ' No title bar takes the bar's height, and a click on each button lands on it, left of the status panels.
+        Assert.True(F.OnUI(Function() oBar.ClientSize.Height >= oBar.pnlCenter.Bottom))
+        Assert.Empty(F.OnUI(Function() oBar.tspToolStripMain.Items.Cast(Of ToolStripItem).Where(Function(i) oBar.tspToolStripMain.GetItemAt(i.Bounds.X + i.Bounds.Width \ 2, i.Bounds.Y + i.Bounds.Height \ 2) IsNot i OrElse
+                                                                                       oBar.pnlCenter.Left + i.Bounds.Right > oBar.pnlRight.Left).Select(Function(i) i.Name).ToArray()))
         F.Post(ClientMessages.PollQuestion, "Question", CoreFixture.Xml(CoreFixture.Question(eQuestionType.SingleResponse, "Bar?", "Yes", "No")), "SlideIndex", "2")
         F.Press({"F60001"}, {"2"}, Function() ControlModule.m_oSession.CurrentQuestion.ResponseCount)
         ' The status the add-in gets twice a second, and the bar's own.
@@ -379,6 +383,8 @@ Public Class CoreTests
         Dim oOpen As Threading.Tasks.Task = Threading.Tasks.Task.Run(Sub() F.Ask(ClientMessages.ShowReceivers))
         Assert.True(CoreFixture.WaitFor(Function() F.OpenForm(Of frmTTSettings)() IsNot Nothing, 20000), "no settings")
         Dim oSettings As frmTTSettings = F.OpenForm(Of frmTTSettings)()
+        ' It shows the hardware settings alone.
+        Assert.Equal({"Hardware"}, F.OnUI(Function() oSettings.Controls.OfType(Of PropertyGrid).First().SelectedGridItem.Parent.Parent.GridItems.Cast(Of GridItem).Select(Function(g) g.Label).ToArray()))
         F.OnUI(Sub() oSettings.BeginInvoke(New Action(Sub() CoreFixture.Click(oSettings, "btnPresenterCard"))))
         Assert.True(CoreFixture.WaitFor(Function() F.OpenForm(Of PresenterCardPair)() IsNot Nothing, 20000), "no pairing")
         Dim oPair As PresenterCardPair = F.OpenForm(Of PresenterCardPair)()
