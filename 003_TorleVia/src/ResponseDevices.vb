@@ -463,7 +463,7 @@ Friend Module ResponseDevices
                                                 ByVal DeviceID As String, _
                                                 ByVal FirstName As String, _
                                                 ByVal LastName As String, _
-                                                ByVal UserInfo As String) Handles m_oResponseSource.NewUserData
+                                                ByVal UserInfo As String) Handles m_oResponseSource.UserData
 
     End Sub
 

@@ -11,11 +11,26 @@
  * or multiple numeric/alpha, true/false, numeric, alpha, multi-digit) one packet of that type,
  * STX type length device-ID(6 characters) 2 message bytes keys ETX; otherwise one key-data packet
  * per key, STX 'k' length(11) device-ID key ETX. A presenter card's keys (FTStandIn_PressPresenterKey)
- * go as a presentation packet. In the test mode a keypad sends its whole test (FTStandIn_SendTest).
+ * go as a presentation packet, a typed message (FTStandIn_SendMessage) as a question-data packet. In
+ * the test mode a keypad sends its whole test (FTStandIn_SendTest), in the user-data mode its login
+ * (FTStandIn_Login).
+ *
+ * Control input from outside the process: when the environment variable FTD2XX_CONTROL names a file
+ * or FIFO, a thread reads it from the start, line by line, and keeps following it:
+ *   plug | unplug                          the receiver is plugged in / pulled out
+ *   key DEVICE KEYS                        a keypad presses KEYS
+ *   presenter DEVICE KEYS                  a presenter card presses KEYS
+ *   test DEVICE CONTROL ANSWER ...         a keypad sends its test (answers split by spaces)
+ *   login DEVICE FIRST LAST STUDENT-ID     a keypad's login
+ *   message DEVICE TEXT                    a keypad's typed message
+ * Each line's result (packets passed on) goes to stderr.
  */
 #include <pthread.h>
 #include <stdint.h>
+#include <stdio.h>
+#include <stdlib.h>
 #include <string.h>
+#include <unistd.h>
 
 #define FT_OK 0
 #define FT_DEVICE_NOT_FOUND 2
@@ -65,6 +80,20 @@ int FTStandIn_Attach(int on)
 /* Packet types of the answer modes, in the order they are looked for. */
 static const unsigned char ANSWER_MODES[] = {0x8E, 0x8F, 0x8A, 0x8B, 0x89, 0x8C, 0x78, 0x61, 0x6D};
 
+/* One packet, STX type length device-ID 2 message bytes data ETX, when the receiver is receiving
+ * with the mode on. Called with the lock held; returns the packets passed on. */
+static int packet(unsigned char mode, unsigned char type, const char *device_id, const char *data)
+{
+    int n = (int)strlen(data);
+    unsigned char p[256] = {STX, type, (unsigned char)(12 + n)};
+    if (!attached || !opened || !data_mode || !modes[mode] || strlen(device_id) != 6 || n < 1 || n > 240) return 0;
+    memcpy(p + 3, device_id, 6);
+    memcpy(p + 11, data, n);
+    p[11 + n] = ETX;
+    rx_put(p, 12 + n);
+    return 1;
+}
+
 /* Control: the keypad with the 6-character ID presses the keys. Returns the number of packets
  * the receiver passed on (0 when it is not receiving). */
 int FTStandIn_PressKey(const char *device_id, const char *keys)
@@ -72,21 +101,12 @@ int FTStandIn_PressKey(const char *device_id, const char *keys)
     int sent = 0, n = (int)strlen(keys);
     pthread_mutex_lock(&lock);
     if (attached && opened && data_mode && any_mode() && strlen(device_id) == 6 && n > 0 && n < 200) {
-        unsigned char type = 0, p[256] = {STX};
+        unsigned char type = 0, p[11] = {STX, 'k', 11};
         for (unsigned i = 0; i < sizeof ANSWER_MODES && !type; i++)
             if (modes[ANSWER_MODES[i]]) type = ANSWER_MODES[i];
-        memcpy(p + 3, device_id, 6);
-        if (type) {
-            p[1] = type;
-            p[2] = (unsigned char)(12 + n);
-            p[9] = p[10] = 0;
-            memcpy(p + 11, keys, n);
-            p[11 + n] = ETX;
-            rx_put(p, 12 + n);
-            sent = 1;
-        } else {
-            p[1] = 'k';
-            p[2] = 11;
+        if (type) sent = packet(type, type, device_id, keys);
+        else {
+            memcpy(p + 3, device_id, 6);
             p[10] = ETX;
             for (; sent < n; sent++) {
                 p[9] = (unsigned char)keys[sent];
@@ -103,32 +123,32 @@ int FTStandIn_PressKey(const char *device_id, const char *keys)
  * device-ID 2 message bytes keys ETX. Returns the number of packets (0 when it is not receiving). */
 int FTStandIn_PressPresenterKey(const char *device_id, const char *keys)
 {
-    int sent = 0, n = (int)strlen(keys);
     pthread_mutex_lock(&lock);
-    if (attached && opened && data_mode && modes[0x70] && strlen(device_id) == 6 && n > 0 && n < 200) {
-        unsigned char p[256] = {STX, 0x70, (unsigned char)(12 + n)};
-        memcpy(p + 3, device_id, 6);
-        memcpy(p + 11, keys, n);
-        p[11 + n] = ETX;
-        rx_put(p, 12 + n);
-        sent = 1;
-    }
+    int sent = packet(0x70, 0x70, device_id, keys);
     pthread_mutex_unlock(&lock);
     return sent;
 }
 
-/* Control: the keypad with the 6-character ID sends its test (the self-paced test mode, 't' on): the
- * answers (tab-separated) under the control code of its version, as one message of several packets,
- * STX 't' length device-ID counter(2) data ETX: a header (counter 0, the data length in four digits,
- * the control code in eight characters), 16 data bytes per packet (counter 1, 2, ...) and an end packet
- * (counter 0x64AB) with the sum of the data bytes mod 256. Returns the number of packets (0 when the
- * receiver is not taking tests). */
-int FTStandIn_SendTest(const char *device_id, const char *control, const char *answers)
+/* Control: the keypad with the 6-character ID sends a typed message: with the question-data mode on,
+ * one question-data packet, STX 'q' length device-ID 2 message bytes text ETX. Returns the packets. */
+int FTStandIn_SendMessage(const char *device_id, const char *text)
 {
-    int sent = 0, n = (int)strlen(answers), sum = 0;
     pthread_mutex_lock(&lock);
-    if (attached && opened && data_mode && modes[0x74] && strlen(device_id) == 6 && strlen(control) <= 8 && n < 10000) {
-        unsigned char p[32] = {STX, 0x74, 24};
+    int sent = packet(0x71, 0x71, device_id, text);
+    pthread_mutex_unlock(&lock);
+    return sent;
+}
+
+/* A message of several packets with the mode on, STX type length device-ID counter(2) data ETX: a
+ * header (counter 0, the data length in four digits, the control code in eight characters), 16 data
+ * bytes per packet (counter 1, 2, ...) and an end packet (counter 0x64AB) with the sum of the data
+ * bytes mod 256. Returns the number of packets (0 when the receiver is not taking them). */
+static int send_long(unsigned char type, const char *device_id, const char *control, const char *data)
+{
+    int sent = 0, n = (int)strlen(data), sum = 0;
+    pthread_mutex_lock(&lock);
+    if (attached && opened && data_mode && modes[type] && strlen(device_id) == 6 && strlen(control) <= 8 && n < 10000) {
+        unsigned char p[32] = {STX, type, 24};
         memcpy(p + 3, device_id, 6);
         p[9] = p[10] = 0;
         p[11] = (unsigned char)('0' + n / 1000); p[12] = (unsigned char)('0' + n / 100 % 10);
@@ -141,8 +161,8 @@ int FTStandIn_SendTest(const char *device_id, const char *control, const char *a
             int len = n - k * 16 < 16 ? n - k * 16 : 16;
             p[2] = (unsigned char)(12 + len);
             p[9] = (unsigned char)((k + 1) >> 8); p[10] = (unsigned char)((k + 1) & 0xFF);
-            memcpy(p + 11, answers + k * 16, len);
-            for (int i = 0; i < len; i++) sum += (unsigned char)answers[k * 16 + i];
+            memcpy(p + 11, data + k * 16, len);
+            for (int i = 0; i < len; i++) sum += (unsigned char)data[k * 16 + i];
             p[11 + len] = ETX;
             rx_put(p, 12 + len);
         }
@@ -155,6 +175,68 @@ int FTStandIn_SendTest(const char *device_id, const char *control, const char *a
     }
     pthread_mutex_unlock(&lock);
     return sent;
+}
+
+/* Control: the keypad with the 6-character ID sends its test (the self-paced test mode, 't' on): the
+ * answers (tab-separated) under the control code of its version. */
+int FTStandIn_SendTest(const char *device_id, const char *control, const char *answers)
+{
+    return send_long(0x74, device_id, control, answers);
+}
+
+/* Control: the keypad with the 6-character ID logs in (the user-data mode, 'e' on): first name, last
+ * name and student ID, tab-separated. */
+int FTStandIn_Login(const char *device_id, const char *user_data)
+{
+    return send_long(0x65, device_id, "", user_data);
+}
+
+/* One line of the control input; spaces in a test's answers and a login's fields become tabs. */
+static void control_line(char *line)
+{
+    char *cmd = strtok(line, " \r\n"), *id = strtok(NULL, " \r\n"), *rest = strtok(NULL, "\r\n"), *control;
+    int sent = -1;
+    if (!cmd) return;
+    if (!strcmp(cmd, "plug") || !strcmp(cmd, "unplug")) {
+        FTStandIn_Attach(cmd[0] == 'p');
+        fprintf(stderr, "FTD2XX stand-in: %s\n", cmd);
+        return;
+    }
+    if (!id) id = "";
+    if (!rest) rest = "";
+    if (!strcmp(cmd, "test") || !strcmp(cmd, "login"))
+        for (char *c = rest; *c; c++) if (*c == ' ') *c = '\t';
+    if (!strcmp(cmd, "key")) sent = FTStandIn_PressKey(id, rest);
+    else if (!strcmp(cmd, "presenter")) sent = FTStandIn_PressPresenterKey(id, rest);
+    else if (!strcmp(cmd, "login")) sent = FTStandIn_Login(id, rest);
+    else if (!strcmp(cmd, "message")) sent = FTStandIn_SendMessage(id, rest);
+    else if (!strcmp(cmd, "test")) {
+        control = rest;
+        if ((rest = strchr(rest, '\t')) != NULL) *rest++ = 0; else rest = "";
+        sent = FTStandIn_SendTest(id, control, rest);
+    }
+    if (sent < 0) fprintf(stderr, "FTD2XX stand-in: unknown control \"%s\"\n", cmd);
+    else fprintf(stderr, "FTD2XX stand-in: %s %s: %d packet(s) passed on\n", cmd, id, sent);
+}
+
+/* Reads the control input named by FTD2XX_CONTROL, following it as it grows (a FIFO: as writers come). */
+static void *control_reader(void *path)
+{
+    char line[1024];
+    FILE *f = fopen((const char *)path, "r");
+    if (!f) { perror((const char *)path); return NULL; }
+    for (;;) {
+        if (fgets(line, sizeof line, f)) control_line(line);
+        else { clearerr(f); usleep(100000); }
+    }
+    return NULL;
+}
+
+__attribute__((constructor)) static void start_control(void)
+{
+    pthread_t thread;
+    char *path = getenv("FTD2XX_CONTROL");
+    if (path && *path && pthread_create(&thread, NULL, control_reader, path) == 0) pthread_detach(thread);
 }
 
 /* The receiver side of a command frame written to it. */

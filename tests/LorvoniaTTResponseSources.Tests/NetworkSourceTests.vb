@@ -8,13 +8,19 @@ Imports System.Xml
 Imports Lorvonia.TTResponseSources
 Imports Xunit
 
-''' <summary>The ResponseWare stand-in server (stubs/ResponseWareServer), in process, with its shipped accounts.</summary>
+''' <summary>
+''' The ResponseWare stand-in server (stubs/ResponseWareServer), in process, with the test's own accounts file beside
+''' its pages: a licensed account and one without a licence (what the server ships has no licence).
+''' </summary>
 Public Class ResponseWareServerFixture
     Implements IDisposable
 
-    Public ReadOnly Server As New ResponseWareServer.WebHostServer(Path.Combine(Path.GetDirectoryName(GetType(ResponseWareServerFixture).Assembly.Location), "accounts.txt"))
+    Public ReadOnly Server As ResponseWareServer.WebHostServer
 
     Public Sub New()
+        Dim sAccounts As String = Path.Combine(Path.GetDirectoryName(GetType(ResponseWareServerFixture).Assembly.Location), "test-accounts.txt")
+        File.WriteAllLines(sAccounts, {"account|demo|demo123|Dana|Demo|active|40|no|no", "account|expired|expired123|Eli|Expired|nolicense|0|no|no"})
+        Server = New ResponseWareServer.WebHostServer(sAccounts)
         Server.Start(0)
     End Sub
 

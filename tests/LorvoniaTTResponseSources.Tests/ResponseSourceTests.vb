@@ -119,11 +119,22 @@ Public Class ResponseSourceTests
         Assert.Equal(iCount, Responses().Length)
     End Sub
 
+    ''' <summary>
+    ''' A USB HID receiver is plugged in, but its library refuses the key that 022 starts it with: 022 drops the
+    ''' HID receivers, and with no receiver the capacity is the unlicensed one.
+    ''' </summary>
     <Fact>
-    Public Sub NoReceiverGivesTheUnlicensedCapacity()
+    Public Sub HIDReceiversAreDroppedAsTheirLibraryRefusesTheKey_NoReceiverGivesTheUnlicensedCapacity()
         FTD2XXStandIn.FTDIStandIn.Attach(False)
-        F.Rescan()
+        Dim oHID As New HIDStandIn.StandInReceiver("A10001", &H2047, &HFFBF)
+        HIDStandIn.HidBus.Plug(oHID)
+        Try
+            F.Rescan()
+        Finally
+            HIDStandIn.HidBus.Unplug(oHID)
+        End Try
         Assert.Empty(oRS.ChannelManager.RFReceivers)
+        Assert.Empty(oRS.ChannelManager.IRReceivers)
         Assert.False(oRS.Unlimited)
         Assert.Equal(5, oRS.Capacity)
     End Sub
