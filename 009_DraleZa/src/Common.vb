@@ -22,8 +22,30 @@ Module Common
     Public Const CONSONANTS As String = "BCDFGHJKLMNPQRSTVWXYZ"
     Public Const VOWELS As String = "AEIOU"
 
-    Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As Long) As Long
-    Public Declare Function LockWindowUpdate Lib "user32" (ByVal hwndLock As Long) As Long
+    Private Declare Function User32FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As Long) As Long
+    Private Declare Function User32LockWindowUpdate Lib "user32" Alias "LockWindowUpdate" (ByVal hwndLock As Long) As Long
+
+    ''' <summary>
+    ''' Without user32 (Mono) no window is found: 0.
+    ''' </summary>
+    Public Function FindWindow(ByVal lpClassName As String, ByVal lpWindowName As Long) As Long
+        Try
+            Return User32FindWindow(lpClassName, lpWindowName)
+        Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+            Return 0
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Without user32 (Mono) no window is locked, and the caller goes on.
+    ''' </summary>
+    Public Function LockWindowUpdate(ByVal hwndLock As Long) As Long
+        Try
+            Return User32LockWindowUpdate(hwndLock)
+        Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+            Return 0
+        End Try
+    End Function
 
     Public Sub Initialize()
 

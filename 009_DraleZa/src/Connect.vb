@@ -265,11 +265,7 @@ Public Class Connect
                 If oReply.Value("Handle") <> "" Then
                     ' The handle arrives as a string and is converted implicitly to an Integer.
                     iMainWindowHwnd = oReply.Value("Handle")
-                    Try
-                        frmTPActivity.SetForegroundWindow(CType(iMainWindowHwnd, IntPtr))
-                    Catch ex As EntryPointNotFoundException
-                        ' No user32 (Mono): the core's window stays where it is.
-                    End Try
+                    frmTPActivity.SetForegroundWindow(CType(iMainWindowHwnd, IntPtr))
                 End If
             End If
 

@@ -114,7 +114,6 @@ Public Class frmImport
                 Else
                     oList = oTPQImport.LoadQuestionListXML(oXMLDoc)
                 End If
-                oList.WorkingDirectory = sWorkingPath
 
             Case ".TKY"
                 sXML = File.ReadAllText(sFile)

@@ -4,7 +4,7 @@ Public Class frmTPActivity
 #Region "Class Data"
     Friend Shared Instance As frmTPActivity
     Private Declare Auto Function GetWindowRect Lib "user32.dll" (ByVal hwnd As Integer, ByRef lpRect As RECT) As Integer
-    Public Declare Auto Function SetForegroundWindow Lib "user32.dll" (ByVal hWnd As IntPtr) As Long
+    Private Declare Auto Function User32SetForegroundWindow Lib "user32.dll" Alias "SetForegroundWindow" (ByVal hWnd As IntPtr) As Long
     Private Declare Auto Function FindWindow Lib "user32.dll" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
     Private Declare Auto Function GetActiveWindow Lib "user32.dll" () As IntPtr
     Private Declare Auto Function GetForegroundWindow Lib "user32.dll" () As IntPtr
@@ -16,6 +16,17 @@ Public Class frmTPActivity
     Public Structure RECT
         Public Left, Top, Right, Bottom As Integer
     End Structure
+
+    ''' <summary>
+    ''' Without user32 (Mono) no window is brought forward, and the caller goes on.
+    ''' </summary>
+    Public Shared Function SetForegroundWindow(ByVal hWnd As IntPtr) As Long
+        Try
+            Return User32SetForegroundWindow(hWnd)
+        Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+            Return 0
+        End Try
+    End Function
 
     ''' <summary>
     ''' Sends oMsg under a new ID and blocks until the form is hidden. It returns the reply, or the
@@ -53,6 +64,8 @@ Public Class frmTPActivity
         Instance.ShowDialog()
 
         If Common.g_frmQuestionSettingsPane IsNot Nothing AndAlso (Not Common.g_frmQuestionSettingsPane.IsDisposed) Then
+            ' Mono leaves the other windows disabled when a modal form ends by Hide.
+            Common.g_frmQuestionSettingsPane.Enabled = True
             Common.g_frmQuestionSettingsPane.TopMost = True
             Common.g_frmQuestionSettingsPane.BringToFront()
             Common.PPApp.Activate()

@@ -1,9 +1,11 @@
 ' The host's part for the PowerPoint add-in (009), and no more: it creates the stand-in PowerPoint with a new
 ' presentation, loads DraleZa.Connect the way PowerPoint loads a COM add-in (OnConnection, GetCustomUI, OnLoad,
 ' OnStartupComplete, which starts the core DraleZa.exe from the add-in's folder), then does what its arguments say,
-' in order, and ends with OnBeginShutdown:
+' in order (an exception that the add-in's callback or handler throws is reported, and the host goes on, as
+' PowerPoint does), and ends with OnBeginShutdown:
 '   press:ID[=INDEX]  presses the ribbon control ID: calls the onAction callback the ribbon XML names for it
-'                     (a drop-down gets item INDEX)
+'                     (a drop-down gets item INDEX and its id: the static <item>'s, or what getItemID gives)
+'   click:CAPTION     right-clicks the selection and clicks the command-bar control CAPTION on the context menu
 '   select:N          selects slide N (SlideSelectionChanged)
 '   show              starts the slide show (SlideShowBegin, SlideShowNextSlide)
 '   next              clicks on in the slide show (SlideShowNextClick/OnNext/NextBuild or SlideShowNextSlide)
@@ -44,19 +46,25 @@ Module Program
             Dim sAction As String = sArg.Split(":"c)(0).ToLowerInvariant()
             Dim sValue As String = If(sArg.Contains(":"), sArg.Substring(sArg.IndexOf(":"c) + 1), "")
             Console.WriteLine("> " & sArg)
-            Select Case sAction
-                Case "press" : Press(oConnect, sRibbon, sValue)
-                Case "select" : oApp.ActivePresentation.Slides(CInt(sValue)).Select()
-                Case "show" : oApp.ActivePresentation.SlideShowSettings.Run()
-                Case "next" : oApp.SlideShowWindows(1).View.Next()
-                Case "end" : oApp.SlideShowWindows(1).View.Exit()
-                Case "wait" : Pump(CInt(sValue) * 1000)
-                Case "save"
-                    oApp.ActivePresentation.FullName = IO.Path.GetFullPath(sValue)
-                    oApp.ActivePresentation.Save()
-                Case "print" : Print(oApp)
-                Case Else : Console.WriteLine("Unknown action: " & sArg)
-            End Select
+            Try
+                Select Case sAction
+                    Case "press" : Press(oConnect, sRibbon, sValue)
+                    Case "click" : Click(oApp, sValue)
+                    Case "select" : oApp.ActivePresentation.Slides(CInt(sValue)).Select()
+                    Case "show" : oApp.ActivePresentation.SlideShowSettings.Run()
+                    Case "next" : oApp.SlideShowWindows(1).View.Next()
+                    Case "end" : oApp.SlideShowWindows(1).View.Exit()
+                    Case "wait" : Pump(CInt(sValue) * 1000)
+                    Case "save"
+                        oApp.ActivePresentation.FullName = IO.Path.GetFullPath(sValue)
+                        oApp.ActivePresentation.Save()
+                    Case "print" : Print(oApp)
+                    Case Else : Console.WriteLine("Unknown action: " & sArg)
+                End Select
+            Catch ex As Exception
+                Dim oError As Exception = If(TypeOf ex Is TargetInvocationException, ex.InnerException, ex)
+                Console.WriteLine(sArg & " failed, and the host goes on: " & oError.GetType().Name & ": " & oError.Message)
+            End Try
             Pump()
         Next
 
@@ -86,9 +94,25 @@ Module Program
         Dim oControl As New RibbonControl(sId, CStr(oElement.Attribute("tag")))
         If oMethod.GetParameters().Length = 3 Then
             Dim iIndex As Integer = If(sControl.Contains("="), CInt(sControl.Split("="c)(1)), 0)
-            oMethod.Invoke(oConnect, New Object() {oControl, sId & iIndex, iIndex})
+            ' The chosen item's own id: a static <item id=...>, or what the getItemID callback gives for the index.
+            Dim oItem As XElement = oElement.Elements().Where(Function(x) x.Name.LocalName = "item").ElementAtOrDefault(iIndex)
+            Dim sItemId As String = If(oItem IsNot Nothing, CStr(oItem.Attribute("id")),
+                CStr(oConnect.GetType().GetMethod(CStr(oElement.Attribute("getItemID"))).Invoke(oConnect, New Object() {oControl, iIndex})))
+            oMethod.Invoke(oConnect, New Object() {oControl, sItemId, iIndex})
         Else
             oMethod.Invoke(oConnect, New Object() {oControl})
+        End If
+    End Sub
+
+    ''' <summary>Right-clicks the selection (WindowBeforeRightClick) and clicks the control sCaption on the command bars' menus.</summary>
+    Private Sub Click(ByVal oApp As PowerPoint.Application, ByVal sCaption As String)
+        If oApp.RightClick() Then Exit Sub
+        Dim oControl As CommandBarControl = oApp.CommandBars.Cast(Of CommandBar)().SelectMany(Function(b) b.Controls.Cast(Of CommandBarControl)()).
+            FirstOrDefault(Function(c) c.Caption = sCaption AndAlso c.Visible)
+        If oControl Is Nothing Then
+            Console.WriteLine("No command-bar control shown: " & sCaption)
+        Else
+            oControl.Execute()
         End If
     End Sub
 

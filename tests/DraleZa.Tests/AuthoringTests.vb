@@ -303,12 +303,17 @@ Public Class AuthoringTests
                 oWriter.Write("<securefile type=""DraleZa Question File"">3q2+7w==</securefile>")
             End Using
         End Using
-        Dim oRefused As Action = oHost.Start(Sub() DraleZa.frmImport.ImportQuestionList(sTqz))
-        oHost.Dialog(Of CYVIRO.DradaVan)(Sub(f)
-                                             Assert.Contains("cannot be loaded", LoadedAddIn.Texts(f))
-                                             LoadedAddIn.Button(f, "OK").PerformClick()
-                                         End Sub)
-        oRefused()
+        ' So is a .tpq with no slides in it.
+        Dim sNoSlides As String = IO.Path.Combine(sDir, "none.tpq")
+        IO.File.WriteAllText(sNoSlides, "<questions />")
+        For Each sFile As String In {sTqz, sNoSlides}
+            Dim oRefused As Action = oHost.Start(Sub() DraleZa.frmImport.ImportQuestionList(sFile))
+            oHost.Dialog(Of CYVIRO.DradaVan)(Sub(f)
+                                                 Assert.Contains("cannot be loaded", LoadedAddIn.Texts(f))
+                                                 LoadedAddIn.Button(f, "OK").PerformClick()
+                                             End Sub)
+            oRefused()
+        Next
     End Sub
     ''' <summary>Picks the slide oSlide in a combo box of the add-in's polling slides.</summary>
     Private Shared Sub PickSlide(ByVal f As Form, ByVal sCombo As String, ByVal oSlide As PowerPoint.Slide)

@@ -20,6 +20,13 @@ Public Class ShowTests
         oHost.Run(Sub()
                       ' Simulated responses, chosen on the ribbon's polling source list.
                       oHost.Connect.OnPollingSourceChange(New RibbonControl("PollingSource"), "PollingSource1", 1)
+                      ' Participant lists chosen on the ribbon (PowerPoint hands the item's id from getItemID): Anonymous,
+                      ' then Auto again for the poll; with no responses yet, no reset is asked for.
+                      Dim oList As New RibbonControl("ParticipantList")
+                      For Each i As Integer In {1, 0}
+                          oHost.Connect.OnParticipantChange(oList, oHost.Connect.GetParticipantItemID(oList, i), i)
+                          Assert.Equal(i, oHost.Connect.GetParticipantSelectedItemIndex(oList))
+                      Next
                       ' A show of its own: a title, the question, a slide the rule skips and its target.
                       oPres = oHost.App.Presentations.Add(MsoTriState.msoTrue)
                       oPres.Slides.Add(1, PowerPoint.PpSlideLayout.ppLayoutTitle).Shapes(1).TextFrame.TextRange.Text = "Welcome"
@@ -72,5 +79,29 @@ Public Class ShowTests
             CoreWindows.Shown(sTitle, True)
             oDone()
         Next
+        ' Once the add-in's wait for them is over, the settings pane takes input again.
+        Assert.True(oHost.OnThread(Function() CType(oHost.Field("DraleZa.Common", "g_frmQuestionSettingsPane"), Form).Enabled))
+    End Sub
+    <Fact>
+    Public Sub AResponsesOnlyChartsPollEndsOnTheClick()
+        Dim oShown As DraleZa.TPPollingSlide = Nothing
+        oHost.Run(Sub()
+                      oHost.App.Presentations.Add(MsoTriState.msoTrue)
+                      oHost.Press("TrueFalse")
+                      oHost.Press("ResponsesOnly")
+                      ' The show opens the poll; in PowerPoint 2010 each click redraws a Responses Only chart.
+                      oHost.App.ActivePresentation.SlideShowSettings.Run()
+                      oShown = CType(oHost.Field("DraleZa.TPSlides", "g_oCurrentShowTPSlide"), DraleZa.TPPollingSlide)
+                  End Sub)
+        Assert.True(oHost.PumpUntil(Function() oShown.IsPolling, 10000), "the poll did not open")
+        oHost.Run(Sub() oHost.App.SlideShowWindows(1).View.Next())
+        Assert.True(oHost.PumpUntil(Function() Not oShown.IsPolling, 10000), "the click did not end the poll")
+        oHost.Run(Sub() oHost.App.SlideShowWindows(1).View.Exit())
+    End Sub
+    <Fact>
+    Public Sub ResponseWareLoginOpensInTheCore()
+        oHost.Run(Sub() oHost.Press("ResponseWare"))
+        Assert.True(oHost.PumpUntil(Function() CoreWindows.Shown("ResponseWare"), 20000), "the ResponseWare login did not open in the core")
+        CoreWindows.Shown("ResponseWare", True)
     End Sub
 End Class
