@@ -464,8 +464,14 @@ Friend Module ResponseDevices
                                                 ByVal FirstName As String, _
                                                 ByVal LastName As String, _
                                                 ByVal UserInfo As String) Handles m_oResponseSource.UserData
-        ' A keypad's login: its responder takes the name and user ID, which match it to the participant of the list.
-        If m_oSession IsNot Nothing Then m_oSession.AddResponder(DeviceID, FirstName, LastName, UserInfo)
+        ' A keypad's login: its responder takes the name and user ID, which match it to the participant of the list,
+        ' whose row then shows it logged in.
+        If m_oSession Is Nothing Then Exit Sub
+        m_oSession.AddResponder(DeviceID, FirstName, LastName, UserInfo)
+        Dim oPart As TTParticipant = m_oSession.ParticipantList.Participants(DeviceID)
+        If oPart Is Nothing Then Exit Sub
+        oPart.TestSubmitStatus = TTSubmitStatus.InProgress
+        m_ofrmMain.qParticipants.Enqueue(oPart)
     End Sub
 
     Private Sub m_oResponseSource_TestResponseReceived(ByRef Response As Lorvonia.TTSessionLibrary.TTResponse, ByVal QuestionIndex As Integer) Handles m_oResponseSource.NewTestResponse

@@ -50,16 +50,9 @@ Public Class SelfPacedTests
         Assert.True(FTD2XXStandIn.FTDIStandIn.SendTest(sDevice, sControl, String.Join(vbTab, aAnswers)) > 0)
     End Sub
 
-    ''' <summary>
-    ''' The keypad logs in with its name and user ID: the receiver's UserData event, raised on a thread of its own as the
-    ''' receiver's poll thread does (the stand-in receiver sends no login packet yet).
-    ''' </summary>
+    ''' <summary>The keypad logs in with its name and user ID: the receiver's login packet.</summary>
     Private Sub Login(ByVal sDevice As String, ByVal sFirst As String, ByVal sLast As String, ByVal sUserID As String)
-        Dim Field = Function(o As Object, sName As String) o.GetType().GetField(sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(o)
-        Dim oReceiver As Object = CType(Field(Field(F.RS, "_oRIDevice"), "_Receivers"), IEnumerable).Cast(Of Object).Single()
-        Dim oThread As New Threading.Thread(Sub() CType(Field(oReceiver, "UserDataEvent"), [Delegate]).DynamicInvoke(oReceiver, sDevice, "", sFirst, sLast, sUserID))
-        oThread.Start()
-        oThread.Join()
+        Assert.True(FTD2XXStandIn.FTDIStandIn.Login(sDevice, sFirst, sLast, sUserID) > 0)
     End Sub
 
     Private Function State() As TTPollingState
@@ -192,9 +185,11 @@ Public Class SelfPacedTests
                 Assert.Equal({"Ada Lovelace S-1001 7001", "Alan Turing S-1002 7002", "Grace Hopper S-1003 7003"},
                              oTest.ParticipantList.Participants.Select(Function(p) p.FirstName & " " & p.LastName & " " & p.Userinfo & " " & p.Header("Acuity ID")).OrderBy(Function(x) x))
 
-                ' The export: a student logs in on her keypad with her ID and sends her test, two questions answered.
+                ' The export: a student logs in on her keypad with her ID (her row shows her logged in) and sends her test,
+                ' two questions answered.
                 F.Click(oMain, "TogglePolling")
                 Login("00A001", "Ada", "Lovelace", "S-1001")
+                Assert.True(SelfPacedFixture.WaitFor(Function() F.Run(Function() oMain.lblLoginsData.Text = "1" AndAlso oMain.dgvParticipants.Rows.Cast(Of DataGridViewRow).Any(Function(r) "A001".Equals(r.Cells(1).Value) AndAlso "S-1001".Equals(r.Cells(4).Value))), 10000))
                 F.Click(oMain, "TogglePolling")
                 SendTest("00A001", "V1", "2", "", "1", "")
                 Assert.True(SelfPacedFixture.WaitFor(Function() F.Run(Function() oTest.CompletedTests = 1), 10000))
