@@ -81,12 +81,12 @@ int FTStandIn_Attach(int on)
 static const unsigned char ANSWER_MODES[] = {0x8E, 0x8F, 0x8A, 0x8B, 0x89, 0x8C, 0x78, 0x61, 0x6D};
 
 /* One packet, STX type length device-ID 2 message bytes data ETX, when the receiver is receiving
- * with the mode on. Called with the lock held; returns the packets passed on. */
-static int packet(unsigned char mode, unsigned char type, const char *device_id, const char *data)
+ * with the mode of that type on. Called with the lock held; returns the packets passed on. */
+static int packet(unsigned char type, const char *device_id, const char *data)
 {
     int n = (int)strlen(data);
     unsigned char p[256] = {STX, type, (unsigned char)(12 + n)};
-    if (!attached || !opened || !data_mode || !modes[mode] || strlen(device_id) != 6 || n < 1 || n > 240) return 0;
+    if (!attached || !opened || !data_mode || !modes[type] || strlen(device_id) != 6 || n < 1 || n > 240) return 0;
     memcpy(p + 3, device_id, 6);
     memcpy(p + 11, data, n);
     p[11 + n] = ETX;
@@ -104,7 +104,7 @@ int FTStandIn_PressKey(const char *device_id, const char *keys)
         unsigned char type = 0, p[11] = {STX, 'k', 11};
         for (unsigned i = 0; i < sizeof ANSWER_MODES && !type; i++)
             if (modes[ANSWER_MODES[i]]) type = ANSWER_MODES[i];
-        if (type) sent = packet(type, type, device_id, keys);
+        if (type) sent = packet(type, device_id, keys);
         else {
             memcpy(p + 3, device_id, 6);
             p[10] = ETX;
@@ -124,7 +124,7 @@ int FTStandIn_PressKey(const char *device_id, const char *keys)
 int FTStandIn_PressPresenterKey(const char *device_id, const char *keys)
 {
     pthread_mutex_lock(&lock);
-    int sent = packet(0x70, 0x70, device_id, keys);
+    int sent = packet(0x70, device_id, keys);
     pthread_mutex_unlock(&lock);
     return sent;
 }
@@ -134,7 +134,7 @@ int FTStandIn_PressPresenterKey(const char *device_id, const char *keys)
 int FTStandIn_SendMessage(const char *device_id, const char *text)
 {
     pthread_mutex_lock(&lock);
-    int sent = packet(0x71, 0x71, device_id, text);
+    int sent = packet(0x71, device_id, text);
     pthread_mutex_unlock(&lock);
     return sent;
 }
