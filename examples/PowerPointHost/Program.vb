@@ -7,6 +7,7 @@
 '                     (a drop-down gets item INDEX and its id: the static <item>'s, or what getItemID gives)
 '   click:CAPTION     right-clicks the selection and clicks the command-bar control CAPTION on the context menu
 '   select:N          selects slide N (SlideSelectionChanged)
+'   picture:FILE      inserts the picture FILE into the slide shown, centred, and selects it (Insert > Picture)
 '   show              starts the slide show (SlideShowBegin, SlideShowNextSlide)
 '   next              clicks on in the slide show (SlideShowNextClick/OnNext/NextBuild or SlideShowNextSlide)
 '   end               ends the slide show (SlideShowEnd)
@@ -51,6 +52,7 @@ Module Program
                     Case "press" : Press(oConnect, sRibbon, sValue)
                     Case "click" : Click(oApp, sValue)
                     Case "select" : oApp.ActivePresentation.Slides(CInt(sValue)).Select()
+                    Case "picture" : Picture(oApp, sValue)
                     Case "show" : oApp.ActivePresentation.SlideShowSettings.Run()
                     Case "next" : oApp.SlideShowWindows(1).View.Next()
                     Case "end" : oApp.SlideShowWindows(1).View.Exit()
@@ -114,6 +116,15 @@ Module Program
         Else
             oControl.Execute()
         End If
+    End Sub
+
+    ''' <summary>Inserts the picture sFile into the slide shown in the window, centred on it, and selects it, as Insert > Picture does.</summary>
+    Private Sub Picture(ByVal oApp As PowerPoint.Application, ByVal sFile As String)
+        Dim oSlide As PowerPoint.Slide = CType(oApp.ActiveWindow.View.Slide, PowerPoint.Slide)
+        Dim oShape As PowerPoint.Shape = oSlide.Shapes.AddPicture(IO.Path.GetFullPath(sFile), MsoTriState.msoFalse, MsoTriState.msoTrue, 0, 0)
+        oShape.Left = (oApp.ActivePresentation.PageSetup.SlideWidth - oShape.Width) / 2
+        oShape.Top = (oApp.ActivePresentation.PageSetup.SlideHeight - oShape.Height) / 2
+        oShape.Select()
     End Sub
 
     Private Sub Print(ByVal oApp As PowerPoint.Application)

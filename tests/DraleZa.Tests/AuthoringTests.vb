@@ -408,12 +408,12 @@ Public Class AuthoringTests
                       Assert.Equal({"Spring", "Summer"}, DirectCast(oTP.Question, MultiChoiceQuestion).Answers.Cast(Of TTAnswer).Select(Function(a) a.Text.Trim()))
                       Assert.Equal("1", oSlide.Shapes("TPChart").Tags("Type"))
 
-                      ' Pictures on it become its answers.
-                      Dim sPicture As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(DraleZa.Connect).Assembly.Location), "Resources", "response.png")
-                      oSlide.Shapes.AddPicture(sPicture, Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue, 100, 300)
-                      oSlide.Shapes.AddPicture(sPicture, Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue, 400, 300)
+                      ' Pictures on it become its answers; inserting a picture leaves it selected, as the host's picture: does.
                       oHost.Slides(1).Select()
                       oSlide.Select()
+                      Dim sPicture As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(DraleZa.Connect).Assembly.Location), "Resources", "response.png")
+                      oSlide.Shapes.AddPicture(sPicture, Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue, 100, 300)
+                      oSlide.Shapes.AddPicture(sPicture, Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue, 400, 300).Select()
                       oHost.Press("ConvertToPicture")
                       Assert.Equal("True", oSlide.Tags("IsPictureSlide"))
                       Assert.Equal(3, oSlide.Shapes("TPPictureChoice2").GroupItems.Count)
