@@ -118,6 +118,10 @@ Partial Public Class frmResults
 
     Private Sub frmResults_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         If Me.Visible = True Then
+            ' Mono disables the form, hidden though it is (FixResultsForm), when the bar's modal
+            ' loop starts; a change of Enabled enables its window again.
+            Me.Enabled = False
+            Me.Enabled = True
             Me.Activate()
         End If
     End Sub
