@@ -6,6 +6,8 @@ Friend Module ResponseDevices
     Private WithEvents m_oResponseSource As TTResponseSource
     Private WithEvents m_oChannelManager As TTChannelManager
     Private ePollingState As TTPollingState
+    ''' <summary>The version code each device's invalid test was sent with, for frmValidateVersion's heading.</summary>
+    Public InvalidVersionCodes As New Dictionary(Of String, String)
 
     Public Sub Initialize(ByVal oRS As TTResponseSource)
         Try
@@ -386,6 +388,7 @@ Friend Module ResponseDevices
                 For j As Integer = 0 To Math.Min(sResponses.Count, m_oSession.QuestionCount) - 1
                     If sResponses(j) <> "" Then m_oSession.Question(j).AddResponse(DeviceID, sResponses(j), Now)
                 Next
+                InvalidVersionCodes(DeviceID) = ControlNumber
                 oPart.TestSubmitStatus = TTSubmitStatus.SubmitInvalid
                 ParticipantInfoChanged(oPart)
                 m_oResponseSource.CallInvalidVersion(DeviceID, oPart)

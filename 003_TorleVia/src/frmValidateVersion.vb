@@ -37,7 +37,7 @@ Public Class frmValidateVersion
         Else
             sID = DisplayString(My.Resources.Main.DeviceID_Paren, GetParticipantDeviceID(oParticipant))
         End If
-
+        lblDescriptionMessage.Text = DisplayString("{1} has submitted an invalid version code ({2}). Select a valid version to re-align the responses to a valid version.", sID, InvalidVersionCodes(oParticipant.Responder.DeviceID))
 
         For Each version As TTVersion In m_oSession.Versions
             cboVersions.Items.Add(DisplayString(My.Resources.Main.VersionColonNumber, version.Code))

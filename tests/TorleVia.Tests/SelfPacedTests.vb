@@ -98,6 +98,8 @@ Public Class SelfPacedTests
             Assert.True(SelfPacedFixture.WaitFor(Function() F.Run(Function() Application.OpenForms.OfType(Of frmValidateVersion).Any(Function(x) x.Visible)), 5000))
             F.Run(Sub()
                       Dim oValidate As frmValidateVersion = Application.OpenForms.OfType(Of frmValidateVersion).Single(Function(x) x.Visible)
+                      ' The heading names the device (the auto list has no names) and the code it sent.
+                      Assert.StartsWith("(A003) has submitted an invalid version code (7).", oValidate.lblDescriptionMessage.Text)
                       oValidate.cboVersions.SelectedIndex = 0
                       Assert.Equal("66.67%", oValidate.lblPercentageData.Text)
                       Assert.Equal(TTSubmitStatus.SubmitInvalid, Part("A003").TestSubmitStatus)
