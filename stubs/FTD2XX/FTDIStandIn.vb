@@ -19,8 +19,9 @@ Public NotInheritable Class FTDIStandIn
         FTStandIn_Attach(If(attached, 1, 0))
     End Sub
 
-    ''' <summary>The keypad with the 6-character DeviceID presses each key of Keys. Returns how many
-    ''' presses the receiver passed on: none while it is not receiving (not open, or not polling).</summary>
+    ''' <summary>The keypad with the 6-character DeviceID presses each key of Keys (in the essay mode, 0x86,
+    ''' it types Keys as one answer). Returns how many packets the receiver passed on: none while it is not
+    ''' receiving (not open, or not polling).</summary>
     Public Shared Function PressKey(ByVal DeviceID As String, ByVal Keys As String) As Integer
         Return FTStandIn_PressKey(DeviceID, Keys)
     End Function

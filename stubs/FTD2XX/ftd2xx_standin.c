@@ -9,8 +9,9 @@
  * key presses with FTStandIn_PressKey. While the receiver is in data mode with a poll mode on, it
  * passes them on as the packets that FTDIReceiver's parser reads: with an answer mode on (single
  * or multiple numeric/alpha, true/false, numeric, alpha, multi-digit) one packet of that type,
- * STX type length device-ID(6 characters) 2 message bytes keys ETX; otherwise one key-data packet
- * per key, STX 'k' length(11) device-ID key ETX. A presenter card's keys (FTStandIn_PressPresenterKey)
+ * STX type length device-ID(6 characters) 2 message bytes keys ETX; with the essay mode (0x86) on, the
+ * typed text as one message of several packets (as a test is sent, below); otherwise one key-data
+ * packet per key, STX 'k' length(11) device-ID key ETX. A presenter card's keys (FTStandIn_PressPresenterKey)
  * go as a presentation packet, a typed message (FTStandIn_SendMessage) as a question-data packet. In
  * the test mode a keypad sends its whole test (FTStandIn_SendTest), in the user-data mode its login
  * (FTStandIn_Login).
@@ -94,11 +95,14 @@ static int packet(unsigned char type, const char *device_id, const char *data)
     return 1;
 }
 
-/* Control: the keypad with the 6-character ID presses the keys. Returns the number of packets
- * the receiver passed on (0 when it is not receiving). */
+static int send_long(unsigned char type, const char *device_id, const char *control, const char *data);
+
+/* Control: the keypad with the 6-character ID presses the keys (in the essay mode: types them). Returns
+ * the number of packets the receiver passed on (0 when it is not receiving). */
 int FTStandIn_PressKey(const char *device_id, const char *keys)
 {
     int sent = 0, n = (int)strlen(keys);
+    if (modes[0x86] && n > 0) return send_long(0x86, device_id, "", keys);
     pthread_mutex_lock(&lock);
     if (attached && opened && data_mode && any_mode() && strlen(device_id) == 6 && n > 0 && n < 200) {
         unsigned char type = 0, p[11] = {STX, 'k', 11};

@@ -255,4 +255,13 @@ Public Class AnywhereTests
             F.Run(Sub() SyraTix.ControlModule.g_oSettings.DefaultCountdownTime = iBefore)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AShortAnswerPollTakesEachKeypadsTypedAnswerWhole()
+        Dim oQuestion As TTQuestion = F.Poll(Sub() F.Bar.mnuShortAnswer.PerformClick(), "PARIS", "paris", "ROME")
+
+        Dim oTop As TTResults = F.OnUI(Function() oQuestion.GetResults().ShowTopResults(6, True))
+        Assert.Equal({"PARIS", "ROME"}, oTop.GetAnswers())
+        Assert.Equal(New Double() {2, 1}, oTop.GetCounts())
+    End Sub
 End Class
