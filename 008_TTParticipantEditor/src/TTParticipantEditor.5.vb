@@ -40,6 +40,11 @@ Partial Public Class TTParticipantEditor
         aCol.SortMode = DataGridViewColumnSortMode.Programmatic
         aCol.CellTemplate.Style.BackColor = Color.White
 
+        ' Under Mono the new row holding the current cell counts as being added, and such a row is
+        ' not rebuilt for a new column: it lacks the column's cell and the grid stops painting. The
+        ' current cell leaves the new row first, which ends that state.
+        If TtDataGridView1.CurrentCellAddress.Y = TtDataGridView1.NewRowIndex Then TtDataGridView1.CurrentCell = Nothing
+
         ' The new column goes right after the selected column when every selected cell is in one
         ' column. Otherwise it is appended.
         If bShowAllColsSame Then
@@ -116,6 +121,8 @@ Partial Public Class TTParticipantEditor
             Next
         End If
 
+        ' The current cell leaves the new row first, as in AddTextBoxColumn.
+        If TtDataGridView1.CurrentCellAddress.Y = TtDataGridView1.NewRowIndex Then TtDataGridView1.CurrentCell = Nothing
         If bShowAllColsSame Then
             TtDataGridView1.Columns.Add(aCol)
         Else

@@ -200,8 +200,24 @@ Public Class EditorTests
                    Dim frm As frmParticipantEditor = OpenEditor(Sub(isNew, l) handed = l)
                    Dim ed As Global.TTParticipantEditor.TTParticipantEditor = frm.oTTParticipantEditor
                    Dim g As DataGridView = Grid(frm)
-                   g.ClearSelection()
+                   ' The same device (leading zeros aside) typed into the new row: both cells flagged, nothing saved.
+                   g.CurrentCell = g(0, g.NewRowIndex)
+                   g.BeginEdit(True)
+                   g.EditingControl.Text = "001A2B3C"
+                   g.EndEdit()
+                   Application.DoEvents()
+                   g.Refresh()
+                   Assert.Equal({"Duplicate Device ID", "Duplicate Device ID"}, {g(0, 0).ToolTipText, g(0, 2).ToolTipText})
+                   Dim said As New List(Of String)
+                   Answer("btnOK", said)
+                   Click(ed, "btnSave")
+                   Assert.Contains("Unable to save", said.Last())
+                   Assert.Null(handed)
+                   g(0, 2).Value = "7A8B9C"
 
+                   ' A group added while the current cell sits in the new row, as after typing a participant: it goes
+                   ' after the current cell's column, the new row gets its cell and the grid still paints.
+                   g.CurrentCell = g(0, g.NewRowIndex)
                    WhenShown(Of frmGroups)(Sub(f)
                                                Find(Of TextBox)(f, "txtGroupName").Text = "House"
                                                For Each sChoice In {"Red", "Blue", " red "}
@@ -213,16 +229,16 @@ Public Class EditorTests
                                                Click(f, "btnOK")
                                            End Sub)
                    MenuItem(ed, "btnGroups", "mnuAddGroup").PerformClick()
-                   Assert.Equal("House (Team)", Headers(g).Last())
-                   Assert.IsType(Of DataGridViewComboBoxColumn)(g.Columns(3))
+                   Assert.Equal({"Device ID(s)", "House (Team)", "Last Name", "First Name"}, Headers(g))
+                   Assert.IsType(Of DataGridViewComboBoxCell)(g(1, g.NewRowIndex))
+                   g.DrawToBitmap(New Bitmap(g.Width, g.Height), g.ClientRectangle)
                    ' A group is chosen in its cell's drop-down.
-                   g.CurrentCell = g(3, 1)
+                   g.CurrentCell = g(1, 1)
                    Assert.True(g.BeginEdit(True))
                    DirectCast(g.EditingControl, ComboBox).SelectedItem = "Blue"
                    g.EndEdit()
 
                    ' A second group of the same name (any case) is refused.
-                   Dim said As New List(Of String)
                    WhenShown(Of frmGroups)(Sub(f)
                                                Find(Of TextBox)(f, "txtGroupName").Text = "house"
                                                Find(Of TextBox)(f, "txtGroupOptions").Text = "Green"
@@ -232,29 +248,14 @@ Public Class EditorTests
                                                Click(f, "btnCancel")
                                            End Sub)
                    MenuItem(ed, "btnGroups", "mnuAddGroup").PerformClick()
-                   Assert.Equal({"Column already exists"}, said)
+                   Assert.Equal("Column already exists", said.Last())
                    Assert.Equal(4, g.ColumnCount)
 
-                   Dim oHeader As TTParticipantHeader = ed.GetParticipantList().Headers(3)
+                   Click(ed, "btnSave")
+                   Dim oHeader As TTParticipantHeader = handed.Headers(1)
                    Assert.True(oHeader.Group AndAlso oHeader.Team)
                    Assert.Equal({"Red", "Blue"}, Enumerable.Range(0, oHeader.ChoiceCount).Select(Function(i) oHeader.Choice(i)).ToArray())
-                   Assert.Equal("Blue", ed.GetParticipantList().Participants(1).Header("House"))
-
-                   ' The same device (leading zeros aside) typed into the new row: both cells flagged, nothing saved.
-                   g.CurrentCell = g(0, g.NewRowIndex)
-                   g.BeginEdit(True)
-                   g.EditingControl.Text = "001A2B3C"
-                   g.EndEdit()
-                   Application.DoEvents()
-                   g.Refresh()
-                   Assert.Equal({"Duplicate Device ID", "Duplicate Device ID"}, {g(0, 0).ToolTipText, g(0, 2).ToolTipText})
-                   Answer("btnOK", said)
-                   Click(ed, "btnSave")
-                   Assert.Contains("Unable to save", said.Last())
-                   Assert.Null(handed)
-                   g(0, 2).Value = "7A8B9C"
-                   Click(ed, "btnSave")
-                   Assert.NotNull(handed)
+                   Assert.Equal("Blue", handed.Participants(1).Header("House"))
                End Sub)
     End Sub
 
