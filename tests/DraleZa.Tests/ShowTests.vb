@@ -71,12 +71,12 @@ Public Class ShowTests
             ' The add-in waits for the core's answer while the core shows its window.
             Dim oDone As Action = oHost.Start(Sub() oHost.Press(sId))
             Assert.True(oHost.PumpUntil(Function()
-                                            sTitle = aDialogs(k, 1).Split("|"c).FirstOrDefault(Function(t) CoreWindows.Shown(t))
+                                            sTitle = aDialogs(k, 1).Split("|"c).FirstOrDefault(Function(t) XWindows.Shown(t))
                                             Return sTitle IsNot Nothing
                                         End Function, 20000), aDialogs(k, 1) & " did not open in the core")
             Assert.True(oHost.OnThread(Function() Application.OpenForms.OfType(Of DraleZa.frmTPActivity)().Any(Function(f) f.Visible)))
             ' The user closes it; the core answers and the add-in goes on.
-            CoreWindows.Shown(sTitle, True)
+            XWindows.Shown(sTitle, True)
             oDone()
         Next
         ' Once the add-in's wait for them is over, the settings pane takes input again.
@@ -101,7 +101,7 @@ Public Class ShowTests
     <Fact>
     Public Sub ResponseWareLoginOpensInTheCore()
         oHost.Run(Sub() oHost.Press("ResponseWare"))
-        Assert.True(oHost.PumpUntil(Function() CoreWindows.Shown("ResponseWare"), 20000), "the ResponseWare login did not open in the core")
-        CoreWindows.Shown("ResponseWare", True)
+        Assert.True(oHost.PumpUntil(Function() XWindows.Shown("ResponseWare"), 20000), "the ResponseWare login did not open in the core")
+        XWindows.Shown("ResponseWare", True)
     End Sub
 End Class

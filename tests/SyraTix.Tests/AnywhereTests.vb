@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Drawing
 Imports System.Reflection
-Imports System.Runtime.InteropServices
 Imports System.Threading
 Imports System.Windows.Forms
 Imports Lorvonia.Repository
@@ -160,43 +159,11 @@ Public Class AnywhereTests
         F.Run(Sub() oResults.pnlChart.Refresh())
         Dim oDrawn As FieldInfo = GetType(SyraTix.frmResults).GetField("oSeriesPaths", BindingFlags.NonPublic Or BindingFlags.Instance)
         Dim oBar As Rectangle = F.OnUI(Function() CType(oDrawn.GetValue(oResults), List(Of Rectangle))(1))
-        RightClick(F.OnUI(Function() oResults.pnlChart.Handle), oBar.X + oBar.Width \ 2, oBar.Y + oBar.Height \ 2)
+        XWindows.RightClick(F.OnUI(Function() oResults.pnlChart.Handle), oBar.X + oBar.Width \ 2, oBar.Y + oBar.Height \ 2)
         Assert.True(AnywhereFixture.WaitFor(Function() F.OnUI(Function() oResults.cmsRightClick.Visible), 5000), "no menu on the bar")
         F.Run(Sub() oResults.SetAsCorrectToolStripMenuItem.PerformClick())
         F.Run(Sub() oResults.cmsRightClick.Close())
         Assert.True(F.OnUI(Function() DirectCast(oQuestion, ITTMultiChoiceQuestion).Answers(1).IsCorrect))
-    End Sub
-
-    <DllImport("libX11.so.6")> Private Shared Function XOpenDisplay(ByVal sName As IntPtr) As IntPtr
-    End Function
-    <DllImport("libX11.so.6")> Private Shared Function XSendEvent(ByVal oDisplay As IntPtr, ByVal w As IntPtr, ByVal bPropagate As Boolean, ByVal iMask As IntPtr, ByVal pEvent As IntPtr) As Integer
-    End Function
-    <DllImport("libX11.so.6")> Private Shared Function XCloseDisplay(ByVal oDisplay As IntPtr) As Integer
-    End Function
-
-    ''' <summary>
-    ''' A right click at (x, y) in the X window w: the button's press and release go through the X
-    ''' server to the program, and take Mono's input path as the mouse's do.
-    ''' </summary>
-    Private Shared Sub RightClick(ByVal w As IntPtr, ByVal x As Integer, ByVal y As Integer)
-        Dim oDisplay As IntPtr = XOpenDisplay(IntPtr.Zero)
-        Dim pEvent As IntPtr = Marshal.AllocHGlobal(192)
-        ' XButtonEvent (64 bits) of button 3: ButtonPress (4), then ButtonRelease (5).
-        For Each iType As Integer In {4, 5}
-            For i As Integer = 0 To 191 Step 4
-                Marshal.WriteInt32(pEvent, i, 0)
-            Next
-            Marshal.WriteInt32(pEvent, 0, iType)
-            Marshal.WriteIntPtr(pEvent, 24, oDisplay)
-            Marshal.WriteIntPtr(pEvent, 32, w)
-            Marshal.WriteInt32(pEvent, 64, x)
-            Marshal.WriteInt32(pEvent, 68, y)
-            Marshal.WriteInt32(pEvent, 84, 3)
-            Marshal.WriteInt32(pEvent, 88, 1)
-            XSendEvent(oDisplay, w, False, IntPtr.Zero, pEvent)
-        Next
-        XCloseDisplay(oDisplay)
-        Marshal.FreeHGlobal(pEvent)
     End Sub
 
     <Fact>

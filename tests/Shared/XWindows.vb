@@ -1,10 +1,12 @@
 Imports System.Runtime.InteropServices
 
+' Shared by the test projects that reach a window through the X server (DraleZa.Tests, SyraTix.Tests).
 ''' <summary>
-''' The core's windows: the core (DraleZa.exe) is another process on the same X display, so its dialogs are
-''' found by title among the display's top-level windows and closed as the window's close box closes them.
+''' Windows of the X display: the core (DraleZa.exe) is another process on the same display, so its dialogs are
+''' found by title among the display's top-level windows and closed as the window's close box closes them; a
+''' click goes through the X server, and takes Mono's input path as the mouse's does.
 ''' </summary>
-Friend Module CoreWindows
+Friend Module XWindows
     <DllImport("libX11.so.6")> Private Function XOpenDisplay(ByVal sName As IntPtr) As IntPtr
     End Function
     <DllImport("libX11.so.6")> Private Function XCloseDisplay(ByVal oDisplay As IntPtr) As Integer
@@ -52,16 +54,11 @@ Friend Module CoreWindows
                 If sName <> sTitle OrElse Marshal.ReadInt32(pBuffer, 92) <> 2 Then Continue For
                 If bClose Then
                     ' A ClientMessage WM_PROTOCOLS / WM_DELETE_WINDOW, as a window manager sends for the close box.
-                    For i As Integer = 0 To 191 Step 4
-                        Marshal.WriteInt32(pBuffer, i, 0)
-                    Next
-                    Marshal.WriteInt32(pBuffer, 0, 33)
-                    Marshal.WriteIntPtr(pBuffer, 24, oDisplay)
-                    Marshal.WriteIntPtr(pBuffer, 32, w)
-                    Marshal.WriteIntPtr(pBuffer, 40, XInternAtom(oDisplay, "WM_PROTOCOLS", False))
-                    Marshal.WriteInt32(pBuffer, 48, 32)
-                    Marshal.WriteIntPtr(pBuffer, 56, XInternAtom(oDisplay, "WM_DELETE_WINDOW", False))
-                    XSendEvent(oDisplay, w, False, IntPtr.Zero, pBuffer)
+                    SendEvent(oDisplay, w, 33, pBuffer, Sub()
+                                                            Marshal.WriteIntPtr(pBuffer, 40, XInternAtom(oDisplay, "WM_PROTOCOLS", False))
+                                                            Marshal.WriteInt32(pBuffer, 48, 32)
+                                                            Marshal.WriteIntPtr(pBuffer, 56, XInternAtom(oDisplay, "WM_DELETE_WINDOW", False))
+                                                        End Sub)
                     XFlush(oDisplay)
                 End If
                 Return True
@@ -73,4 +70,34 @@ Friend Module CoreWindows
             XCloseDisplay(oDisplay)
         End Try
     End Function
+
+    ''' <summary>A right click at (x, y) in the X window w: the button's press and release go through the X server to the program.</summary>
+    Public Sub RightClick(ByVal w As IntPtr, ByVal x As Integer, ByVal y As Integer)
+        Dim oDisplay As IntPtr = XOpenDisplay(IntPtr.Zero)
+        Dim pEvent As IntPtr = Marshal.AllocHGlobal(192)
+        ' XButtonEvent (64 bits) of button 3: ButtonPress (4), then ButtonRelease (5).
+        For Each iType As Integer In {4, 5}
+            SendEvent(oDisplay, w, iType, pEvent, Sub()
+                                                       Marshal.WriteInt32(pEvent, 64, x)
+                                                       Marshal.WriteInt32(pEvent, 68, y)
+                                                       Marshal.WriteInt32(pEvent, 84, 3)
+                                                       Marshal.WriteInt32(pEvent, 88, 1)
+                                                   End Sub)
+        Next
+        XCloseDisplay(oDisplay)
+        Marshal.FreeHGlobal(pEvent)
+    End Sub
+
+    ''' <summary>Sends the X event of type iType to the window w: pEvent (192 bytes) is cleared, given its type, display and
+    ''' window (64 bits), and then the fields that Fill writes.</summary>
+    Private Sub SendEvent(ByVal oDisplay As IntPtr, ByVal w As IntPtr, ByVal iType As Integer, ByVal pEvent As IntPtr, ByVal Fill As Action)
+        For i As Integer = 0 To 191 Step 4
+            Marshal.WriteInt32(pEvent, i, 0)
+        Next
+        Marshal.WriteInt32(pEvent, 0, iType)
+        Marshal.WriteIntPtr(pEvent, 24, oDisplay)
+        Marshal.WriteIntPtr(pEvent, 32, w)
+        Fill()
+        XSendEvent(oDisplay, w, False, IntPtr.Zero, pEvent)
+    End Sub
 End Module
