@@ -585,9 +585,9 @@ namespace DalveRix
                 myMessage[10] = (byte)(myMessage[10] + 1);
             }
 
-            // Description is copied from byte 11 with no length check; more than 24 bytes
-            // overwrites the end marker slot or throws once past index 35.
-            for (I = 0; I < Description.Length; I++)
+            // Description is copied from byte 11 and cut at 24 bytes so the end marker slot
+            // stays free.
+            for (I = 0; I < Description.Length && I < 24; I++)
             {
                 myMessage[I + 11] = (byte)Description[I];
             }
