@@ -245,7 +245,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         }
         else
         {
-            int Cnt = Convert.ToInt32(encoding.GetString(IRBuffer, 10, 3));
+            int Cnt = (IRBufferCount >= 13) ? Convert.ToInt32(encoding.GetString(IRBuffer, 10, 3)) : 0;
             if ((IRBufferCount >= 13) && (IRBufferCount >= ((Cnt - 1) / 10 * 11 + 24)))
             {
                 HIDResponseEventArgs eventArgs;
@@ -1091,7 +1091,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
             int iLocalPacket = Data.PacketCount;
             if (iLocalPacket > -1)
             {
-                int iNum = Buffer[(int)(HIDConstants.Start + 9)] * 255 + Buffer[(int)(HIDConstants.Start + 10)];
+                int iNum = Buffer[(int)(HIDConstants.Start + 9)] * 100 + Buffer[(int)(HIDConstants.Start + 10)];
                 if (iLocalPacket == (iNum - 1))
                 {
                     Data.PacketCount = iNum;
@@ -1201,7 +1201,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
             int iLocalPacket = Data.PacketCount;
             if (iLocalPacket > -1)
             {
-                int iNum = Buffer[(int)(HIDConstants.Start + 9)] * 255 + Buffer[(int)(HIDConstants.Start + 10)];
+                int iNum = Buffer[(int)(HIDConstants.Start + 9)] * 100 + Buffer[(int)(HIDConstants.Start + 10)];
                 if (iLocalPacket == (iNum - 1))
                 {
                     Data.PacketCount = iNum;
