@@ -229,6 +229,8 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
             return;
         }
 
+        if (IRBufferCount < 13)
+            return;
         i = Convert.ToInt32(NetASCII.GetString(IRBuffer, 10, 3));
         if (IRBufferCount >= 13 && IRBufferCount >= ((i - 1) / 10) * 11 + 24)
         {
