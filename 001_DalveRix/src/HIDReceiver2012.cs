@@ -893,7 +893,7 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
             {
                 int high = Buffer[9];
                 int low = Buffer[10];
-                int Ss = (high * 255) + low;
+                int Ss = (high * 100) + low;
                 if (PacketCount == (Ss - 1))
                     oData.PacketCount = Ss;
                 else if (PacketCount < iCount)
@@ -981,7 +981,7 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
             int PacketCount = oData.PacketCount;
             if (PacketCount > -1)
             {
-                os = (high * 255) + low;
+                os = (high * 100) + low;
                 if (PacketCount == (os - 1))
                     oData.PacketCount = os;
                 else
