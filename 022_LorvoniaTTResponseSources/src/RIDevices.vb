@@ -504,9 +504,8 @@ Friend Class RIDevices
 		bMsg(10) += 16
 		If bNameVerify Then bMsg(10) += 2
 		If bTimed Then bMsg(10) += 1
-        ' Description fills bytes 11-34. It must be at most 24 bytes, and shorter ones are
-        ' space-padded.
-        For iPtr = 0 To Description.Length - 1
+        ' Description fills bytes 11-34: cut at 24 bytes, and shorter ones are space-padded.
+        For iPtr = 0 To Math.Min(Description.Length, 24) - 1
             bMsg(11 + iPtr) = Description(iPtr)
 		Next
 		For iPtr = Description.Length To 23
