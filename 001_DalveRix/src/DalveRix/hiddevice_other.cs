@@ -208,14 +208,13 @@ namespace DalveRix
         /// </summary>
         public string GetRFChannel(string SerialNumber)
         {
-            bool tempRef_legacy = true;
             var receiver = FindHIDReceiver(SerialNumber);
 
             if (receiver == null)
             {
                 return "";
             }
-            if (receiver.Legacy == tempRef_legacy)
+            if (receiver.Legacy)
             {
                 return "";
             }
@@ -293,11 +292,6 @@ namespace DalveRix
         /// </summary>
         public bool SendTestStartResponse(string DeviceID, bool bVersionPrompt, bool bHighStakes, StudentIDMode iStudentIDMode, ResultsMode iResultsMode, UserIDInput iUserIDInput, VersionInput iVersionInput, bool bNameVerify, bool bTimed, bool bWipe, int iTotalSeconds, TestStartMode iTestStartMode, int DeviceIndex)
         {
-            bool tempRef_bTimed = true;
-            bool tempRef_bNameVerify = true;
-            bool tempRef_bVersionPrompt = true;
-            bool tempRef_bWipe = true;
-            bool tempRef_bHighStakes = true;
             int I;
             int J;
             int K;
@@ -316,11 +310,11 @@ namespace DalveRix
             myMessage[8] = 241;
             // Start mode occupies bits 6-7; 0..3 times 64 fits without overflow.
             myMessage[9] = (byte)(((int)iTestStartMode) * 64);
-            if (bHighStakes == tempRef_bHighStakes)
+            if (bHighStakes)
             {
                 myMessage[9] = (byte)(myMessage[9] + 1);
             }
-            if (bWipe == tempRef_bWipe)
+            if (bWipe)
             {
                 myMessage[9] = (byte)(myMessage[9] + 2);
             }
@@ -331,16 +325,16 @@ namespace DalveRix
             // Student-ID mode lands in bits 6-7 and results mode in bits 2-3; bit 4 is always set
             // below.
             myMessage[10] = (byte)(((((((int)iStudentIDMode) << 4)) + ((int)iResultsMode)) << 2));
-            if (bVersionPrompt == tempRef_bVersionPrompt)
+            if (bVersionPrompt)
             {
                 myMessage[10] = (byte)(myMessage[10] + 32);
             }
             myMessage[10] = (byte)(myMessage[10] + 16);
-            if (bNameVerify == tempRef_bNameVerify)
+            if (bNameVerify)
             {
                 myMessage[10] = (byte)(myMessage[10] + 2);
             }
-            if (bTimed == tempRef_bTimed)
+            if (bTimed)
             {
                 myMessage[10] = (byte)(myMessage[10] + 1);
             }
@@ -379,12 +373,6 @@ namespace DalveRix
         /// </summary>
         public bool SendTestVersionResponse(string DeviceID, bool bVersionPrompt, bool bHighStakes, StudentIDMode iStudentIDMode, ResultsMode iResultsMode, UserIDInput iUserIDInput, VersionInput iVersionInput, bool bNameVerify, bool bTimed, bool bWipe, int TotalSeconds, bool bVersionAccepted, int TotalQuestions)
         {
-            bool tempRef_bTimed = true;
-            bool tempRef_bNameVerify = true;
-            bool tempRef_bVersionPrompt = true;
-            bool tempRef_bWipe = true;
-            bool tempRef_bVersionAccepted = true;
-            bool tempRef_bHighStakes = true;
             int J;
             int minutes;
             byte[] myMessage;
@@ -400,7 +388,7 @@ namespace DalveRix
             myMessage[6] = (byte)DeviceID[4];
             myMessage[7] = (byte)DeviceID[5];
             myMessage[8] = 242;
-            if (bVersionAccepted == tempRef_bVersionAccepted)
+            if (bVersionAccepted)
             {
                 myMessage[9] = 64;
             }
@@ -408,26 +396,26 @@ namespace DalveRix
             {
                 myMessage[9] = 0;
             }
-            if (bHighStakes == tempRef_bHighStakes)
+            if (bHighStakes)
             {
                 myMessage[9] = (byte)(myMessage[9] + 1);
             }
-            if (bWipe == tempRef_bWipe)
+            if (bWipe)
             {
                 myMessage[9] = (byte)(myMessage[9] + 2);
             }
             myMessage[9] = (byte)((((((((((int)iUserIDInput) << 2)) + (int)iVersionInput)) << 2)) + (myMessage[9])));
             myMessage[10] = (byte)(((((((int)iStudentIDMode) << 4)) + ((int)iResultsMode)) << 2));
-            if (bVersionPrompt == tempRef_bVersionPrompt)
+            if (bVersionPrompt)
             {
                 myMessage[10] = (byte)((myMessage[10] + 32));
             }
             myMessage[10] = (byte)(myMessage[10] + 16);
-            if (bNameVerify == tempRef_bNameVerify)
+            if (bNameVerify)
             {
                 myMessage[10] = (byte)(myMessage[10] + 2);
             }
-            if (bTimed == tempRef_bTimed)
+            if (bTimed)
             {
                 myMessage[10] = (byte)(myMessage[10] + 1);
             }
@@ -459,12 +447,6 @@ namespace DalveRix
         /// </summary>
         public bool SendTestUserIDVerifyResponse(string DeviceID, bool bVersionPrompt, bool bHighStakes, StudentIDMode iStudentIDMode, ResultsMode iResultsMode, UserIDInput iUserIDInput, VersionInput iVersionInput, bool bNameVerify, bool bTimed, bool bWipe, int TotalSeconds, bool bUserIDAccepted, int TotalQuestions)
         {
-            bool tempRef_bTimed = true;
-            bool tempRef_bNameVerify = true;
-            bool tempRef_bVersionPrompt = true;
-            bool tempRef_bWipe = true;
-            bool tempRef_bUserIDAccepted = true;
-            bool tempRef_bHighStakes = true;
             int J;
             int minutes;
             byte[] myMessage;
@@ -480,7 +462,7 @@ namespace DalveRix
             myMessage[6] = (byte)DeviceID[4];
             myMessage[7] = (byte)DeviceID[5];
             myMessage[8] = 243;
-            if (bUserIDAccepted == tempRef_bUserIDAccepted)
+            if (bUserIDAccepted)
             {
                 myMessage[9] = 64;
             }
@@ -488,26 +470,26 @@ namespace DalveRix
             {
                 myMessage[9] = 0;
             }
-            if (bHighStakes == tempRef_bHighStakes)
+            if (bHighStakes)
             {
                 myMessage[9] = (byte)(myMessage[9] + 1);
             }
-            if (bWipe == tempRef_bWipe)
+            if (bWipe)
             {
                 myMessage[9] = (byte)(myMessage[9] + 2);
             }
             myMessage[9] = (byte)((((((((((int)iUserIDInput) << 2)) + (int)iVersionInput)) << 2)) + (myMessage[9])));
             myMessage[10] = (byte)(((((((int)iStudentIDMode) << 4)) + ((int)iResultsMode)) << 2));
-            if (bVersionPrompt == tempRef_bVersionPrompt)
+            if (bVersionPrompt)
             {
                 myMessage[10] = (byte)(myMessage[10] + 32);
             }
             myMessage[10] = (byte)(myMessage[10] + 16);
-            if (bNameVerify == tempRef_bNameVerify)
+            if (bNameVerify)
             {
                 myMessage[10] = (byte)(myMessage[10] + 2);
             }
-            if (bTimed == tempRef_bTimed)
+            if (bTimed)
             {
                 myMessage[10] = (byte)(myMessage[10] + 1);
             }
@@ -538,11 +520,6 @@ namespace DalveRix
         /// </summary>
         public bool SendTestDescriptionResponse(string DeviceID, bool bVersionPrompt, bool bHighStakes, StudentIDMode iStudentIDMode, ResultsMode iResultsMode, UserIDInput iUserIDInput, VersionInput iVersionInput, bool bNameVerify, bool bTimed, bool bWipe, TestStartMode iTestStartMode, byte[] Description)
         {
-            bool tempRef_bTimed = true;
-            bool tempRef_bNameVerify = true;
-            bool tempRef_bVersionPrompt = true;
-            bool tempRef_bWipe = true;
-            bool tempRef_bHighStakes = true;
             int I;
             int J;
             int K;
@@ -560,27 +537,27 @@ namespace DalveRix
             myMessage[8] = 245;
 
             myMessage[9] = (byte)(((int)iTestStartMode) * 64);
-            if (bHighStakes == tempRef_bHighStakes)
+            if (bHighStakes)
             {
                 myMessage[9] = (byte)(myMessage[9] + 2);
             }
-            if (bWipe == tempRef_bWipe)
+            if (bWipe)
             {
                 myMessage[9] = (byte)(myMessage[9] + 1);
             }
             myMessage[9] = (byte)((((((((((int)iUserIDInput) << 2)) + (int)iVersionInput)) << 2)) + (myMessage[9])));
             myMessage[10] = (byte)(((((((int)iStudentIDMode) << 4)) + ((int)iResultsMode)) << 2));
-            if (bVersionPrompt == tempRef_bVersionPrompt)
+            if (bVersionPrompt)
             {
                 myMessage[10] = (byte)(myMessage[10] + 32);
             }
             myMessage[10] = (byte)(myMessage[10] + 16);
-            if (bNameVerify == tempRef_bNameVerify)
+            if (bNameVerify)
             {
                 myMessage[10] = (byte)(myMessage[10] + 2);
             }
 
-            if (bTimed == tempRef_bTimed)
+            if (bTimed)
             {
                 myMessage[10] = (byte)(myMessage[10] + 1);
             }
@@ -612,11 +589,6 @@ namespace DalveRix
         /// </summary>
         public bool SendTestInfoResponse(string DeviceID, bool bVersionPrompt, bool bHighStakes, StudentIDMode iStudentIDMode, ResultsMode iResultsMode, UserIDInput iUserIDInput, VersionInput iVersionInput, bool bNameVerify, bool bTimed, bool bWipe, int TotalSeconds, TestStartMode iTestStartMode, int TotalQuestions)
         {
-            bool tempRef_bTimed = true;
-            bool tempRef_bNameVerify = true;
-            bool tempRef_bVersionPrompt = true;
-            bool tempRef_bWipe = true;
-            bool tempRef_bHighStakes = true;
             int J;
             int minutes;
             byte[] myMessage;
@@ -633,27 +605,27 @@ namespace DalveRix
             myMessage[8] = 244;
 
             myMessage[9] = (byte)(((int)iTestStartMode) * 64);
-            if (bHighStakes == tempRef_bHighStakes)
+            if (bHighStakes)
             {
                 myMessage[9] = (byte)(myMessage[9] + 2);
             }
 
-            if (bWipe == tempRef_bWipe)
+            if (bWipe)
             {
                 myMessage[9] = (byte)(myMessage[9] + 1);
             }
             myMessage[9] = (byte)((((((((((int)iUserIDInput) << 2)) + (int)iVersionInput)) << 2)) + (myMessage[9])));
             myMessage[10] = (byte)(((((((int)iStudentIDMode) << 4)) + ((int)iResultsMode)) << 2));
-            if (bVersionPrompt == tempRef_bVersionPrompt)
+            if (bVersionPrompt)
             {
                 myMessage[10] = (byte)(myMessage[10] + 32);
             }
             myMessage[10] = (byte)(myMessage[10] + 16);
-            if (bNameVerify == tempRef_bNameVerify)
+            if (bNameVerify)
             {
                 myMessage[10] = (byte)(myMessage[10] + 2);
             }
-            if (bTimed == tempRef_bTimed)
+            if (bTimed)
             {
                 myMessage[10] = (byte)(myMessage[10] + 1);
             }
