@@ -183,8 +183,8 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
         string NXTCode;
         string NXTSN;
         string NXTSW;
-        string Ss;
-        string Sn;
+        string ID;
+        string Response;
         HIDResponseEventArgs e;
         int Offset;
         int IRBufferLen;
@@ -221,9 +221,9 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
             IRBufferCount = IRBufferLen;
         if (IRBuffer[0] != 36)
         {
-            Ss = NetASCII.GetString(IRBuffer, 0, 6);
-            Sn = NetASCII.GetString(IRBuffer, 6, 1);
-            e = new HIDResponseEventArgs(serialNumber, Ss, Sn);
+            ID = NetASCII.GetString(IRBuffer, 0, 6);
+            Response = NetASCII.GetString(IRBuffer, 6, 1);
+            e = new HIDResponseEventArgs(serialNumber, ID, Response);
             ReceiverResponse(e);
             IRBufferCount = 0;
             return;
@@ -245,8 +245,8 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
 
     private unsafe void BuildStdPollingMessage(byte* Buffer)
     {
-        string Sn;
-        string Ss;
+        string Response;
+        string ID;
         int i;
         byte[] by;
         HIDResponseEventArgs e;
@@ -257,10 +257,10 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
         by = new byte[6];
         for (i = 0; i<6; i++)
             by[i] = Data[i];
-        Ss = NetASCII.GetString(by, 0, 6);
+        ID = NetASCII.GetString(by, 0, 6);
         by[0] = Buffer[9];
-        Sn = NetASCII.GetString(by, 0, 1);
-        e = new HIDResponseEventArgs(serialNumber, Ss, Sn);
+        Response = NetASCII.GetString(by, 0, 1);
+        e = new HIDResponseEventArgs(serialNumber, ID, Response);
         ReceiverResponse(e);
     }
 
@@ -269,8 +269,8 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
         int i;
         byte[] by;
         byte[] by2;
-        string Sn;
-        string Ss;
+        string Response;
+        string ID;
         int j;
         byte* Data;
         HIDResponseEventArgs e;
@@ -282,7 +282,7 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
         Data = Buffer + 3;
         for (j = 0; j < 6; j++)
             by[j] = Data[j];
-        Ss = System.Text.Encoding.ASCII.GetString(by, 0, 6);
+        ID = System.Text.Encoding.ASCII.GetString(by, 0, 6);
 
         i = 0;
         Data = Buffer + 11;
@@ -291,14 +291,14 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
         j = 0;
         for (j = 0; j<15; j++)
             by[j] = by2[j];
-        Sn = MakeString(by2, 0, 15, caNXTMap);
-        e = new HIDResponseEventArgs(serialNumber, Ss, Sn);
+        Response = MakeString(by2, 0, 15, caNXTMap);
+        e = new HIDResponseEventArgs(serialNumber, ID, Response);
         IDDataData(e);
         if (ReportID == (int) ReceiveModes._132_Enhanced_Std_Polling)
         {
             by[0] = by2[15];
-            Sn = System.Text.Encoding.ASCII.GetString(by, 0, 1);
-            e = new HIDResponseEventArgs(serialNumber, Ss, Sn);
+            Response = System.Text.Encoding.ASCII.GetString(by, 0, 1);
+            e = new HIDResponseEventArgs(serialNumber, ID, Response);
             ReceiverResponse(e);
         }
 
@@ -341,7 +341,7 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
         int N;
         byte[] uid;
         byte[] sn;
-        string Ss;
+        string ID;
 
         uid = new byte[16];
         j = 0;
@@ -350,7 +350,7 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
         Data = Buffer + 3;
         for (j = 0; j<6; j++)
             uid[j] = Data[j];
-        Ss = System.Text.Encoding.ASCII.GetString(uid, 0, 6);
+        ID = System.Text.Encoding.ASCII.GetString(uid, 0, 6);
 
         i = 0;
         Data = Buffer + 11;
@@ -366,14 +366,14 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
         else if (N > 999999)
             N = 0;
 
-        NXTTestResponseEventArgs e = new NXTTestResponseEventArgs(serialNumber, Ss, uid, Buffer[9], N);
+        NXTTestResponseEventArgs e = new NXTTestResponseEventArgs(serialNumber, ID, uid, Buffer[9], N);
         NXTTestMessage(e); 
     }
 
     private unsafe void BuildNXTTestBlock(byte* Buffer)
     {
         int i;
-        string Ss;
+        string ID;
         byte[] uid;
 
         uid = new byte[16];
@@ -383,13 +383,13 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
         Data = Buffer + 3;
         for (i = 0; i<6; i++)
             uid[i] = Data[i];
-        Ss = System.Text.Encoding.ASCII.GetString(uid, 0, 6);
+        ID = System.Text.Encoding.ASCII.GetString(uid, 0, 6);
         
         Data = Buffer + 11;
         for (i = 0; i<16; i++)
             uid[i] = Data[i];
 
-        NXTTestResponseEventArgs e = new NXTTestResponseEventArgs(serialNumber, Ss, uid, uid[0]);
+        NXTTestResponseEventArgs e = new NXTTestResponseEventArgs(serialNumber, ID, uid, uid[0]);
         NXTTestBlock(e);
     }
 
@@ -401,7 +401,7 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
         Int32 j;
         PacketData oData = null;
         byte[] uid = null;
-        Int32 WW1;
+        Int32 PacketsReceived;
         byte[] sSend = null;
         string Code;
         NXTTestResponseEventArgs e;
@@ -486,8 +486,8 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
                 oData.PacketCount = -1;
             for (i = 0; i<12; i++)
                 uid[i] = Buffer[11 + i];
-            WW1 = oData.PacketCount;
-            if (WW1 == -1)
+            PacketsReceived = oData.PacketCount;
+            if (PacketsReceived == -1)
                 Temp = 0;
             else
             {
@@ -495,7 +495,7 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
                     Temp = oData.Buffer[i] + Temp;
                 Temp = Temp % 256;
             }
-            if ((Temp == uid[3]) && (WW1 != -1) && (_FailCRC == false))
+            if ((Temp == uid[3]) && (PacketsReceived != -1) && (_FailCRC == false))
             {
                 e = new NXTTestResponseEventArgs(serialNumber, Code, oData.Buffer, (byte) 0x1, oData.FinalLength);
                 NXTTestSend(e);
@@ -542,10 +542,10 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
         }
         else if (oData.Length <= oData.FinalLength)
         {
-            WW1 = oData.PacketCount;
-            if (WW1 > -1)
+            PacketsReceived = oData.PacketCount;
+            if (PacketsReceived > -1)
             {
-                if (WW1 == (iCount - 1) && (iCount * 16) <= oData.Buffer.Length)
+                if (PacketsReceived == (iCount - 1) && (iCount * 16) <= oData.Buffer.Length)
                 {
                     oData.PacketCount = iCount;
                     for (i = 0; i<16; i++)
@@ -555,7 +555,7 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
                         oData.Buffer[Temp + j] = uid[j];
                     oData.Length = oData.Length + 16;
                 }
-                else if (WW1 < iCount)
+                else if (PacketsReceived < iCount)
                     oData.PacketCount = -1;
             }
         }
@@ -806,7 +806,7 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
         string Answer;
         byte[] by;
         int iCount;
-        int Junk;
+        int PacketsReceived;
         int ihigh;
         int ilow;
         HIDResponseEventArgs e;
@@ -849,14 +849,14 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
             CRC = 0;
             if (oData.Length < oData.FinalLength)
                 oData.PacketCount = -1;
-            Junk = oData.PacketCount;
-            if (Junk != -1)
+            PacketsReceived = oData.PacketCount;
+            if (PacketsReceived != -1)
             {
                 for (i = 0; i < oData.Length; i++)
                     CRC = oData.Buffer[i] + CRC;
                 CRC = CRC & 0xff;
             }
-            if ((CRC == Buffer[14]) && (Junk != -1) && (_FailCRC == false))
+            if ((CRC == Buffer[14]) && (PacketsReceived != -1) && (_FailCRC == false))
             {
                 j = 0;
                 Start = 0;
@@ -893,9 +893,9 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
             {
                 int high = Buffer[9];
                 int low = Buffer[10];
-                int Ss = (high * 100) + low;
-                if (PacketCount == (Ss - 1))
-                    oData.PacketCount = Ss;
+                int PacketNumber = (high * 100) + low;
+                if (PacketCount == (PacketNumber - 1))
+                    oData.PacketCount = PacketNumber;
                 else if (PacketCount < iCount)
                     oData.PacketCount = -1;
             }
@@ -914,8 +914,8 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
         string ID;
         byte[] uid;
         int iCount;
-        int Junk;
-        int os;
+        int PacketsReceived;
+        int PacketNumber;
         int high;
         int low;
         HIDResponseEventArgs e;
@@ -958,14 +958,14 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
         else if (iCount == 25755)
         {
             CRC = 0;
-            Junk = oData.PacketCount;
-            if (Junk != -1)
+            PacketsReceived = oData.PacketCount;
+            if (PacketsReceived != -1)
             {
                 for (i = 0; i<oData.Length; i++)
                     CRC = oData.Buffer[i] + CRC;
                 CRC = CRC & 0xff;
             }
-            if ((CRC == Buffer[14]) && (Junk != -1) && (_FailCRC == false))
+            if ((CRC == Buffer[14]) && (PacketsReceived != -1) && (_FailCRC == false))
             {
                 string Answer = System.Text.Encoding.ASCII.GetString(oData.Buffer, 0, oData.FinalLength);
                 string Code = oData.Code;
@@ -981,9 +981,9 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
             int PacketCount = oData.PacketCount;
             if (PacketCount > -1)
             {
-                os = (high * 100) + low;
-                if (PacketCount == (os - 1))
-                    oData.PacketCount = os;
+                PacketNumber = (high * 100) + low;
+                if (PacketCount == (PacketNumber - 1))
+                    oData.PacketCount = PacketNumber;
                 else
                     oData.PacketCount = -1;
             }
@@ -998,43 +998,43 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
     {
         int i;
         int j;
-        string K;
+        string ID;
         PacketData oData = null;
-        byte[] al;
+        byte[] uid;
         HIDResponseEventArgs e;
 
         int iCount = (Buffer[9] * 100) + Buffer[10];
 
-        al = new byte[24];
+        uid = new byte[24];
 
         for (i = 0; i<6; i++)
-            al[i] = Buffer[3 + i];
-        K = System.Text.Encoding.ASCII.GetString(al, 0, 6);
-        if (oLargePackets.ContainsKey(K) == false)
+            uid[i] = Buffer[3 + i];
+        ID = System.Text.Encoding.ASCII.GetString(uid, 0, 6);
+        if (oLargePackets.ContainsKey(ID) == false)
         {
             oData = new PacketData();
             oData.Buffer = new byte[2048];
             oData.Length = 0;
             oData.FinalLength = 0;
-            oLargePackets.Add(K, oData);
+            oLargePackets.Add(ID, oData);
         }
         else
-            oLargePackets.TryGetValue(K, out oData);
+            oLargePackets.TryGetValue(ID, out oData);
 
         if (iCount == 0)
         {
             oData.Length = 0;
             for (i = 6; i<20; i++)
-                al[i] = Buffer[3 + i];
+                uid[i] = Buffer[3 + i];
             oData.PacketCount = 0;
-            string tt = System.Text.Encoding.ASCII.GetString(al, 8, 4);
-            oData.FinalLength = System.Convert.ToInt32(tt);
+            string osize = System.Text.Encoding.ASCII.GetString(uid, 8, 4);
+            oData.FinalLength = System.Convert.ToInt32(osize);
             if (oData.FinalLength < 0)
             {
                 oData.FinalLength = 0;
                 oData.PacketCount = -1;
             }
-            oData.Code = System.Text.Encoding.ASCII.GetString(al, 12, 8);
+            oData.Code = System.Text.Encoding.ASCII.GetString(uid, 12, 8);
             oData.Buffer = new byte[oData.FinalLength + 16];
         }
         else if (iCount == 25755)
@@ -1049,14 +1049,14 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
                 CRC = CRC & 0xff;
             }
             for (i = 0; i<24; i++)
-                al[i] = Buffer[i];
+                uid[i] = Buffer[i];
             string Answer = MakeString(oData.Buffer, 0, oData.FinalLength, caNXTMap);
             int ck;
             if ((CRC == Buffer[14]) && (oData.PacketCount != -1) && (_FailCRC == false))
                 ck = 0;
             else
                 ck = 1;
-            e = new HIDResponseEventArgs(serialNumber, K, Answer, oData.Code, ck);
+            e = new HIDResponseEventArgs(serialNumber, ID, Answer, oData.Code, ck);
             switch (ReportId)
             {
                 case ((int) ReceiveModes._109_Spelling):
@@ -1069,7 +1069,7 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
                     AlphaDataData(e);
                     break;
             }
-            oLargePackets.Remove(K);
+            oLargePackets.Remove(ID);
         }
         else if (oData.Length <= oData.FinalLength)
         {
@@ -1080,10 +1080,10 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
                 {
                     oData.PacketCount = iCount;
                     for (i = 0; i<16; i++)
-                        al[i] = Buffer[11 + i];
+                        uid[i] = Buffer[11 + i];
                     int Temp = iCount * 16 - 16;
                     for (j = 0; j<16; j++)
-                        oData.Buffer[Temp + j] = al[j];
+                        oData.Buffer[Temp + j] = uid[j];
                     oData.Length = oData.Length + 16;
                 }
                 else if (PacketCount < iCount)
