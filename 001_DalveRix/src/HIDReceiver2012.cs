@@ -860,18 +860,17 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
             {
                 j = 0;
                 Start = 0;
-                string X = "";
-                string Y = X;
-                string Z = X;
+                string FirstName = "";
+                string LastName = "";
                 for (i = 0; i<oData.FinalLength; i++)
                 {
                     by = oData.Buffer;
                     if (by[i] == 9)
                     {
                         if (j == 0)
-                            Y = MakeString(by, Start, i - Start, caXRMap);
+                            FirstName = MakeString(by, Start, i - Start, caXRMap);
                         else if (j == 1)
-                            Z = MakeString(by, Start, i - Start, caXRMap);
+                            LastName = MakeString(by, Start, i - Start, caXRMap);
                         else if (j == 2)
                             MakeString(by, Start, i - Start, caXRMap);
                         Start = i + 1;
@@ -879,7 +878,7 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
                     }
                 }
                 Answer = MakeString(oData.Buffer, Start, i - Start, caXRMap);
-                e = new HIDResponseEventArgs(serialNumber, ID, Y + "\t" + Z + "\t" + Answer); 
+                e = new HIDResponseEventArgs(serialNumber, ID, FirstName + "\t" + LastName + "\t" + Answer); 
                 UserDataData(e);
             }
             oLargePackets.Remove(ID);
