@@ -432,10 +432,10 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
                     for (i = 0; i<6; i++)
                         sSend[2 + i] = (byte)Code[i];
                     sSend[8] = (byte)ReceiveModes._118_NXT_Block_Send;
-                    sSend[9] = (byte)1;
+                    sSend[9] = 1;
                     for (i = 0; i<25; i++)
-                        sSend[10 + i] = (byte)32;
-                    sSend[35] = (byte)3;
+                        sSend[10 + i] = 32;
+                    sSend[35] = 3;
                     this.oMessages.Enqueue(sSend);
                     return;
                 }
@@ -508,10 +508,10 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
                 for (i = 0; i<6; i++)
                     sSend[2 + i] = (byte)Code[i];
                 sSend[8] = (byte)ReceiveModes._118_NXT_Block_Send;
-                sSend[9] = (byte)1;
+                sSend[9] = 1;
                 for (i = 0; i<25; i++)
-                    sSend[10 + i] = (byte)32;
-                sSend[35] = (byte)3;
+                    sSend[10 + i] = 32;
+                sSend[35] = 3;
                 oMessages.Enqueue(sSend);
                 oLastLargeSend.Add(Code, DateTime.Now);
             }
@@ -527,7 +527,7 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
                 sSend[8] = (byte)ReceiveModes._118_NXT_Block_Send;
                 sSend[9] = 0;
                 for (i = 0; i<25; i++)
-                    sSend[10 + i] = (byte)32;
+                    sSend[10 + i] = 32;
                 if (Temp > 6)
                     sSend[10] = (byte) Temp;
                 else
