@@ -74,7 +74,7 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
                 SetPollingMode(107, true);
             if ((ReceiveMode & 4) != 0)
             {
-                SetPollingMode(97, true);
+                SetPollingMode((byte) ReceiveModes._97_RFID_SingleAndMulti, true);
                 if (AdvReceiveMode == (int) ReceiveModes._97_RFID_SingleAndMulti)
                     SetPollingMode((byte) ReceiveModes._148_Multi_Continuous, true);
             }
