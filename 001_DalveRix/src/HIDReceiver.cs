@@ -237,9 +237,9 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         if (IRBuffer[0] != 36)
         {
             HIDResponseEventArgs eventArgs;
-            string ss1 = encoding.GetString(IRBuffer, 0, 6);
-            string ss2 = encoding.GetString(IRBuffer, 6, 1);
-            eventArgs = new HIDResponseEventArgs(serialNumber, ss1, ss2);
+            string sSer = encoding.GetString(IRBuffer, 0, 6);
+            string ss = encoding.GetString(IRBuffer, 6, 1);
+            eventArgs = new HIDResponseEventArgs(serialNumber, sSer, ss);
             ReceiverResponse(eventArgs);
             IRBufferCount = 0;
         }
@@ -287,7 +287,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         int I;
         int J;
         byte[] btSerBuffer, btBuffer;
-        string ser, data;
+        string response, data;
         btSerBuffer = new byte[15];
         btBuffer = new byte[16];
         J = 0;
@@ -325,8 +325,8 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         if (CommandByte == 132)
         {
             btSerBuffer[0] = btBuffer[15];
-            ser = System.Text.ASCIIEncoding.ASCII.GetString(btSerBuffer, 0, 1);
-            eventArgs2 = new HIDResponseEventArgs(serialNumber, idData, ser);
+            response = System.Text.ASCIIEncoding.ASCII.GetString(btSerBuffer, 0, 1);
+            eventArgs2 = new HIDResponseEventArgs(serialNumber, idData, response);
             ReceiverResponse(eventArgs2);
         }
     }
@@ -1325,10 +1325,10 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         }
         else if (Data.Length <= Data.FinalLength)
         {
-            int L = Data.PacketCount;
-            if (L > -1)
+            int PacketCount = Data.PacketCount;
+            if (PacketCount > -1)
             {
-                if (L == (iCounter - 1))
+                if (PacketCount == (iCounter - 1))
                 {
                     Data.PacketCount = iCounter;
                     I = 0;
@@ -1343,7 +1343,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
                     }
                     Data.Length += 16;
                 }
-                else if (L < iCounter)
+                else if (PacketCount < iCounter)
                 {
                     Data.PacketCount = -1;
                 }
