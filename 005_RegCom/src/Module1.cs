@@ -8,13 +8,13 @@ namespace RegCom
         [STAThread]
         public static void Main()
         {
-            VallaNor.RegisterAddIn a;
-            a = new VallaNor.RegisterAddIn();
+            VallaNor.RegisterAddIn registration;
+            registration = new VallaNor.RegisterAddIn();
             // An uncaught exception from any step ends Main, so later settings are never written.
-            a.RegisterTP();
-            a.AddLoadBehavior();
-            a.AddAlwaysLoadedSetting();
-            a = null;
+            registration.RegisterTP();
+            registration.AddLoadBehavior();
+            registration.AddAlwaysLoadedSetting();
+            registration = null;
         }
     }
 }
