@@ -68,23 +68,23 @@ public partial class HIDReceiver
         return bIsPolling;
     }
 
-    public override bool SetPollingMode(byte e, bool s)
+    public override bool SetPollingMode(byte Mode, bool Enabled)
     {
-        return SendCommand(HIDConstants.PollingMode, e, (byte)(s ? 1 : 0));
+        return SendCommand(HIDConstants.PollingMode, Mode, (byte)(Enabled ? 1 : 0));
     }
 
     /// <summary>
     /// Starts polling, then gives the receiver the valid keys so that keypads can refuse others.
     /// </summary>
-    public override bool StartCorrectPolling(char[] e)
+    public override bool StartCorrectPolling(char[] Answers)
     {
         if (!StartPolling() || Legacy)
             return bIsPolling;
         EnterCommandMode();
-        byte[] keys = new byte[Math.Min(e.Length, 60) + 1];
+        byte[] keys = new byte[Math.Min(Answers.Length, 60) + 1];
         keys[0] = (byte)(keys.Length - 1);
         for (int i = 1; i < keys.Length; i++)
-            keys[i] = (byte)e[i - 1];
+            keys[i] = (byte)Answers[i - 1];
         SendCommand(HIDConstants.ValidKeys, keys);
         return EnterDataMode();
     }

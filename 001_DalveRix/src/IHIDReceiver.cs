@@ -223,7 +223,7 @@ public class IHIDReceiver
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    public virtual bool StartCorrectPolling(char[] e)
+    public virtual bool StartCorrectPolling(char[] Answers)
     {
         return false;
     }
@@ -235,7 +235,7 @@ public class IHIDReceiver
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    public virtual bool SetPollingMode(byte e, [MarshalAs(UnmanagedType.U1)] bool s)
+    public virtual bool SetPollingMode(byte Mode, [MarshalAs(UnmanagedType.U1)] bool Enabled)
     {
         return false;
     }
@@ -269,7 +269,7 @@ public class IHIDReceiver
     /// base never touches it.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
-    public virtual unsafe bool ReadResponse(byte* e)
+    public virtual unsafe bool ReadResponse(byte* CommandResponse)
     {
         return false;
     }
@@ -314,7 +314,7 @@ public class IHIDReceiver
     {
     }
 
-    public virtual void AddMessage(byte[] e)
+    public virtual void AddMessage(byte[] Data)
     {
     }
 
