@@ -303,7 +303,7 @@ Module Common
             ' controls are moved and re-anchored.
             If Not (item.Dock = DockStyle.Fill Or item.Dock = DockStyle.Top Or item.Dock = DockStyle.Bottom) Then
                 If (item.Anchor And AnchorStyles.Left) = AnchorStyles.Left Then
-                    'TFS: #8091 Since Arabic is an RTL language, ensure the control is actually anchored to the right. If you change the anchoring of the
+                    'Since Arabic is an RTL language, ensure the control is actually anchored to the right. If you change the anchoring of the
                     'control programmatically, it does NOT change it's location on the screen... but the control still handles the mouse clicks properly.
                     If (item.Anchor And AnchorStyles.Right) <> AnchorStyles.Right Then
                         ' A control anchored only Left becomes anchored only Right. A control

@@ -248,7 +248,7 @@ Partial Friend Module ResponseDevices
         ElseIf Not ControlModule.m_ofrmMain Is Nothing AndAlso Not ControlModule.m_ofrmMain.IsDisposed AndAlso ControlModule.m_ofrmMain.CanFocus AndAlso _
                                             DeviceID = oPresenterDeviceID Then
 
-            ' only accept commands if not less than 500 ms of the previous.. issue 12626
+            ' only accept commands if not less than 500 ms of the previous.
             If Not presenterCardCheckTime() Then Exit Sub
 
             'Is Adobe Acrobat Reader in focus
