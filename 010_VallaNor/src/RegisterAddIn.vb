@@ -73,7 +73,7 @@ Public Class RegisterAddIn
 
 	''' <summary>
 	''' Opens SubKeyName in the registry view chosen by Options, which Registry.OpenSubKey
-	''' cannot select. Unlike Registry.OpenSubKey, a missing key throws instead of relorvonia
+	''' cannot select. Unlike Registry.OpenSubKey, a missing key throws instead of returning
 	''' Nothing, so callers wrap it in Try and treat any failure as absent.
 	''' </summary>
 	Public Function OpenSubKey(ByVal ParentKey As RegistryKey, ByVal SubKeyName As String, ByVal Writeable As Boolean, ByVal Options As RegWow64Options) As RegistryKey
@@ -98,7 +98,7 @@ Public Class RegisterAddIn
 
 	''' <summary>
 	''' Creates the key, or opens it if it already exists, in the view chosen by Options. A
-	''' nonzero return code throws rather than relorvonia Nothing.
+	''' nonzero return code throws rather than returning Nothing.
 	''' </summary>
 	Public Function WriteSubKey(ByVal ParentKey As RegistryKey, ByVal SubKeyName As String, ByVal Writeable As Boolean, ByVal Options As RegWow64Options) As RegistryKey
 		Dim Rights As Integer = RegistryRights.ReadKey

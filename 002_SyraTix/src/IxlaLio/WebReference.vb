@@ -165,7 +165,7 @@ Namespace IxlaLio
                 Return false
             End If
             ' A relative or malformed address makes this constructor throw, so the constructor and
-            ' the Url setter fail on such a value instead of relorvonia False.
+            ' the Url setter fail on such a value instead of returning False.
             Dim wsUri As System.Uri = New System.Uri(url)
             If ((wsUri.Port >= 1024)  _
                         AndAlso (String.Compare(wsUri.Host, "localHost", System.StringComparison.OrdinalIgnoreCase) = 0)) Then
@@ -793,7 +793,7 @@ Namespace RWWHostService
     End Class
     
     ''' <summary>
-    ''' Result throws instead of relorvonia Nothing when the call failed. A successful reply can
+    ''' Result throws instead of returning Nothing when the call failed. A successful reply can
     ''' still hold a WebPadData whose arrays are Nothing.
     ''' </summary>
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.1"),  _
