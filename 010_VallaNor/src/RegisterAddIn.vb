@@ -394,13 +394,13 @@ Public Class RegisterAddIn
 	''' returns Nothing, the exception is swallowed.
 	''' </summary>
 	Public Sub AddLoadBehavior()
-		Dim skLeerand As Microsoft.Win32.RegistryKey
+		Dim skAddIn As Microsoft.Win32.RegistryKey
 		Try
-			skLeerand = Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\PowerPoint\Addins\_DraleZa5.Connect")
-			skLeerand.SetValue("Description", "DraleZa")
-			skLeerand.SetValue("FriendlyName", "DraleZa")
-			skLeerand.SetValue("LoadBehavior", 3)
-			skLeerand.Close()
+			skAddIn = Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\PowerPoint\Addins\_DraleZa5.Connect")
+			skAddIn.SetValue("Description", "DraleZa")
+			skAddIn.SetValue("FriendlyName", "DraleZa")
+			skAddIn.SetValue("LoadBehavior", 3)
+			skAddIn.Close()
 		Catch ex As System.Exception
 		End Try
 
