@@ -34,7 +34,7 @@ Public Class RegisterAddIn
 		Public bInheritHandle As Integer
 	End Structure
 
-	Private Declare Ansi Function GetBinaryType Lib "kernel32" Alias "GetBinaryTypeA" (ByVal lpApplicationName As String, ByRef hWnd As IntPtr) As Long
+	Private Declare Ansi Function GetBinaryType Lib "kernel32" Alias "GetBinaryTypeA" (ByVal lpApplicationName As String, ByRef lpBinaryType As IntPtr) As Long
 
 	Private Declare Auto Function RegOpenKeyEx Lib "advapi32.dll" (ByVal hKey As IntPtr, ByVal lpSubKey As String, ByVal ulOptions As Integer, ByVal samDesired As Integer, ByRef phkResult As Integer) As Integer
 
@@ -443,7 +443,7 @@ Public Class RegisterAddIn
 	''' </summary>
 	ReadOnly Property isPPTx64() As Boolean
 		Get
-			Dim hWnd As IntPtr
+			Dim binaryType As IntPtr
 
 			Dim result As Long
 
@@ -452,8 +452,8 @@ Public Class RegisterAddIn
 					' GetBinaryType writes the binary type into its second argument. The
 					' return value is not checked, so on failure the argument stays 0
 					' (SCS_32BIT_BINARY) and the result is False.
-					result = GetBinaryType(Me.PPTPath, hWnd)
-					If hWnd = SCS_64BIT_BINARY Then
+					result = GetBinaryType(Me.PPTPath, binaryType)
+					If binaryType = SCS_64BIT_BINARY Then
 						Return True
 					End If
 				Catch ex As Exception
