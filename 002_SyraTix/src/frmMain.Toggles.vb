@@ -429,7 +429,7 @@ Partial Public Class frmMain
             ' Handing the system a non-client left-button-down with hit-test code 2 (caption)
             ' starts the window manager's own move loop, so the borderless form drags like a
             ' titled window. Mouse capture is released first so that loop receives the mouse.
-            WndProc(Message.Create(Me.Handle, WM_NCLBUTTONDOWN, CType(2, IntPtr), IntPtr.Zero))
+            WndProc(Message.Create(Me.Handle, WM_NCLBUTTONDOWN, CType(HT_CAPTION, IntPtr), IntPtr.Zero))
         End If
         If TitleBar.IsVisible(e.X, e.Y) Then
             ' Shift+Alt held while clicking the title area toggles the flat style, which raises
