@@ -609,19 +609,19 @@ Partial Public Class frmMain
             Const DEFAULT_CLASSSTYLE As Integer = &H8
 
             Dim cp As CreateParams = MyBase.CreateParams
-            Dim tmp As Integer = DEFAULT_CLASSSTYLE
+            Dim classStyle As Integer = DEFAULT_CLASSSTYLE
 
-            ' Major * 10 + Minor turns 5.1 into 51 and 6.1 into 61. tmp is &H8 on both branches,
+            ' Major * 10 + Minor turns 5.1 into 51 and 6.1 into 61. classStyle is &H8 on both branches,
             ' so ClassStyle is always &H8.
             If (Environment.OSVersion.Version.Major * 10) + Environment.OSVersion.Version.Minor >= 51 Then
                 'Version is XP or later
-                tmp = DEFAULT_CLASSSTYLE
+                classStyle = DEFAULT_CLASSSTYLE
             End If
             ' Assigning replaces the style inherited from the base class rather than adding bits
             ' to it.
             cp.Style = &H20A0000
             'Make sure we're not a child window.
-            cp.ClassStyle = tmp
+            cp.ClassStyle = classStyle
             Return cp
         End Get
     End Property
