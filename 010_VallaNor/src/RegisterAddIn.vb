@@ -34,7 +34,7 @@ Public Class RegisterAddIn
 		Public bInheritHandle As Integer
 	End Structure
 
-	Private Declare Ansi Function GetBinaryType Lib "kernel32" Alias "GetBinaryTypeA" (ByVal lpApplicationName As String, ByRef hWnd As IntPtr) As Long
+	Private Declare Ansi Function GetBinaryType Lib "kernel32" Alias "GetBinaryTypeA" (ByVal lpApplicationName As String, ByRef lpBinaryType As IntPtr) As Long
 
 	Private Declare Auto Function RegOpenKeyEx Lib "advapi32.dll" (ByVal hKey As IntPtr, ByVal lpSubKey As String, ByVal ulOptions As Integer, ByVal samDesired As Integer, ByRef phkResult As Integer) As Integer
 
@@ -73,7 +73,7 @@ Public Class RegisterAddIn
 
 	''' <summary>
 	''' Opens SubKeyName in the registry view chosen by Options, which Registry.OpenSubKey
-	''' cannot select. Unlike Registry.OpenSubKey, a missing key throws instead of relorvonia
+	''' cannot select. Unlike Registry.OpenSubKey, a missing key throws instead of returning
 	''' Nothing, so callers wrap it in Try and treat any failure as absent.
 	''' </summary>
 	Public Function OpenSubKey(ByVal ParentKey As RegistryKey, ByVal SubKeyName As String, ByVal Writeable As Boolean, ByVal Options As RegWow64Options) As RegistryKey
@@ -98,7 +98,7 @@ Public Class RegisterAddIn
 
 	''' <summary>
 	''' Creates the key, or opens it if it already exists, in the view chosen by Options. A
-	''' nonzero return code throws rather than relorvonia Nothing.
+	''' nonzero return code throws rather than returning Nothing.
 	''' </summary>
 	Public Function WriteSubKey(ByVal ParentKey As RegistryKey, ByVal SubKeyName As String, ByVal Writeable As Boolean, ByVal Options As RegWow64Options) As RegistryKey
 		Dim Rights As Integer = RegistryRights.ReadKey
@@ -394,13 +394,13 @@ Public Class RegisterAddIn
 	''' returns Nothing, the exception is swallowed.
 	''' </summary>
 	Public Sub AddLoadBehavior()
-		Dim skLeerand As Microsoft.Win32.RegistryKey
+		Dim skAddIn As Microsoft.Win32.RegistryKey
 		Try
-			skLeerand = Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\PowerPoint\Addins\_DraleZa5.Connect")
-			skLeerand.SetValue("Description", "DraleZa")
-			skLeerand.SetValue("FriendlyName", "DraleZa")
-			skLeerand.SetValue("LoadBehavior", 3)
-			skLeerand.Close()
+			skAddIn = Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\PowerPoint\Addins\_DraleZa5.Connect")
+			skAddIn.SetValue("Description", "DraleZa")
+			skAddIn.SetValue("FriendlyName", "DraleZa")
+			skAddIn.SetValue("LoadBehavior", 3)
+			skAddIn.Close()
 		Catch ex As System.Exception
 		End Try
 
@@ -443,7 +443,7 @@ Public Class RegisterAddIn
 	''' </summary>
 	ReadOnly Property isPPTx64() As Boolean
 		Get
-			Dim hWnd As IntPtr
+			Dim binaryType As IntPtr
 
 			Dim result As Long
 
@@ -452,8 +452,8 @@ Public Class RegisterAddIn
 					' GetBinaryType writes the binary type into its second argument. The
 					' return value is not checked, so on failure the argument stays 0
 					' (SCS_32BIT_BINARY) and the result is False.
-					result = GetBinaryType(Me.PPTPath, hWnd)
-					If hWnd = SCS_64BIT_BINARY Then
+					result = GetBinaryType(Me.PPTPath, binaryType)
+					If binaryType = SCS_64BIT_BINARY Then
 						Return True
 					End If
 				Catch ex As Exception
