@@ -272,7 +272,7 @@ Friend Module ResponseDevices
         Next
 
         '   If the responder is null then we need to update the control number to its actual value so 
-        '   that we do not assign this device to the first version. (Case 45421).
+        '   that we do not assign this device to the first version.
         If m_oSession.Responder(DeviceID) Is Nothing Then
             ' A device with no responder yet gets its control number reduced to the number after
             ' the first character, so " A03 " becomes "03", then 3, then "3". A one-character

@@ -205,7 +205,7 @@ Partial Public Class frmMain
             For Each oQ As TTQuestion In m_oSession.Questions
                 'reset properties that could change on individual questions
 
-                '05/26/2015 - TTP-3013 - Don't allow speed scoring in TK
+                '05/26/2015 - Don't allow speed scoring in TK
                 oQ.ScoringInfo.SpeedScoring = False
                 oQ.FirstResponseOnly = False
 

@@ -96,7 +96,7 @@ Partial Public MustInherit Class TPGraph
                     End If
                     Try 'need to put this in a Try-catch block since for some reason if the slide has been animated (e.g., builds), then this statement preforms 
                         'an illegal operation that shuts down PowerPoint
-                        'TFS52703: XPP Presenter stopped working on shortanswer question with 9-10 answers in MCL rollcall
+                        'XPP Presenter stopped working on shortanswer question with 9-10 answers in MCL rollcall
                         If oTextBoxesShape.TextFrame2.AutoSize = MsoAutoSize.msoAutoSizeNone Then
                             Dim dblHeight As Double = oTextBoxesShape.TextFrame2.TextRange.BoundHeight
                             ' This block runs only while AutoSize is still none. Once the
@@ -878,7 +878,6 @@ Partial Public MustInherit Class TPGraph
                 ElseIf eColorType = TTTPSettings.TPChartColorType.Defined Then
                     oChartGraph.SeriesCollection(CX).Fill.ForeColor.SchemeColor = CInt(astrColors(CX - 1))
 
-                    '6.0.3468 - Bug 1320
                 ElseIf eColorType = TTTPSettings.TPChartColorType.Correct_Incorrect Then
                     oChartGraph.SeriesCollection(CX).Fill.ForeColor.SchemeColor = -4105
                 Else
@@ -934,7 +933,6 @@ Partial Public MustInherit Class TPGraph
                                 oChartGraph.SeriesCollection(iSeriesCount).Points(INDEX).Explosion = 25
                             End If
                         End If
-                        '6.0.3346 - Bug Fix 1302
                         '6.0.4096 - clicking on the Chart in type 'B' templates caused the chart to show the last answer as highlighted
                         If oChartGraph.SeriesCollection(iSeriesCount).Points(INDEX).Fill.Type = -4142 Then
                             oChartGraph.SeriesCollection(iSeriesCount).Points(INDEX).Fill.Visible = False
@@ -953,7 +951,6 @@ Partial Public MustInherit Class TPGraph
                     'write in normal order
                     Dim NumAnswers As Integer = oldNumAnswers + 1
                     For INDEX As Integer = NumAnswers To oChartGraph.SeriesCollection(iSeriesCount).Points.Count
-                        '6.0.3346 - Bug Fix 1302
                         '6.0.4096 - clicking on the Chart in type 'B' templates caused the chart to show the last answer as highlighted
                         If oChartGraph.SeriesCollection(iSeriesCount).Points(INDEX).Fill.Type = -4142 Then
                             oChartGraph.SeriesCollection(iSeriesCount).Points(INDEX).Fill.Visible = False
@@ -1074,7 +1071,7 @@ Partial Public MustInherit Class TPGraph
                     ' recoloured. From 12 on, every point is recoloured inside a Try, so a failure
                     ' on one point skips only that point.
                     If PowerPointVersion < 12 Then 'transparency option did not exist prior to PP2007
-                        '6.0.5932 - Bug Fix 2771 (PP2003 - transparent charts don't initially display color options when selected.) - Added condition for transparent
+                        '6.0.5932 - (PP2003 - transparent charts don't initially display color options when selected.) - Added condition for transparent
                         'fill when setting color
                         If oChartGraph.SeriesCollection(iSeriesCount).Points(INDEX).Fill.Type = -4142 Then
                             oChartGraph.SeriesCollection(iSeriesCount).Points(INDEX).Fill.Visible = False
@@ -1119,7 +1116,7 @@ Partial Public MustInherit Class TPGraph
                         If astrColors.Length = 11 Then iColorCode = astrColors(10)
                     End If
                     If iColorCode = -1 Then
-                        iColorCode = g_oSettings.DefinedLabelColor '6.0.5597 - Bug Fix 1942 - Use the selected lable color instead of black
+                        iColorCode = g_oSettings.DefinedLabelColor '6.0.5597 - Use the selected lable color instead of black
                     End If
                     For Each XSeries As Graph.Series In oChartGraph.SeriesCollection
                         If XSeries.HasDataLabels = True Then
@@ -1130,7 +1127,7 @@ Partial Public MustInherit Class TPGraph
                         ' Each series is released inside the loop rather than after it.
                         ReleaseCOMObjects(XSeries)
                     Next
-                    '6.0.2802 - 9487 - label font colors changed for groups of four answers plus label.
+                    '6.0.2802 - label font colors changed for groups of four answers plus label.
                     If ChartType <> ITPChart.TPChartType.DistributedPie AndAlso ChartType <> ITPChart.TPChartType.Doughnut AndAlso ChartType <> ITPChart.TPChartType.Pie Then
                         If oChartGraph.HasAxis(Graph.XlAxisType.xlCategory) Then
                             Dim cat As Graph.Axis = oChartGraph.Axes(Graph.XlAxisType.xlCategory)

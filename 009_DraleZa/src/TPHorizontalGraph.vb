@@ -112,7 +112,7 @@ Public Class TPHorizontalGraph
 
 		oChartGraph = oChartShape.OLEFormat.Object
 
-		'TP-3871: Set the data label size based on the number of answers
+		'Set the data label size based on the number of answers
 		Select Case oQuestion.TPQuestionType
 			Case eQuestionType.SingleResponse, eQuestionType.MultiResponse
 				Dim oMCQuestion As MultiChoiceQuestion = oQuestion
@@ -136,7 +136,7 @@ Public Class TPHorizontalGraph
 
 		oChartGraph = oChartShape.OLEFormat.Object
 
-		'TP-3871: Set the data label size based on the number of answers
+		'Set the data label size based on the number of answers
 		Select Case oQuestion.TPQuestionType
 			Case eQuestionType.SingleResponse, eQuestionType.MultiResponse
 				Dim oMCQuestion As MultiChoiceQuestion = oQuestion

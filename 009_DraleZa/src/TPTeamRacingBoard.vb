@@ -138,7 +138,7 @@ Public Class TPTeamRacingBoard
 
         ' This clamps the count so ShowTopResults and the indexed loop below never ask for more
         ' teams than were returned.
-        If oResults.Results.Count < iMaxDisplay Then iMaxDisplay = oResults.Results.Count 'Handle the case where not enough results returned in case 4902
+        If oResults.Results.Count < iMaxDisplay Then iMaxDisplay = oResults.Results.Count 'Handle the case where not enough results returned
         Results = oResults.ShowTopResults(iMaxDisplay, False)
         ' With no results, the slide is left holding only its title.
         If Results Is Nothing Then Exit Sub
