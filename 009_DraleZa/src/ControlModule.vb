@@ -1203,26 +1203,26 @@ Public Module ControlModule
             Case ITPChart.TPChartType.ThreeDColumn To ITPChart.TPChartType.TwoDBar
                 Select Case nChartType
                     Case ITPChart.TPChartType.ThreeDColumn
-                        Dim TDC As New TPThreeDColumnFlash
-                        TDC.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
+                        Dim oFlashChart As New TPThreeDColumnFlash
+                        oFlashChart.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
                     Case ITPChart.TPChartType.TwoDColumn
-                        Dim TDC As New TPTwoDColumnFlash
-                        TDC.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
+                        Dim oFlashChart As New TPTwoDColumnFlash
+                        oFlashChart.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
                     Case ITPChart.TPChartType.ThreeDPie
-                        Dim TDC As New TPThreeDPieFlash
-                        TDC.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
+                        Dim oFlashChart As New TPThreeDPieFlash
+                        oFlashChart.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
                     Case ITPChart.TPChartType.TwoDPie
-                        Dim TDC As New TPTwoDPieFlash
-                        TDC.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
+                        Dim oFlashChart As New TPTwoDPieFlash
+                        oFlashChart.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
                     Case ITPChart.TPChartType.ThreeDDoughnut
-                        Dim TDC As New TPThreeDDoughnutFlash
-                        TDC.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
+                        Dim oFlashChart As New TPThreeDDoughnutFlash
+                        oFlashChart.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
                     Case ITPChart.TPChartType.TwoDDoughnut
-                        Dim TDC As New TPTwoDDoughnutFlash
-                        TDC.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
+                        Dim oFlashChart As New TPTwoDDoughnutFlash
+                        oFlashChart.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
                     Case ITPChart.TPChartType.TwoDBar
-                        Dim TDC As New TPTwoDBarFlash
-                        TDC.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
+                        Dim oFlashChart As New TPTwoDBarFlash
+                        oFlashChart.ShowResults(GetResults(oMsg.Value("Results")), Nothing, NumberFormat)
                 End Select
 
                 ' The chart form is shown only while it exists and has not been disposed.
@@ -1232,9 +1232,9 @@ Public Module ControlModule
                 End If
 
                 ' Tells the server that a chart was displayed.
-                Dim oTemp1 As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.PresenterWareChart)
-                If Not oTemp1 Is Nothing Then
-                    g_oPipeClient.SendMessage(oTemp1)
+                Dim oChartShownMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.PresenterWareChart)
+                If Not oChartShownMsg Is Nothing Then
+                    g_oPipeClient.SendMessage(oChartShownMsg)
                 End If
         End Select
     End Sub

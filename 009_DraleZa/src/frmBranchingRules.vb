@@ -1171,7 +1171,7 @@ Public Class frmBranchingRules
     Private Sub m_llCompound_ClickAny(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs)
         ' Opens the matching picker for the clicked part, stores the choice in the condition being
         ' edited and puts the shown choice in place of the link text.
-        Dim sam As String = ""
+        Dim sChoice As String = ""
         Dim iLinkNumber As Integer = -1
         Dim llClicked As LinkLabel = sender
 
@@ -1181,24 +1181,24 @@ Public Class frmBranchingRules
             End If
         Next i
         If m_llCompound.Links(iLinkNumber).Tag = "Comparison" Then
-            sam = showComparison()
+            sChoice = showComparison()
 
-            If sam = "Nothing" Or sam = Nothing Then
+            If sChoice = "Nothing" Or sChoice = Nothing Then
                 Return
             End If
             ' Choices are matched by their shown text and stored as codes 1 to 6; saveData and
             ' compoundCondition use the same codes.
-            If sam = My.Resources.Branching.Branch_GT Then
+            If sChoice = My.Resources.Branching.Branch_GT Then
                 m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sCompOp = 1
-            ElseIf sam = My.Resources.Branching.Branch_LT Then
+            ElseIf sChoice = My.Resources.Branching.Branch_LT Then
                 m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sCompOp = 2
-            ElseIf sam = My.Resources.Branching.Branch_EQ Then
+            ElseIf sChoice = My.Resources.Branching.Branch_EQ Then
                 m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sCompOp = 3
-            ElseIf sam = My.Resources.Branching.Branch_NE Then
+            ElseIf sChoice = My.Resources.Branching.Branch_NE Then
                 m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sCompOp = 4
-            ElseIf sam = My.Resources.Branching.Branch_GE Then
+            ElseIf sChoice = My.Resources.Branching.Branch_GE Then
                 m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sCompOp = 5
-            ElseIf sam = My.Resources.Branching.Branch_LE Then
+            ElseIf sChoice = My.Resources.Branching.Branch_LE Then
                 m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sCompOp = 6
             Else
                 m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sCompOp = 0
@@ -1211,49 +1211,49 @@ Public Class frmBranchingRules
             ' Template 0 asks for a percentage and template 1 for a count of responses, so the
             ' value dialog opens in the matching mode.
             If m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).iTemplateID = 0 Then
-                sam = showValue(2)
+                sChoice = showValue(2)
             ElseIf m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).iTemplateID = 1 Then
-                sam = showValue(1)
+                sChoice = showValue(1)
             End If
             ' showValue returns 0 on Cancel. It arrives here as "0" and leaves the value
             ' unchanged.
-            If sam = "Nothing" Or sam = Nothing Or sam = "0" Then
+            If sChoice = "Nothing" Or sChoice = Nothing Or sChoice = "0" Then
                 Return
             End If
 
-            m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).iValue = sam
+            m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).iValue = sChoice
             lvCBRules.Items(0).SubItems(6).Text = m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).iValue
         ElseIf m_llCompound.Links(iLinkNumber).Tag = "Answer-Value" Then
-            sam = showAnswers()
-            If sam = "Nothing" Or sam = Nothing Then
+            sChoice = showAnswers()
+            If sChoice = "Nothing" Or sChoice = Nothing Then
                 Return
             End If
             ' The all-correct entry is stored as "0"; any other answer is stored by its leading
             ' number.
-            If sam.Equals(My.Resources.Branching.Branch_TotCor) Then
+            If sChoice.Equals(My.Resources.Branching.Branch_TotCor) Then
                 m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sAnswer = "0"
             Else
-                m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sAnswer = Split(sam, " ")(0)
+                m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sAnswer = Split(sChoice, " ")(0)
             End If
             lvCBRules.Items(0).SubItems(5).Text = m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sAnswer
         End If
         ' A chosen part replaces the link text with the shown choice, so every later link moves by
         ' the length difference. Example: a 12-character label replaced by "40" moves each later
         ' link 10 to the left.
-        If sam = "Nothing" Or sam = Nothing Then
+        If sChoice = "Nothing" Or sChoice = Nothing Then
             Return
         End If
         For i As Integer = iLinkNumber + 1 To m_llCompound.Links.Count - 1 Step 1
-            m_llCompound.Links(i).Start = m_llCompound.Links(i).Start - (e.Link.Length - sam.Length)
+            m_llCompound.Links(i).Start = m_llCompound.Links(i).Start - (e.Link.Length - sChoice.Length)
         Next i
 
 
         m_rtbCompound.Controls.Remove(m_llCompound)
         m_llCompound.Text = m_llCompound.Text.Remove(e.Link.Start, e.Link.Length)
-        m_llCompound.Text = m_llCompound.Text.Insert(e.Link.Start, sam)
+        m_llCompound.Text = m_llCompound.Text.Insert(e.Link.Start, sChoice)
 
 
-        m_llCompound.Links(iLinkNumber).Length = sam.Length
+        m_llCompound.Links(iLinkNumber).Length = sChoice.Length
 
         m_rtbCompound.Controls.Add(m_llCompound)
     End Sub
