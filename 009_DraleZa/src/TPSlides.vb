@@ -1,657 +1,1205 @@
-Imports Lorvonia
-Imports Lorvonia.TTNamedPipe
+Imports System.IO
+Imports Microsoft.Office.Core
+Imports Microsoft.Office.Interop.PowerPoint
+Imports stdole
 
-#Region "TPRankingDataSlide"
-''' <summary>
-''' Ranking-data slide: a multiple-choice question whose answers form the rating scale, linked to
-''' ranking data shared through TPRankingChartSlide.
-''' </summary>
-Public Class TPRankingDataSlide
-    Inherits TPPollingSlide
-
-    Public Sub New()
-
-    End Sub
-
-    Public Overrides Sub ValidateSlide()
-        MyBase.ValidateSlide()
-    End Sub
-
-    Public Overrides ReadOnly Property SupportsStats() As Boolean
-        Get
-            Return True
-        End Get
-    End Property
+Friend Module TPSlides
+    Public g_oCurrentEditTPSlide As ITPSlide
+    Public g_oCurrentShowTPSlide As ITPSlide
 
     ''' <summary>
-    ''' Builds a new session and question from the slide's named shapes and tags, then attaches the
-    ''' question to the ranking data kept in TPRankingChartSlide.ConversionData, so slides with the
-    ''' same RANKID key share one TTRankingData.
+    ''' Scans the active presentation in slide order and returns the first slide with that GUID, or
+    ''' Nothing if none matches. Each slide goes through LoadSlide, so untagged slides and slides
+    ''' that fail to load are skipped.
     ''' </summary>
-    Public Overrides Sub Convert2008Slide(ByRef oSlide As Microsoft.Office.Interop.PowerPoint.Slide)
+    Public Function FindSlideBySlideGUID(ByVal oGUID As System.Guid) As ITPSlide
+        Dim oSlide As ITPSlide
 
-        Dim oTPSession As New Lorvonia.TTSessionLibrary.TTSession(TTSessionLibrary.TTSessionType.DraleZa)
-        Dim oTPQuestion As Lorvonia.TTSessionLibrary.MultiChoiceQuestion,
-            oQuestionShape, oAnswerShape As Microsoft.Office.Interop.PowerPoint.Shape
+        For I As Integer = 1 To PPApp.ActivePresentation.Slides.Count
+            oSlide = LoadSlide(PPApp.ActivePresentation.Slides(I))
+            If Not oSlide Is Nothing Then
+                If oGUID = oSlide.SlideGUID Then
+                    Return oSlide
+                End If
 
-        _Question = oTPSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse)
-
-        oTPQuestion = _Question
-
-        _Slide = oSlide
-        oSlide.Tags.Add("Type", CStr(302))
-
-        'Get the question (includes split question properties)
-        oQuestionShape = GetShape(oSlide, "TPQuestion")
-        If Not oQuestionShape Is Nothing Then
-            If oQuestionShape.HasTextFrame Then
-                Dim sQuestion As String,
-                        e As Exception
-
-                Try
-                    sQuestion = oQuestionShape.TextFrame.TextRange.Text
-                    ' Tabs and vertical tabs are removed so the stored question text holds neither
-                    ' character.
-                    sQuestion = Replace(sQuestion, vbTab, "")
-                    sQuestion = Replace(sQuestion, vbVerticalTab, "")
-                    oTPQuestion.Text = sQuestion
-
-                Catch e
-                    ' A failure reading the text is shown and conversion goes on with the question
-                    ' text left unset.
-                    MsgBox(e.ToString)
-                End Try
-
-
-            End If
-        End If
-
-        oAnswerShape = GetShape(oSlide, "TPAnswers")
-        If Not oAnswerShape Is Nothing Then
-            If oAnswerShape.HasTextFrame Then
-                ' Each paragraph of TPAnswers becomes one answer, in order, and the answer count
-                ' later sets the ranking scale.
-                For i As Integer = 1 To oAnswerShape.TextFrame.TextRange.Paragraphs.Count
-                    oTPQuestion.AddAnswer(oAnswerShape.TextFrame.TextRange.Paragraphs(i).Text)
-                Next
-            End If
-        End If
-
-        Dim sXML As String,
-            oRankingData As Lorvonia.TTSessionLibrary.TTRankingData,
-            oRankingQuestionInfo As Lorvonia.TTSessionLibrary.TTRankingQuestionInfo,
-            oRankingItem As Lorvonia.TTSessionLibrary.TTRankingItem,
-            oRankingItem2 As Lorvonia.TTSessionLibrary.TTRankingItem
-
-        ' Only the first "|smicln|"-separated field of RANKID is the key, and it must parse as a
-        ' Guid; an empty or non-GUID value makes New Guid throw.
-        sXML = Split(oSlide.Tags.Item("RANKID"), "|smicln|")(0)
-
-        ' Reusing the entry lets every slide with this key add its question to the same ranking
-        ' data.
-        If TPRankingChartSlide.ConversionData.ContainsKey(sXML) Then
-            oRankingData = TPRankingChartSlide.ConversionData.Item(sXML)
-        Else
-            oRankingData = New Lorvonia.TTSessionLibrary.TTRankingData(Nothing)
-            oRankingData.ID = New Guid(sXML)
-            TPRankingChartSlide.ConversionData.Add(sXML, oRankingData)
-        End If
-
-        ' A RANKITEMTEXT tag means one ranked item; without it the slide ranks the pair named by
-        ' ONEPAIREDTEXT and TWOPAIREDTEXT.
-        If oSlide.Tags.Item("RANKITEMTEXT") <> "" Then
-
-            ' Items are keyed by their text alone and are appended to this ranking data's Items
-            ' only when first created.
-            If TPRankingChartSlide.ConversionItems.ContainsKey(oSlide.Tags.Item("RANKITEMTEXT")) Then
-                oRankingItem = TPRankingChartSlide.ConversionItems.Item(oSlide.Tags.Item("RANKITEMTEXT"))
-            Else
-                oRankingItem = New Lorvonia.TTSessionLibrary.TTRankingItem(oSlide.Tags.Item("RANKITEMTEXT"))
-                TPRankingChartSlide.ConversionItems.Add(oSlide.Tags.Item("RANKITEMTEXT"), oRankingItem)
-                oRankingData.Items.Add(oRankingItem)
-            End If
-
-            ' AXISLETTER is stored 1-based in the tag and passed 0-based, so "1" becomes 0; an
-            ' empty or non-numeric tag makes CInt throw.
-            oRankingQuestionInfo = New Lorvonia.TTSessionLibrary.TTRankingQuestionInfo(TTSessionLibrary.PublicMethods.ShowGUID(oTPQuestion.GUID), CInt(oSlide.Tags.Item("AXISLETTER")) - 1, oRankingItem)
-
-        Else
-
-            If TPRankingChartSlide.ConversionItems.ContainsKey(oSlide.Tags.Item("ONEPAIREDTEXT")) Then
-                oRankingItem = TPRankingChartSlide.ConversionItems.Item(oSlide.Tags.Item("ONEPAIREDTEXT"))
-            Else
-                oRankingItem = New Lorvonia.TTSessionLibrary.TTRankingItem(oSlide.Tags.Item("ONEPAIREDTEXT"))
-                TPRankingChartSlide.ConversionItems.Add(oSlide.Tags.Item("ONEPAIREDTEXT"), oRankingItem)
-                oRankingData.Items.Add(oRankingItem)
-            End If
-
-
-            If TPRankingChartSlide.ConversionItems.ContainsKey(oSlide.Tags.Item("TWOPAIREDTEXT")) Then
-                oRankingItem2 = TPRankingChartSlide.ConversionItems.Item(oSlide.Tags.Item("TWOPAIREDTEXT"))
-            Else
-                oRankingItem2 = New Lorvonia.TTSessionLibrary.TTRankingItem(oSlide.Tags.Item("TWOPAIREDTEXT"))
-                TPRankingChartSlide.ConversionItems.Add(oSlide.Tags.Item("TWOPAIREDTEXT"), oRankingItem2)
-                oRankingData.Items.Add(oRankingItem2)
-            End If
-            oRankingQuestionInfo = New Lorvonia.TTSessionLibrary.TTRankingQuestionInfo(TTSessionLibrary.PublicMethods.ShowGUID(oTPQuestion.GUID), CInt(oSlide.Tags.Item("AXISLETTER")) - 1, oRankingItem, oRankingItem2)
-
-        End If
-
-        oRankingData.Questions.Add(oRankingQuestionInfo)
-        ' Each converted slide overwrites Scale with its own answer count, so the last slide
-        ' converted for a key decides it; five answer paragraphs give a scale of 5.
-        oRankingData.Scale = oTPQuestion.AnswerCount
-
-        ' Only the exact text "True" switches to zero-based bullets; otherwise the style stays as
-        ' AddQuestion set it.
-        If oSlide.Tags.Item("ZeroBased") = "True" Then
-            oTPQuestion.BulletStyle = Lorvonia.TTSessionLibrary.eBulletStyle.Zero
-        End If
-
-        ' Any ReviewOnly value other than "True" leaves results shown.
-        If oSlide.Tags.Item("ReviewOnly") = "True" Then
-            oTPQuestion.ShowResults = False
-        Else
-            oTPQuestion.ShowResults = True
-        End If
-
-        oSlide.Tags.Add("AutoOpenPoll", "True")
-        oSlide.Tags.Add("LiveCharting", "False")
-
-
-        ' The base conversion runs only after the question, ranking data and tags are filled in,
-        ' and SaveSlide comes after it.
-        MyBase.Convert2008Slide(oSlide)
-
-        SaveSlide()
-
-    End Sub
-
-    ''' <summary>
-    ''' Expects the second shape on the slide to be the answer placeholder after the base populate;
-    ''' it is renamed so later GetShape lookups find it, and Shapes.Item(2) throws if the slide has
-    ''' fewer than two shapes.
-    ''' </summary>
-    Public Overrides Sub PopulateSlide(ByRef oSlide As Microsoft.Office.Interop.PowerPoint.Slide)
-
-        MyBase.PopulateSlide(oSlide)
-
-        Dim oTPQuestion As TTSessionLibrary.MultiChoiceQuestion
-
-        oTPQuestion = _Question
-
-        'Add the Answer Shape
-        Dim oAnswerShape As Microsoft.Office.Interop.PowerPoint.Shape
-        oAnswerShape = oSlide.Shapes.Item(2)
-        oAnswerShape.Name = "TPAnswers"
-
-        'Fill in the answers
-        Dim sAnswers As String,
-                oTPAnswer As Lorvonia.TTSessionLibrary.TTAnswer
-
-        ' Answers are joined with new lines so each lands in its own paragraph.
-        For Each oTPAnswer In oTPQuestion.Answers
-            If sAnswers Is Nothing Then
-                sAnswers = oTPAnswer.Text
-            Else
-                sAnswers = sAnswers + vbNewLine + oTPAnswer.Text
             End If
         Next
 
-        oAnswerShape.TextFrame.TextRange.Text = sAnswers
-        oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Type = Microsoft.Office.Interop.PowerPoint.PpBulletType.ppBulletNumbered
-        oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletArabicPeriod
+        Return Nothing
+    End Function
 
+    ''' <summary>
+    ''' Copies the global defaults onto a new question. Callers that need a fixed response limit
+    ''' (true/false, analogy, Likert, word scramble) set ResponseLimit after this call so their
+    ''' value is not replaced.
+    ''' </summary>
+    Friend Sub QuestionSettings(ByVal oQuestion As Lorvonia.TTSessionLibrary.TTQuestion)
+        With oQuestion
+            .ShowResults = g_oSettings.TPShowResults
+            .ScoringInfo.Correct = g_oSettings.DefaultCorrectPointValue
+            .ScoringInfo.Incorrect = g_oSettings.DefaultIncorrectPointValue
+            .CountdownTime = g_oSettings.DefaultCountdownTime
+            .FirstResponseOnly = g_oSettings.AcceptFirstResponseOnly
+
+            If .BaseQuestionType = Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse Then
+                With CType(oQuestion, Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+                    .AllOrNothingScoring = g_oSettings.AllOrNothingScoring
+                    .AllowDuplicates = g_oSettings.AllowDuplicates
+                    .BulletStyle = g_oSettings.DefaultBulletStyle
+                    ' ResponseLimit keeps the question's own value unless multiple responses are
+                    ' enabled in the settings.
+                    If g_oSettings.MultipleResponses = True Then
+                        .ResponseLimit = g_oSettings.ResponseLimit
+                    End If
+
+                End With
+            End If
+
+            .UseCorrectAnswerIndicator = True
+
+        End With
 
     End Sub
 
-    Public Overrides ReadOnly Property Name() As String
-        Get
-            Return "Ranking Data"
-        End Get
-    End Property
-
-    Public Overrides ReadOnly Property SlideType() As ITPSlide.TPSlideType
-        Get
-            Return ITPSlide.TPSlideType.RankingDataSlide
-        End Get
-    End Property
 
     ''' <summary>
-    ''' The shape is indexed by name directly, so TPQuestion must exist or this throws.
+    ''' When sAnswers is given, it replaces the iNumAnswers placeholders and iNumAnswers is not
+    ''' used. The default text depends on whether a slide show is running.
     ''' </summary>
-    Friend Overrides Sub UpdateQuestion()
+    Public Function InsertMultipleChoice(ByVal iNumAnswers As Integer, Optional ByVal sQuestionText As String = "", Optional ByVal sAnswers As String() = Nothing, Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim I As Integer
+        Dim sBullets As String()
 
-        Dim oQuestionShape As Microsoft.Office.Interop.PowerPoint.Shape
+        Dim iChartType As ITPChart.TPChartType = GetDefaultChartType()
 
-        oQuestionShape = _Slide.Shapes("TPQuestion")
-        oQuestionShape.TextFrame.TextRange.Text = _Question.Text
+        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
 
-    End Sub
+        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        QuestionSettings(oMCQ)
 
-    ''' <summary>
-    ''' Rewrites the answer text from the question after clearing empty paragraphs; only the bullet
-    ''' style is reapplied, the bullet type is left as it is.
-    ''' </summary>
-    Protected Overrides Sub UpdateAnswers()
+        If PPApp.SlideShowWindows.Count = 0 Then
+            If sQuestionText = "" Then
+                oMCQ.Text = "Enter Question Text"
+            Else
+                oMCQ.Text = sQuestionText
+            End If
 
-        Dim oAnswerShape As Microsoft.Office.Interop.PowerPoint.Shape = GetShape(_Slide, "TPAnswers")
+            If sAnswers Is Nothing Then
+                For I = 1 To iNumAnswers
+                    oMCQ.AddAnswer("Enter Answer Text")
+                Next
 
-        If Not oAnswerShape Is Nothing Then
+            Else
 
-            Dim oAnswerText As Microsoft.Office.Interop.PowerPoint.TextRange
+                For I = 0 To sAnswers.Count - 1
+                    oMCQ.AddAnswer(sAnswers(I))
+                Next
 
-            oAnswerText = oAnswerShape.TextFrame.TextRange.Paragraphs
-            ClearEmptyParagraphs(oAnswerText)
+            End If
 
+        Else
+            ' In a running show the default answers are labelled from the bullet list, so
+            ' iNumAnswers must not exceed the number of bullets returned.
+            sBullets = Common.GetBullets(oMCQ.BulletStyle)
 
-            Dim oQuestion As TTSessionLibrary.MultiChoiceQuestion
+            If sQuestionText = "" Then
+                oMCQ.Text = "Please make your selection..."
+            Else
+                oMCQ.Text = sQuestionText
+            End If
 
-            oQuestion = _Question
+            If sAnswers Is Nothing Then
+                For I = 1 To iNumAnswers
+                    ' The label drops the last character of each bullet.
+                    oMCQ.AddAnswer("Answer " & sBullets(I - 1).Substring(0, sBullets(I - 1).Length - 1))
+                Next
 
-            Dim sAnswers As String
+            Else
+                For I = 0 To sAnswers.Count - 1
+                    oMCQ.AddAnswer(sAnswers(I))
+                Next
 
-            sAnswers = Nothing
+            End If
 
-            For Each oAnswer As TTSessionLibrary.TTAnswer In oQuestion.Answers
-                If sAnswers Is Nothing Then
-                    sAnswers = oAnswer.Text
+        End If
+
+        Return CreatePollingSlide(oMCQ, iChartType, bFromImport)
+    End Function
+
+    Public Function InsertShortAnswer(Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType = ITPChart.TPChartType.Vertical
+        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
+
+        Dim oSAQ As Lorvonia.TTSessionLibrary.ShortAnswerQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.ShortAnswer), Lorvonia.TTSessionLibrary.ShortAnswerQuestion)
+        QuestionSettings(oSAQ)
+
+        ' Default text differs between edit view and a running show.
+        If PPApp.SlideShowWindows.Count = 0 Then
+            oSAQ.Text = "Enter Question Text"
+        Else
+            oSAQ.Text = "Please enter your response..."
+        End If
+
+        Return CreatePollingSlide(oSAQ, iTPChartType, bFromImport)
+    End Function
+
+    Public Function InsertNumericResponse(Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType = ITPChart.TPChartType.Vertical
+        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
+        Dim oNR As Lorvonia.TTSessionLibrary.NumericResponseQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.Numeric), Lorvonia.TTSessionLibrary.NumericResponseQuestion)
+        QuestionSettings(oNR)
+
+        If PPApp.SlideShowWindows.Count = 0 Then
+            oNR.Text = "Enter Question Text"
+        Else
+            oNR.Text = "Please enter your response..."
+        End If
+
+        Return CreatePollingSlide(oNR, iTPChartType, bFromImport)
+    End Function
+
+    Public Function InsertTrueFalse(Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType = GetDefaultChartType()
+        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
+        Dim iTPSlideType As ITPSlide.TPSlideType = ITPSlide.TPSlideType.TrueFalse
+        Dim oQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        QuestionSettings(oQ)
+
+        ' Set after QuestionSettings, so a single response holds whatever the global response
+        ' limit setting is.
+        oQ.ResponseLimit = 1
+
+        oQ.Text = "Enter Question Text"
+        oQ.TrueFalse = True
+        oQ.AddAnswer("True", Lorvonia.TTSessionLibrary.eValueType.Correct)
+        oQ.AddAnswer("False", Lorvonia.TTSessionLibrary.eValueType.Incorrect)
+
+        Return CreateSpecialPollingSlide(oQ, iTPChartType, iTPSlideType, bFromImport)
+    End Function
+
+    Public Function InsertMatching() As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType = GetDefaultChartType()
+        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
+        Dim oMQ As Lorvonia.TTSessionLibrary.MatchingQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.Matching), Lorvonia.TTSessionLibrary.MatchingQuestion)
+        QuestionSettings(oMQ)
+
+        oMQ.Text = "Enter Question Text"
+        oMQ.AddAnswer("Enter Answer Text")
+        ' One match to pair with the answer; setting the limit creates the match list.
+        oMQ.ResponseLimit = 1
+
+        Return CreatePollingSlide(oMQ, iTPChartType)
+    End Function
+
+    Public Function InsertPriorityRanking(Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType = GetDefaultChartType()
+        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
+        Dim oPRQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.PriorityRanking), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        QuestionSettings(oPRQ)
+
+        oPRQ.Text = "Enter Question Text"
+        oPRQ.AddAnswer("Enter Answer Text")
+
+        Return CreatePollingSlide(oPRQ, iTPChartType, bFromImport)
+    End Function
+
+    Public Function InsertDemographicAssignment(ByVal iNumAnswers As Integer, ByVal bTeam As Boolean, Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim I As Integer
+        Dim iTPChartType As ITPChart.TPChartType = GetDefaultChartType()
+        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
+        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        ' QuestionSettings does not touch the group settings, so they can be set before it.
+        oMCQ.GroupAssignment = True
+        oMCQ.Team = bTeam
+
+        ' Team groups are named "Teams"; non-team groups get an empty name.
+        If bTeam = True Then
+            oMCQ.GroupName = "Teams"
+        Else
+            oMCQ.GroupName = ""
+        End If
+
+        QuestionSettings(oMCQ)
+        oMCQ.Text = "Enter Question Text"
+
+        For I = 1 To iNumAnswers
+            oMCQ.AddAnswer("Enter Answer Text")
+        Next
+
+        Return CreatePollingSlide(oMCQ, iTPChartType, bFromImport)
+    End Function
+
+    Public Function InsertEssay(Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType = ITPChart.TPChartType.None
+        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
+        Dim oEQ As Lorvonia.TTSessionLibrary.EssayQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.Essay), Lorvonia.TTSessionLibrary.EssayQuestion)
+        QuestionSettings(oEQ)
+
+        oEQ.Text = "Enter Question Text"
+        Return CreatePollingSlide(oEQ, iTPChartType, bFromImport)
+    End Function
+
+    Public Function InsertM2M(Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType = ITPChart.TPChartType.M2M
+        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
+        Dim oM2MQ As Lorvonia.TTSessionLibrary.M2MQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.M2M), Lorvonia.TTSessionLibrary.M2MQuestion)
+        QuestionSettings(oM2MQ)
+
+        oM2MQ.Text = "On a scale of 1 to 5 rate:__________"
+        Return CreatePollingSlide(oM2MQ, iTPChartType, bFromImport)
+    End Function
+
+    Public Function InsertWager(Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType = ITPChart.TPChartType.None
+        Dim iTPSlideType As ITPSlide.TPSlideType = ITPSlide.TPSlideType.WagerSlide
+        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
+        ' QuestionSettings is not applied to wager questions; only the bullet style is copied from
+        ' the settings.
+        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        oMCQ.Text = "What percentage of your current points would you like to wager on the next question?"
+        oMCQ.AddAnswer("0%")
+        oMCQ.AddAnswer("25%")
+        oMCQ.AddAnswer("50%")
+        oMCQ.AddAnswer("75%")
+        oMCQ.AddAnswer("100%")
+        oMCQ.BulletStyle = g_oSettings.DefaultBulletStyle
+
+        Return CreateSpecialPollingSlide(oMCQ, iTPChartType, iTPSlideType, bFromImport)
+    End Function
+
+    Public Function InsertAnalogy(Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        'Populate the WhatIs list
+        Dim oAnalogies As ArrayList
+
+        Dim iTPChartType As ITPChart.TPChartType = GetDefaultChartType()
+        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
+        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        QuestionSettings(oMCQ)
+        ' Set after QuestionSettings, so only one response is accepted.
+        oMCQ.ResponseLimit = 1
+
+        oAnalogies = PopulateAnalogies()
+        Dim iCorrect As Integer
+
+        Dim aSplit() As String
+        Dim sTPAnswers As String
+
+        ' Randomize with no argument seeds Rnd from the system timer, so repeated inserts pick
+        ' different entries.
+        Randomize()
+        ' Rnd returns a value in [0, 1), so Int(Count * Rnd()) is an index from 0 to Count - 1.
+        aSplit = Split(CStr(oAnalogies.Item(Int(oAnalogies.Count * Rnd()))), ",")
+        sTPAnswers = ""
+
+        ' Each entry holds seven comma-separated fields: the first pair, the third term, the
+        ' correct fourth term, then three wrong choices. The question shows the first three terms
+        ' and leaves the fourth blank.
+        oMCQ.Text = aSplit(0) & " : " & aSplit(1) & " :: " & aSplit(2) & " : "
+        ' Answers are built only for a seven-field entry; any other shape leaves sTPAnswers empty
+        ' and the question with no answers.
+        If UBound(aSplit) = 6 Then
+            ' iCorrect runs from 1 to 4 and is the position the correct term takes among the four
+            ' choices.
+            iCorrect = CInt(Int(4 * Rnd()) + 1)
+            For j = 4 To 6
+                ' The correct term is put just before the distractor that would otherwise sit at
+                ' position iCorrect. For iCorrect = 2 the order is field 4, field 3, field 5,
+                ' field 6.
+                If j - 3 = iCorrect Then
+                    sTPAnswers = sTPAnswers & ControlChars.CrLf & CStr(aSplit(3))
+                End If
+                sTPAnswers = sTPAnswers & ControlChars.CrLf & CStr(aSplit(j))
+            Next
+            ' Position 4 comes after the last distractor, so the correct term goes at the end.
+            If iCorrect = 4 Then
+                sTPAnswers = sTPAnswers & ControlChars.CrLf & CStr(aSplit(3))
+            End If
+        End If
+
+        ' Every piece was prefixed with CrLf, so element 0 of the split is empty. The choices
+        ' start at index 1, which lines up with iCorrect.
+        Dim aAnswers() As String = Split(sTPAnswers, ControlChars.CrLf)
+        For I = 1 To aAnswers.Length - 1
+            If I = iCorrect Then
+                oMCQ.AddAnswer(aAnswers(I), Lorvonia.TTSessionLibrary.eValueType.Correct)
+            Else
+                oMCQ.AddAnswer(aAnswers(I), Lorvonia.TTSessionLibrary.eValueType.Incorrect)
+            End If
+        Next
+
+        Return CreatePollingSlide(oMCQ, iTPChartType, bFromImport)
+    End Function
+
+    Private Function PopulateAnalogies() As ArrayList
+        Dim alAnalogies As New ArrayList
+
+        'Analogies
+        alAnalogies.Add("pancake,griddle,hamburger,grill,lettuce,bun,ketchup")
+        alAnalogies.Add("pumpkin pie,cool whip,lemon pie,meringue,ice cream,crust,nuts")
+        alAnalogies.Add("lion,pride,elephant,herd,pack,family,brood")
+        alAnalogies.Add("brain,CPU,eyes,webcam,hard drive,mouse,monitor")
+        alAnalogies.Add("Clark Kent,Superman,Bruce Wayne,Batman,Hulk,Spiderman,Wolverine")
+        alAnalogies.Add("grape,raisin,plum,prune,peach,fig,apricot")
+        alAnalogies.Add("apple,core,peach,pit,peel,skin,stem")
+        alAnalogies.Add("piano,keys,trumpet,valves,levers,buttons,frets")
+        alAnalogies.Add("frame,picture,water,island,peninsula,lake,reservoir")
+        alAnalogies.Add("water,plants,host,parasite,party,restaurant,game show")
+        alAnalogies.Add("puppy,dog,kitten,cat,tiger,lion,bear")
+        alAnalogies.Add("seamstress,cloth,shoemaker,leather,wood,steel,paper")
+        alAnalogies.Add("thespian,theater,musician,symphony,instrument,cd,movie")
+        alAnalogies.Add("license,driver,DNA,person,table,blackboard,candle")
+        alAnalogies.Add("mortar,brick,glue,wood,stone,water,oil")
+        alAnalogies.Add("filament,light bulb,wick,candle,wax,broom,jar")
+        alAnalogies.Add("stem,flower,trunk,tree,leaf,branch,root")
+        alAnalogies.Add("sound,tweeter,light,LED,reflection,shadow,mirror")
+        alAnalogies.Add("pencil,paper,paint brush,canvas,painting,paint,palette")
+        alAnalogies.Add("hieroglyphics,Egyptian,cuneiform,Sumerian,Incan,Chinese,American")
+        alAnalogies.Add("Nile,Egypt,Ganges,India,China,Russia,Korea")
+        alAnalogies.Add("Pope,Vatican,Dalai Lama,Tibet,Mongolia,Indonesia,Kazakhstan")
+        alAnalogies.Add("Spirit,rover,Cassini,orbiter,climber,digger,swimmer")
+        alAnalogies.Add("Ag,silver,Au,gold,copper,iron,lead")
+        alAnalogies.Add("C#,Microsoft,Java,Sun,Borland,Apple,Linux")
+        alAnalogies.Add("Samurai,Japan,Knight,England,United States,France,Jamaica")
+        alAnalogies.Add("Dollar,US,Pound,Britain,Italy,Norway,Spain")
+        alAnalogies.Add("parking brake,car,anchor,ship,plane,train,bus")
+        alAnalogies.Add("feather,peacock,scale,bass,shark,dolphin,whale")
+        alAnalogies.Add("Hercules,Rome,Heracles,Greece,mythology,cartoon,fable")
+        alAnalogies.Add("Alexander,Macedonia,Hannibal,Carthage,Rome,Jerusalem,Babylon")
+        alAnalogies.Add("ninjitsu,Japan,kung-fu,China,Korea,Thailand,Malaysia")
+        alAnalogies.Add("Led Zeppelin,Jimmy Page,Doors,Jim Morrison,Robert Plant,Jimi Hendrix,Janis Joplin")
+        alAnalogies.Add("tooth brush,teeth,comb,hair,nails,ears,eyes")
+        alAnalogies.Add("arachnid,spider,marsupial,kangaroo,lizard,fish,beetle")
+        alAnalogies.Add("PowerPoint,Excel,presentation,spreadsheet,document,database,web page")
+        alAnalogies.Add("rocket,space,submarine,sea,land,air,cave")
+        alAnalogies.Add("Titanic,ship,Hindenburg,zeppelin,plane,train,car")
+        alAnalogies.Add("Simon Bolivar,Bolivia,George Washington,United States,Mexico,Canada,England")
+
+        Return alAnalogies
+    End Function
+
+    Public Function InsertLikert(Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType = GetDefaultChartType()
+        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
+        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        QuestionSettings(oMCQ)
+        oMCQ.ResponseLimit = 1
+
+        oMCQ.Text = "What is your opinion?"
+        oMCQ.AddAnswer("Strongly Agree")
+        oMCQ.AddAnswer("Agree")
+        oMCQ.AddAnswer("Somewhat Agree")
+        oMCQ.AddAnswer("Neutral")
+        oMCQ.AddAnswer("Somewhat Disagree")
+        oMCQ.AddAnswer("Disagree")
+        oMCQ.AddAnswer("Strongly Disagree")
+
+        Return CreatePollingSlide(oMCQ, iTPChartType, bFromImport)
+    End Function
+
+    Public Function InsertWordScramble(Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType = GetDefaultChartType()
+        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
+        Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+        QuestionSettings(oMCQ)
+        oMCQ.ResponseLimit = 1
+
+        ' The input box caps entry at 30 characters. The length test below also rejects anything
+        ' under 2 characters; no slide is made in that case and Nothing is returned.
+        Dim sWord As String = CYVIRO.TTInputBox.ShowForm("DraleZa", "Please enter a word or phrase between 2 and 30 characters.", "", False, Nothing, Nothing, "OK", "Cancel", 30)
+        Dim sChar As String
+        Dim sQuestionText As String = ""
+        Dim sCorrectAnswer As String = ""
+        Dim I As Integer
+        Dim iConsonants As Integer, iVowels As Integer 'Counters for Word Scramble
+
+        If sWord.Length > 1 AndAlso sWord.Length < 31 Then
+            Randomize()
+            ' Even positions (0, 2, 4 ...) stay visible, and so do non-letters at odd positions.
+            ' Odd-position letters become "_" and form the answer. "HELLO" gives "H_L_O" with
+            ' answer "EL": one vowel and one consonant.
+            For I = 0 To sWord.Length - 1
+                sChar = sWord.Substring(I, 1)
+                If I Mod 2 = 0 Then
+                    sQuestionText &= sChar.ToUpper
                 Else
-                    sAnswers = sAnswers & vbNewLine & oAnswer.Text
+                    If Char.IsLetter(sWord.Chars(I)) = False Then
+                        sQuestionText &= sChar.ToUpper
+                    Else
+                        sQuestionText &= "_"
+                        sCorrectAnswer &= sChar.ToUpper
+                        ' Only A, E, I, O and U count as vowels; every other hidden letter counts
+                        ' as a consonant. The distractors are built with the same counts.
+                        If "AEIOU".IndexOf(sChar.ToUpper) <> -1 Then iVowels += 1 Else iConsonants += 1
+                    End If
                 End If
             Next
 
-            oAnswerShape.TextFrame.TextRange.Text = sAnswers
-            oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletArabicPeriod
+            Dim iCorrect As Integer = CInt(Int(4 * Rnd()) + 1)
+            Dim sWSAnswers(3) As String
+            Dim sAnswer As String
+            Dim sAnswers As String
 
-        End If
+            sAnswers = ""
+            ' Slot 0 keeps the answer unshuffled for the uniqueness check. The choice shown to the
+            ' audience is the shuffled, space-separated form.
+            sWSAnswers(0) = sCorrectAnswer
+            sCorrectAnswer = ChangeOrder(sCorrectAnswer)
 
-    End Sub
+            Dim bUnique As Boolean
+            Dim J As Integer
+            I = 1
+            ' Loops until three distractors are accepted. A candidate that fails either check is
+            ' discarded and a new one is generated.
+            Do While I < 4
+                sAnswer = ""
+                ' Vowels come first and consonants after. ChangeOrder shuffles them before
+                ' display, so the fixed order is not visible.
+                For J = 1 To iVowels : sAnswer &= "AEIOU".Substring(Int("AEIOU".Length * Rnd()), 1) : Next
+                For J = 1 To iConsonants : sAnswer &= "BCDFGHJKLMNPQRSTVWXYZ".Substring(Int("BCDFGHJKLMNPQRSTVWXYZ".Length * Rnd()), 1) : Next
 
-    ''' <summary>
-    ''' Serialises the question list, sends StartPolling with the slide index, adjusts countdown and
-    ''' counter shapes, announces any grid, then marks the slide as polling and refreshes the
-    ''' controls.
-    ''' </summary>
-    Protected Overrides Sub StartPolling()
+                For J = 0 To I - 1
+                    bUnique = False
+                    ' Substring(K) is the suffix starting at K. If the whole candidate is missing
+                    ' from an earlier entry, the K = 0 test already succeeds; if it is present,
+                    ' every suffix is too. The effect is to reject a candidate found inside any
+                    ' earlier entry.
+                    For K = 0 To sAnswer.Length - 1
+                        If sWSAnswers(J).IndexOf(sAnswer.Substring(K)) = -1 Then
+                            bUnique = True
+                            Exit For
+                        End If
+                    Next
 
-        Dim oMemStream As System.IO.MemoryStream = _Question.Parent.SaveQuestionList(),
-            bContents() As Byte
+                    If bUnique = False Then Exit For
+                Next
 
-        ' Only the bytes before the stream's current position are copied, so the position must sit
-        ' at the end of the written data; a position of 1200 gives bytes 0 to 1199, and 0 gives an
-        ' empty array.
-        ReDim bContents(oMemStream.Position - 1)
-        ' Rewind so the read starts at the first byte.
-        oMemStream.Position = 0
+                If bUnique = True Then
+                    sWSAnswers(I) = sAnswer
+                    sAnswer = ChangeOrder(sAnswer)
+                    ' Compared in shuffled form against the shown correct choice and against the
+                    ' choices already listed, so no two displayed strings are equal.
+                    If sAnswer <> sCorrectAnswer And sAnswers.IndexOf(sAnswer) = -1 Then
+                        ' The correct choice is placed before the distractor that would take
+                        ' position iCorrect, as in InsertAnalogy.
+                        If I = iCorrect Then sAnswers &= ControlChars.CrLf & sCorrectAnswer
+                        sAnswers &= ControlChars.CrLf & sAnswer
+                        I += 1
+                    End If
+                End If
+            Loop
 
-        oMemStream.Read(bContents, 0, bContents.Length)
+            ' Position 4 comes after all three distractors, so the correct choice is appended
+            ' last.
+            If iCorrect = 4 Then sAnswers &= ControlChars.CrLf & sCorrectAnswer
 
-        Dim sXML As String = System.Text.Encoding.UTF8.GetString(bContents)
+            oMCQ.Text = sQuestionText
 
-        Dim oMessage As Lorvonia.TTNamedPipe.TTMessage
-
-        oMessage = g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.PollQuestion)
-
-        oMessage.Value("Question") = sXML
-        oMessage.Value("SlideIndex") = _Slide.SlideIndex
-
-        Dim oShape As Microsoft.Office.Interop.PowerPoint.Shape,
-                oRSHape As Microsoft.Office.Interop.PowerPoint.Shape
-
-        oShape = GetShape(_Slide, "TPCountdown")
-        If Not oShape Is Nothing Then
-            oShape.Visible = Microsoft.Office.Core.MsoTriState.msoFalse
-        End If
-
-
-        oRSHape = GetShape(_Slide, "TPResponseCounter")
-
-        ' ResponseCounter is added to the message only when the shape exists.
-        If Not oRSHape Is Nothing Then
-            oRSHape.Visible = Microsoft.Office.Core.MsoTriState.msoTrue
-            oMessage.Value("ResponseCounter") = "True"
-        End If
-
-
-        ' StartPolling is sent before any grid message.
-        g_oPipeClient.SendMessage(oMessage)
-
-        oMessage = Nothing
-        oShape = GetShape(_Slide, "TPGrid")
-        If Not oShape Is Nothing Then
-            ' The grid's Type tag must hold a TPGridType name; an empty or unknown value makes
-            ' Enum.Parse throw, and a type not listed below sends nothing.
-            Dim eType As TPGrids.TPGridType = System.Enum.Parse(GetType(TPGrids.TPGridType), oShape.Tags.Item("Type"))
-            Select Case eType
-                Case TPGrids.TPGridType.ResponseTable
-                    oMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.ShowResponseTable)
-                    g_oPipeClient.SendMessage(oMessage)
-                Case TPGrids.TPGridType.NonResponseGrid
-                    oMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.ShowNonResponseGrid)
-                    g_oPipeClient.SendMessage(oMessage)
-                Case TPGrids.TPGridType.ResponseGrid
-                    oMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.ShowResponseGrid)
-                    g_oPipeClient.SendMessage(oMessage)
-            End Select
-        End If
-
-        oMemStream.Close()
-        IsPolling = True
-
-        ' IsPolling is set first so the refreshed ribbon or command bar controls read the new
-        ' state.
-        If Val(PowerPointVersion) > 11 Then
-            If g_oTPRibbon IsNot Nothing Then
-                g_oTPRibbon.InvalidateControl("Reset")
-                g_oTPRibbon.InvalidateControl("PollingSource")
-            End If
-        Else
-            TPCommandBar.SetPollingControls()
-        End If
-
-    End Sub
-
-End Class
-#End Region
-
-#Region "TPShortAnswerSlide"
-''' <summary>
-''' Short-answer slide: keyword scoring with a results table and a keywords table.
-''' </summary>
-Public Class TPShortAnswerSlide
-    Inherits TPPollingSlide
-
-    Public Sub New()
-
-    End Sub
-
-    Public Overrides Sub ValidateSlide()
-
-        MyBase.ValidateSlide()
-
-    End Sub
-
-    ''' <summary>
-    ''' Reads scoring, keywords and anonymity from the slide's tags, deletes every shape except
-    ''' TPQuestion, and rebuilds the chart and both tables.
-    ''' </summary>
-    Public Overrides Sub Convert2008Slide(ByRef oSlide As Microsoft.Office.Interop.PowerPoint.Slide)
-        Dim i As Integer
-        Dim oSession As New TTSessionLibrary.TTSession(TTSessionLibrary.TTSessionType.DraleZa)
-        _Slide = oSlide
-        oSlide.Tags.Add("Type", CStr(102))
-
-        _Question = oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.ShortAnswer)
-
-        Dim oSAQuestion As Lorvonia.TTSessionLibrary.ShortAnswerQuestion = _Question
-
-        oSAQuestion.ShowResults = True
-
-        If oSlide.Tags.Item("CorrectPointValue") <> "" Then
-            ' Val reads only the leading number, so "5 pts" gives 5 and "abc" gives 0.
-            oSAQuestion.ScoringInfo.Correct = Val(oSlide.Tags.Item("CorrectPointValue"))
-        End If
-
-        If oSlide.Tags.Item("IncorrectPointValue") <> "" Then
-            oSAQuestion.ScoringInfo.Incorrect = Val(oSlide.Tags.Item("IncorrectPointValue"))
-        End If
-
-        If oSlide.Tags.Item("Values") <> "" Then
-            ' Matched without regard to case; any other value leaves the keyword value type
-            ' unchanged.
-            Select Case oSlide.Tags.Item("Values").ToUpper
-                Case "CORRECT"
-                    oSAQuestion.ScoringInfo.KeywordValueType = Lorvonia.TTSessionLibrary.eValueType.Correct
-                Case "INCORRECT"
-                    oSAQuestion.ScoringInfo.KeywordValueType = Lorvonia.TTSessionLibrary.eValueType.Incorrect
-                Case "NO VALUE"
-                    oSAQuestion.ScoringInfo.KeywordValueType = Lorvonia.TTSessionLibrary.eValueType.NoValue
-            End Select
-        End If
-
-        If oSlide.Tags.Item("Keywords") <> "" Then
-            Dim saKeywords() As String
-
-            ' Keywords are separated by semicolons; "a;b;" yields "a", "b" and an empty keyword.
-            saKeywords = Split(oSlide.Tags.Item("Keywords"), ";")
-
-            For i = 0 To saKeywords.Count - 1
-                oSAQuestion.AddKeyword(saKeywords(i))
+            ' The leading CrLf makes element 0 empty, so choices run from index 1 and line up with
+            ' iCorrect.
+            Dim aAnswers() As String = Split(sAnswers, ControlChars.CrLf)
+            For I = 1 To aAnswers.Length - 1
+                If I = iCorrect Then
+                    oMCQ.AddAnswer(aAnswers(I), Lorvonia.TTSessionLibrary.eValueType.Correct)
+                Else
+                    oMCQ.AddAnswer(aAnswers(I), Lorvonia.TTSessionLibrary.eValueType.Incorrect)
+                End If
             Next
+
+            Return CreatePollingSlide(oMCQ, iTPChartType, bFromImport)
         End If
 
-        If oSlide.Tags.Item("Anonymous") = "True" Then
-            oSAQuestion.Anonymous = True
-        End If
-
-        oSAQuestion.ShowResults = True
-
-        If oSlide.Tags.Item("Values") = "Correct" Then
-            oSAQuestion.ScoringInfo.KeywordValueType = Lorvonia.TTSessionLibrary.eValueType.Correct
-        End If
-
-        oSlide.Tags.Add("AutoOpenPoll", "True")
-        oSlide.Tags.Add("LiveCharting", "False")
-
-        ' Deleting from the last index down keeps the indexes of shapes still to visit from
-        ' shifting.
-        For i = oSlide.Shapes.Count To 1 Step -1
-            If oSlide.Shapes(i).Name <> "TPQuestion" Then
-                oSlide.Shapes(i).Delete()
-            End If
-        Next
-
-        AddChart(ITPSlide.TPSlideType.ShortAnswerSlide, ITPChart.TPChartType.Vertical)
-        AddResultsTable(oSlide)
-        AddKeywordsTable(oSlide, -1, -1)
-
-        MyBase.Convert2008Slide(oSlide)
-
-        SaveSlide()
-
-    End Sub
+        Return Nothing
+    End Function
 
     ''' <summary>
-    ''' The second shape is deleted and replaced by the results and keywords tables.
+    ''' Returns the characters of Value in random order, separated by single spaces: "EL" gives "E
+    ''' L" or "L E".
     ''' </summary>
-    Public Overrides Sub PopulateSlide(ByRef oSlide As Microsoft.Office.Interop.PowerPoint.Slide)
+    Private Function ChangeOrder(ByVal Value As String) As String
+        Dim j As Integer
+        Dim sResult As String = ""
 
-        MyBase.PopulateSlide(oSlide)
+        Randomize()
+        Try
+            Do While Value.Length > 0
+                ' Picks a random remaining character, appends it and removes it, so each character
+                ' is used exactly once.
+                j = CInt(Int(Value.Length * Rnd()))
+                sResult &= " " & Value.Substring(j, 1)
+                Value = Value.Remove(j, 1)
+            Loop
 
-        Dim oTPSAQuestion As Lorvonia.TTSessionLibrary.ShortAnswerQuestion = _Question
+        Catch x As Exception
+            Console.WriteLine(x.ToString)
+        End Try
 
-        'Add The SA Results Table
-        oSlide.Shapes(2).Delete()
-        AddResultsTable(oSlide)
-        AddKeywordsTable(oSlide, -1, -1)
+        ' Drops the leading space added before the first character. Value must be non-empty,
+        ' because this line runs outside the Try.
+        Return sResult.Substring(1)
 
-    End Sub
+    End Function
 
-    Public Overrides Sub ShowResults(ByVal oResults As TTSessionLibrary.TTResults)
+    Public Function InsertPartLeaderBoard(Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType
+        Dim iTPSlideType As ITPSlide.TPSlideType = ITPSlide.TPSlideType.ParticipantLeaderboardSlide
+        iTPChartType = ITPChart.TPChartType.None
 
-        If oResults Is Nothing Then Exit Sub
+        Return CreateLeaderboardSlide(iTPSlideType, bFromImport)
+    End Function
 
-        ' Only the top 6 results reach the base display; Nothing is ignored.
-        oResults = oResults.ShowTopResults(6, True)
+    Public Function InsertRacingBoard(Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType
+        Dim iTPSlideType As ITPSlide.TPSlideType = ITPSlide.TPSlideType.RacingSlide
+        iTPChartType = ITPChart.TPChartType.None
 
-        MyBase.ShowResults(oResults)
-    End Sub
+        Return CreateLeaderboardSlide(iTPSlideType, bFromImport)
+    End Function
 
+    Public Function InsertTeamWinnerSlide() As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType
+        Dim iTPSlideType As ITPSlide.TPSlideType = ITPSlide.TPSlideType.TeamWinnerSlide
+        iTPChartType = ITPChart.TPChartType.None
 
-    Public Overrides ReadOnly Property Name() As String
-        Get
-            Return "Short Answer"
-        End Get
-    End Property
+        Return CreateLeaderboardSlide(iTPSlideType)
+    End Function
 
-    Public Overrides ReadOnly Property SlideType() As ITPSlide.TPSlideType
-        Get
-            Return ITPSlide.TPSlideType.ShortAnswerSlide
-        End Get
-    End Property
+    Public Function InsertTeamLeaderBoard(Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType
+        Dim iTPSlideType As ITPSlide.TPSlideType = ITPSlide.TPSlideType.TeamLeaderboardSlide
+        iTPChartType = ITPChart.TPChartType.None
 
-End Class
-#End Region
+        Return CreateLeaderboardSlide(iTPSlideType, bFromImport)
+    End Function
 
-#Region "TPTrueFalseSlide"
-''' <summary>
-''' True/false slide whose answer numbering follows the question's bullet style.
-''' </summary>
-Public Class TPTrueFalseSlide
-    Inherits TPPollingSlide
+    Public Function InsertTeamMVPBoard(Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType
+        Dim iTPSlideType As ITPSlide.TPSlideType = ITPSlide.TPSlideType.TeamMVPSlide
+        iTPChartType = ITPChart.TPChartType.None
 
-    Public Sub New()
+        Return CreateLeaderboardSlide(iTPSlideType, bFromImport)
+    End Function
 
-    End Sub
+    Public Function InsertFastestResponders(Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType
+        Dim iTPSlideType As ITPSlide.TPSlideType = ITPSlide.TPSlideType.FastestResponderSlide
+        iTPChartType = ITPChart.TPChartType.None
 
-    Public Overrides ReadOnly Property Name() As String
-        Get
-            Return "True / False"
-        End Get
-    End Property
+        Return CreateLeaderboardSlide(iTPSlideType, bFromImport)
+    End Function
 
-    Public Overrides ReadOnly Property SlideType() As ITPSlide.TPSlideType
-        Get
-            Return ITPSlide.TPSlideType.TrueFalse
-        End Get
-    End Property
+    Public Function InsertRankingChartSlide(ByVal oData As Lorvonia.TTSessionLibrary.TTRankingData, Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPSlideType As ITPSlide.TPSlideType = ITPSlide.TPSlideType.RankingChartSlide
+        Dim iTPChartType As ITPChart.TPChartType = ITPChart.TPChartType.None
 
+        Dim s As Slide = TPSlides.AddSlide(iTPSlideType, iTPChartType)
+        s.Tags.Add("Type", iTPSlideType)
 
-    Public Overrides ReadOnly Property SupportsStats() As Boolean
-        Get
-            Return True
-        End Get
-    End Property
+        Dim oTPSlide As New TPRankingChartSlide
+        oTPSlide.SetData(oData)
+        oTPSlide.PopulateSlide(s)
+        oTPSlide.SaveSlide()
 
-    Public Overrides ReadOnly Property SupportsCorrectAnswerIndicator() As Boolean
-        Get
-            Return True
-        End Get
+        ' Selected even during a show; unlike the polling and leaderboard inserts, the show is not
+        ' moved to the new slide.
+        s.Select()
 
-    End Property
+        Return oTPSlide
+    End Function
 
-    Public Overrides Sub ValidateSlide()
-        MyBase.ValidateSlide()
-    End Sub
+    Public Function InsertDemographicComparisonSlide(ByVal oDemo As TPDemographicSlide.DemoData, ByVal oSource As TPPollingSlide, Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPSlideType As ITPSlide.TPSlideType = ITPSlide.TPSlideType.DemographicComparisonSlide
+        Dim iTPChartType As ITPChart.TPChartType = ITPChart.TPChartType.None
 
-    Public Overrides Sub PopulateSlide(ByRef oSlide As Microsoft.Office.Interop.PowerPoint.Slide)
+        Dim s As Slide = TPSlides.AddSlide(iTPSlideType, iTPChartType)
+        s.Tags.Add("Type", iTPSlideType)
 
-        MyBase.PopulateSlide(oSlide)
+        Dim oTPSlide As New TPDemographicSlide
+        oTPSlide.SetData(oDemo, oSource)
+        oTPSlide.PopulateSlide(s)
+        oTPSlide.SaveSlide()
 
-        'Add the Answer Shape
-        Dim oAnswerShape As Microsoft.Office.Interop.PowerPoint.Shape
-        Dim oTPQuestion As TTSessionLibrary.MultiChoiceQuestion,
-                sAnswers As String,
-                oTPAnswer As Lorvonia.TTSessionLibrary.TTAnswer
+        s.Select()
 
-        oTPQuestion = _Question
+        Return oTPSlide
+    End Function
 
-        oAnswerShape = oSlide.Shapes.Item(2)
-        oAnswerShape.Name = "TPAnswers"
+    Public Function InsertComparativeLinkSlide(ByVal oPrimary As TPPollingSlide, ByVal oSecondary As TPPollingSlide, Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPSlideType As ITPSlide.TPSlideType = ITPSlide.TPSlideType.ComparativeLinkSlide
+        Dim iTPChartType As ITPChart.TPChartType = ITPChart.TPChartType.None
 
-        For Each oTPAnswer In oTPQuestion.Answers
-            If sAnswers Is Nothing Then
-                sAnswers = oTPAnswer.Text
-            Else
-                sAnswers = sAnswers + vbNewLine + oTPAnswer.Text
+        Dim s As Slide = TPSlides.AddSlide(iTPSlideType, iTPChartType)
+        s.Tags.Add("Type", iTPSlideType)
+
+        Dim oTPSlide As New TPComparativeLinkSlide
+        oTPSlide.SetData(oPrimary, oSecondary)
+        oTPSlide.PopulateSlide(s)
+        oTPSlide.SaveSlide()
+
+        s.Select()
+
+        Return oTPSlide
+    End Function
+
+    ''' <summary>
+    ''' oPres is ByRef: when the caller passes Nothing, the caller's variable receives the active
+    ''' presentation used for the insert.
+    ''' </summary>
+    Public Function AddSlide(ByVal iTPSlideType As ITPSlide.TPSlideType, ByVal iTPChartType As ITPChart.TPChartType, Optional ByRef oPres As Presentation = Nothing) As Slide
+        If oPres Is Nothing Then
+            ' Makes sure a presentation exists; the active one is then used either way.
+            If PPApp.Presentations.Count = 0 Then
+                oPres = PPApp.Presentations.Add(MsoTriState.msoTrue)
             End If
-        Next
 
-        oAnswerShape.TextFrame.TextRange.Text = sAnswers
-        oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Type = Microsoft.Office.Interop.PowerPoint.PpBulletType.ppBulletNumbered
+            oPres = PPApp.ActivePresentation
+        End If
 
-        ' NumberedLC maps to lowercase letters; every other style, including ZeroBased, falls back
-        ' to Arabic numbers.
-        Select Case oTPQuestion.BulletStyle
-            Case TTSessionLibrary.eBulletStyle.LowerAlpha
-                oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletAlphaLCPeriod
-            Case TTSessionLibrary.eBulletStyle.UpperAlpha
-                oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletAlphaUCPeriod
-            Case TTSessionLibrary.eBulletStyle.LowerRoman
-                oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletRomanLCPeriod
-            Case TTSessionLibrary.eBulletStyle.UpperRoman
-                oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletRomanUCPeriod
-            Case Else
-                oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style = Microsoft.Office.Interop.PowerPoint.PpNumberedBulletStyle.ppBulletArabicPeriod
+        If PowerPointVersion > 9 AndAlso PPApp.SlideShowWindows.Count = 0 Then
+            PPApp.ActiveWindow.Panes(2).Activate()
+        End If
+
+        Dim iSlideIndex As Integer
+        ' Insert position is after the current slide in edit view, or at the end when there is no
+        ' current slide. During a show it is after the slide being shown.
+        If oPres.Slides.Count = 0 Then
+            iSlideIndex = 1
+        Else
+
+            If PPApp.SlideShowWindows.Count = 0 Then
+                If Not PPApp.ActiveWindow.View.Slide Is Nothing Then
+                    iSlideIndex = PPApp.ActiveWindow.View.Slide.SlideIndex + 1
+                Else
+                    iSlideIndex = PPApp.ActivePresentation.Slides.Count + 1
+                End If
+
+            Else
+                ' Team winner slides go at the shown slide's own index, which puts them in front
+                ' of it. After the show has ended, they go in front of the last slide.
+                If iTPSlideType = ITPSlide.TPSlideType.TeamWinnerSlide Then
+                    If PPApp.SlideShowWindows.Item(1).View.State = PpSlideShowState.ppSlideShowDone Then
+                        iSlideIndex = PPApp.SlideShowWindows(1).Presentation.Slides.Count
+                    Else
+                        iSlideIndex = PPApp.SlideShowWindows(1).View.Slide.SlideIndex
+                    End If
+
+                Else
+                    If PPApp.SlideShowWindows(1).View.State = PpSlideShowState.ppSlideShowDone Then
+                        ' After the show has ended, versions above 11 first move the show to the
+                        ' last slide, so the new slide lands at the end either way.
+                        If PowerPointVersion > 11 Then
+                            PPApp.SlideShowWindows(1).View.GotoSlide(PPApp.SlideShowWindows(1).Presentation.Slides.Count)
+                            iSlideIndex = PPApp.SlideShowWindows(1).View.Slide.SlideIndex + 1
+                        Else
+                            iSlideIndex = PPApp.SlideShowWindows(1).Presentation.Slides.Count + 1
+                        End If
+
+                    Else
+                        iSlideIndex = PPApp.SlideShowWindows(1).View.Slide.SlideIndex + 1
+                    End If
+
+                End If
+
+            End If
+
+        End If
+
+        ' Every inserted slide starts with the text layout, whatever its type.
+        Return oPres.Slides.Add(iSlideIndex, PpSlideLayout.ppLayoutText)
+    End Function
+
+
+    ''' <summary>
+    ''' Returns the wrapper for a PowerPoint slide, or Nothing when the slide has no Type tag, its
+    ''' type has no case below, or loading throws. Unless bAlwaysNew is set, the current edit
+    ''' slide's own instance is returned when it wraps the same slide, rather than a new copy.
+    ''' </summary>
+    Public Function LoadSlide(ByRef oSlide As Slide, Optional ByVal bAlwaysNew As Boolean = False) As ITPSlide
+        Try
+            If bAlwaysNew = False Then
+                If Not g_oCurrentEditTPSlide Is Nothing Then
+                    If g_oCurrentEditTPSlide.PowerPointSlide Is oSlide Then
+                        Return g_oCurrentEditTPSlide
+                    End If
+
+                End If
+
+            End If
+
+            If oSlide.Tags("Type") = "" Then Return Nothing
+
+            ' Type tags hold the enum's numeric value, because Tags.Add converts the enum to its
+            ' number; "101" from ConvertPowerPointSlide is stored the same way. Enum.Parse accepts
+            ' the numeric form as well as a member name.
+            Dim iTPSlideType As ITPSlide.TPSlideType = CType(System.Enum.Parse(GetType(ITPSlide.TPSlideType), oSlide.Tags("Type")), ITPSlide.TPSlideType)
+            Dim oTPSlide As ITPSlide
+
+            Select Case iTPSlideType
+                Case ITPSlide.TPSlideType.MultiChoiceSlide : oTPSlide = New TPMultichoiceSlide
+                Case ITPSlide.TPSlideType.ShortAnswerSlide : oTPSlide = New TPShortAnswerSlide
+                Case ITPSlide.TPSlideType.NumericSlide : oTPSlide = New TPNumericSlide
+                Case ITPSlide.TPSlideType.EssaySlide : oTPSlide = New TPEssaySlide
+                Case ITPSlide.TPSlideType.M2MSlide : oTPSlide = New TPM2MSlide
+                Case ITPSlide.TPSlideType.TrueFalse : oTPSlide = New TPTrueFalseSlide
+                Case ITPSlide.TPSlideType.WagerSlide : oTPSlide = New TPWagerSlide
+                Case ITPSlide.TPSlideType.RankingDataSlide : oTPSlide = New TPRankingDataSlide
+                Case ITPSlide.TPSlideType.RFChannelSlide : oTPSlide = New TPRFChannelSlide
+                Case ITPSlide.TPSlideType.ResponseWareSlide : oTPSlide = New TPResponseWareSlide
+                Case ITPSlide.TPSlideType.DemographicComparisonSlide : oTPSlide = New TPDemographicSlide
+                Case ITPSlide.TPSlideType.ComparativeLinkSlide : oTPSlide = New TPComparativeLinkSlide
+                Case ITPSlide.TPSlideType.RankingChartSlide : oTPSlide = New TPRankingChartSlide
+                Case ITPSlide.TPSlideType.FastestResponderSlide : oTPSlide = New TPFastestResponderSlide
+                Case ITPSlide.TPSlideType.TeamMVPSlide : oTPSlide = New TPTeamMVPSlide
+                Case ITPSlide.TPSlideType.TeamLeaderboardSlide : oTPSlide = New TPTeamLeaderboardSlide
+                Case ITPSlide.TPSlideType.ParticipantLeaderboardSlide : oTPSlide = New TPParticipantLeaderboardSlide
+                Case ITPSlide.TPSlideType.RacingSlide : oTPSlide = New TPTeamRacingBoard
+
+
+                ' TeamWinnerSlide and any other type without a case here load as Nothing.
+                Case Else : Return Nothing
+            End Select
+
+            oTPSlide.LoadSlide(oSlide)
+            Return oTPSlide
+
+        Catch ex As Exception
+            Return Nothing
+        End Try
+
+    End Function
+
+    Public Function CreateLeaderboardSlide(ByVal iTPSlideType As ITPSlide.TPSlideType, Optional ByVal bFromImport As Boolean = False) As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType = ITPChart.TPChartType.None
+        Dim oPTPSlide As ITPSlide
+
+        Dim s As Slide = TPSlides.AddSlide(iTPSlideType, iTPChartType)
+        s.Tags.Add("Type", iTPSlideType)
+
+        Select Case iTPSlideType
+            Case ITPSlide.TPSlideType.FastestResponderSlide
+                oPTPSlide = New TPFastestResponderSlide()
+
+            Case ITPSlide.TPSlideType.TeamMVPSlide
+                oPTPSlide = New TPTeamMVPSlide()
+
+            Case ITPSlide.TPSlideType.TeamLeaderboardSlide
+                oPTPSlide = New TPTeamLeaderboardSlide()
+
+            Case ITPSlide.TPSlideType.ParticipantLeaderboardSlide
+                oPTPSlide = New TPParticipantLeaderboardSlide()
+
+            Case ITPSlide.TPSlideType.RacingSlide
+                oPTPSlide = New TPTeamRacingBoard()
+
+            Case ITPSlide.TPSlideType.TeamWinnerSlide
+                oPTPSlide = New TPTeamWinnerSlide()
+
+            Case Else : Return Nothing
+        End Select
+
+        oPTPSlide.PopulateSlide(s)
+
+        If PPApp.SlideShowWindows.Count = 0 Then
+            s.Select()
+        Else
+            PPApp.SlideShowWindows.Item(1).View.GotoSlide(s.SlideIndex)
+        End If
+
+        Return oPTPSlide
+    End Function
+
+
+    Public Function CreateNonInteractiveSlide(ByVal iTPSlideType As ITPSlide.TPSlideType) As ITPSlide
+        Dim iTPChartType As ITPChart.TPChartType = ITPChart.TPChartType.None
+        Dim oTPSlide As ITPSlide
+
+        Dim s As Slide = TPSlides.AddSlide(iTPSlideType, iTPChartType)
+        s.Tags.Add("Type", iTPSlideType)
+
+        Select Case iTPSlideType
+            Case ITPSlide.TPSlideType.RFChannelSlide
+                oTPSlide = New TPRFChannelSlide
+                oTPSlide.PopulateSlide(s)
+
+            Case ITPSlide.TPSlideType.ResponseWareSlide
+                oTPSlide = New TPResponseWareSlide
+                oTPSlide.PopulateSlide(s)
+
+            Case Else : Return Nothing
+        End Select
+
+        s.Select()
+        Return oTPSlide
+
+    End Function
+
+    Public Function CreateSpecialPollingSlide(ByVal oQuestion As Lorvonia.TTSessionLibrary.TTQuestion, ByVal iTPChartType As ITPChart.TPChartType, ByVal iTPSlideType As ITPSlide.TPSlideType, Optional ByVal bFromImport As Boolean = False) As TPPollingSlide
+        Dim oTPSlide As TPPollingSlide
+
+        ' The wrapper type is chosen before AddSlide, so an unsupported type returns Nothing
+        ' without changing the deck.
+        Select Case iTPSlideType
+            Case ITPSlide.TPSlideType.RankingDataSlide : oTPSlide = New TPRankingDataSlide()
+            Case ITPSlide.TPSlideType.WagerSlide : oTPSlide = New TPWagerSlide()
+            Case ITPSlide.TPSlideType.TrueFalse : oTPSlide = New TPTrueFalseSlide()
+            Case ITPSlide.TPSlideType.RankingDataSlide : oTPSlide = New TPRankingDataSlide()
+            Case Else : Return Nothing
+        End Select
+
+        Dim s As Slide = TPSlides.AddSlide(iTPSlideType, iTPChartType)
+        s.Tags.Add("Type", iTPSlideType)
+
+        oTPSlide.SetQuestion(oQuestion)
+        oTPSlide.PopulateSlide(s)
+        oTPSlide.AddChart(iTPSlideType, iTPChartType)
+
+        ' LiveCharting is tagged only for true/false slides, only when results display during
+        ' polling, and only on PowerPoint versions other than 12.
+        If PowerPointVersion <> 12 AndAlso iTPSlideType = ITPSlide.TPSlideType.TrueFalse AndAlso g_oSettings.ResultsDisplay = TTTPSettings.ResultsDisplayType.During Then
+            s.Tags.Add("LiveCharting", "True")
+        End If
+
+        ' Imported slides skip the countdown timer, response grid and prompt objects.
+        If Not bFromImport Then InsertSlideObjects(s)
+
+        ' During a show, the show moves to the new slide; in edit view the slide is selected
+        ' instead.
+        If PPApp.SlideShowWindows.Count > 0 Then
+            PPApp.SlideShowWindows.Item(1).View.GotoSlide(s.SlideIndex)
+        Else
+            s.Select()
+        End If
+
+        Return oTPSlide
+    End Function
+
+    ''' <summary>
+    ''' Pie3D maps to the plain pie chart; unknown settings values fall back to Vertical.
+    ''' </summary>
+    Public Function GetDefaultChartType() As ITPChart.TPChartType
+        Select Case g_oSettings.TPChartType
+            Case TTTPSettings.TTChartType.Doughnut : Return ITPChart.TPChartType.Doughnut
+            Case TTTPSettings.TTChartType.Horizontal : Return ITPChart.TPChartType.Horizontal
+            Case TTTPSettings.TTChartType.Offset : Return ITPChart.TPChartType.Offset
+            Case TTTPSettings.TTChartType.PieDistributed : Return ITPChart.TPChartType.DistributedPie
+            Case TTTPSettings.TTChartType.ResponseOnly : Return ITPChart.TPChartType.ResponsesOnly
+            Case TTTPSettings.TTChartType.Vertical : Return ITPChart.TPChartType.Vertical
+            Case TTTPSettings.TTChartType.Pie3D : Return ITPChart.TPChartType.Pie
+            Case Else : Return ITPChart.TPChartType.Vertical
+        End Select
+
+    End Function
+
+    Public Function CreatePollingSlide(ByVal oQuestion As Lorvonia.TTSessionLibrary.TTQuestion, ByVal iTPChartType As ITPChart.TPChartType, Optional ByVal bFromImport As Boolean = False) As TPPollingSlide
+        Dim oTPPollingSlide As TPPollingSlide
+        Dim iTPSlideType As ITPSlide.TPSlideType
+
+        ' Wager and priority questions get the multiple choice slide type here. InsertWager goes
+        ' through CreateSpecialPollingSlide instead.
+        Select Case oQuestion.TPQuestionType
+            Case Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse, Lorvonia.TTSessionLibrary.eQuestionType.MultiResponse, Lorvonia.TTSessionLibrary.eQuestionType.PriorityRanking, Lorvonia.TTSessionLibrary.eQuestionType.Matching
+                oTPPollingSlide = New TPMultichoiceSlide : iTPSlideType = ITPSlide.TPSlideType.MultiChoiceSlide
+
+            Case Lorvonia.TTSessionLibrary.eQuestionType.ShortAnswer
+                oTPPollingSlide = New TPShortAnswerSlide : iTPSlideType = ITPSlide.TPSlideType.ShortAnswerSlide
+
+            Case Lorvonia.TTSessionLibrary.eQuestionType.Numeric
+                oTPPollingSlide = New TPNumericSlide : iTPSlideType = ITPSlide.TPSlideType.NumericSlide
+
+            Case Lorvonia.TTSessionLibrary.eQuestionType.Essay
+                oTPPollingSlide = New TPEssaySlide : iTPSlideType = ITPSlide.TPSlideType.EssaySlide
+
+            Case Lorvonia.TTSessionLibrary.eQuestionType.M2M
+                oTPPollingSlide = New TPM2MSlide : iTPSlideType = ITPSlide.TPSlideType.M2MSlide
+
+            ' ModifiedMultiChoice questions produce no slide.
+            Case Lorvonia.TTSessionLibrary.eQuestionType.Unknown
+                Return Nothing
+
+            Case Else : Return Nothing
+        End Select
+
+        ' Reached only for a supported type, so nothing is added to the deck when Nothing is
+        ' returned above.
+        Dim s As Slide = TPSlides.AddSlide(iTPSlideType, iTPChartType)
+        s.Tags.Add("Type", iTPSlideType)
+
+        oTPPollingSlide.SetQuestion(oQuestion)
+        oTPPollingSlide.PopulateSlide(s)
+        oTPPollingSlide.AddChart(iTPSlideType, iTPChartType)
+
+        ' Same rule as in CreateSpecialPollingSlide, but for the multiple choice slide type, which
+        ' here includes wager and priority questions.
+        If PowerPointVersion <> 12 AndAlso iTPSlideType = ITPSlide.TPSlideType.MultiChoiceSlide AndAlso g_oSettings.ResultsDisplay = TTTPSettings.ResultsDisplayType.During Then
+            s.Tags.Add("LiveCharting", "True")
+        End If
+
+        If Not bFromImport Then InsertSlideObjects(s)
+
+        If PPApp.SlideShowWindows.Count > 0 Then
+            PPApp.SlideShowWindows.Item(1).View.GotoSlide(s.SlideIndex)
+        Else
+            s.Select()
+        End If
+
+        Return oTPPollingSlide
+    End Function
+
+    ''' <summary>
+    ''' Adds the countdown timer, response grid and prompt chosen in the settings. Each is
+    ''' independent, and a setting value not listed adds nothing of that kind.
+    ''' </summary>
+    Private Sub InsertSlideObjects(ByRef oSlide As Slide)
+        Select Case g_oSettings.CountdownTimer
+            Case TPCountdownTimer.TPCountdownType.Square : TPSlideObjects.InsertCountdownTimer(TPCountdownTimer.TPCountdownType.Square, oSlide)
+            Case TPCountdownTimer.TPCountdownType.Clock : TPSlideObjects.InsertCountdownTimer(TPCountdownTimer.TPCountdownType.Clock, oSlide)
+            Case TPCountdownTimer.TPCountdownType.Gemstone : TPSlideObjects.InsertCountdownTimer(TPCountdownTimer.TPCountdownType.Gemstone, oSlide)
+            Case TPCountdownTimer.TPCountdownType.Letter : TPSlideObjects.InsertCountdownTimer(TPCountdownTimer.TPCountdownType.Letter, oSlide)
+        End Select
+
+        If g_oSettings.TPResponseGrid = True Then
+            Select Case g_oSettings.TPResponseGridType
+                ' The grid settings do not map name for name: ResponseOnly gives a response table
+                ' and OnlyResponses gives a response grid.
+                Case Lorvonia.TTSessionLibrary.TTQuestion.eResponseGrid.ResponseTable : TPSlideObjects.InsertGrid(TPGrids.TPGridType.ResponseTable, oSlide)
+                Case Lorvonia.TTSessionLibrary.TTQuestion.eResponseGrid.ResponseGrid : TPSlideObjects.InsertGrid(TPGrids.TPGridType.ResponseGrid, oSlide)
+                Case Lorvonia.TTSessionLibrary.TTQuestion.eResponseGrid.NonResponseGrid : TPSlideObjects.InsertGrid(TPGrids.TPGridType.NonResponseGrid, oSlide)
+            End Select
+        End If
+
+        Select Case g_oSettings.PromptType
+            Case TTTPSettings.PromptTypes.Bevel : TPSlideObjects.InsertPrompt(TPPrompts.TPPromptType.Bevel, oSlide)
+            Case TTTPSettings.PromptTypes.Explosion : TPSlideObjects.InsertPrompt(TPPrompts.TPPromptType.Explosion, oSlide)
+            Case TTTPSettings.PromptTypes.Marquis : TPSlideObjects.InsertPrompt(TPPrompts.TPPromptType.Marquis, oSlide)
+            Case TTTPSettings.PromptTypes.Speech : TPSlideObjects.InsertPrompt(TPPrompts.TPPromptType.Speech, oSlide)
         End Select
 
     End Sub
 
-    Protected Overrides Sub UpdateAnswers()
+    ''' <summary>
+    ''' Acts only on the slide being edited, and only when it is a multiple choice polling slide not
+    ''' already tagged IsPictureSlide = "True". Otherwise it does nothing.
+    ''' </summary>
+    Public Sub ConvertToPictureSlide()
+        If Not g_oCurrentEditTPSlide Is Nothing AndAlso g_oCurrentEditTPSlide.IsPollingSlide = True Then
+            Dim oTPPollSlide As TPPollingSlide = CType(g_oCurrentEditTPSlide, TPPollingSlide)
+            If oTPPollSlide.SlideType = ITPSlide.TPSlideType.MultiChoiceSlide Then
+                Dim oTPMCSlide As TPMultichoiceSlide = CType(oTPPollSlide, TPMultichoiceSlide)
+                If oTPMCSlide.PowerPointSlide.Tags("IsPictureSlide") <> "True" Then
+                    oTPMCSlide.ConvertToPictureSlide(oTPMCSlide.PowerPointSlide)
 
-        Dim oAnswerShape As Microsoft.Office.Interop.PowerPoint.Shape = GetShape(_Slide, "TPAnswers")
-
-        If Not oAnswerShape Is Nothing Then
-
-            Dim oAnswerText As Microsoft.Office.Interop.PowerPoint.TextRange
-
-            'clear shape for numbered bullets and correct answer highlighting.
-            oAnswerText = oAnswerShape.TextFrame.TextRange.Paragraphs
-            ClearEmptyParagraphs(oAnswerText)
-
-
-            Dim oQuestion As TTSessionLibrary.MultiChoiceQuestion
-
-            oQuestion = _Question
-
-            Dim sAnswers As String
-
-            sAnswers = Nothing
-
-            For Each oAnswer As TTSessionLibrary.TTAnswer In oQuestion.Answers
-                If sAnswers Is Nothing Then
-                    sAnswers = oAnswer.Text
-                Else
-                    sAnswers = sAnswers & vbNewLine & oAnswer.Text
-                End If
-            Next
-
-            oAnswerShape.TextFrame.TextRange.Text = sAnswers
-
-            Dim sBullet As String
-
-            ' The style is read back by its enum name from the shape, so numbering changed in
-            ' PowerPoint is carried into the question's BulletStyle.
-            sBullet = System.Enum.GetName(oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style.GetType, oAnswerShape.TextFrame.TextRange.ParagraphFormat.Bullet.Style)
-
-            If sBullet.Contains("RomanUC") Then
-                oQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.UpperRoman
-                oAnswerShape.Tags.Add("Zerobased", "False")
-            ElseIf sBullet.Contains("RomanLC") Then
-                oQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.LowerRoman
-                oAnswerShape.Tags.Add("Zerobased", "False")
-            ElseIf sBullet.Contains("AlphaUC") Then
-                oQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.UpperAlpha
-                oAnswerShape.Tags.Add("Zerobased", "False")
-            ElseIf sBullet.Contains("AlphaLC") Then
-                oQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.LowerAlpha
-                oAnswerShape.Tags.Add("Zerobased", "False")
-            Else
-                ' A missing tag defaults to "False" so CBool never receives an empty string, which
-                ' it cannot convert.
-                If oAnswerShape.Tags.Item("Zerobased") = "" Then
-                    oAnswerShape.Tags.Add("Zerobased", "False")
                 End If
 
-
-                If CBool(oAnswerShape.Tags.Item("Zerobased")) Then
-                    For i As Integer = 1 To oAnswerShape.TextFrame.TextRange.Paragraphs.Count
-                        ' Paragraph i gets character code 47 + i, so paragraph 1 shows "0" and
-                        ' paragraph 2 shows "1"; BulletStyle is left unchanged here.
-                        oAnswerShape.TextFrame.TextRange.Paragraphs(i).ParagraphFormat.Bullet.Character = 47 + i
-                    Next
-                Else
-                    ' Any style that is not a letter or Roman style is stored as Numbered.
-                    oQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.Normal
-                    oAnswerShape.Tags.Add("Zerobased", "False")
-                End If
             End If
 
         End If
 
     End Sub
 
+    ''' <summary>
+    ''' Turns an ordinary slide into a multiple choice polling slide in place. Returns False when
+    ''' the answer text has more than 10 paragraphs or a missing placeholder cannot be added.
+    ''' </summary>
+    Public Function ConvertPowerPointSlide(ByRef oSlide As Slide, ByVal iChartType As ITPChart.TPChartType) As Boolean
+        Dim bResult = True
 
-End Class
-#End Region
+        Dim oShape, oPTitleShape, oPQuestionShape As Shape
+        oPTitleShape = Nothing
+        oPQuestionShape = Nothing
+        oShape = Nothing
+
+        ' Text layout below version 12, object layout from 12 on.
+        If PowerPointVersion < 12 Then
+            oSlide.Layout = PpSlideLayout.ppLayoutText
+        Else
+            oSlide.Layout = PpSlideLayout.ppLayoutObject
+        End If
+
+        ' oPQuestionShape takes the first title-type placeholder and supplies the question.
+        ' oPTitleShape takes the first body, subtitle or object placeholder and supplies the
+        ' answers.
+        For Each oShape In oSlide.Shapes.Placeholders
+            Select Case oShape.PlaceholderFormat.Type
+                Case PpPlaceholderType.ppPlaceholderTitle, PpPlaceholderType.ppPlaceholderCenterTitle, PpPlaceholderType.ppPlaceholderVerticalTitle
+                    If oPQuestionShape Is Nothing Then oPQuestionShape = oShape
+
+                Case PpPlaceholderType.ppPlaceholderBody, PpPlaceholderType.ppPlaceholderSubtitle, PpPlaceholderType.ppPlaceholderVerticalBody, PpPlaceholderType.ppPlaceholderObject
+                    If oPTitleShape Is Nothing Then
+                        oPTitleShape = oShape
+
+                        If oPTitleShape.HasTextFrame Then
+                            ' Paragraphs are counted before empty ones are cleared, so blank lines
+                            ' count toward the limit of 10.
+                            If oPTitleShape.TextFrame.TextRange.Paragraphs().Count > 10 Then
+                                CYVIRO.DradaVan.ShowForm("DraleZa only supports up to 10 answer choices.", MsgBoxStyle.OkOnly, "DraleZa", Nothing, "OK")
+                                Return False
+                            Else
+                                ' The wrapper is created only to call ClearEmptyParagraphs on the
+                                ' answer text.
+                                Dim oTPSlide = New TPMultichoiceSlide()
+                                oTPSlide.ClearEmptyParagraphs(oPTitleShape.TextFrame.TextRange)
+                                oTPSlide = Nothing
+                            End If
+
+                        End If
+
+                    End If
+            End Select
+
+        Next
+
+        Try
+            ' Placeholders missing from the layout are added here. If either add fails, the slide
+            ' gets no tags and False is returned.
+            If oPQuestionShape Is Nothing Then oPQuestionShape = oSlide.Shapes.AddPlaceholder(PpPlaceholderType.ppPlaceholderTitle, -1, -1, -1, -1)
+            If oPTitleShape Is Nothing Then oPTitleShape = oSlide.Shapes.AddPlaceholder(PpPlaceholderType.ppPlaceholderBody, -1, -1, -1, -1)
+
+        Catch ex As Exception
+            bResult = False
+        End Try
+
+        If bResult Then
+            oPQuestionShape.Name = "TPQuestion"
+            If oPQuestionShape.TextFrame.TextRange.Text = "" Then oPQuestionShape.TextFrame.TextRange.Text = "Enter Question Text"
+            oPTitleShape.Name = "TPAnswers"
+            If oPTitleShape.TextFrame.TextRange.Text = "" Then oPTitleShape.TextFrame.TextRange.Text = "Enter Answer Text"
+
+            oPTitleShape.TextFrame.TextRange.ParagraphFormat.Bullet.Type = Microsoft.Office.Interop.PowerPoint.PpBulletType.ppBulletNumbered
+            oPTitleShape.TextFrame.TextRange.ParagraphFormat.Bullet.StartValue = 1
+
+            Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
+            Dim oMCQ As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = CType(oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.SingleResponse), Lorvonia.TTSessionLibrary.MultiChoiceQuestion)
+            ' ShowResults is forced on, and QuestionSettings is not applied here.
+            oMCQ.ShowResults = True
+            ' Line breaks, vertical tabs and tabs become spaces. CrLf is replaced first so that a
+            ' CR LF pair gives one space rather than two.
+            oMCQ.Text = oPQuestionShape.TextFrame.TextRange.Text.Replace(ControlChars.CrLf, " ").Replace(ControlChars.Cr, " ").Replace(ControlChars.Lf, " ").Replace(ControlChars.VerticalTab, " ").Replace(ControlChars.Tab, " ")
+            For I = 1 To oPTitleShape.TextFrame.TextRange.Paragraphs.Count
+                oMCQ.AddAnswer(oPTitleShape.TextFrame.TextRange.Paragraphs(I).Text.Replace(ControlChars.CrLf, " ").Replace(ControlChars.Cr, " ").Replace(ControlChars.Lf, " ").Replace(ControlChars.VerticalTab, " ").Replace(ControlChars.Tab, " "))
+            Next
+
+            Dim os As System.IO.MemoryStream = oMCQ.Parent.SaveQuestionList()
+            ' The array is sized from the stream's current position, so SaveQuestionList must
+            ' leave the position at the end of the written data. A position of 512 gives indexes 0
+            ' to 511, which is 512 bytes.
+            Dim bytes(CInt(os.Position - 1)) As Byte
+            ' Rewinds before reading; without this, Read starts at the end and fills nothing.
+            os.Position = 0
+            os.Read(bytes, 0, bytes.Length)
+            Dim str As String = System.Text.Encoding.UTF8.GetString(bytes)
+
+            oSlide.Tags.Add("TPQuestionXML", str)
+            os.Close()
+
+            ' Type is written last, so LoadSlide treats the slide as a polling slide only once the
+            ' question XML tag is in place.
+            oSlide.Tags.Add("Type", "101")
+
+        End If
+
+        Return bResult
+
+    End Function
+
+    ''' <summary>
+    ''' Converts slides from the older format in place. Only slides with a SlideGUID tag are
+    ''' considered; their SlideType tag picks the converter, and codes not listed are left
+    ''' unchanged.
+    ''' </summary>
+    Public Sub ConvertPresentation(ByRef oPres As Presentation)
+        Dim x As Integer
+        Dim oProgress As CYVIRO.frmProgress = CYVIRO.frmProgress.GetForm
+        Dim iMax As Integer = oProgress.StartProgress("Converting Presentation...", False, False)
+
+        Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(-1000)
+
+        For x = 1 To oPres.Slides.Count
+            If Not oPres.Slides(x).Tags("SlideGUID") = "" Then
+                ' Upper-cased so the codes match regardless of case.
+                Dim sSlideType As String = oPres.Slides(x).Tags("SlideType").ToUpper
+                Select Case sSlideType
+                    Case "Q"
+                        ' A "Q" slide with a RankID tag becomes a ranking data slide; other "Q"
+                        ' slides become multiple choice.
+                        If Not oPres.Slides(x).Tags("RankID") = "" Then
+                            Dim oConvertSlide As New TPRankingDataSlide
+                            oConvertSlide.Convert2008Slide(oPres.Slides(x))
+
+                        Else
+                            Dim oConvertSlide As New TPMultichoiceSlide
+                            oConvertSlide.Convert2008Slide(oPres.Slides(x))
+
+                        End If
+
+                    Case "F"
+                        ' Only the exact tag value "True" selects numeric; anything else converts
+                        ' as short answer.
+                        If oPres.Slides(x).Tags("NumericResponse") = "True" Then
+                            Dim oConvertSlide As New TPNumericSlide
+                            oConvertSlide.Convert2008Slide(oPres.Slides(x))
+
+                        Else
+                            Dim oConvertSlide As New TPShortAnswerSlide
+                            oConvertSlide.Convert2008Slide(oPres.Slides(x))
+
+                        End If
+
+                    Case "E"
+                        Dim oConvertSlide As New TPEssaySlide
+                        oConvertSlide.Convert2008Slide(oPres.Slides(x))
+
+                    Case "M"
+                        Dim oConvertSlide As New TPM2MSlide
+                        oConvertSlide.Convert2008Slide(oPres.Slides(x))
+
+                    Case "W"
+                        Dim oConvertSlide As New TPWagerSlide
+                        oConvertSlide.Convert2008Slide(oPres.Slides(x))
+
+                    Case "TR"
+                        Dim oConvertSlide As New TPTeamRacingBoard
+                        oConvertSlide.Convert2008Slide(oPres.Slides(x))
+
+                    Case "T"
+                        Dim oConvertSlide As New TPTeamLeaderboardSlide
+                        oConvertSlide.Convert2008Slide(oPres.Slides(x))
+
+                    Case "P"
+                        Dim oConvertSlide As New TPParticipantLeaderboardSlide
+                        oConvertSlide.Convert2008Slide(oPres.Slides(x))
+
+                    Case "S"
+                        Dim oConvertSlide As New TPFastestResponderSlide
+                        oConvertSlide.Convert2008Slide(oPres.Slides(x))
+
+                    Case "MVP"
+                        Dim oConvertSlide As New TPTeamMVPSlide
+                        oConvertSlide.Convert2008Slide(oPres.Slides(x))
+
+                    Case "DC"
+                        Dim oConvertSlide As New TPDemographicSlide
+                        oConvertSlide.Convert2008Slide(oPres.Slides(x))
+
+                    Case "CL"
+                        Dim oConvertSlide As New TPComparativeLinkSlide
+                        oConvertSlide.Convert2008Slide(oPres.Slides(x))
+
+                    Case "R"
+                        Dim oConvertSlide As New TPRankingChartSlide
+                        oConvertSlide.Convert2008Slide(oPres.Slides(x))
+
+                End Select
+
+            End If
+
+        Next
+
+        oProgress.StopProgress(iMax)
+
+        ' These shared lists are emptied only after every slide has been converted, so they stay
+        ' filled for the whole pass and the next conversion starts empty.
+        TPRankingChartSlide.ConversionData.Clear()
+        TPRankingChartSlide.ConversionItems.Clear()
+
+    End Sub
+
+End Module
