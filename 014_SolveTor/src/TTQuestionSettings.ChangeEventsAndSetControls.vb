@@ -241,11 +241,11 @@ Partial Public Class TTQuestionSettings
     End Sub
 
     Private Sub pnlAnswerValue_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlAnswerValue.Paint
-        Dim _as As Drawing2D.LinearGradientMode
-        Dim aam As Drawing2D.LinearGradientBrush
-        _as = LinearGradientMode.Vertical
-        aam = New LinearGradientBrush(pnlAnswerValueSettings.ClientRectangle, CorrectValueBackColor1, CorrectValueBackColor2, _as)
-        e.Graphics.FillRectangle(aam, pnlAnswerValueSettings.ClientRectangle)
+        Dim gradientMode As Drawing2D.LinearGradientMode
+        Dim gradientBrush As Drawing2D.LinearGradientBrush
+        gradientMode = LinearGradientMode.Vertical
+        gradientBrush = New LinearGradientBrush(pnlAnswerValueSettings.ClientRectangle, CorrectValueBackColor1, CorrectValueBackColor2, gradientMode)
+        e.Graphics.FillRectangle(gradientBrush, pnlAnswerValueSettings.ClientRectangle)
 
         ' Only the top edge (169 gray) and bottom edge (147 gray) are drawn; left and right have
         ' width 0 and style None.
@@ -259,17 +259,17 @@ Partial Public Class TTQuestionSettings
                                  ButtonBorderStyle.None, _
                                  Color.FromArgb(147, 147, 147), 1, _
                                  ButtonBorderStyle.Solid)
-        aam.Dispose()
+        gradientBrush.Dispose()
     End Sub
 
     ' Matching a look with a pnlQuestion...  
     Private Sub pnlMatch_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
         ' Shared by all match panels, always drawn in the green Correct colors.
         Dim panel As CYVIRO.TTDoubleBufferedPanel = DirectCast(sender, CYVIRO.TTDoubleBufferedPanel)
-        Dim _as As Drawing2D.LinearGradientMode = LinearGradientMode.Vertical
+        Dim gradientMode As Drawing2D.LinearGradientMode = LinearGradientMode.Vertical
         ' The brush needs a nonzero panel size; it is disposed after each paint.
-        Dim aam As Drawing2D.LinearGradientBrush = New LinearGradientBrush(panel.ClientRectangle, Color.FromArgb(255, 194, 222, 145), Color.FromArgb(255, 105, 156, 84), _as)
-        e.Graphics.FillRectangle(aam, panel.ClientRectangle)
+        Dim gradientBrush As Drawing2D.LinearGradientBrush = New LinearGradientBrush(panel.ClientRectangle, Color.FromArgb(255, 194, 222, 145), Color.FromArgb(255, 105, 156, 84), gradientMode)
+        e.Graphics.FillRectangle(gradientBrush, panel.ClientRectangle)
 
         ControlPaint.DrawBorder(e.Graphics, _
                                  panel.DisplayRectangle, _
@@ -281,7 +281,7 @@ Partial Public Class TTQuestionSettings
                                  ButtonBorderStyle.None, _
                                  Color.FromArgb(147, 147, 147), 1, _
                                  ButtonBorderStyle.Solid)
-        aam.Dispose()
+        gradientBrush.Dispose()
     End Sub
 
 #End Region

@@ -441,21 +441,21 @@ Partial Public Class TTQuestionSettings
 
     Public Shared Function RemoveInvalidNXTCharacters(ByRef sString As String) As Integer
         Dim iRemoved As Integer = 0
-        Dim test As New System.Text.StringBuilder
+        Dim keptChars As New System.Text.StringBuilder
 
         ' Keeps only characters found in kValidNXTCharacters, in their original order. The
         ' caller's string is replaced and the number dropped is returned; an empty string stays
         ' empty and returns 0.
         For Each c As Char In sString
             If kValidNXTCharacters.IndexOf(c) >= 0 Then
-                test.Append(c)
+                keptChars.Append(c)
             Else
                 iRemoved += 1
             End If
 
         Next
 
-        sString = test.ToString
+        sString = keptChars.ToString
         Return iRemoved
 
     End Function
