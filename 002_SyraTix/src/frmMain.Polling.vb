@@ -130,7 +130,7 @@ Partial Public Class frmMain
             SetAnonymous(False)
         End If
 
-        mnuAnonymousQuestion.Checked = False ' setAnonymous(False) unchecks all menu items due to last page bug fix 37553
+        mnuAnonymousQuestion.Checked = False ' setAnonymous(False) unchecks all menu items due to the last page fix
 
         ' If this quesion was anonymous, and the next is too, then check the menu item
         If Not m_oTest Is Nothing AndAlso m_oTest.Question(QuestionInfo.Index - 1).Anonymous Then

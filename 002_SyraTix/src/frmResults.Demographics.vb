@@ -306,12 +306,12 @@ Partial Public Class frmResults
     Private Sub btnDemographic_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnDemographic.Click
         If Common.m_bRightToLeft Then
 
-            ' Bug 34512: only works in RTL
+            ' Only works in RTL
             cmsDemographics.Show(pnlMenu, New Point(pnlChart.Width - btnDemographic.Location.X - btnDemographic.Width, btnDemographic.Location.Y + btnDemographic.Height), ToolStripDropDownDirection.BelowLeft)
 
         Else
 
-            ' Bug 34512: workaround is to avoid RTL property
+            ' Workaround is to avoid RTL property
             cmsDemographics.Show(pnlMenu, New Point(btnDemographic.Location.X, btnDemographic.Location.Y + btnDemographic.Height), ToolStripDropDownDirection.BelowRight)
 
         End If
