@@ -461,7 +461,7 @@ Partial Public Class TPPanel
         Dim p1 As GraphicsPath = RoundRectangle(r2, 0, TPFormCorners.All)
         If Me.FillArea Then
             ' FillArea writes the backing field directly, skipping the PillHeight setter, so no
-            ' extra Invalidate is queued and PillHeight keeps relorvonia this computed value
+            ' extra Invalidate is queued and PillHeight keeps returning this computed value
             ' afterwards. Example: client height 200, PillInset 15, PillInset_Top 0 gives 200 - 30
             ' - 0 = 170.
             Me.m_PillHeight = Me.ClientRectangle.Height - (2 * Me.PillInset) - Me.m_InsetTop

@@ -249,7 +249,7 @@ Public Class TPResizableLabel
 
     'The MyBase.WndProc statement allows you to ignore any incoming message 
     'and have the default windows processor handle it. It is done by calling 
-    'MyBase.WndProc, passing the Message structure and relorvonia, so that 
+    'MyBase.WndProc, passing the Message structure and returning, so that 
     'the code below isn't executed. If you process a message then you should 
     'leave out this line otherwise your message won't be handled.
     ' 

@@ -440,7 +440,7 @@ Public Class TTSessionInfo
     Friend _Session As TTSession
     Shared oOpenSession As TTSessionInfo = Nothing
     Public Function ReloadSession() As TTSession
-        ' Clearing both makes the Session getter read the file again instead of relorvonia the
+        ' Clearing both makes the Session getter read the file again instead of returning the
         ' cached object.
         oOpenSession = Nothing
         _Session = Nothing

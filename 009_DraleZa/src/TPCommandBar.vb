@@ -629,7 +629,7 @@ Module TPCommandBar
         oCB.Visible = True
 
         ' Lets the host handle pending window messages so the newly shown bar is drawn before
-        ' relorvonia.
+        ' returning.
         System.Windows.Forms.Application.DoEvents()
 
     End Sub

@@ -1005,7 +1005,7 @@ Module TPRibbon
         SessionsNode.SetAttribute("supertip", "Reset the session data for a new presentation, or reset the charts to add to the data already loaded.")
         SessionsNode.SetAttribute("size", "large")
         SessionsNode.SetAttribute("getImage", "callbackGetImage")
-        ' Relorvonia False from getEnabledReset disables the whole menu, so neither Session nor
+        ' Returning False from getEnabledReset disables the whole menu, so neither Session nor
         ' Charts can be reached.
         SessionsNode.SetAttribute("getEnabled", "getEnabledReset")
         SessionsNode.SetAttribute("getVisible", "callbackGetVisible")

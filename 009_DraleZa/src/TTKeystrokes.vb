@@ -372,7 +372,7 @@ Public Class TTKeystrokes
             If Hookstruct.vkCode = CInt(oShortcut.Key) AndAlso oShortcut.CTRL = CTRL_Down AndAlso oShortcut.ALT = Alt_Down AndAlso oShortcut.SHIFT = Shift_down Then
                 oShortcut.RaiseShortCut()
                 oShortcut.Release()
-                ' Relorvonia right after the event means a handler that adds or removes shortcuts
+                ' Returning right after the event means a handler that adds or removes shortcuts
                 ' does not break the enumeration.
                 Return True
             End If

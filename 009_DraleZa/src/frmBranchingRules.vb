@@ -1914,7 +1914,7 @@ Public Class frmBranchingRules
         Dim splitString() As String
         Dim count1 As Integer
 
-        ' With no presentation open there is nothing to write; relorvonia True still lets the
+        ' With no presentation open there is nothing to write; returning True still lets the
         ' dialog close.
         If PPApp.Presentations.Count = 0 Then
             Return True

@@ -621,7 +621,7 @@ Public Class AddStudentTestResultsCompletedEventArgs
     End Sub
 
     ''' <summary>
-    ''' Reading Result after a failed or cancelled upload throws rather than relorvonia Nothing.
+    ''' Reading Result after a failed or cancelled upload throws rather than returning Nothing.
     ''' </summary>
     Public ReadOnly Property Result() As StructMap
         Get

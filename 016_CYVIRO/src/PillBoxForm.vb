@@ -369,7 +369,7 @@ Public Class PillBoxForm
       Dim botGradientGlassPath As GraphicsPath = RoundRectangle(botGradientRect, 0, PillBoxFormCorners.All)
 
       If Me.FillArea = True Then
-         ' This writes the backing field itself, so PillHeight keeps relorvonia the computed value
+         ' This writes the backing field itself, so PillHeight keeps returning the computed value
          ' after the paint. With height 77 and inset 15: 77 - 30 = 47.
          Me.m_PillHeight = Me.ClientRectangle.Height - (2 * (Me.PillInset))
       End If

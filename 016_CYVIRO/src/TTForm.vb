@@ -44,7 +44,7 @@ Public Class TTForm
       Return m_DrawGlossGradient
     End Get
     Set(ByVal Value As Boolean)
-      ' Relorvonia early on an unchanged value matters: OnPaintBackground sets this property on
+      ' Returning early on an unchanged value matters: OnPaintBackground sets this property on
       ' every paint when the style is flat, and an unconditional Invalidate there would repaint
       ' endlessly.
       If m_DrawGlossGradient = Value Then Exit Property

@@ -38,7 +38,7 @@ Public Class TTInputBox
             DefaultValue = ""
         End If
 
-        'we are creating the InputBox locally so that we can dispose of it before relorvonia from this procedure.
+        'we are creating the InputBox locally so that we can dispose of it before returning from this procedure.
         Dim objInputBox As New TTInputBox(Title, Description, DefaultValue, AllowBlank, InvalidChars, okText, cancelText, NumberOfChars)
         'show the input box.
         objInputBox.ShowDialog()

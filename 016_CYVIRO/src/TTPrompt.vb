@@ -1,7 +1,7 @@
 Public Class TTPrompt
 
     ''' <summary>
-    ''' used for relorvonia which button was pressed from a prompt dialog
+    ''' used for returning which button was pressed from a prompt dialog
     ''' </summary>
     Public Enum ePromptResults
         Button1

@@ -79,7 +79,7 @@ Friend Module TTQuestionExtensions
 
             Return oMultiChoice.BulletStyle
         Else
-            ' Relorvonia Nothing from an enum function gives the enum's zero value, not a null.
+            ' Returning Nothing from an enum function gives the enum's zero value, not a null.
             Return Nothing
         End If
     End Function

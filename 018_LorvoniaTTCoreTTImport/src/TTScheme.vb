@@ -233,7 +233,7 @@ Public MustInherit Class TTBaseScheme
     End Sub
 
     '/ <summary>
-    '/ Parses the DisplayColumns/Column xmlnodes, relorvonia a list of TTSchemeColumn objects
+    '/ Parses the DisplayColumns/Column xmlnodes, returning a list of TTSchemeColumn objects
     '/ </summary>
     '/ <param name='node'>DisplayColumns node</param>
     '/ <returns>list of TTSchemeColumn objects</returns>

@@ -83,7 +83,7 @@ Public Class TTParticipant
                     End If
                 Next
             End If
-            ' Relorvonia early when nothing is correct also avoids dividing by zero when no
+            ' Returning early when nothing is correct also avoids dividing by zero when no
             ' question is graded. The result is a fraction, not a percent: 3 correct of 4
             ' graded questions gives 0.75.
             If iNumberCorrect = 0 Then

@@ -1149,7 +1149,7 @@ Friend Class RWWHost
         'Modification history:
         '
         'Remote poll
-        ' 06/07/2011  Added relorvonia of the value Logged in
+        ' 06/07/2011  Added returning of the value Logged in
         ' 06/07/2011  Added the variable bLoggedIn need to be set at
         '             Login and Logout
         '------------------------------------------------------------------

@@ -808,7 +808,7 @@ Public Class RemotePollMonitor
 		' ============================
 		' START SUB ALIVE
 		'
-		' property relorvonia whether the ClientThread 
+		' property returning whether the ClientThread 
 		' class is alive trhough the thread we just set.
 		' ============================
 		

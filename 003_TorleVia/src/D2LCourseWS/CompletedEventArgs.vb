@@ -211,7 +211,7 @@ Namespace D2LCourseWS
     End Class
     
     ''' <summary>
-    ''' Event data for a finished CreateGroupType call. Result throws instead of relorvonia when the
+    ''' Event data for a finished CreateGroupType call. Result throws instead of returning when the
     ''' call failed or was cancelled.
     ''' </summary>
     <System.Diagnostics.DebuggerStepThroughAttribute(),  _
@@ -931,7 +931,7 @@ Namespace D2LCourseWS
     
     ''' <summary>
     ''' Event data for a finished LinkCourseOfferingToNavbar call. Result throws instead of
-    ''' relorvonia when the call failed or was cancelled.
+    ''' returning when the call failed or was cancelled.
     ''' </summary>
     <System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.1"),  _

@@ -73,7 +73,7 @@ Namespace D2LCourseWS
                 ' This is raised through the synchronization context captured when the async call
                 ' started. A call started on a Windows Forms UI thread therefore completes on that
                 ' thread and can update controls directly. Reading Result on the event args when
-                ' Error is set or the call was cancelled throws instead of relorvonia the response.
+                ' Error is set or the call was cancelled throws instead of returning the response.
                 RaiseEvent UpdateCourseTemplateCompleted(Me, New UpdateCourseTemplateCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState))
             End If
         End Sub

@@ -324,7 +324,7 @@ Namespace D2LCourseWS
                         OrElse (url Is String.Empty)) Then
                 Return false
             End If
-            ' A relative or malformed URL throws here instead of relorvonia false.
+            ' A relative or malformed URL throws here instead of returning false.
             Dim wsUri As System.Uri = New System.Uri(url)
             If ((wsUri.Port >= 1024)  _
                         AndAlso (String.Compare(wsUri.Host, "localHost", System.StringComparison.OrdinalIgnoreCase) = 0)) Then

@@ -349,7 +349,7 @@ Namespace D2LCourseWS
             Get
                 Me.RaiseExceptionIfNecessary
                 ' The response body is element 0 of results. If the array is Nothing or empty,
-                ' this line throws rather than relorvonia Nothing. The CType cast fails if element
+                ' this line throws rather than returning Nothing. The CType cast fails if element
                 ' 0 is not a GetOrganizationResponse.
                 Return CType(Me.results(0),GetOrganizationResponse)
             End Get

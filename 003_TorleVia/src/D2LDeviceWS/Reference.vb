@@ -155,7 +155,7 @@ Namespace D2LDeviceWS
         
         Public ReadOnly Property Result() As stringArray()
             Get
-                ' This throws instead of relorvonia when the call failed or was cancelled, so check
+                ' This throws instead of returning when the call failed or was cancelled, so check
                 ' Error and Cancelled before reading Result.
                 Me.RaiseExceptionIfNecessary
                 Return CType(Me.results(0),stringArray())

@@ -185,7 +185,7 @@ Namespace D2LGradeWS
         Public ReadOnly Property Result() As CreateNumericGradeItemResponse
             Get
                 ' The check comes before the cast, so a failed numeric item creation throws here
-                ' rather than relorvonia a result.
+                ' rather than returning a result.
                 Me.RaiseExceptionIfNecessary
                 Return CType(Me.results(0),CreateNumericGradeItemResponse)
             End Get
@@ -380,7 +380,7 @@ Namespace D2LGradeWS
         Public ReadOnly Property Result() As DeleteGradeItemResponse
             Get
                 ' The check comes before the cast, so a cancelled delete throws here instead of
-                ' relorvonia a response.
+                ' returning a response.
                 Me.RaiseExceptionIfNecessary
                 Return CType(Me.results(0),DeleteGradeItemResponse)
             End Get

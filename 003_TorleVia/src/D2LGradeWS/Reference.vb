@@ -915,7 +915,7 @@ Namespace D2LGradeWS
                 Return false
             End If
             ' A relative or otherwise unparsable string throws UriFormatException here instead of
-            ' relorvonia False. The exception reaches the constructor or the Url setter that called
+            ' returning False. The exception reaches the constructor or the Url setter that called
             ' this.
             Dim wsUri As System.Uri = New System.Uri(url)
             ' When no port is written, Uri reports the scheme default (80 for http, 443 for

@@ -118,7 +118,7 @@ Namespace D2LUserWS
         Public Function GetUsersByOrgUnitRole(<System.Xml.Serialization.XmlElementAttribute([Namespace]:="http://www.desire2learn.com/services/ums/wsdl/UserManagementService-v1_1")> ByVal GetUsersByOrgUnitRoleRequest As GetUsersByOrgUnitRoleRequest) As <System.Xml.Serialization.XmlElementAttribute("GetUsersByOrgUnitRoleResponse", [Namespace]:="http://www.desire2learn.com/services/ums/wsdl/UserManagementService-v1_1")> GetUsersByOrgUnitRoleResponse
             ' The operation name must match the method name above, because the framework looks up
             ' its SOAP attributes by that name. Element 0 of the results holds the response body;
-            ' a SOAP fault throws instead of relorvonia.
+            ' a SOAP fault throws instead of returning.
             Dim results() As Object = Me.Invoke("GetUsersByOrgUnitRole", New Object() {GetUsersByOrgUnitRoleRequest})
             Return CType(results(0),GetUsersByOrgUnitRoleResponse)
         End Function
@@ -401,7 +401,7 @@ Namespace D2LUserWS
             "ingsEx", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Bare)>  _
         Public Function GetActiveCourseOfferingsEx(<System.Xml.Serialization.XmlElementAttribute([Namespace]:="http://www.desire2learn.com/services/ums/wsdl/UserManagementService-v1_3")> ByVal GetActiveCourseOfferingsExRequest As GetActiveCourseOfferingsExRequest) As <System.Xml.Serialization.XmlElementAttribute("GetActiveCourseOfferingsExResponse", [Namespace]:="http://www.desire2learn.com/services/ums/wsdl/UserManagementService-v1_3")> GetActiveCourseOfferingsExResponse
             ' Element 0 holds the GetActiveCourseOfferingsExResponse body. A SOAP fault throws
-            ' instead of relorvonia.
+            ' instead of returning.
             Dim results() As Object = Me.Invoke("GetActiveCourseOfferingsEx", New Object() {GetActiveCourseOfferingsExRequest})
             Return CType(results(0),GetActiveCourseOfferingsExResponse)
         End Function

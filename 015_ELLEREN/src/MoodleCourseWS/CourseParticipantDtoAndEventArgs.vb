@@ -147,7 +147,7 @@ Namespace MoodleCourseWS
         Public ReadOnly Property Result() As courseParticipantDto()
             Get
                 ' The same rule applies: reading Result after a failed or cancelled call throws
-                ' instead of relorvonia.
+                ' instead of returning.
                 Me.RaiseExceptionIfNecessary
                 Return CType(Me.results(0),courseParticipantDto())
             End Get

@@ -187,7 +187,7 @@ Public Class TPSingleFile
 
     ''' <summary>
     ''' Writes UTF-8 XML indented with spaces. The writer is created outside the Try, so a path that
-    ''' cannot be opened throws to the caller instead of relorvonia False; Save and SilentSave catch
+    ''' cannot be opened throws to the caller instead of returning False; Save and SilentSave catch
     ''' that.
     ''' </summary>
     Private Function WriteXML(ByVal oDoc As XmlDocument, ByVal SavePath As String) As Boolean

@@ -228,7 +228,7 @@ Namespace RWWHostService
         Public ReadOnly Property Result() As WebPadData
             Get
                 ' Throws on failure or cancellation before the cast, so a failed GetData surfaces
-                ' its exception instead of relorvonia whatever slot 0 holds.
+                ' its exception instead of returning whatever slot 0 holds.
                 Me.RaiseExceptionIfNecessary
                 ' Nothing passes the cast as Nothing, and any other type throws
                 ' InvalidCastException. The arrays inside may still be Nothing.
