@@ -245,8 +245,12 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         }
         else
         {
-            int Cnt = (IRBufferCount >= 13) ? Convert.ToInt32(encoding.GetString(IRBuffer, 10, 3)) : 0;
-            if ((IRBufferCount >= 13) && (IRBufferCount >= ((Cnt - 1) / 10 * 11 + 24)))
+            if (IRBufferCount < 13)
+            {
+                return;
+            }
+            int Cnt = Convert.ToInt32(encoding.GetString(IRBuffer, 10, 3));
+            if (IRBufferCount >= ((Cnt - 1) / 10 * 11 + 24))
             {
                 HIDResponseEventArgs eventArgs;
                 string ss = encoding.GetString(IRBuffer, 7, 3);

@@ -232,7 +232,7 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
         if (IRBufferCount < 13)
             return;
         i = Convert.ToInt32(NetASCII.GetString(IRBuffer, 10, 3));
-        if (IRBufferCount >= 13 && IRBufferCount >= ((i - 1) / 10) * 11 + 24)
+        if (IRBufferCount >= ((i - 1) / 10) * 11 + 24)
         {
             NXTSW = NetASCII.GetString(IRBuffer, 7, 3);
             NXTCode = NetASCII.GetString(IRBuffer, 1, 6);
