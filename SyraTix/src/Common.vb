@@ -181,11 +181,9 @@ Module Common
                     ControlModule.m_oSession.RepositoryID = Nothing 'detach from the repository side.
                     ControlModule.m_oSession.MetaData = Nothing
 
-                    Lorvonia.Repository.Repository.SaveSessionFile(ControlModule.m_oSession, Nothing, SaveFile.FileName, True)
-
-                    ' True is returned once the dialog is confirmed. Save errors surface only as
-                    ' exceptions caught below.
-                    Return True
+                    ' The result of the save is returned once the dialog is confirmed. Exceptions
+                    ' are caught below.
+                    Return Lorvonia.Repository.Repository.SaveSessionFile(ControlModule.m_oSession, Nothing, SaveFile.FileName, True)
                 Else
                     Return False
                 End If
@@ -253,7 +251,7 @@ Module Common
         ' Nothing to undo when the language is left-to-right and the control is already
         ' left-to-right.
         If m_bRightToLeft = False And oContainer.RightToLeft = RightToLeft.No Then Exit Sub
-        If m_bRightToLeft And oContainer.RightToLeft = True Then Exit Sub
+        If m_bRightToLeft And oContainer.RightToLeft = RightToLeft.Yes Then Exit Sub
         RTLAlignContainer_Internal(oContainer)
     End Sub
     Private Sub RTLAlignContainer_Internal(ByVal oContainer As Control)
