@@ -176,11 +176,12 @@ Module ControlModule
     End Sub
 
     Public Function DisplayWarning(ByVal Prompt As String, Optional ByVal Buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal Title As String = APPNAME) As DialogResult
-        Return TPMessageBox(Prompt, Title, MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+        Return TPMessageBox(Prompt, Title, Buttons, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
     End Function
 
     Public Function DisplayError(ByVal Prompt As String, Optional ByVal Details As String = "", Optional ByVal Buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal Title As String = APPNAME) As DialogResult
-        Return TPMessageBox(Prompt, Title, Buttons, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+        If Details <> "" Then Prompt = Prompt & vbCrLf & vbCrLf & Details
+        Return TPMessageBox(Prompt, Title, Buttons, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
     End Function
 
     Private Sub m_oCountdownPlayPause_ShortCutPressed() Handles m_oCountdownPlayPause.ShortCutPressed
