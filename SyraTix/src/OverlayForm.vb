@@ -316,6 +316,8 @@ Public Class OverlayForm
         End If
 
         e.Graphics.DrawString(Me.Message, TestFont, Brushes.Black, CInt(Me.Width / 2 - 5), 10, oSF)
+        TestFont.Dispose()
+        oSF.Dispose()
 
         If bMoved Then
             SetPosition(eVert, eHorz)
