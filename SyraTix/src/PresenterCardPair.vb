@@ -17,10 +17,10 @@ Public Class PresenterCardPair
         ' Assign values to the form controls
         Dim sDeviceId As String = g_oSettings.PresentationCardPairedDeviceId
         sCurrentDeviceId = sDeviceId
-        If sDeviceId Is String.Empty Then
+        If String.IsNullOrEmpty(sDeviceId) Then
             sDeviceId = My.Resources.Main.PresCardForm_None
         End If
-        If ResponseDevices.Channels Is String.Empty Then
+        If String.IsNullOrEmpty(ResponseDevices.Channels) Then
             lblPresCardPairCurChanValue.Text = My.Resources.Main.PresCardForm_None
         Else
             lblPresCardPairCurChanValue.Text = ResponseDevices.Channels
@@ -30,7 +30,7 @@ Public Class PresenterCardPair
 
         ' Clear saves the None resource text rather than an empty string, so both values mean no
         ' device is paired and Pair stays disabled.
-        If (sCurrentDeviceId Is String.Empty) OrElse (sCurrentDeviceId = My.Resources.Main.PresCardForm_None) Then
+        If String.IsNullOrEmpty(sCurrentDeviceId) OrElse (sCurrentDeviceId = My.Resources.Main.PresCardForm_None) Then
             btnPresPair.Enabled = False
         End If
 
@@ -46,7 +46,7 @@ Public Class PresenterCardPair
     ''' Pair is clicked.
     ''' </summary>
     Public Sub PairNewPresenterCard(ByRef sNewDeviceId As String)
-        If sNewDeviceId IsNot String.Empty Then
+        If Not String.IsNullOrEmpty(sNewDeviceId) Then
             ' Update the form control and set save the device id for later saving if OK is pressed
             lblPresCardPairDeviceId.Text = sNewDeviceId
             sCurrentDeviceId = sNewDeviceId
