@@ -95,7 +95,11 @@ Public Module LoginInfo
 
 
     Public Sub Destroy()
-        ' Only drops the reference. The next update builds a new form.
+        ' Disposes the form, then drops the reference. The next update builds a new form. No Close
+        ' here: its FormClosing would turn off the stored DisplayConnectionInfo setting.
+        If oLoginInfo IsNot Nothing AndAlso Not oLoginInfo.IsDisposed Then
+            oLoginInfo.Dispose()
+        End If
         oLoginInfo = Nothing
     End Sub
 
