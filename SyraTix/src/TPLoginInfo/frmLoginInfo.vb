@@ -359,6 +359,7 @@ Public Class frmLoginInfo
                 System.Drawing.GraphicsUnit.Pixel)
         iSize = CInt(qfsize)
         ' Paint builds its fonts from oFont, so a Resize must have run before the first paint.
+        If oFont IsNot Nothing Then oFont.Dispose()
         oFont = newFont
         Me.ResumeLayout()
         If bDocked Then
@@ -428,10 +429,12 @@ Public Class frmLoginInfo
             Me.Height = m_ofrmMain.Width * aspect_ratio
             Me.Left = m_ofrmMain.Left
             Me.Top = m_ofrmMain.Top + m_ofrmMain.Height
+            If Not bDocked Then
+                oMin = MinimumSize
+                oMax = MaximumSize
+                oRevert = Me.Size
+            End If
             bDocked = True
-            oMin = MinimumSize
-            oMax = MaximumSize
-            oRevert = Me.Size
             MaximumSize = Me.Size
             MinimumSize = Me.Size
             Me.TopMost = True
@@ -560,15 +563,20 @@ Public Class frmLoginInfo
             If oFont.Size > 28 Then
                 Exit While
             Else
-                oFont = New Font(oFont.FontFamily, oFont.Size + 1, _
-                                oFont.Style, GraphicsUnit.Pixel)
+                Dim oldFont As Font = oFont
+                oFont = New Font(oldFont.FontFamily, oldFont.Size + 1, _
+                                oldFont.Style, GraphicsUnit.Pixel)
+                oldFont.Dispose()
                 fontSize = e.Graphics.MeasureString(text, oFont, New SizeF(1000, 1000))
             End If
         End While
-        ' Then shrinks the font until the text takes no more than 90% of the width.
-        While fontSize.Width / Me.Width > 0.9
-            oFont = New Font(oFont.FontFamily, oFont.Size - 1, _
-                    oFont.Style, GraphicsUnit.Pixel)
+        ' Then shrinks the font until the text takes no more than 90% of the width, but stops at
+        ' 1 px, so a text too wide even then is drawn at 1 px.
+        While fontSize.Width / Me.Width > 0.9 AndAlso oFont.Size > 1
+            Dim oldFont As Font = oFont
+            oFont = New Font(oldFont.FontFamily, oldFont.Size - 1, _
+                    oldFont.Style, GraphicsUnit.Pixel)
+            oldFont.Dispose()
             fontSize = e.Graphics.MeasureString(text, oFont, New SizeF(1000, 1000))
         End While
 
@@ -587,7 +595,10 @@ Public Class frmLoginInfo
             newRect.Y = newRect.Y - 1
             newRect.Height = newRect.Height + 1
         End If
-        e.Graphics.DrawRectangle(New Pen(Color.FromArgb(136, 136, 136)), newRect)
+        Using borderPen As New Pen(Color.FromArgb(136, 136, 136))
+            e.Graphics.DrawRectangle(borderPen, newRect)
+        End Using
+        stringFormat.Dispose()
 
     End Sub
 #End Region
