@@ -30,7 +30,7 @@ Public Module QuestionInfo
 
     Public ReadOnly Property CurrentQuestion() As String
         Get
-            If m_Questions Is Nothing Then Return ""
+            If m_Questions Is Nothing OrElse m_Index < 0 Then Return ""
             Return m_Questions(m_Index).Text
         End Get
     End Property
@@ -100,10 +100,8 @@ Public Module QuestionInfo
             m_Index = 0
             m_CurrentQuestion = m_oTest.Question(0).Text
             m_ofrmMain.populateQuestionListCombo()
-            ' Only ever checks the menu item, never clears it.
-            If m_oTest.Question(0).Anonymous = True Then
-                m_ofrmMain.mnuAnonymousQuestion.Checked = True
-            End If
+            ' Mirrors the first question's anonymous flag on the menu item.
+            m_ofrmMain.mnuAnonymousQuestion.Checked = (m_oTest.Question(0).Anonymous = True)
 
         End If
 
