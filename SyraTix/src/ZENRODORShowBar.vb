@@ -59,7 +59,11 @@ Public Module ZENRODORShowBar
         '' Create a new object.
         m_ofrmMain = New frmMain
         ' Modal, so Show returns only after the main window closes.
-        m_ofrmMain.ShowDialog()
+        Try
+            m_ofrmMain.ShowDialog()
+        Finally
+            m_ofrmMain.Dispose()
+        End Try
 
     End Sub
 End Module
