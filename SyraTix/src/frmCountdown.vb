@@ -7,6 +7,7 @@ Public Class frmCountdown
     Private bMenuVisible As Boolean
     Private bIsAnimating As Boolean
     Private oForeColor As Color
+    Private oTimeFont As Font
 
     Public Sub New(ByVal ParentForm As frmMain, Optional ByVal QuestionCountdownTime As Double = 0)
         ' The text colour comes from the parent's background. A black result later selects
@@ -26,9 +27,15 @@ Public Class frmCountdown
         lblTime.Text = FormatNumber(m_oTimer.TimeLeft, 0)
         lblTime.ForeColor = oForeColor
 
-        btnAdd.Image = CYVIRO.TTStyle.DarkenImage(My.Resources.CountdownAdd)
-        btnSubtract.Image = CYVIRO.TTStyle.DarkenImage(My.Resources.CountdownSubtract)
-        btnStartStop.Image = CYVIRO.TTStyle.DarkenImage(My.Resources.CountdownPause)
+        If oForeColor = Color.Black Then
+            btnAdd.Image = CYVIRO.TTStyle.DarkenImage(My.Resources.CountdownAdd)
+            btnSubtract.Image = CYVIRO.TTStyle.DarkenImage(My.Resources.CountdownSubtract)
+            btnStartStop.Image = CYVIRO.TTStyle.DarkenImage(My.Resources.CountdownPause)
+        Else
+            btnAdd.Image = My.Resources.CountdownAdd
+            btnSubtract.Image = My.Resources.CountdownSubtract
+            btnStartStop.Image = My.Resources.CountdownPause
+        End If
 
         ' This seeds the length so the first tick resizes only if the digit count actually
         ' changed.
@@ -159,7 +166,7 @@ Public Class frmCountdown
     Private Sub AdjustFontSize()
         Dim oNewFont As Font
 
-        ' Three-digit times get the smaller size. One and two digits share a size. With
+        ' Times of three or more digits get the smaller size. One and two digits share a size. With
         ' bMenuVisible set, each case uses its smaller font.
         Select Case lblTime.Text.Length
             Case 1
@@ -174,7 +181,7 @@ Public Class frmCountdown
                 Else
                     oNewFont = New Drawing.Font(lblTime.Font.FontFamily, 64, lblTime.Font.Style)
                 End If
-            Case 3
+            Case Else
                 If bMenuVisible Then
                     oNewFont = New Drawing.Font(lblTime.Font.FontFamily, 32, lblTime.Font.Style)
                 Else
@@ -183,6 +190,8 @@ Public Class frmCountdown
         End Select
 
         lblTime.Font = oNewFont
+        If oTimeFont IsNot Nothing Then oTimeFont.Dispose()
+        oTimeFont = oNewFont
 
     End Sub
 
@@ -192,18 +201,24 @@ Public Class frmCountdown
         Dim rect = New Rectangle(Me.ClientRectangle.X, Me.ClientRectangle.Y + rectTitle.Height, Me.ClientRectangle.Width, Me.ClientRectangle.Height - rectTitle.Height)
         Dim rectBorder = New Rectangle(rect.X, rect.Y, rect.Width - 1, rect.Height - 1)
 
-        e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(67, 67, 67)), rectTitle)
-        Dim stringFormat As New StringFormat
-        stringFormat.Alignment = StringAlignment.Center
-        stringFormat.LineAlignment = StringAlignment.Center
-        e.Graphics.DrawString(FormTitle(), New Font(Me.Font, FontStyle.Bold), New SolidBrush(Color.FromArgb(190, 190, 190)), rectTitle, stringFormat)
+        Using oTitleBrush As New SolidBrush(Color.FromArgb(67, 67, 67))
+            e.Graphics.FillRectangle(oTitleBrush, rectTitle)
+        End Using
+        Using stringFormat As New StringFormat, oTitleFont As New Font(Me.Font, FontStyle.Bold), oTextBrush As New SolidBrush(Color.FromArgb(190, 190, 190))
+            stringFormat.Alignment = StringAlignment.Center
+            stringFormat.LineAlignment = StringAlignment.Center
+            e.Graphics.DrawString(FormTitle(), oTitleFont, oTextBrush, rectTitle, stringFormat)
+        End Using
 
-        Dim oBrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(New Point(rect.X, rect.Y), New Point(rect.X, rect.Y + rect.Height), Color.FromArgb(215, 217, 215), Color.FromArgb(180, 180, 180))
+        Using oBrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(New Point(rect.X, rect.Y), New Point(rect.X, rect.Y + rect.Height), Color.FromArgb(215, 217, 215), Color.FromArgb(180, 180, 180))
 
-        'Fill form 
-        e.Graphics.FillRectangle(oBrush, rect)
+            'Fill form 
+            e.Graphics.FillRectangle(oBrush, rect)
+        End Using
 
-        e.Graphics.DrawRectangle(New Pen(Color.FromArgb(136, 136, 136)), rectBorder)
+        Using oPen As New Pen(Color.FromArgb(136, 136, 136))
+            e.Graphics.DrawRectangle(oPen, rectBorder)
+        End Using
 
     End Sub
 
