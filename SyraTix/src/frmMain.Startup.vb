@@ -121,10 +121,10 @@ Partial Public Class frmMain
             Else
                 targetLeft = Me.Left + startWidth - targetWidth
             End If
-            ' The bottom edge is compared with the screen height plus 5 px. Past that, the bar is
+            ' The bottom edge is compared with the screen's bottom bound plus 5 px. Past that, the bar is
             ' pulled 32 px inside.
-            If Me.Location.Y + Me.Height > currentScreen.Bounds.Height + 5 Then
-                targetTop = currentScreen.Bounds.Height - (startHeight - targetHeight) - 32
+            If Me.Location.Y + Me.Height > currentScreen.Bounds.Bottom + 5 Then
+                targetTop = currentScreen.Bounds.Bottom - (startHeight - targetHeight) - 32
             Else
                 targetTop = Me.Top + startHeight - targetHeight
             End If
@@ -168,7 +168,7 @@ Partial Public Class frmMain
                 initialHeight = Me.Height
                 initialTop = Me.Top
                 heightDelta = Me.Height - targetHeight
-                topDelta = Me.Height - targetTop
+                topDelta = Me.Top - targetTop
                 tCollapse.Start()
             End If
         Else
@@ -196,7 +196,7 @@ Partial Public Class frmMain
             targetLeft = Me.Left - (targetWidth - startWidth)
             lFrameRate = CLng((targetLeft - Me.Left) / tExpand.Interval)
             hFrameRate = CLng((targetHeight - Me.Height) / tExpand.Interval)
-            targetTop = Me.Left - (targetHeight - startHeight)
+            targetTop = Me.Top - (targetHeight - startHeight)
             tFrameRate = CLng((targetTop - Me.Top) / tExpand.Interval)
 
             If animate Then
