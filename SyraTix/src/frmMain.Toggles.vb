@@ -47,11 +47,13 @@ Partial Public Class frmMain
         If Not bDoNotToggle Then
             btnTimer.Selected = Not btnTimer.Selected
         End If
-        ' A closed countdown form is disposed, so a new one is built. It uses the current
-        ' question's time only when that question has its timer on and a positive time, and 0
-        ' otherwise.
+        ' A closed countdown form is disposed, so a new one is built when the timer is switched on;
+        ' switching it off then leaves none. It uses the current question's time only when that
+        ' question has its timer on and a positive time, and 0 otherwise.
         If m_ofrmCountdown Is Nothing OrElse m_ofrmCountdown.IsDisposed Then
-            If Not m_oSession Is Nothing AndAlso Not m_oSession.CurrentQuestion Is Nothing AndAlso m_oSession.CurrentQuestion.CountdownTimer AndAlso m_oSession.CurrentQuestion.CountdownTime > 0 Then
+            If Not btnTimer.Selected Then
+                m_ofrmCountdown = Nothing
+            ElseIf Not m_oSession Is Nothing AndAlso Not m_oSession.CurrentQuestion Is Nothing AndAlso m_oSession.CurrentQuestion.CountdownTimer AndAlso m_oSession.CurrentQuestion.CountdownTime > 0 Then
                 m_ofrmCountdown = New frmCountdown(Me, m_oSession.CurrentQuestion.CountdownTime)
 
             Else
@@ -572,8 +574,8 @@ Partial Public Class frmMain
     Private Sub cmbQuestionList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbQuestionList.SelectedIndexChanged
         setQuestionNumber(cmbQuestionList.SelectedIndex + 1, Not bPopulatingQuestionListCombo)
         ' Keeps the anonymous menu check in line with the chosen question, but only for user
-        ' selections.
-        If Not bPopulatingQuestionListCombo Then
+        ' selections of a question; the last entry gives none and leaves the check as it is.
+        If Not bPopulatingQuestionListCombo AndAlso cmbQuestionList.SelectedIndex <> cmbQuestionList.Items.Count - 1 Then
             If m_oTest.Question(TTQuestionInfo.QuestionInfo.Index - 1).Anonymous Then
                 m_ofrmMain.mnuAnonymousQuestion.Checked = True
             Else
@@ -589,17 +591,25 @@ Partial Public Class frmMain
         ' DrawRectangle covers width + 1 by height + 1 pixels, so the border rectangle is shrunk
         ' by one to stay inside the client area.
         Dim bodyRectangle As Rectangle = New Rectangle(clientRect.X, clientRect.Y, clientRect.Width - 1, clientRect.Height - 1)
-        e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(67, 67, 67)), barRect)
+        Using barBrush As New SolidBrush(Color.FromArgb(67, 67, 67))
+            e.Graphics.FillRectangle(barBrush, barRect)
+        End Using
         Dim sf As New StringFormat
         sf.Alignment = StringAlignment.Center
         sf.LineAlignment = StringAlignment.Center
-        e.Graphics.DrawString(FormTitle, New Font(Me.Font, FontStyle.Bold), New SolidBrush(Color.FromArgb(190, 190, 190)), barRect, sf)
+        Using titleFont As New Font(Me.Font, FontStyle.Bold), titleBrush As New SolidBrush(Color.FromArgb(190, 190, 190))
+            e.Graphics.DrawString(FormTitle, titleFont, titleBrush, barRect, sf)
+        End Using
+        sf.Dispose()
 
         Dim pt1 As New Point(clientRect.X, clientRect.Y)
         Dim pt2 As New Point(clientRect.X, clientRect.Y + clientRect.Height)
         Dim linearBrush As New Drawing2D.LinearGradientBrush(pt1, pt2, Color.FromArgb(215, 217, 215), Color.FromArgb(180, 180, 180))
         e.Graphics.FillRectangle(linearBrush, clientRect)
-        e.Graphics.DrawRectangle(New Pen(Color.FromArgb(136, 136, 136)), bodyRectangle)
+        linearBrush.Dispose()
+        Using borderPen As New Pen(Color.FromArgb(136, 136, 136))
+            e.Graphics.DrawRectangle(borderPen, bodyRectangle)
+        End Using
     End Sub
 
     Private Sub lblResponses_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblResponses.TextChanged
