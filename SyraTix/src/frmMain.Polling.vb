@@ -188,6 +188,7 @@ Partial Public Class frmMain
                     ' overwrites its earlier screenshot.
                     If Directory.Exists(m_oSession.WorkingDirectory & "Screenshots\") = False Then Directory.CreateDirectory(m_oSession.WorkingDirectory & "Screenshots\")
                     bm.Save(m_oSession.WorkingDirectory & "Screenshots\" & ShowGUID(m_oSession.CurrentQuestion.GUID) & ".jpg", Imaging.ImageFormat.Jpeg)
+                    bm.Dispose()
                 End If
                 bm = Nothing
             End If
@@ -291,8 +292,9 @@ Partial Public Class frmMain
             sz.Height = area.Height
             bm = New Bitmap(area.Width, area.Height)
 
-            Dim g As Graphics = Graphics.FromImage(bm)
-            g.CopyFromScreen(allscreensleft, allscreenstop, 0, 0, sz, CopyPixelOperation.SourceCopy)
+            Using g As Graphics = Graphics.FromImage(bm)
+                g.CopyFromScreen(allscreensleft, allscreenstop, 0, 0, sz, CopyPixelOperation.SourceCopy)
+            End Using
 
             Return bm
 
