@@ -265,7 +265,7 @@ Partial Class frmMain
         Me.btnCloseQList.BackColor = System.Drawing.Color.Transparent
         Me.btnCloseQList.BorderColor = System.Drawing.Color.Transparent
         Me.btnCloseQList.ButtonAlpha = 0
-        Me.btnCloseQList.ButtonText = My.Resources.Resources.About
+        Me.btnCloseQList.ButtonText = Nothing
         Me.btnCloseQList.CornerRadius = 0
         Me.btnCloseQList.DefaultImageColor = CYVIRO.Common.DefaultImageColor.Black
         Me.btnCloseQList.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
