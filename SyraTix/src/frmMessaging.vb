@@ -131,12 +131,13 @@ Public Class frmMessaging
     ' InitializeParticipantInfo
     '
     Public Sub InitializeParticipantInfo()
-        ' The current choice is kept by index across a rebuild. Device ID is always item 0; the
-        ' name and user-data items are added only when the session's participant list has those
-        ' headers.
+        ' The current choice is kept by its field across a rebuild, falling back to item 0. Device
+        ' ID is always item 0; the name and user-data items are added only when the session's
+        ' participant list has those headers.
         Dim iIndex As Integer = 0
+        Dim sField As String = Nothing
         If cboParticipantInformation.Items.Count > 0 Then
-            iIndex = cboParticipantInformation.SelectedIndex
+            sField = CStr(cboParticipantInformation.SelectedItem)
             cboParticipantInformation.Items.Clear()
         End If
         cboParticipantInformation.Items.Add(My.Resources.Main.FieldDevID)
@@ -147,6 +148,7 @@ Public Class frmMessaging
         If m_oSession IsNot Nothing AndAlso _
             m_oSession.ParticipantList.HeaderExists("userid") _
         Then cboParticipantInformation.Items.Add(My.Resources.Main.FieldUserData)
+        If sField IsNot Nothing Then iIndex = Math.Max(0, cboParticipantInformation.Items.IndexOf(sField))
         cboParticipantInformation.SelectedIndex = iIndex
     End Sub
 
@@ -236,6 +238,8 @@ Public Class frmMessaging
                 ' Send Message and add feedback to form
                 SendDeviceMessage(strDevice, txtMessage.Text)
                 MessagingForm.AddFeedback("", strDevice, txtMessage.Text)
+            Else
+                Exit Sub
             End If
         ElseIf cboRecipient.SelectedIndex > 0 AndAlso _
                cboRecipient.SelectedIndex < (cboRecipient.Items.Count - 1) AndAlso _
