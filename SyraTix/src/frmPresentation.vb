@@ -43,6 +43,13 @@ Public Class frmPresentation
         (ByVal hWnd As Long, _
          ByVal nIndex As Long, _
          ByVal dwNewLong As Long) As Long
+    Private Declare Function GetWindowLongInt Lib "user32" Alias "GetWindowLongA" _
+        (ByVal hWnd As IntPtr, _
+         ByVal nIndex As Integer) As Integer
+    Private Declare Function SetWindowLongInt Lib "user32" Alias "SetWindowLongA" _
+        (ByVal hWnd As IntPtr, _
+         ByVal nIndex As Integer, _
+         ByVal dwNewLong As Integer) As Integer
     ''''''''''''End alt-tab stuff
 
     Private Shared HWND_TOP As System.IntPtr = IntPtr.Zero
@@ -242,7 +249,7 @@ Public Class frmPresentation
     Private Sub frmPresentation_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         'Not in taskbar, not in alt-tab
         Try
-            SetWindowLong(hWnd, GWL_EXSTYLE, GetWindowLong(hWnd, GWL_EXSTYLE) And Not WS_EX_APPWINDOW)
+            SetWindowLongInt(Me.Handle, GWL_EXSTYLE, GetWindowLongInt(Me.Handle, GWL_EXSTYLE) And Not WS_EX_APPWINDOW)
         Catch ex As EntryPointNotFoundException
             ' No user32 (Mono): ShowInTaskbar already keeps it off the taskbar.
         End Try
@@ -253,6 +260,8 @@ Public Class frmPresentation
             ' Full screen bounds rather than the working area, so the borderless maximized form
             ' also covers the taskbar.
             Me.MaximizedBounds = oScreen.Bounds
+            oLastPosition = Me.Location
+            oSize = Me.Size
             Me.FormBorderStyle = Windows.Forms.FormBorderStyle.None
             Me.WindowState = FormWindowState.Maximized
         End If
@@ -287,6 +296,7 @@ Public Class frmPresentation
             Me.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
 
             Me.Size = oSize
+            Me.Location = oLastPosition
             ' E.g. a 1920x1080 screen and a 1920x1080 saved size give (0,0), so the form is
             ' maximized rather than left at screen size.
             Dim oDiff As Point = Screen.FromControl(wbPresentation).Bounds.Size - oSize
@@ -309,6 +319,7 @@ Public Class frmPresentation
 
         'Store current position
         oLastPosition = Me.Location
+        oSize = Me.Size
         ' Border removed before maximizing so the maximized window shows no frame.
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.None
         Dim oScreen As Screen = Screen.FromControl(wbPresentation)
@@ -345,10 +356,12 @@ Public Class frmPresentation
     'Get rid of minimizing behavior when form close button clicked
     'Just hide the form
     Private Sub frmPresentation_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Closing by button or Escape is always cancelled and the form only hidden, so the
+        ' Closing by button or Escape is cancelled and the form only hidden, so the
         ' instance and its content survive.
-        MakeHidden()
-        e.Cancel = True
+        If e.CloseReason = CloseReason.UserClosing Then
+            MakeHidden()
+            e.Cancel = True
+        End If
     End Sub
 
 End Class
