@@ -176,7 +176,7 @@ Partial Public Class frmResults
                                 End If
                             End If
                             Me.btnToggle.Visible = True
-                            m_CanToggleResultType = True
+                            m_CanToggleResultType = ResponseDevices.IsPolling OrElse Not m_bEditMode
                             Me.btnEditMode.Visible = True
                             If m_oQuestion.TPQuestionType = Lorvonia.TTSessionLibrary.eQuestionType.eventIDCommand OrElse (m_oQuestion.TPQuestionType = Lorvonia.TTSessionLibrary.eQuestionType.PriorityRanking) Then
                                 Me.btnEditMode.Enabled = False
