@@ -161,7 +161,7 @@ Partial Public Class frmResults
 
 
         ' Nothing is drawn when both series are empty.
-        If nClusters < 1 Then Exit Sub
+        If nClusters < 1 Then oElementPath.Dispose() : Exit Sub
 
         ' The chart is laid out as at least 100 by 325 even when the panel is smaller.
         If nChartWidth < 100 Then nChartWidth = 100
@@ -479,10 +479,10 @@ Partial Public Class frmResults
 
                 If nScaledMax1 > nScaledMax2 Then
                     nNewRatio = nChartHeight / nRatioMax1
-                    nNewRatio2 = nChartHeight * (nScaledMax2 / nScaledMax1) / nRatioMax2
+                    If nRatioMax2 > 0 Then nNewRatio2 = nChartHeight * (nScaledMax2 / nScaledMax1) / nRatioMax2
                 Else
                     nNewRatio2 = nChartHeight / nRatioMax2
-                    nNewRatio = nChartHeight * (nScaledMax1 / nScaledMax2) / nRatioMax1
+                    If nRatioMax1 > 0 Then nNewRatio = nChartHeight * (nScaledMax1 / nScaledMax2) / nRatioMax1
                 End If
             End If
         Else
@@ -507,13 +507,17 @@ Partial Public Class frmResults
 
                     oPerspectivePath = New System.Drawing.Pen(System.Drawing.Color.Black, 2)
                     e.Graphics.DrawPath(oPerspectivePath, oElementPath)
+                    oPerspectivePath.Dispose()
 
-                    e.Graphics.FillPath(New System.Drawing.SolidBrush(System.Drawing.Color.LightGray), oElementPath)
+                    Using oFloorBrush As New System.Drawing.SolidBrush(System.Drawing.Color.LightGray)
+                        e.Graphics.FillPath(oFloorBrush, oElementPath)
+                    End Using
                 Else
                     oElementPath.AddLine(ptZero, New Point(pnlChart.Width - (ptZero.X + nIdx), ptZero.Y))
 
                     oCubePath = New System.Drawing.Pen(System.Drawing.Color.Black, 2)
                     e.Graphics.DrawPath(oCubePath, oElementPath)
+                    oCubePath.Dispose()
                 End If
             Else
                 If b3DChart = True Then
@@ -523,13 +527,17 @@ Partial Public Class frmResults
 
                     oSeriesPath = New System.Drawing.Pen(System.Drawing.Color.Black, 2)
                     e.Graphics.DrawPath(oSeriesPath, oElementPath)
+                    oSeriesPath.Dispose()
 
-                    e.Graphics.FillPath(New System.Drawing.SolidBrush(System.Drawing.Color.LightGray), oElementPath)
+                    Using oFloorBrush As New System.Drawing.SolidBrush(System.Drawing.Color.LightGray)
+                        e.Graphics.FillPath(oFloorBrush, oElementPath)
+                    End Using
                 Else
                     oElementPath.AddLine(ptZero, New Point(ptZero.X + nIdx, ptZero.Y))
 
                     oHighlightPath = New System.Drawing.Pen(System.Drawing.Color.Black, 2)
                     e.Graphics.DrawPath(oHighlightPath, oElementPath)
+                    oHighlightPath.Dispose()
                 End If
             End If
         End If
@@ -744,7 +752,7 @@ Partial Public Class frmResults
                         ' Y is the top of the bar, shifted by the depth face's vertical
                         ' translation and one more pixel up.
                         e.Graphics.DrawString(sAxis1(n), oAWFont, Brushes.Black, _
-                                          (pnlChart.Width - ((ptZero.X + (n * 2 * nBarClusterWidth) + (n * 2 * nBarSpacing)) + nBarSpacing + nPerspectiveHeight + 10)) - e.Graphics.MeasureString(sAxis1(n), oAWFont).Width + nBarClusterWidth, _
+                                          (pnlChart.Width - ((ptZero.X + (n * 2 * nBarClusterWidth) + (n * 2 * nBarSpacing)) + nBarSpacing + nPerspectiveHeight + 10)) - e.Graphics.MeasureString(sAxis1(n), oAWFont).Width - nBarClusterWidth, _
                                           (ptZero.Y - (m_oElements(n) * nNewRatio) + yTranslationForAngle(nPerspectiveAngle, nPerspectiveWidth)) - 1)
                     End If
 
@@ -773,6 +781,10 @@ Partial Public Class frmResults
             End If
             'End Secondary performance questions usage of the Ratio
         Next
+
+        oElementPath.Dispose()
+        If oMatrix IsNot Nothing Then oMatrix.Dispose()
+        If oFormat IsNot Nothing Then oFormat.Dispose()
 
     End Sub
 End Class
