@@ -220,6 +220,7 @@ Partial Public Class frmResults
         If iDataCount < 1 Then
             ' With no answers nothing is drawn. This also keeps the divisions by iDataCount below
             ' from dividing by zero.
+            mGraphics.Dispose()
             Exit Sub
         End If
         ' Floors of 100 wide by 325 high apply before the label and value space is taken off.
@@ -530,13 +531,15 @@ Partial Public Class frmResults
                     mGraphics.AddLine(New Point((pnlChart.Width - oTransform.X), oTransform.Y), New Point((pnlChart.Width - (oTransform.X + dAdjustment)), oTransform.Y))
                     mGraphics.AddLine(New Point((pnlChart.Width - (oMaxPoint.X + dAdjustment)), oMaxPoint.Y), New Point((pnlChart.Width - oMaxPoint.X), oMaxPoint.Y))
                     mGraphics.AddLine(New Point((pnlChart.Width - oTransform.X), oTransform.Y), New Point((pnlChart.Width - oMaxPoint.X), oMaxPoint.Y))
-                    Dim oPen1 As New Pen(Color.Black, 2)
-                    e.Graphics.DrawPath(oPen1, mGraphics)
-                    e.Graphics.FillPath(New SolidBrush(Color.LightGray), mGraphics)
+                    Using oPen1 As New Pen(Color.Black, 2)
+                        e.Graphics.DrawPath(oPen1, mGraphics)
+                        e.Graphics.FillPath(Brushes.LightGray, mGraphics)
+                    End Using
                 Else
                     mGraphics.AddLine(oTransform, New Point((pnlChart.Width - (oTransform.X + dAdjustment)), oTransform.Y))
-                    Dim oPen1 As New Pen(Color.Black, 2)
-                    e.Graphics.DrawPath(oPen1, mGraphics)
+                    Using oPen1 As New Pen(Color.Black, 2)
+                        e.Graphics.DrawPath(oPen1, mGraphics)
+                    End Using
                 End If
             Else
                 If bUse3DEffect Then
@@ -546,13 +549,15 @@ Partial Public Class frmResults
                     mGraphics.AddLine(oTransform, New Point((oTransform.X + dAdjustment), oTransform.Y))
                     mGraphics.AddLine(New Point((oMaxPoint.X + dAdjustment), oMaxPoint.Y), oMaxPoint)
                     mGraphics.AddLine(oTransform, oMaxPoint)
-                    Dim oPen1 As New Pen(Color.Black, 2)
-                    e.Graphics.DrawPath(oPen1, mGraphics)
-                    e.Graphics.FillPath(New SolidBrush(Color.LightGray), mGraphics)
+                    Using oPen1 As New Pen(Color.Black, 2)
+                        e.Graphics.DrawPath(oPen1, mGraphics)
+                        e.Graphics.FillPath(Brushes.LightGray, mGraphics)
+                    End Using
                 Else
                     mGraphics.AddLine(oTransform, New Point((oTransform.X + dAdjustment), oTransform.Y))
-                    Dim oPen1 As New Pen(Color.Black, 2)
-                    e.Graphics.DrawPath(oPen1, mGraphics)
+                    Using oPen1 As New Pen(Color.Black, 2)
+                        e.Graphics.DrawPath(oPen1, mGraphics)
+                    End Using
                 End If
             End If
         End If
@@ -707,6 +712,8 @@ Partial Public Class frmResults
             End If
             ' In flipped mode this undoes the shift made before the labels; otherwise it moves the
             ' origin by the label extent.
+            oMatrix.Dispose()
+            oStringFormat.Dispose()
             oTransform.Y = (oTransform.Y + oMaxHeightPoint.Y)
         End If
         ' Values are drawn one text height above the bar tops.
@@ -717,12 +724,12 @@ Partial Public Class frmResults
 
             lblChartToggle.Visible = True
 
+            If bFlip Then DataLabelsFont = New Font("Arial Unicode MS", m_Settings.ZENRODORFontSize)
             For I As Integer = 0 To iDataCount - 1
                 If bFlip Then
                     ' Marks are drawn in Arial Unicode MS at the settings font size instead of the
                     ' table font: ✓ for 1, ✗ for -1, ⊘ for 0, and always ⊘ for survey and
                     ' open-ended questions.
-                    DataLabelsFont = New Font("Arial Unicode MS", m_Settings.ZENRODORFontSize)
                     If m_oQuestion.TPQuestionType = eQuestionType.TrueFalse Or m_oQuestion.TPQuestionType = eQuestionType.YesNo Then
                         Select Case DirectCast(m_oQuestion, ITTMultiChoiceQuestion).Answers(I).ValueType
                         Case 1
@@ -750,6 +757,7 @@ Partial Public Class frmResults
                     End If
                 End If
             Next
+            If bFlip Then DataLabelsFont.Dispose()
         Else
             lblChartToggle.Visible = False
             For I As Integer = 0 To iDataCount - 1
@@ -767,6 +775,7 @@ Partial Public Class frmResults
             Next
         End If
 
+        mGraphics.Dispose()
 
     End Sub
 
