@@ -76,6 +76,7 @@ Partial Public Class frmResults
                     oPath.AddLines(New PointF() {New Point(pnlChart.Width - oOrigin.X, oOrigin.Y), oBottomLeft, oTopLeft, oTopRight, New Point(pnlChart.Width - oOrigin.X, oOrigin.Y)})
                     Dim p As New Pen(oColor, 2)
                     e.Graphics.DrawPath(p, oPath)
+                    p.Dispose()
                 Else
                     ' Both gradient colours are the same, so the flat bar is a solid fill.
                     Dim oFill As New Drawing2D.LinearGradientBrush(oRectangle, oColor, oColor, Drawing2D.LinearGradientMode.Vertical)
@@ -86,7 +87,10 @@ Partial Public Class frmResults
                     ' of the 2-pixel black outline.
                     e.Graphics.DrawPath(p, oPath)
                     e.Graphics.FillPath(oFill, oPath)
+                    p.Dispose()
+                    oFill.Dispose()
                 End If
+                oPath.Dispose()
 
                 Return New Rectangle(pnlChart.Width - oOrigin.X, 0, dWidth, oOrigin.Y)
             Else
@@ -114,6 +118,7 @@ Partial Public Class frmResults
                     oPath.AddLines(New PointF() {oOrigin, oBottomLeft, oTopLeft, oTopRight, oOrigin})
                     Dim p As New Pen(oColor, 2)
                     e.Graphics.DrawPath(p, oPath)
+                    p.Dispose()
                 Else
                     Dim oFill As New Drawing2D.LinearGradientBrush(oRectangle, oColor, oColor, Drawing2D.LinearGradientMode.Vertical)
                     oPath.AddLines(New PointF() {oOrigin, oBottomLeft, oTopLeft, oTopRight, oOrigin})
@@ -121,7 +126,10 @@ Partial Public Class frmResults
                     Dim p As New Pen(Color.Black, 2)
                     e.Graphics.DrawPath(p, oPath)
                     e.Graphics.FillPath(oFill, oPath)
+                    p.Dispose()
+                    oFill.Dispose()
                 End If
+                oPath.Dispose()
 
                 Return New Rectangle(oOrigin.X, 0, dWidth, oOrigin.Y)
             End If
@@ -191,9 +199,12 @@ Partial Public Class frmResults
                 oPath.AddLine(oBottomLeft, oTopLeft)
                 oPath.AddLine(oTopLeft, oSideTopRight)
                 e.Graphics.DrawPath(p, oPath)
+                p.Dispose()
+                oBrush.Dispose()
+                oPath.Dispose()
 
                 If m_bRightToLeft Then
-                    Return New Rectangle(pnlChart.Width - oOrigin.X, 0, dWidth + (oTranslatedPoint.X - (pnlChart.Width - oOrigin.X)), oOrigin.Y)
+                    Return New Rectangle(pnlChart.Width - oOrigin.X, 0, dWidth + (oTranslatedPoint.X - oOrigin.X), oOrigin.Y)
                 Else
                     ' The width includes the horizontal depth offset. Example: dWidth 40, origin X
                     ' 100, translated X 108 gives width 48.
@@ -202,6 +213,7 @@ Partial Public Class frmResults
 
             End If
         End If
+        oPath.Dispose()
 
     End Function
 
