@@ -84,6 +84,7 @@ Friend Class AESEncryption
         Dim memStream As MemoryStream = New MemoryStream
         ' Set up stream to performe the encryption
         Dim cryptStream As CryptoStream = New CryptoStream(memStream, CryptoTransform, CryptoStreamMode.Write)
+        Try
         ' perform the encryption and flush the store to the memory stream
         cryptStream.Write(input, 0, input.Length)
         ' With the default PKCS7 padding, 5 plaintext bytes become 16 ciphertext bytes and 16
@@ -101,5 +102,12 @@ Friend Class AESEncryption
         cryptStream.Close()
         ' Resturn the encrypted data array
         Return result
+        Finally
+            Try
+                cryptStream.Dispose()
+            Finally
+                CryptoTransform.Dispose()
+            End Try
+        End Try
     End Function
 End Class
