@@ -86,6 +86,11 @@ Namespace Animation
             ' Set before the timer is created so a second call while running is ignored.
             Me.isAnimating = True
 
+            If Me.animTimer IsNot Nothing Then
+                Me.animTimer.Stop()
+                RemoveHandler Me.animTimer.Tick, AddressOf Me.animate
+                Me.animTimer.Dispose()
+            End If
             Me.animTimer = New Timer
             ' The Windows Forms timer ticks on the UI thread, so the target property is also set
             ' there.
