@@ -806,7 +806,7 @@ Namespace D2LGradeWS
         <System.Web.Services.Protocols.SoapHeaderAttribute("RequestHeader"),  _
          System.Web.Services.Protocols.SoapHeaderAttribute("ResponseHeader", Direction:=System.Web.Services.Protocols.SoapHeaderDirection.Out),  _
          System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://www.desire2learn.com/services/gms/wsdl/GradesManagementService-v1/GetGradeV"& _ 
-            "alueByGradeObject", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Bare)>  _
+            "aluesByGradeObject", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Bare)>  _
         Public Function GetGradeValuesByGradeObject(<System.Xml.Serialization.XmlElementAttribute([Namespace]:="http://www.desire2learn.com/services/gms/wsdl/GradesManagementService-v1_0")> ByVal GetGradeValuesByGradeObjectRequest As GetGradeValuesByGradeObjectRequest) As <System.Xml.Serialization.XmlElementAttribute("GetGradeValuesByGradeObjectResponse", [Namespace]:="http://www.desire2learn.com/services/gms/wsdl/GradesManagementService-v1_0")> GetGradeValuesByGradeObjectResponse
             ' The Invoke string follows the method name, GetGradeValuesByGradeObject, as the
             ' reflection lookup requires.
