@@ -157,9 +157,9 @@ Namespace LMS
                 ' Each instance parses its own copy of the configuration.
                 mConfig = New XmlDocument
                 Dim assembly = System.Reflection.Assembly.GetCallingAssembly
-                Dim configStream As Stream
-                configStream = assembly.GetManifestResourceStream("TorleVia.lms_properties_torlevia.xml")
-                mConfig.Load(configStream)
+                Using configStream As Stream = assembly.GetManifestResourceStream("TorleVia.lms_properties_torlevia.xml")
+                    mConfig.Load(configStream)
+                End Using
             End If
         End Sub
     End Class
