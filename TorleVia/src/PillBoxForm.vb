@@ -47,6 +47,12 @@ Public Class PillBoxForm
         End Get
     End Property
 
+    Private Function IsInResizeRegion(ByVal x As Integer, ByVal y As Integer) As Boolean
+        Using rgn As Region = ResizeRegion
+            Return rgn.IsVisible(x, y)
+        End Using
+    End Function
+
     <Category("Appearance"), _
     DefaultValue(1), _
     Description("Defines thw border width of the PillBox.")> _
@@ -66,7 +72,7 @@ Public Class PillBoxForm
     End Property
 
     <Category("Appearance"), _
-    DefaultValue(50), _
+    DefaultValue(8), _
     Description("Defines thw height of the PillBox.")> _
     Public Property PillHeight() As Integer
         Get
@@ -212,7 +218,7 @@ Public Class PillBoxForm
     End Property
 
     <Category("Appearance"), _
-    DefaultValue(30), _
+    DefaultValue(False), _
     Description("Fill the entire form with the pill")> _
     Public Property FillArea() As Boolean
         Get
@@ -301,7 +307,7 @@ Public Class PillBoxForm
     End Property
 
     <Category("Appearance"), _
-    DefaultValue(GetType(ContentAlignment), "MiddleCenter"), _
+    DefaultValue(GetType(ContentAlignment), "MiddleRight"), _
     Description("The alignment of the text that will be displayed in the face of the control.")> _
     Public Property TextAlign() As ContentAlignment
         Get
@@ -397,6 +403,7 @@ Public Class PillBoxForm
         gradientOverlay.Height = ClientRectangle.Height
         Dim topMask As GraphicsPath = RoundRectangle(gradientRect, 0, PillBoxFormCorners.All)
         Dim bottomMask As GraphicsPath = RoundRectangle(gradientOverlay, 0, PillBoxFormCorners.All)
+        Dim clientPath As GraphicsPath = RoundRectangle(ClientRectangle, 0, PillBoxFormCorners.All)
 
         ' With FillArea on, this overwrites the stored pill height, so PillHeight then reads the
         ' computed value. For a height of 77 and inset 15, the pill is 77 - 30 = 47 high.
@@ -428,11 +435,14 @@ Public Class PillBoxForm
             formGradientBrush.Blend = blend
 
             ' The whole client area is filled first, and the top band is painted over it.
-            pevent.Graphics.FillPath(formGradientBrush, RoundRectangle(ClientRectangle, 0, PillBoxFormCorners.All))
+            pevent.Graphics.FillPath(formGradientBrush, clientPath)
             pevent.Graphics.FillPath(fullGradientWhiteToFade, topMask)
             fullGradientWhiteToFade.Dispose()
             topGradientBrush.Dispose()
         Else
+            formGradientBrush.Dispose()
+            fullGradientWhiteToFade.Dispose()
+            topGradientBrush.Dispose()
             If DrawDarkGradient Then
                 If InvertDrawGradientFill Then
                     formGradientBrush = New LinearGradientBrush(ClientRectangle, topStart, darkGradient, LinearGradientMode.Vertical)
@@ -447,7 +457,7 @@ Public Class PillBoxForm
                 End If
             End If
 
-            pevent.Graphics.FillPath(formGradientBrush, RoundRectangle(ClientRectangle, 0, PillBoxFormCorners.All))
+            pevent.Graphics.FillPath(formGradientBrush, clientPath)
         End If
 
         formGradientBrush.Dispose()
@@ -466,14 +476,23 @@ Public Class PillBoxForm
 
             borderPen.Width = BorderWidth
             ' The outer border is drawn only when the pill is drawn.
-            pevent.Graphics.DrawPath(borderPen, RoundRectangle(ClientRectangle, 0, PillBoxFormCorners.All))
+            pevent.Graphics.DrawPath(borderPen, clientPath)
 
+            borderPen.Dispose()
             borderPen = New Pen(innerPen)
             borderPen.Alignment = PenAlignment.Outset
 
             pevent.Graphics.DrawPath(borderPen, pillPath)
             borderPen.Dispose()
+            innerPen.Dispose()
+        Else
+            borderPen.Dispose()
         End If
+
+        clientPath.Dispose()
+        topMask.Dispose()
+        bottomMask.Dispose()
+        pillPath.Dispose()
 
         ' The title colour comes from the theme's text colour for the form background, not from
         ' GetTextColor.
@@ -493,6 +512,8 @@ Public Class PillBoxForm
         End With
         Dim rectOfTitle As RectangleF = boundsOfTitle
         pevent.Graphics.DrawString(FormTitle, m_titleFont, titleBrush, rectOfTitle, titleFormat)
+        titleBrush.Dispose()
+        titleFormat.Dispose()
     End Sub
 
     Protected Overrides Sub OnPaint( _
@@ -587,6 +608,8 @@ Public Class PillBoxForm
         Else
             ControlPaint.DrawStringDisabled(g, Me.Text, Me.Font, Me.BackColor, boundsf, format)
         End If
+        textBrush.Dispose()
+        format.Dispose()
     End Sub
 
     Private Sub DrawGripperImage( _
@@ -596,9 +619,9 @@ Public Class PillBoxForm
         Dim image As Image = m_ResizeImage
         Dim location As Point
 
-        ' The grip sits at contentRect's bottom-right, 2 pixels in from the right edge.
-        location.X = contentRect.Right - image.Width - 2
-        location.Y = contentRect.Bottom - image.Height
+        ' The grip sits at the client area's bottom-right, 2 pixels in from the right edge.
+        location.X = ClientRectangle.Right - image.Width - 2
+        location.Y = ClientRectangle.Bottom - image.Height
         g.DrawImage(m_ResizeImage, New Rectangle(location.X, location.Y, image.Width, m_ResizeImage.Height))
     End Sub
 
@@ -754,7 +777,7 @@ Public Class PillBoxForm
     Private Sub PillBoxForm_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         If Resizable Then
             If e.Button = Windows.Forms.MouseButtons.Left Then
-                If ResizeRegion.IsVisible(e.X, e.Y) Then
+                If IsInResizeRegion(e.X, e.Y) Then
                     m_Down = True
                 End If
             End If
@@ -766,7 +789,7 @@ Public Class PillBoxForm
     ''' </summary>
     Private Sub PillBoxForm_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
         Dim coords = PointToClient(MousePosition)
-        If Resizable AndAlso ResizeRegion.IsVisible(coords.X, coords.Y) Then
+        If Resizable AndAlso IsInResizeRegion(coords.X, coords.Y) Then
             Cursor = Windows.Forms.Cursors.SizeNWSE
         Else
             Cursor = Windows.Forms.Cursors.Arrow
