@@ -228,7 +228,9 @@ Friend Module ResponseDevices
         ' responder.
         If Feedback = "?" Then
             Feedback = ""
-            m_oSession.AddFeedback(sResponder, Feedback, Now)
+            If Not m_oSession Is Nothing Then
+                m_oSession.AddFeedback(sResponder, Feedback, Now)
+            End If
         Else
             ' Other feedback is kept only from devices that already have a responder in the
             ' session.
