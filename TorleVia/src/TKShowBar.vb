@@ -36,6 +36,7 @@ Public Module TKShowBar
         ' ShowDialog blocks until the main window closes, so recovery files are deleted only after
         ' the session ends.
         ControlModule.m_ofrmMain.ShowDialog()
+        ControlModule.m_ofrmMain.Dispose()
 
         Lorvonia.Repository.Recovery.DeleteRecoveryFiles()
     End Sub
