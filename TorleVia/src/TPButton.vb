@@ -249,6 +249,11 @@ Partial Public Class TPButton
         If Toggleable Then
             Selected = Not Selected
         End If
+        ' A DialogResult other than None is handed to the form, which closes a modal dialog.
+        Dim parentForm As Form = Me.FindForm()
+        If parentForm IsNot Nothing AndAlso m_DialogResult <> System.Windows.Forms.DialogResult.None Then
+            parentForm.DialogResult = m_DialogResult
+        End If
         ' Calls the base OnClick directly. The overridden OnClick calls PerformClick, so going
         ' through it would loop.
         MyBase.OnClick(EventArgs.Empty)
@@ -486,7 +491,7 @@ Partial Public Class TPButton
 
     Protected Overrides Function ProcessMnemonic(ByVal charCode As Char) As Boolean
         ' A mnemonic raises Click through the base directly, so Selected is not flipped for it.
-        If Control.IsMnemonic(charCode, Text) Then
+        If Me.Enabled AndAlso Me.Visible AndAlso Control.IsMnemonic(charCode, Text) Then
             MyBase.OnClick(EventArgs.Empty)
             Return True
         End If
@@ -589,6 +594,7 @@ Partial Public Class TPButton
         End If
         ' In hyperlink mode a plain text-coloured pen replaces the gradient pen.
         If m_AsHyperlink Then
+            borderPen.Dispose()
             borderPen = New Pen(TPStyle.TextColor(Me.BackColor))
         End If
 
@@ -601,6 +607,7 @@ Partial Public Class TPButton
             Dim textSize As SizeF = pevent.Graphics.MeasureString(ButtonText, Me.Font)
             textWidth = CInt(textSize.Width)
             offset = 5
+            borderPath.Dispose()
             borderPath = New GraphicsPath()
             borderPath.AddLine(rect.X + offset, rect.Y + rect.Height - 2, rect.X + offset + textWidth, rect.Y + rect.Height - 2)
         End If
@@ -613,6 +620,8 @@ Partial Public Class TPButton
             arrowBrush = New LinearGradientBrush(New Point(0, Me.ClientRectangle.Height - 14), New Point(0, Me.ClientRectangle.Height - 4), Me.ForeColor, DarkenColor(Me.ForeColor, 5))
             arrowPath.AddPolygon(arrowPoints)
             pevent.Graphics.FillPath(arrowBrush, arrowPath)
+            arrowBrush.Dispose()
+            arrowPath.Dispose()
         End If
 
         ' The outline is drawn only while enabled. A toggle button shows it when Selected, or when
@@ -635,6 +644,9 @@ Partial Public Class TPButton
                 gradBrush.Dispose()
             End If
         End If
+        borderPen.Dispose()
+        gradBrush.Dispose()
+        borderPath.Dispose()
 
         ' Shrinks the rectangle by one pixel per side until all four corners lie inside the
         ' rounded fill path. The loop also stops once the rectangle has no width or height left.
@@ -646,6 +658,7 @@ Partial Public Class TPButton
         ' contentRect is only updated here, so OnPaint relies on the background having been
         ' painted earlier in the same paint cycle.
         contentRect = rect
+        fillPath.Dispose()
     End Sub
 
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
@@ -767,6 +780,8 @@ Partial Public Class TPButton
         Else
             ControlPaint.DrawStringDisabled(g, Text, Me.Font, Me.BackColor, layoutRect, fmt)
         End If
+        textBrush.Dispose()
+        fmt.Dispose()
     End Sub
 
     Private Sub DrawBorder(ByVal g As Graphics)
@@ -813,6 +828,8 @@ Partial Public Class TPButton
             borderPen.Width = 1
             borderPen.Alignment = PenAlignment.Inset
             g.DrawPath(borderPen, innerPath)
+            gradBrush.Dispose()
+            borderPen.Dispose()
         End If
     End Sub
 
