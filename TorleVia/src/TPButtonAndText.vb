@@ -108,9 +108,10 @@ Public Class TPButtonAndText
                 Me.oButton.ShowBorder = True
                 Me.oButton.InvertBorderGradient = True
             Else
-                ' Untoggling hides the border whatever ShowBorder holds, and leaves
-                ' InvertBorderGradient set.
-                Me.oButton.ShowBorder = False
+                ' Untoggling restores the border to ShowBorder and clears the inverted
+                ' gradient.
+                Me.oButton.ShowBorder = bShowBorder
+                Me.oButton.InvertBorderGradient = False
             End If
             Invalidate()
         End Set
@@ -163,6 +164,8 @@ Public Class TPButtonAndText
         Else
             ControlPaint.DrawStringDisabled(g, Me.ButtonText, Me.Font, Me.BackColor, oRectangle, sf)
         End If
+        sf.Dispose()
+        oBrush.Dispose()
     End Sub
 
 
@@ -175,6 +178,8 @@ Public Class TPButtonAndText
         Dim b As New SolidBrush(oLabel.ForeColor)
         arrowGP.AddPolygon(arrowPoints)
         oGraphics.FillPath(b, arrowGP)
+        b.Dispose()
+        arrowGP.Dispose()
 
     End Sub
 
@@ -230,16 +235,15 @@ Public Class TPButtonAndText
     End Sub 'oButton_Click
 
     ''' <summary>
-    ''' Enter and Leave on the button are focus events; the label forwards real MouseEnter and
-    ''' MouseLeave.
+    ''' The button and the label both forward their MouseEnter and MouseLeave events.
     ''' </summary>
-    Private Sub oButton_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles oButton.Enter
+    Private Sub oButton_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles oButton.MouseEnter
 
         RaiseEvent ButtonMouseEnter()
 
     End Sub 'oButton_Enter
 
-    Private Sub oButton_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles oButton.Leave
+    Private Sub oButton_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles oButton.MouseLeave
 
         RaiseEvent ButtonMouseLeave()
 
