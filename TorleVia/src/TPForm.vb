@@ -185,7 +185,10 @@ Public Partial Class TPForm
         Dim innerPathGradient As LinearGradientBrush
         innerPathGradient = New LinearGradientBrush(outerRect2, PillGradientEndColor, bottomGradientStartColor, LinearGradientMode.Vertical)
         Dim someOtherGradient As LinearGradientBrush
-        someOtherGradient = New LinearGradientBrush(innerRect, pillBorderColor, PillGradientEndColor, LinearGradientMode.Vertical)
+        If innerRect.Height > 0 Then
+            someOtherGradient = New LinearGradientBrush(innerRect, pillBorderColor, PillGradientEndColor, LinearGradientMode.Vertical)
+            someOtherGradient.Dispose()
+        End If
 
         ' Factor 0 up to 30%, a linear ramp to 70%, then 1: the start color holds over the top 30%
         ' and the end color over the bottom 30%. Also used by borderBrushLine.
@@ -200,10 +203,9 @@ Public Partial Class TPForm
             ' These two parts create the small gradient near the close/minimize buttons
             ' and in the lower left of the control.
             pevent.Graphics.FillPath(borderBrushGradient, outerPath)
-            borderBrushGradient.Dispose()
             pevent.Graphics.FillPath(innerPathGradient, glossPath)
-            innerPathGradient.Dispose()
         Else
+            mainFormbrush.Dispose()
             ' Top to bottom: dark goes DarkenColor 25 to LightenColor 25, inverted the reverse;
             ' otherwise LightenColor 50 to DarkenColor 10, inverted DarkenColor 10 to LightenColor
             ' 25.
@@ -221,8 +223,16 @@ Public Partial Class TPForm
                 End If
             End If
             Dim graph As Graphics = pevent.Graphics
-            graph.FillPath(mainFormbrush, RoundRectangle(Me.ClientRectangle, 0, TPFormCorners.All))
+            Using fillPath As GraphicsPath = RoundRectangle(Me.ClientRectangle, 0, TPFormCorners.All)
+                graph.FillPath(mainFormbrush, fillPath)
+            End Using
         End If
+        mainFormbrush.Dispose()
+        borderBrushGradient.Dispose()
+        innerPathGradient.Dispose()
+        outerPath.Dispose()
+        glossPath.Dispose()
+        innerPath.Dispose()
 
         ' Draws lines shaping the four point border
 
@@ -236,8 +246,11 @@ Public Partial Class TPForm
         Dim borderPen As Pen = New Pen(borderBrushLine)
 
         borderPen.Width = 1
-        pevent.Graphics.DrawPath(borderPen, RoundRectangle(Me.ClientRectangle, 0, TPFormCorners.All))
+        Using linePath As GraphicsPath = RoundRectangle(Me.ClientRectangle, 0, TPFormCorners.All)
+            pevent.Graphics.DrawPath(borderPen, linePath)
+        End Using
         borderPen.Dispose()
+        borderBrushLine.Dispose()
 
     End Sub
 
