@@ -129,6 +129,8 @@ Public Class TPMenuStrip
             outerPath.IsVisible(outerRect2.Right, outerRect2.Bottom)
             outerRect2.Inflate(-1, -1)
         End While
+        outerPath.Dispose()
+        glossPath.Dispose()
 
     End Sub
 
