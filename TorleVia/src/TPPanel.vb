@@ -342,7 +342,7 @@ Partial Public Class TPPanel
     End Property
 
     <Description("The alignment of the text that will be displayed in the face of the control."), _
-     DefaultValue(GetType(ContentAlignment), "MiddleCenter"), _
+     DefaultValue(GetType(ContentAlignment), "MiddleRight"), _
      Category("Appearance")> _
     Public Property TextAlign() As ContentAlignment
         Get
@@ -464,7 +464,7 @@ Partial Public Class TPPanel
             ' extra Invalidate is queued and PillHeight keeps returning this computed value
             ' afterwards. Example: client height 200, PillInset 15, PillInset_Top 0 gives 200 - 30
             ' - 0 = 170.
-            Me.m_PillHeight = Me.ClientRectangle.Height - (2 * Me.PillInset) - Me.m_InsetTop
+            Me.m_PillHeight = Math.Max(1, Me.ClientRectangle.Height - (2 * Me.PillInset) - Me.m_InsetTop)
         End If
         ' r3 is the pill box. Example: a 300 by 200 client with PillInset 15, PillInset_Top 0 and
         ' PillHeight 8 gives r3 = (14, 14, 272, 8). Every pill brush below is built on r3, so its
@@ -511,6 +511,7 @@ Partial Public Class TPPanel
             pevent.Graphics.FillPath(b1, RoundRectangle(Me.ClientRectangle, 0, TPFormCorners.All))
             pevent.Graphics.FillPath(b2, p1G)
         Else
+            b1.Dispose()
             If Me.DrawDarkGradient Then
                 If (Me.InvertDrawGradientFill) Then
                     b1 = New LinearGradientBrush(Me.ClientRectangle, reflectionColor, darkColor, LinearGradientMode.Vertical)
@@ -523,6 +524,7 @@ Partial Public Class TPPanel
                     ' This branch replaces the pill brush chosen above, so DrawSolidPill and
                     ' InvertPillGradient have no effect on the outline while
                     ' InvertDrawGradientFill is set without the gloss or dark gradient.
+                    pillColor.Dispose()
                     pillColor = New LinearGradientBrush(r3, lighterColor, darkerColor, LinearGradientMode.Vertical)
 
                 Else
@@ -578,6 +580,9 @@ Partial Public Class TPPanel
             Dim p2 As Pen = New Pen(pillFillBrush)
             p2.Width = 2.0F
             pevent.Graphics.DrawPath(p2, pillFillPath)
+            p2.Dispose()
+            pillFillPath.Dispose()
+            pillFillBrush.Dispose()
 
         End If
 
@@ -585,6 +590,10 @@ Partial Public Class TPPanel
         b1.Dispose()
         b2.Dispose()
         b3.Dispose()
+        pillColor.Dispose()
+        p1G.Dispose()
+        p1.Dispose()
+        p.Dispose()
 
 
     End Sub
