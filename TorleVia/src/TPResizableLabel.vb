@@ -10,6 +10,7 @@ Public Class TPResizableLabel
     Inherits System.Windows.Forms.UserControl
 
     Private sText As String                     'The text of the label
+    Private bHiddenForEmpty As Boolean          'True while the label is hidden because its text is empty
     Private oColor As Color                     'The foreground color
     Private fontBrush As Brush                  'The brush for writing the text
     Private sTemplate As String                 'A Template string which defines the maximum visible text
@@ -67,6 +68,10 @@ Public Class TPResizableLabel
         Set(ByVal value As String)
             If (value = sText) Then Return
             sText = value
+            If bHiddenForEmpty AndAlso Trim(sText) <> "" Then
+                bHiddenForEmpty = False
+                Me.Visible = True
+            End If
             Invalidate()
         End Set
     End Property
@@ -143,6 +148,7 @@ Public Class TPResizableLabel
         'If the label is empty, make it invisible
         If sText Is Nothing OrElse Trim(sText) = "" Then
             Me.Visible = False
+            bHiddenForEmpty = True
         Else
             Me.Visible = True
         End If
@@ -171,6 +177,7 @@ Public Class TPResizableLabel
         Else
             testString = sTemplate
         End If
+        If fontBrush IsNot Nothing Then fontBrush.Dispose()
         fontBrush = New SolidBrush(oColor)
         If (eAlignment = LabelTextAlignment.MiddleLeft) Then
             totalLabelSize = e.Graphics.MeasureString(testString, oFont, New PointF(0, 1000), oStr)
@@ -179,17 +186,18 @@ Public Class TPResizableLabel
         End If
         iCount = 0
         Dim initialFontSize As Integer = CInt(oFont.Size)
+        Dim startFont As Font = oFont
 
         'Increase font size by one until the string is 80% as wide as the Rectangle
         While ((totalLabelSize.Width / Me.Width < 0.8) Or (totalLabelSize.Height / Me.Height < 0.8)) AndAlso iCount < 100
-            oFont = New Font(oFont.FontFamily, oFont.Size + 1.0F, oFont.Style, GraphicsUnit.Point)
+            ReplaceFont(New Font(oFont.FontFamily, oFont.Size + 1.0F, oFont.Style, GraphicsUnit.Point), startFont)
             totalLabelSize = e.Graphics.MeasureString(testString, oFont, New SizeF(1000, 1000))
             iCount += 1
         End While
 
         'If the limit was reached, go back to the initial font size
         If (iCount = 100) Then
-            oFont = New Font(oFont.FontFamily, initialFontSize, oFont.Style, GraphicsUnit.Point)
+            ReplaceFont(New Font(oFont.FontFamily, initialFontSize, oFont.Style, GraphicsUnit.Point), startFont)
         End If
 
         'In case the font is too big, decrease font size until the string is less than 100% as wide as the rectangle
@@ -198,10 +206,10 @@ Public Class TPResizableLabel
         ' rejects a zero size.
         While ((totalLabelSize.Width / Me.Width > 1.0F) Or (totalLabelSize.Height / Me.Height > 1.0F)) AndAlso iCount < 100
             ' Breaks loops when font size reaches 0, even before iteration reaches 100
-            If oFont.Size - 1.0F = 0 Then
+            If oFont.Size - 1.0F <= 0 Then
                 Exit While
             End If
-            oFont = New Font(oFont.FontFamily, oFont.Size - 1.0F, oFont.Style, GraphicsUnit.Point)
+            ReplaceFont(New Font(oFont.FontFamily, oFont.Size - 1.0F, oFont.Style, GraphicsUnit.Point), startFont)
 
             totalLabelSize = e.Graphics.MeasureString(testString, oFont, New SizeF(1000, 1000))
 
@@ -221,6 +229,12 @@ Public Class TPResizableLabel
 
     End Sub
 
+
+    'Sets oFont to newFont, disposing the previous font unless it is keepFont
+    Private Sub ReplaceFont(ByVal newFont As Font, ByVal keepFont As Font)
+        If oFont IsNot keepFont Then oFont.Dispose()
+        oFont = newFont
+    End Sub
 
     Private Sub TPResizableLabel_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.SuspendLayout()
