@@ -168,14 +168,16 @@ Public Class TPStyle
     ''' </summary>
     Public Shared Function LightenImage(ByVal oldImage As Drawing.Image) As Drawing.Image
         If oldImage Is Nothing Then Return oldImage
-        Dim bmpNewImage As New Drawing.Bitmap(oldImage)
-        Return TPStyle.BitmapToHue2(bmpNewImage, System.Drawing.Color.White)
+        Using bmpNewImage As New Drawing.Bitmap(oldImage)
+            Return TPStyle.BitmapToHue2(bmpNewImage, System.Drawing.Color.White)
+        End Using
     End Function
 
     Public Shared Function DarkenImage(ByVal oldImage As Drawing.Image) As Drawing.Image
         If oldImage Is Nothing Then Return oldImage
-        Dim bmpNewImage As New Drawing.Bitmap(oldImage)
-        Return TPStyle.BitmapToHue2(bmpNewImage, System.Drawing.Color.Black)
+        Using bmpNewImage As New Drawing.Bitmap(oldImage)
+            Return TPStyle.BitmapToHue2(bmpNewImage, System.Drawing.Color.Black)
+        End Using
     End Function
 
     ''' <summary>
@@ -195,6 +197,7 @@ Public Class TPStyle
     ''' </summary>
     Public Sub StyleControl(ByRef targetControl As Object, Optional ByVal bgColor As Object = Nothing)
         Dim targetCtl As Control = CType(targetControl, Control)
+        Dim noBgColor As Boolean = (bgColor Is Nothing)
 
         If (bgColor Is Nothing) Then
             bgColor = FormBackColor
@@ -208,7 +211,7 @@ Public Class TPStyle
             targetCtl.BackColor = TextColor(targetCtl.ForeColor)
         End If
 
-        If (TypeOf targetCtl Is TPTitleSeparator AndAlso bgColor Is Nothing) Then
+        If (TypeOf targetCtl Is TPTitleSeparator AndAlso noBgColor) Then
             targetCtl.Font = New Font(targetCtl.Font.FontFamily, 9.75, FontStyle.Bold, targetCtl.Font.Unit)
             If (TextColor(FormBackColor) = Color.White) Then
                 targetCtl.ForeColor = TPStyle.LightenColor(FormBackColor, 90)
@@ -294,7 +297,7 @@ Public Class TPStyle
                 Me.m_ControlForeground = System.Drawing.Color.White
 
             Else
-                Me.m_ShowbarCornerRadius = SB_SQUARE
+                Me.m_ShowbarCornerRadius = SB_ROUND
 
 
                 Me.m_LoginDarkGradient = False
