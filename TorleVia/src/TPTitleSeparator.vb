@@ -81,6 +81,7 @@ Public Class TPTitleSeparator
             linePen.Width = CSng(_LineThickness)
             e.Graphics.DrawLine(linePen, startPoint, endPoint)
             linePen.Dispose()
+            gradientBrush.Dispose()
         End If
     End Sub
 
