@@ -246,8 +246,8 @@ Public Class TTNumericBox
 #Region "Overridden methods"
 
     Protected Overrides Sub OnTextChanged(ByVal e As System.EventArgs)
-        ' Swallows exactly one change without validating it or raising TextChanged. OnGotFocus
-        ' clears the flag if no change used it up.
+        ' Swallows exactly one change without validating it or raising TextChanged. OnLostFocus
+        ' clears the flag after its revert if no change used it up.
         If bIgnoreChange = True Then
             bIgnoreChange = False
             Exit Sub
@@ -280,6 +280,7 @@ Public Class TTNumericBox
                     Me.Text = 0
             End Select
         End If
+        bIgnoreChange = False
 
         MyBase.OnLostFocus(e)
     End Sub
