@@ -107,11 +107,11 @@ Public Class UILoadTest
 
                 oParticipant = m_oSession.ParticipantList.CheckAddParticipant(e_DeviceID)
 
+                If oParticipant Is Nothing Then Exit Select
+
                 oParticipant.FirstName = e_FirstName
                 oParticipant.LastName = e_LastName
                 oParticipant.Userinfo = e_UserID
-
-                If oParticipant Is Nothing Then Exit Select
 
                 bRequestVersion = False
 
