@@ -7,6 +7,7 @@ Namespace Util
     ''' </summary>
     Public MustInherit Class Worker
         Private busy As Boolean = False
+        Private runCount As Integer = 0
 
         Protected WithEvents worker As BackgroundWorker
 
@@ -22,10 +23,11 @@ Namespace Util
             ' A call made while the worker is running or a cancel is pending is ignored instead of
             ' throwing.
             If Not worker.IsBusy() AndAlso Not worker.CancellationPending Then
-                worker.RunWorkerAsync()
                 ' busy is cleared only after WorkCompleted has been raised, so IsBusy stays True
                 ' inside those handlers.
                 busy = True
+                runCount += 1
+                worker.RunWorkerAsync()
             End If
         End Sub
 
@@ -50,8 +52,9 @@ Namespace Util
         Public Event WorkCompleted As RunWorkerCompletedEventHandler
 
         Private Sub OnRunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs) Handles worker.RunWorkerCompleted
+            Dim run As Integer = runCount
             OnRunWorkerCompleted(e)
-            busy = False
+            If runCount = run Then busy = False
         End Sub
 
         ''' <summary>
