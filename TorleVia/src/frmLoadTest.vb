@@ -4,6 +4,7 @@ Public Class frmLoadTest
 
     Private oUITest As New UILoadTest
     Private iQCount As Integer = 0
+    Private oResponseRnd As New Random
 
 
     Private Sub btnAddParticipants_Click(ByVal sender As System.Object, _
@@ -59,6 +60,7 @@ Public Class frmLoadTest
         End If
 
         Me.Cursor = Cursors.WaitCursor
+        iQCount = lstQuestionCount.SelectedIndex
 
         Dim oPartic As TTParticipant
 
@@ -91,7 +93,7 @@ Public Class frmLoadTest
 
             End With
 
-            rndr = New Random
+            rndr = oResponseRnd
             ' The upper bound is exclusive, so with 4 choices the response is "1" to "4".
             rnd = rndr.Next(1, iMaxChoice + 1)
             sResp = rnd.ToString
@@ -122,9 +124,9 @@ Public Class frmLoadTest
             For i = 1 To m_oSession.QuestionCount
                 .Items.Add(i)
             Next
-            ' This requires at least one question, because selecting index 0 of an empty list
-            ' throws.
-            .SelectedIndex = 0
+            ' The first question is selected only when there is one, because selecting index 0
+            ' of an empty list throws.
+            If .Items.Count > 0 Then .SelectedIndex = 0
         End With
 
         Me.lblPartCount.Text = "(Currently " & m_oSession.ParticipantCount.ToString & ")"
@@ -170,9 +172,9 @@ Public Class frmLoadTest
             ' A new Random is seeded from the system tick count. The pause lets the clock advance,
             ' so consecutive instances do not produce the same pick.
             System.Threading.Thread.Sleep(25)
-            ' Next excludes its upper bound, so this picks from 1 to ParticipantCount - 1. With
-            ' 300 participants, indexes 1 to 299 can be chosen.
-            oPartic = m_oSession.Participants(rndr.Next(1, m_oSession.ParticipantCount))
+            ' Next excludes its upper bound, so this picks from 0 to ParticipantCount - 1. With
+            ' 300 participants, indexes 0 to 299 can be chosen.
+            oPartic = m_oSession.Participants(rndr.Next(0, m_oSession.ParticipantCount))
             If oPartic.AssignedDeviceID = "" Then
                 sDevice = oPartic.Device(0)
             Else
