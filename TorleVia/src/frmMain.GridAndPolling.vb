@@ -68,7 +68,7 @@ Partial Public Class frmMain
         If oParticipant Is Nothing OrElse oParticipant.ID = "" Then Return -1
 
         For i As Integer = 0 To ParticipantData.Rows.Count - 1
-            If ParticipantData.Rows(i)(0) Is oParticipant.ID Then
+            If ParticipantData.Rows(i)(0).ToString() = oParticipant.ID Then
                 Return i
             End If
         Next
@@ -122,7 +122,7 @@ Partial Public Class frmMain
         ParticipantData.Rows(iIndex)(3) = ValidateString(oPart.LastName)
         ParticipantData.Rows(iIndex)(4) = ValidateString(oPart.Userinfo)
 
-        ' GetReceivedStatus writes tooltips on the grid row with the same index as the table row.
+        ' GetReceivedStatus writes tooltips on the grid row that shows this table row, if any.
         ' It also counts a login for pending participants, so a rebuild of this row can raise the
         ' login count.
         ParticipantData.Rows(iIndex)(5) = GetReceivedStatus(oPart, iIndex)
@@ -148,9 +148,25 @@ Partial Public Class frmMain
             End If
         End If
     End Sub
+    Private Function GetGridRowForDataRow(ByVal Index As Integer) As DataGridViewRow
+        If Index < 0 OrElse Index >= ParticipantData.Rows.Count Then Return Nothing
+        Dim oDataRow As DataRow = ParticipantData.Rows(Index)
+        ' Unsorted, the grid row has the table row's index; sorted, it is looked for.
+        If Index < dgvParticipants.Rows.Count Then
+            Dim oSame As DataRowView = TryCast(dgvParticipants.Rows(Index).DataBoundItem, DataRowView)
+            If oSame IsNot Nothing AndAlso oSame.Row Is oDataRow Then Return dgvParticipants.Rows(Index)
+        End If
+        For Each oGridRow As DataGridViewRow In dgvParticipants.Rows
+            Dim oView As DataRowView = TryCast(oGridRow.DataBoundItem, DataRowView)
+            If oView IsNot Nothing AndAlso oView.Row Is oDataRow Then Return oGridRow
+        Next
+        Return Nothing
+    End Function
+
     Private Function GetReceivedStatus(ByVal oParticipant As TTParticipant, Optional ByVal Index As Integer = 0) As Byte()
         Dim oImage As System.Drawing.Image
         Dim ms As New MemoryStream()
+        Dim oGridRow As DataGridViewRow = GetGridRowForDataRow(Index)
 
         ' Status images are saved as PNG bytes because the Status column is typed Byte().
         ' Submitted uses image 1, Invalid uses invalid image 1, pending uses 3 while logins are
@@ -158,17 +174,17 @@ Partial Public Class frmMain
         Select Case oParticipant.TestSubmitStatus
             Case TTSubmitStatus.SubmitValid
                 oImage = ilComplete.Images(1)
-                dgvParticipants.Rows(Index).Cells(5).ToolTipText = "Test Received"
+                If oGridRow IsNot Nothing Then oGridRow.Cells(5).ToolTipText = "Test Received"
             Case TTSubmitStatus.SubmitInvalid
                 oImage = ilInvalid.Images(1)
             Case TTSubmitStatus.InProgress
                 If ResponseDevices.PollingState = TTPollingState.AcceptingLogins Then
                     oImage = ilComplete.Images(3)
-                    dgvParticipants.Rows(Index).Cells(5).ToolTipText = "Logged In"
+                    If oGridRow IsNot Nothing Then oGridRow.Cells(5).ToolTipText = "Logged In"
                     ProcessLoginCount(oParticipant.AssignedDeviceID)
                 Else
                     oImage = ilComplete.Images(4)
-                    dgvParticipants.Rows(Index).Cells(5).ToolTipText = "In Progress"
+                    If oGridRow IsNot Nothing Then oGridRow.Cells(5).ToolTipText = "In Progress"
                     ProcessLoginCount(oParticipant.AssignedDeviceID)
                 End If
             Case Else
@@ -454,6 +470,7 @@ Partial Public Class frmMain
                     picPoll.ButtonText = My.Resources.Main.StartPolling
                     OpenLoginPolling()
                     ResponseDevices.PollingState = TTPollingState.AcceptingLogins
+                    Exit Sub
 
                 End If
             Else
