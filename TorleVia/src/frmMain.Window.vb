@@ -225,10 +225,15 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Timers stop first so that no tick runs while the unsaved-data prompt is open. oBackupTimer
-    ''' is always created in InitFormControls, so it needs no Nothing check.
+    ''' Timers stop first so that no tick runs while the unsaved-data prompt is open. A cancelled
+    ''' close starts the countdown and backup timers again if they were running; the hold timer
+    ''' stays stopped, as the press it repeats has ended. oBackupTimer is always created in
+    ''' InitFormControls, so it needs no Nothing check.
     ''' </summary>
     Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+
+        Dim bTimerRunning As Boolean = (Not IsNothing(oTimer)) AndAlso oTimer.Enabled
+        Dim bBackupTimerRunning As Boolean = oBackupTimer.Enabled
 
         If (Not IsNothing(oTimer)) Then
             oTimer.Stop()
@@ -243,6 +248,8 @@ Partial Public Class frmMain
         ' module is terminated.
         If Not CheckUnsavedData() Then
             e.Cancel = True
+            If bTimerRunning Then oTimer.Start()
+            If bBackupTimerRunning Then oBackupTimer.Start()
             Return
         End If
 
@@ -410,6 +417,8 @@ Partial Public Class frmMain
                 sVersionString.Append(oTest.Version(oTest.VersionCount - 1).Code)
 
                 lblVersionsData.Text = sVersionString.ToString
+                lblVersions.Visible = True
+                lblVersionsData.Visible = True
                 ' The fixed Y values depend on whether the versions row shows. When it is hidden,
                 ' description and tags move up about 52 pixels to fill the gap.
                 lblDescription.Location = New Point(lblDescription.Location.X, 136)
@@ -574,6 +583,7 @@ Partial Public Class frmMain
             End Select
         End If
 
+        oLMSWizard.Dispose()
         oLMSWizard = Nothing
 
     End Sub
