@@ -169,6 +169,7 @@ Partial Public Class frmMain
             Dim msg As New SolveTor.frmUnsavedSession()
             msg.Text = "DraleZa"
             Dim DR As DialogResult = msg.ShowDialog(Me)
+            msg.Dispose()
             If DR = DialogResult.Cancel Then
                 Return False
             End If
