@@ -91,14 +91,16 @@ Friend Class frmNewLMS
         'Based on what is selected in the listview, set the LMS.
         Dim iIndex As Integer
 
-        ' Expects an item to be selected. With none, iIndex ends at Count and the item lookup
-        ' below throws.
+        ' Expects an item to be selected. With none, iIndex ends at Count and the form stays open.
         While (iIndex < lv_Integrations.Items.Count)
             If lv_Integrations.Items(iIndex).Selected Then
                 Exit While
             End If
             iIndex += 1
         End While
+        If iIndex >= lv_Integrations.Items.Count Then
+            Exit Sub
+        End If
         'Set the selected language and LMS to the dropdown values
         LMSCommon.m_oSettings.IntegrationsLMS = CType(lv_Integrations.Items(iIndex).Tag, ILMSDescriptor).Name
         ' The dropdown text is stored as it is, for example "English-US", without any conversion.
