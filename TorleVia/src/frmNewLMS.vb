@@ -317,11 +317,8 @@ Public Class frmNewLMS
         For Each oControl In oRequired
             If TypeOf oControl Is TextBox Then
                 oTextBox = oControl
-                ' The trimmed text is written back into the box. Leading and trailing spaces
-                ' disappear as the user types, and the write raises TextChanged once more with the
-                ' already trimmed text.
-                oTextBox.Text = Trim(oTextBox.Text)
-                If oTextBox.Text.Length = 0 Then
+                ' A box holding only spaces counts as empty. The text itself is left as typed.
+                If Trim(oTextBox.Text).Length = 0 Then
                     Me.btnConnect.Enabled = False
                     Exit Sub
                 End If
