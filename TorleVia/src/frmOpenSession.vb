@@ -29,10 +29,11 @@ Public Class frmOpenSession
 
   'Creates a frmOpenSession form and returns the user's choice for the next action
   Public Shared Function ShowForm() As Result
-    Dim form As New frmOpenSession()
-    form.ShowDialog()
-    ' ShowDialog blocks until the form closes, so this reads the final choice.
-    Return form.formResult
+    Using form As New frmOpenSession()
+      form.ShowDialog()
+      ' ShowDialog blocks until the form closes, so this reads the final choice.
+      Return form.formResult
+    End Using
   End Function
 
 #End Region
