@@ -202,10 +202,13 @@ Public Class frmPollMenu
             ControlModule.m_LocalSettings.UserIDLogin = cboUserID.SelectedIndex
         End If
         ControlModule.m_LocalSettings.TimeLimit = cboTimeLimit.SelectedIndex
-        ' Both boxes must hold whole numbers at this point, because CInt fails on text that is not
-        ' a number.
-        ControlModule.m_LocalSettings.Hours = CInt(tbHours.Text)
-        ControlModule.m_LocalSettings.Minutes = CInt(tbMinutes.Text)
+        ' Text in either box that is not a whole number is stored as 0.
+        Dim iHours As Integer = 0
+        Dim iMinutes As Integer = 0
+        Integer.TryParse(tbHours.Text, iHours)
+        Integer.TryParse(tbMinutes.Text, iMinutes)
+        ControlModule.m_LocalSettings.Hours = iHours
+        ControlModule.m_LocalSettings.Minutes = iMinutes
         ControlModule.m_LocalSettings.EndTime = dtTime.Value
         ControlModule.m_LocalSettings.CompletedTestMessage = cboTestMessage.SelectedIndex
         ControlModule.m_LocalSettings.CustomMessage = txtCustom.Text
@@ -215,13 +218,13 @@ Public Class frmPollMenu
             ' Anonymous sessions force login to Off, so they leave the saved login default
             ' untouched.
             If ControlModule.m_oSession.IsAnonymous = False Then
-                ControlModule.g_oSettings.UserIDLogin = cboUserID.SelectedIndex
+                ControlModule.g_oSettings.UserIDLogin = ControlModule.m_LocalSettings.UserIDLogin
             End If
             ControlModule.g_oSettings.TKTimeLimit = cboTimeLimit.SelectedIndex
             ' Hours and minutes become defaults only when Duration is the chosen limit.
             If ControlModule.g_oSettings.TKTimeLimit = 1 Then
-                ControlModule.g_oSettings.TKHours = CInt(tbHours.Text)
-                ControlModule.g_oSettings.TKMinutes = CInt(tbMinutes.Text)
+                ControlModule.g_oSettings.TKHours = iHours
+                ControlModule.g_oSettings.TKMinutes = iMinutes
             End If
             ControlModule.g_oSettings.TestComplete = cboTestMessage.SelectedIndex
             ControlModule.g_oSettings.CustomTestCompleteMessage = txtCustom.Text
