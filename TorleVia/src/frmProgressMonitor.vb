@@ -38,7 +38,7 @@ Public Class frmProgressMonitor
             dgvIndividual.AlternatingRowsDefaultCellStyle.BackColor = Color.FromArgb(255, 237, 243, 254)                'the row alternating color of both the overall and individual grid is set here
             dgvIndividual.AlternatingRowsDefaultCellStyle.SelectionBackColor = Color.FromArgb(255, 51, 153, 255)
             dgvOverall.AlternatingRowsDefaultCellStyle.BackColor = Color.FromArgb(255, 237, 243, 254)
-            dgvOverall.AlternatingRowsDefaultCellStyle.SelectionBackColor = Color.FromArgb(255, 237, 243, 254)
+            dgvOverall.AlternatingRowsDefaultCellStyle.SelectionBackColor = Color.FromArgb(255, 51, 153, 255)
             ' While bInitializing is True, DisplayPanel applies the layout even when the requested
             ' panel equals eCurrentPanel. eCurrentPanel starts at IndividualProgress (0), so
             ' without the flag opening on that panel would skip sizing and docking.
@@ -325,7 +325,7 @@ Public Class frmProgressMonitor
                                 ' Only responses from participants on this version are added, so i
                                 ' is the question index within that version, as the comment above
                                 ' requires.
-                                If oResponse.Responder.Participant.ValidVersionRef Is oVersion Then    'for each response associated with the same version as the response
+                                If Not oResponse.Responder Is Nothing AndAlso oResponse.Responder.Participant.ValidVersionRef Is oVersion Then    'for each response associated with the same version as the response
                                     oArgs = New Object() {oResponse.Responder.Participant, oResponse, i}
                                     Me.Invoke(oUpdateResponse, oArgs)                                   'Add them to the data grid.
                                 End If
@@ -371,6 +371,7 @@ Public Class frmProgressMonitor
         If Not oUpdateTimer Is Nothing Then
             oUpdateTimer.Stop()
         End If
+        oQuestionFont.Dispose()
     End Sub
 
     Private Sub frmProgressMonitor_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
@@ -445,6 +446,7 @@ Public Class frmProgressMonitor
 #End Region
 
 #Region "Question Cell Tooltip events"
+    Private oQuestionFont As New Font("Arial Unicode MS", 8.25)
     Private Sub dgvIndividual_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles dgvIndividual.CellFormatting
         If e.RowIndex >= 0 AndAlso dgvIndividual.Columns.Count > 0 Then
             If e.ColumnIndex >= 10 Then
@@ -455,7 +457,7 @@ Public Class frmProgressMonitor
                 Dim sResponse As String = "-"
 
                 ' Arial Unicode MS is set so the ✓, ✗ and ⊘ symbols render in the question cells.
-                e.CellStyle.Font = New Font("Arial Unicode MS", 8.25)
+                e.CellStyle.Font = oQuestionFont
 
                 ' Column 2 holds the device ID, which is also the key used to look up the
                 ' participant.
@@ -898,7 +900,9 @@ Public Class frmProgressMonitor
 
     Private Sub AddAnswer(ByVal oParticipant As TTParticipant, ByVal oQuestion As TTQuestion)
         For Each oResponse In oQuestion.Responses
-            AddResponse(oParticipant, oResponse, oQuestion.Index, True)
+            If Not oResponse.Responder Is Nothing Then
+                AddResponse(oResponse.Responder.Participant, oResponse, oQuestion.Index, True)
+            End If
         Next
     End Sub
 
@@ -960,6 +964,7 @@ Public Class frmProgressMonitor
         End Select
 
         img.Save(Stream, ImageFormat.Png)
+        img.Dispose()
         Return Stream.ToArray
 
     End Function
