@@ -585,7 +585,7 @@ Public Class ucAcuityImport
 
                 For i As Integer = 0 To oAssignmentArray.Length - 1
                     oAssignment = oAssignmentArray(i)
-                    oAssignments.Add(oAssignment.assignmentId, oAssignment)
+                    oAssignments(oAssignment.assignmentId) = oAssignment
                     dgvAssignments.Rows.Add()
                     ' Every assignment starts checked. Setting the cell raises CellValueChanged,
                     ' which reports the control as ready as soon as rows load.
