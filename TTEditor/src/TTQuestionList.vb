@@ -188,6 +188,10 @@ Public Class TTQuestionList : Inherits UserControl
             mnuCopy.Visible = False
             mnuPaste.Visible = False
             msDelete.Visible = False
+        Else
+            mnuCopy.Visible = True
+            mnuPaste.Visible = True
+            msDelete.Visible = True
         End If
 
         ' Selecting the first item goes through SelectedIndexChanged and the timer, so
@@ -302,11 +306,11 @@ Public Class TTQuestionList : Inherits UserControl
 
         Else
             i = p.Y
-            ' Top edge works the same way. Example: p.Y 5 gives 16 pauses, about 160 ms.
+            ' Top edge works the same way. Example: p.Y 5 gives 6 pauses, about 60 ms.
             If i < 20 Then
                 ' need to scroll up
                 Dim x As Integer
-                For x = 0 To 20 - i
+                For x = 0 To i
                     System.Threading.Thread.Sleep(10)
                     Application.DoEvents()
                 Next
@@ -330,6 +334,10 @@ Public Class TTQuestionList : Inherits UserControl
             oDragID = "QEI " & oDragItem.Index
             oDragOriginalIndex = oDragItem.Index
             DoDragDrop(oDragID, DragDropEffects.Move)
+            If oDragItem IsNot Nothing AndAlso oDragItem.Index <> oDragOriginalIndex Then
+                oQuestionList.MakeDirty()
+            End If
+            oDragItem = Nothing
         End If
     End Sub
 
@@ -692,14 +700,15 @@ Public Class TTQuestionList : Inherits UserControl
             mnuPaste.Enabled = False
         End If
 
+        ' Available holds the item's own setting; Visible reads False until the menu is on screen.
         If bAllowDelete Then
-            If mnuCopy.Visible Then
+            If mnuCopy.Available Then
                 msDelete.Visible = True
             End If
             mnuDelete.Visible = True
         Else
-            If mnuCopy.Visible Then
-                msDelete.Visible = True
+            If mnuCopy.Available Then
+                msDelete.Visible = False
             End If
             mnuDelete.Visible = False
         End If
