@@ -407,6 +407,7 @@ Public Class TTQuestionSettings
             ' Indeterminate.
             chkUseCAIndicator.CheckState = CheckState.Unchecked
             chkCountDown.CheckState = CheckState.Unchecked
+            chkAnonymous.CheckState = CheckState.Unchecked
             chkAnonymous.Checked = oQuestion.Anonymous
             chkAnonymous.Enabled = IsQuestionList
 
@@ -704,7 +705,8 @@ Public Class TTQuestionSettings
     Private Sub cmbNumResponses_TextUpdate(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbNumResponses.TextUpdate
         If bUpdating Then Exit Sub
         ' Typed text is held to the range 1 to 10 that the list offers.
-        If cmbNumResponses.Text = "" Then
+        Dim iTyped As Integer
+        If Not Integer.TryParse(cmbNumResponses.Text, iTyped) Then
             cmbNumResponses.Text = 1
         Else
 
@@ -719,7 +721,7 @@ Public Class TTQuestionSettings
 
         End If
 
-        SetNumResponses(cmbNumResponses.SelectedIndex + 1)
+        SetNumResponses(CInt(cmbNumResponses.Text))
 
 
     End Sub
@@ -734,6 +736,7 @@ Public Class TTQuestionSettings
             Dim oQuestion As PriorityRankingQuestion = DirectCast(Me.oQuestions(0), PriorityRankingQuestion)
             ' Weights are stored as integers; CInt rounds halves to even, so 2.5 becomes 2.
             oQuestion.ResponseWeight(i) = CInt(oBox.Value)
+            RaiseEvent DataChanged(oQuestion)
         End If
     End Sub
 
