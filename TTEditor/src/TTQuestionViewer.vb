@@ -143,7 +143,7 @@ Public Class TTQuestionViewer
             Case Else
                 Select Case oQuestion.TPQuestionType
                     Case eQuestionType.ShortAnswer
-                        lblQuestionType.Text = "Fill in the Blank"
+                        lblQuestionType.Text = "Short Answer"
                         ' UpdateFIB and UpdateNumericResponse convert oQuestion to the concrete
                         ' question class, so it is swapped for its Base first.
                         oQuestion = oQuestion.Base
@@ -152,6 +152,9 @@ Public Class TTQuestionViewer
                         lblQuestionType.Text = "Numeric Response"
                         oQuestion = oQuestion.Base
                         UpdateNumericResponse()
+                    Case eQuestionType.Matching, eQuestionType.M2M, _
+                        eQuestionType.M2MLegacy, eQuestionType.Essay
+                        UpdateUnsupported()
                     Case Else
                         lblQuestionType.Text = "Unknown"
                         UpdateUnsupported()
