@@ -65,6 +65,7 @@ Public Class GridButton
 
     Private Sub DrawArrow(ByRef oGraphics As Graphics)
         Dim oPath As New System.Drawing.Drawing2D.GraphicsPath
+        Dim oBrush As New SolidBrush(ForeColor)
         Dim oPoints() As PointF
         Dim oPoint1 As PointF
         Dim oPoint2 As PointF
@@ -76,8 +77,9 @@ Public Class GridButton
             ' (5,20) to a base at x 20, y 10..30.
             Dim oRectangle As New Rectangle(Width * 0.5 - 2, Height * 0.375, Width * 0.25 + 2, Height * 0.25)
             oPath.AddRectangle(oRectangle)
-            oGraphics.FillPath(New SolidBrush(ForeColor), oPath)
+            oGraphics.FillPath(oBrush, oPath)
 
+            oPath.Dispose()
             oPath = New System.Drawing.Drawing2D.GraphicsPath
             oPoint1 = New PointF(Width * 0.125, Height * 0.5)
             oPoint2 = New PointF(Width * 0.5, Height * 0.25)
@@ -89,14 +91,15 @@ Public Class GridButton
             oPoints(2) = oPoint3
             oPath.AddPolygon(oPoints)
 
-            oGraphics.FillPath(New SolidBrush(ForeColor), oPath)
+            oGraphics.FillPath(oBrush, oPath)
         ElseIf eImageType = ImageType.RightArrow Then
             ' At 40x40 the shaft spans x 8..20 and the head base is at x 18, a 2 px overlap. The
             ' tip is at (34,20).
             Dim oRectangle As New Rectangle(Width * 0.2, Height * 0.375, Width * 0.25 + 2, Height * 0.25)
             oPath.AddRectangle(oRectangle)
-            oGraphics.FillPath(New SolidBrush(ForeColor), oPath)
+            oGraphics.FillPath(oBrush, oPath)
 
+            oPath.Dispose()
             oPath = New System.Drawing.Drawing2D.GraphicsPath
             oPoint1 = New PointF(Width * 0.85, Height * 0.5)
             oPoint2 = New PointF(Width * 0.45, Height * 0.25)
@@ -108,8 +111,10 @@ Public Class GridButton
             oPoints(2) = oPoint3
             oPath.AddPolygon(oPoints)
 
-            oGraphics.FillPath(New SolidBrush(ForeColor), oPath)
+            oGraphics.FillPath(oBrush, oPath)
         End If
+        oPath.Dispose()
+        oBrush.Dispose()
 
     End Sub
 
