@@ -47,6 +47,7 @@ Public Class GridPanel
         ' The base call fills BackColor first. That colour is what shows in the corners outside
         ' the rounded path.
         MyBase.OnPaintBackground(pevent)
+        If Me.ClientRectangle.Width <= 0 OrElse Me.ClientRectangle.Height <= 0 Then Return
 
         Dim oGradientBrush As Brush
         Dim oColor1 As Color
@@ -61,6 +62,7 @@ Public Class GridPanel
            oColor2, Drawing2D.LinearGradientMode.Vertical)
 
         DrawRoundRect(pevent.Graphics, oGradientBrush)
+        oGradientBrush.Dispose()
     End Sub
 
     ''' <summary>
@@ -119,6 +121,7 @@ Public Class GridPanel
 
         ' Draw the path.
         oGraphics.FillPath(oBrush, oPath)
+        oPath.Dispose()
 
     End Sub
 
