@@ -330,12 +330,15 @@ Public Class frmResponseGrid
         iFontSize = iSize
         lblFontSize.Text = Common.DisplayString(My.Resources.GridFontSize, iFontSize)
 
+        If oFont IsNot Nothing Then oFont.Dispose()
         oFont = New Font("Tahoma", iSize, FontStyle.Bold)
 
         ' CreateGraphics needs a live form, so measuring stops here once the form is disposed.
         If Me.IsDisposed Then Exit Sub
-        oGraphics = Me.CreateGraphics()
-        oSize = oGraphics.MeasureString(sTemplateMessage, oFont, New PointF(0, 0), oFormat)
+        ' Measuring uses its own graphics, released here; painting sets oGraphics itself.
+        Using oMeasure As Graphics = Me.CreateGraphics()
+            oSize = oMeasure.MeasureString(sTemplateMessage, oFont, New PointF(0, 0), oFormat)
+        End Using
         ' The extra pixel keeps text from clipping when the measured size is truncated to an
         ' integer, e.g. 87.4 becomes 88.
         iCellWidth = oSize.Width + 1
@@ -532,6 +535,8 @@ Public Class frmResponseGrid
             oGraphics.FillRectangle(oBrush, iStartX, iStartY, iCellWidth, iCellHeight)
             oGraphics.DrawString(GetDisplay(oData), oFont, oFore, New RectangleF(iStartX, iStartY, iCellWidth, iCellHeight), oFormat)
             oGraphics.DrawRectangle(pen, iStartX, iStartY, iCellWidth, iCellHeight)
+            oFore.Dispose()
+            pen.Dispose()
 
         Else
             If oData.State = 0 Then
@@ -541,10 +546,13 @@ Public Class frmResponseGrid
                 oGraphics.FillRectangle(oBrush, iStartX, iStartY, iCellWidth, iCellHeight)
                 oGraphics.DrawString(GetDisplay(oData), oFont, oFore, New RectangleF(iStartX, iStartY, iCellWidth, iCellHeight), oFormat)
                 oGraphics.DrawRectangle(pen, iStartX, iStartY, iCellWidth, iCellHeight)
+                oFore.Dispose()
+                pen.Dispose()
             Else
                 ' In the nonresponse grid, answered participants leave their cell blank.
                 oBrush = New SolidBrush(Color.Transparent)
                 oGraphics.FillRectangle(oBrush, iStartX, iStartY, iCellWidth, iCellHeight)
+                oBrush.Dispose()
             End If
 
         End If
@@ -694,6 +702,7 @@ Public Class frmResponseGrid
                     dFade -= 0.12
                     If dFade < dMinFade Then
                         dFade = dMinFade
+                        MakeTransparent(dFade)
                     Else
                         MakeTransparent(dFade)
                     End If
