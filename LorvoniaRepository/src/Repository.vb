@@ -316,10 +316,10 @@ Public Module Repository
     Public Sub IgnoreSession(ByVal oSession As TTSession)
         ' The entry is added with an empty ID, so it goes into the path lookup only. No file list
         ' save happens here.
-        If Not oPathLookup.ContainsKey(oSession.FileName) Then
+        If Not oPathLookup.ContainsKey(UCase(oSession.FileName)) Then
             Dim oFile As TTRepositoryFile = New TTRepositoryFile(oSession.FileName, Guid.Empty, Now)
             oRepositoryFiles.Add(oFile)
-            oPathLookup.Add(oFile.Path, oFile)
+            oPathLookup.Add(UCase(oFile.Path), oFile)
         End If
     End Sub
 
@@ -817,6 +817,8 @@ Public Module Repository
             End If
         End While
         oMasterCourseList.Remove(oCourse)
+        oAllCourses.Remove(oCourse)
+        oActiveCourses.Remove(oCourse)
         File.Delete(m_oRepositoryDataDirectory + "\" + ShowGUID(oCourse._CourseID) + ".xml")
         Save()
     End Sub
@@ -1174,6 +1176,7 @@ Public Module Repository
                 Return Nothing
             End If
             oZip.Extract(WorkingPath)
+            oZip.CloseZip()
 
             oSession = New TTSession(TTSessionType.QuestionList)
             oStream = New FileStream(WorkingPath + "TTQuestionList.xml", FileMode.Open, FileAccess.Read)
@@ -1227,7 +1230,7 @@ Public Module Repository
             oZip.OpenZip(oSession.FileName)
 
             ' Only the session and metadata entries are replaced inside the existing archive, and
-            ' nothing is extracted to disk. True is returned even when an exception was caught.
+            ' nothing is extracted to disk. False is returned when an exception is caught.
             Dim oEntry As ZipEntry = oZip.FirstMatchingEntry("ttsession.xml")
             oEntry.ReplaceData(oSession.Save.ToArray)
 
@@ -1248,6 +1251,7 @@ Public Module Repository
             oZip.WriteZipAndClose()
         Catch ex As Exception
             If Not oZip Is Nothing Then oZip.CloseZip()
+            Return False
         End Try
 
         Return True
