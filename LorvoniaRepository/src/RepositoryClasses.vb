@@ -37,9 +37,9 @@ Public Class TTCourseInfo
     Public ReadOnly Property Icon() As String
         Get
             If ActiveSessionCount = 0 Then
-                Return "/DraleZa;component/Resources/ParticipantsIcon.png"
-            Else
                 Return "/DraleZa;component/Resources/NoParticipantsIcon.png"
+            Else
+                Return "/DraleZa;component/Resources/ParticipantsIcon.png"
             End If
         End Get
     End Property
