@@ -73,14 +73,16 @@ Public Class TTCourse
                     'The device is currently assigned to someone else.
                     'Unphysically "disassign" the user from the device because it was just reassigned
                     oPart.Unregister(oGrade.AssignedDevice)
+                    oPart = Nothing
                 End If
-                ' The removed list is searched only when no master participant holds the
-                ' device.
+                ' The removed list is searched unless the entry's own participant holds the
+                ' device in the master list.
                 If oPart Is Nothing Then
                     'Self-Paced Situation
                     oPart = oRemovedList.Participants(oGrade.AssignedDevice)
                     If oPart IsNot Nothing AndAlso oPart.ID <> oGrade.ParticipantID Then
                         oPart.Unregister(oGrade.AssignedDevice)
+                        oPart = Nothing
                     End If
                 End If
                 ' The holder is the right person. All their devices are dropped and this one
@@ -634,7 +636,19 @@ Public Class TTCourse
                     oParticipants.oNew.Add(oPart)
                 End If
 
-            Else
+                If oMatch IsNot Nothing Then
+                    oIDLookup.Remove(oMatch)
+                    oUserIDLookup.Remove(oMatch)
+                    oNameLookup.Remove(oMatch)
+                    oDeviceLookup.Remove(oMatch)
+                End If
+            End If
+        Next
+
+        For Each oPart As TTParticipant In oSession.Participants
+            bMatch = False
+
+            If oPart.ID = "" Then
                 oMatch = Nothing
 
                 ' A brand new ID, but a matching userid, lastname, firstname a very strong indicator of the same person
@@ -1087,7 +1101,7 @@ Public Class TTCourse
 
             ' A non-blank team or group value from the session overwrites the course value.
             ' Any other column only fills a blank course value.
-            If oSessionPart.Parent.Headers(i).Group AndAlso oSessionPart.Header(oSessionPart.Parent.Headers(i).Name) <> "" Then
+            If (oSessionPart.Parent.Headers(i).Team OrElse oSessionPart.Parent.Headers(i).Group) AndAlso oSessionPart.Header(oSessionPart.Parent.Headers(i).Name) <> "" Then
                 ' Team Assignment trumps the "recently blanked out team selection"
                 oMatch.Header(oSessionPart.Parent.Headers(i).Name) = oSessionPart.Header(i)
                 bUpdateCourseSessions = True
@@ -1565,7 +1579,7 @@ Public Class TTCourse
                                 oGrade.OverrideAttendancePoints(oPartGrade.AttendancePoints)
                             End If
                             If oPartGrade.IsOverriden Then
-                                oGrade.SetPointOverride(oPartGrade.CalculatedScore)
+                                oGrade.SetPointOverride(oPartGrade.Score)
                             End If
                         Else
                             ' This participant is assigned to something else
