@@ -88,12 +88,12 @@ Public Module TTDirectory
         If Not System.IO.Directory.Exists(oDestination) Then System.IO.Directory.CreateDirectory(oDestination)
         If System.IO.Directory.Exists(oSource) Then
             For Each ssource In System.IO.Directory.GetFiles(oSource)
-                sDestfile = Replace(ssource, oSource, oDestination)
+                sDestfile = System.IO.Path.Combine(oDestination, System.IO.Path.GetFileName(ssource))
                 If Not System.IO.File.Exists(sDestfile) Then System.IO.File.Copy(ssource, sDestfile)
             Next
             'Recursive to copy sub-folders
             For Each sDestDir In System.IO.Directory.GetDirectories(oSource)
-                sDestfile = Replace(sDestDir, oSource, oDestination)
+                sDestfile = System.IO.Path.Combine(oDestination, System.IO.Path.GetFileName(sDestDir))
                 CopyFolder(sDestDir, sDestfile)
             Next
         End If
