@@ -265,6 +265,7 @@ Public Class TTSessionInfo
         _Description = oSession.Description
         ' Sets the backing field of the IsReadOnly auto-property directly.
         _IsReadOnly = oSession.IsReadOnly
+        _AverageScore = oSession.AverageScore
         _MaxPoints = oSession.Points
         _QuestionCount = oSession.QuestionCount
         _ResponderCount = oSession.ActiveParticipantsCount
