@@ -69,7 +69,7 @@ Public Class TTKeystrokes
     Public Declare Function UnhookWindowsHookEx Lib "user32" (ByVal hHook As Integer) As Integer
     Public Declare Function SetWindowsHookEx Lib "user32" Alias "SetWindowsHookExA" (ByVal idHook As Integer, ByVal lpfn As KeyboardHookDelegate, ByVal hmod As Integer, ByVal dwThreadId As Integer) As Integer
     Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Integer) As Integer
-    Private Declare Function CallNextHookEx Lib "user32" (ByVal hHook As Integer, ByVal nCode As Integer, ByVal wParam As Integer, ByVal lParam As KBDLLHOOKSTRUCT) As Integer
+    Private Declare Function CallNextHookEx Lib "user32" (ByVal hHook As Integer, ByVal nCode As Integer, ByVal wParam As Integer, ByRef lParam As KBDLLHOOKSTRUCT) As Integer
 
 
     '  http://www.codeproject.com/Articles/4771/Manage-Your-Keyboard-Layout-Keyboard-State-Global
@@ -507,9 +507,9 @@ Public Class TTKeystrokes
         End If
 
         ' VK_CONTROL, VK_MENU and &H10 (shift) report either the left or the right key.
-        bControl = GetAsyncKeyState(VK_CONTROL) <> 0
-        bAlt = GetAsyncKeyState(VK_MENU) <> 0
-        bShift = GetAsyncKeyState(&H10) <> 0
+        bControl = (GetAsyncKeyState(VK_CONTROL) And &H8000) <> 0
+        bAlt = (GetAsyncKeyState(VK_MENU) And &H8000) <> 0
+        bShift = (GetAsyncKeyState(&H10) And &H8000) <> 0
 
         For Each kKeyShortcut As TPKeyShortCuts In oKeyList
 
