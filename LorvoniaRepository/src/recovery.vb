@@ -24,10 +24,11 @@ Public Module Recovery
         Dim oResults As New TTSessionLibrary.TTSession(CType(-500, TTSessionLibrary.TTSessionType))
         ' Returns Nothing when no recovery file exists.
         If File.Exists(fileName) Then
-            Dim inStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
-            oResults.Load(inStream, Nothing)
-            oResults.WorkingDirectory = Repository.ActiveSessionPath
-            inStream.Close()
+            Using inStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
+                oResults.Load(inStream, Nothing)
+                oResults.WorkingDirectory = Repository.ActiveSessionPath
+                inStream.Close()
+            End Using
             Return oResults
         End If
         Return Nothing
