@@ -21,6 +21,7 @@ Module Common
 
     ''' <summary>
     ''' The extension check is case-sensitive, and any other extension returns a new, empty list.
+    ''' A file that cannot be read returns Nothing, after LoadFile has shown its message.
     ''' </summary>
     Public Function LoadParticipantList(ByVal sFile As String) As Lorvonia.TTSessionLibrary.TTParticipantList
 
@@ -31,7 +32,7 @@ Module Common
         Dim oDoc As System.Xml.XmlDocument
 
         'Load this into a string for safety
-        LoadFile(sFile, sFileContent)
+        If LoadFile(sFile, sFileContent) = False Then Return Nothing
 
         If sFile.EndsWith(".tplx") = True Then
 

@@ -621,6 +621,7 @@ Partial Public Class TTParticipantEditor
             ' duplicate, and that mark sticks.
             Try
                 oPList = LoadParticipantList(sFilename)
+                If oPList Is Nothing Then Return False
                 If sPListName <> "" Then
                     oPList.Name = sPListName
                     _ParticipantListName = sPListName
