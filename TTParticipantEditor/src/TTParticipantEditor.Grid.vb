@@ -217,7 +217,7 @@ Partial Public Class TTParticipantEditor
         e.Graphics.FillRectangle(bgcolor, e.CellBounds)
 
         ' Fill triangle.
-        e.Graphics.FillPath(New SolidBrush(Color.Red), graphicsPath)
+        e.Graphics.FillPath(Brushes.Red, graphicsPath)
 
         ' Paint the lines last.
         Dim triPen As Pen = New Pen(backColorBrush)
@@ -227,15 +227,20 @@ Partial Public Class TTParticipantEditor
         'Right side
         e.Graphics.DrawLine(triPen, e.CellBounds.Right - 1, e.CellBounds.Top, e.CellBounds.Right - 1, e.CellBounds.Bottom - 1)
 
+        triPen.Dispose()
+        backColorBrush.Dispose()
+        bgcolor.Dispose()
+        graphicsPath.Dispose()
+
         If TtDataGridView1(e.ColumnIndex, e.RowIndex).Selected Then
-            e.Graphics.DrawString(e.Value.ToString(), _
+            e.Graphics.DrawString(Convert.ToString(e.Value), _
                   e.CellStyle.Font, _
                   Brushes.White, _
                   e.CellBounds.X + 1, _
                   e.CellBounds.Y + 4, _
                   StringFormat.GenericDefault)
         Else
-            e.Graphics.DrawString(e.Value.ToString(), _
+            e.Graphics.DrawString(Convert.ToString(e.Value), _
                 e.CellStyle.Font, _
                 Brushes.Black, _
                 e.CellBounds.X + 1, _
