@@ -24,8 +24,8 @@ Partial Public Class TTParticipantEditor
                     mnuRemoveColumn.Enabled = False
                 End If
                 ' Rename and Edit Group need every selected cell in one column. A second distinct
-                ' column disables them and ends the scan. Items not set in this branch keep the
-                ' state left by the previous selection.
+                ' column disables them, and the scan ends once Remove Column is also disabled.
+                ' Items not set in this branch keep the state left by the previous selection.
                 If columnIndexList.Count = 0 Then
                     'check if first column added to list
                     columnIndexList.Add(ChosenCol.ColumnIndex)
@@ -34,7 +34,7 @@ Partial Public Class TTParticipantEditor
                     If Not (columnIndexList.Contains(ChosenCol.ColumnIndex)) Then
                         mnuRenameColumn.Enabled = False
                         mnuEditGroup.Enabled = False
-                        Exit For
+                        If Not mnuRemoveColumn.Enabled Then Exit For
                     End If
                 End If
             Next
@@ -549,10 +549,10 @@ Partial Public Class TTParticipantEditor
             frmGroup.ShowDialog(Me)
             If frmGroup.DialogResult = DialogResult.OK Then
                 'delete old tag and add new tag
+                GroupState.HeaderName = frmGroup.HeaderName
                 With GroupState
                     RemoveControlChars(.HeaderName)
                 End With
-                GroupState.HeaderName = frmGroup.HeaderName
                 GroupState.IsTeam = frmGroup.IsTeam
                 GroupState.Choices = frmGroup.Options
                 TtDataGridView1.Columns(iColIndex).Tag = GroupState
