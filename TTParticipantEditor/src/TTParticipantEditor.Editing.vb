@@ -168,6 +168,7 @@ Partial Public Class TTParticipantEditor
         If Common.LoadFile(fileName, sData) Then
             Dim fmTemplate As New frmImportDelimitedParticipantList(System.IO.Path.GetFileName(fileName), sData, TtDataGridView1)
             fmTemplate.ShowDialog(Me)
+            fmTemplate.Dispose()
             fmTemplate = Nothing
         End If
     End Sub
@@ -237,12 +238,13 @@ Partial Public Class TTParticipantEditor
             Return
         End If
 
-        ' After the text box cut, execution carries on into the grid copy and the clearing of
-        ' selected cells below.
+        ' While a cell is being edited, only the text box text is cut. If the editor is not a
+        ' text box, execution carries on into the grid copy and the clearing of selected cells below.
         If TtDataGridView1.EditingControl IsNot Nothing Then
             Try
                 Dim tb As DataGridViewTextBoxEditingControl = CType(TtDataGridView1.EditingControl, DataGridViewTextBoxEditingControl)
                 tb.Cut()
+                Return
             Catch ex As Exception
                 'Just eat it for now
             End Try
@@ -272,7 +274,7 @@ Partial Public Class TTParticipantEditor
         Dim tb As DataGridViewTextBoxEditingControl
         Dim tccol As DataGridViewComboBoxColumn
 
-        Dim rowSeparator As Char() = New Char() {ControlChars.Cr, ControlChars.Cr}
+        Dim rowSeparator As Char() = New Char() {ControlChars.Cr, ControlChars.Lf}
         Dim fieldSeparator As Char() = New Char() {ControlChars.Tab}
 
         'Get the text that is in the clipboard
@@ -339,12 +341,13 @@ Partial Public Class TTParticipantEditor
 
         If data.GetDataPresent(DataFormats.Text) Then
             Dim clip As String = data.GetData(DataFormats.Text)
-            Dim lines As String() = clip.Split(rowSeparator, StringSplitOptions.RemoveEmptyEntries)
+            ' Each CrLf becomes one Lf first, so that CrLf, Lf and Cr each end one row and an empty
+            ' line stays an empty row.
+            Dim lines As String() = clip.Replace(ControlChars.CrLf, ControlChars.Lf).Split(rowSeparator)
 
             If lines.Length > 0 Then
-                ' Splitting on Cr alone leaves the Lf of each CrLf at the start of the next piece.
-                ' This drops a final piece that is only that Lf.
-                If lines(lines.Length - 1) = ControlChars.Lf Then
+                ' A final line break leaves an empty last piece, which is dropped.
+                If lines(lines.Length - 1) = "" Then
                     ReDim Preserve lines(lines.Length - 2)
                 End If
             End If
@@ -412,7 +415,7 @@ Partial Public Class TTParticipantEditor
                             'copy any extra columns.
 
                             Dim iIndexActualCol As Integer = iIndexArrayList(iStartCol + col)
-                            ' Strips the Lf carried over from the CrLf split.
+                            ' Strips any Lf left in the field.
                             cellsFromClipBoard(col) = Replace(cellsFromClipBoard(col), ControlChars.Lf, "")
 
                             ' The SESSIONS column is never written by a paste.
