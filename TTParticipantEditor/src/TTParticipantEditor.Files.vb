@@ -308,10 +308,12 @@ Partial Public Class TTParticipantEditor
                     If TtDataGridView1.Item(iCol, iRow).Value Is Nothing Then
                         sLine = sLine & ","
                     Else
-                        ' Only values containing a comma are wrapped in double quotes. For
-                        ' example, Smith, J is written as "Smith, J".
-                        If TtDataGridView1.Item(iCol, iRow).Value.ToString.Contains(",") Then
-                            sLine = sLine & Chr(34) & TtDataGridView1.Item(iCol, iRow).Value & Chr(34) & ","
+                        ' Values containing a comma, a double quote or a line break are wrapped in
+                        ' double quotes, with inner quotes doubled. For example, Smith, J is
+                        ' written as "Smith, J".
+                        Dim sCell As String = TtDataGridView1.Item(iCol, iRow).Value.ToString
+                        If sCell.Contains(",") OrElse sCell.Contains("""") OrElse sCell.Contains(vbCr) OrElse sCell.Contains(vbLf) Then
+                            sLine = sLine & Chr(34) & sCell.Replace("""", """""") & Chr(34) & ","
                         Else
                             sLine = sLine & TtDataGridView1.Item(iCol, iRow).Value & ","
                         End If
@@ -705,7 +707,7 @@ Partial Public Class TTParticipantEditor
 
                 For j = 0 To sIDs.Length - 1
                     ' IDs are compared after LTrimZeros, not as typed.
-                    sID = Lorvonia.TTSessionLibrary.PublicMethods.LTrimZeros(sIDs(j))
+                    sID = Lorvonia.TTSessionLibrary.PublicMethods.LTrimZeros(Trim(sIDs(j)))
 
                     If sID = "" Then
                         If Not oOIDs.ContainsKey("BLANK-" & iRowIndex) Then
