@@ -522,7 +522,7 @@ Partial Class TTParticipantEditor
         Me.btnOpen.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
         Me.btnOpen.BorderColor = System.Drawing.Color.FromArgb(CType(CType(125, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.btnOpen.ButtonAlpha = 255
-        Me.btnOpen.ButtonText = "Cancel"
+        Me.btnOpen.ButtonText = "Open"
         Me.btnOpen.CornerRadius = 7
         Me.btnOpen.DefaultImageColor = CYVIRO.Common.DefaultImageColor.White
         Me.btnOpen.DisplayMenuArrow = CYVIRO.Common.MenuArrow.None
