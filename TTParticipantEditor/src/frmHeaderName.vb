@@ -1,5 +1,6 @@
 Public Class frmHeaderName
     Private _HeaderName As String
+    Private _OriginalName As String
     Public Property HeaderName() As String
         Get
             Return _HeaderName
@@ -21,6 +22,7 @@ Public Class frmHeaderName
     End Sub
 
     Private Sub frmHeaderName_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        _OriginalName = _HeaderName
         ' Nothing leaves both options unchecked; an empty string preselects Custom with a blank
         ' box.
         If _HeaderName IsNot Nothing Then
@@ -36,7 +38,7 @@ Public Class frmHeaderName
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        ' If neither option is checked, _HeaderName keeps the caller's value.
+        ' If neither option is checked, the user is asked for a name and the form stays open.
         If rdoVotingWeight.Checked Then
             _HeaderName = "Voting Weight"
         ElseIf rdoCustom.Checked Then
@@ -50,9 +52,12 @@ Public Class frmHeaderName
                 ' skipped.
                 Exit Sub
             End If
+        Else
+            CYVIRO.DradaVan.ShowForm("Please enter a name", MsgBoxStyle.OkOnly, "DraleZa", Nothing, "OK")
+            Exit Sub
         End If
         'first look and see if a column with that name already exists
-        If Common.ColumnExists(_HeaderName) = True Then CYVIRO.DradaVan.ShowForm("Header already exists", MsgBoxStyle.OkOnly, "DraleZa", Nothing, "OK") : Exit Sub
+        If _HeaderName <> _OriginalName AndAlso Common.ColumnExists(_HeaderName) = True Then CYVIRO.DradaVan.ShowForm("Header already exists", MsgBoxStyle.OkOnly, "DraleZa", Nothing, "OK") : Exit Sub
         ' Setting DialogResult to OK closes the modal dialog. Every rejected path exits before
         ' this line, so the form stays open for correction.
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
