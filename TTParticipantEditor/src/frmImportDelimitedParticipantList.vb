@@ -428,7 +428,8 @@ Friend Class frmImportDelimitedParticipantList
         For Each colBackup In source.Columns
             column = New DataGridViewColumn
             column = DirectCast(colBackup.Clone, DataGridViewColumn)
-            destination.Columns.Add(column)
+            Dim colIndex As Integer = destination.Columns.Add(column)
+            If TypeOf column Is DataGridViewComboBoxColumn Then oGroupColList.Add(colIndex)
         Next
     End Sub
 
