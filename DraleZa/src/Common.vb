@@ -189,7 +189,7 @@ Module Common
         ElseIf ControlModule.PowerPointVersion <= 11 Then
                 ' Only one pending presentation is held.
                 m_oOpen2003Pres = Pres
-                m_tmrOpen2003Pres = New System.Windows.Forms.Timer
+                If m_tmrOpen2003Pres Is Nothing Then m_tmrOpen2003Pres = New System.Windows.Forms.Timer
                 m_tmrOpen2003Pres.Interval = 500
                 m_tmrOpen2003Pres.Start()
                 Exit Sub
@@ -485,6 +485,7 @@ Module Common
     Public m_bRightToLeft As Boolean = False
 
     Public Function FlipImage(ByRef oSource As System.Drawing.Image) As Image
+        If oSource Is Nothing Then Return oSource
         oSource.RotateFlip(RotateFlipType.RotateNoneFlipX)
         Return oSource
     End Function
@@ -657,6 +658,7 @@ Module Common
             ' True only when the culture was actually changed. Any failure, such as an unknown
             ' language ID, returns False and leaves the culture as it is.
             If Not System.Threading.Thread.CurrentThread.CurrentCulture.LCID = New System.Globalization.CultureInfo(PPApp.LanguageSettings.LanguageID(Microsoft.Office.Core.MsoAppLanguageID.msoLanguageIDUI)).LCID Then
+                oOriginalCulture = System.Threading.Thread.CurrentThread.CurrentCulture
                 System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo(PPApp.LanguageSettings.LanguageID(Microsoft.Office.Core.MsoAppLanguageID.msoLanguageIDUI))
                 Return True
             End If
