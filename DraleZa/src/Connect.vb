@@ -50,7 +50,11 @@ Public Class Connect
         ' Save the RibbonUI object and activate its tab
         g_oTPRibbon = ribbonUI
         ' The tab id must match the id in the ribbon XML that GetCustomUI returns.
-        g_oTPRibbon.ActivateTab("DraleZa.Tab")
+        Try
+            g_oTPRibbon.ActivateTab("DraleZa.Tab")
+        Catch ex As Exception
+
+        End Try
 
     End Sub
 
@@ -152,15 +156,19 @@ Public Class Connect
             ' hidden and later positioned.
             g_frmQuestionSettingsPane.Show()   'Remember to show before hiding the window.       
             g_frmQuestionSettingsPane.Hide()
-            ' These steps share one Try, so a failure in any of them silently skips the rest,
-            ' including closing the progress form.
+            ' These steps share one Try, so a failure in any of them skips the rest; the error is
+            ' shown and the progress form is still closed.
             ControlModule.Initialize()    'Connect to Clicker Server
             RequestSettings()
             g_frmQuestionSettingsPane.SetLocation() 'Before Pane is displayed so Pane only needs to be displayed when changing presentations.
             CloseProgressForm()
 
         Catch ex As Exception
-
+            CYVIRO.TTExceptionForm.Display(ex, "Connect.OnStartupComplete")
+            Try
+                CloseProgressForm()
+            Catch
+            End Try
         End Try
 
         Try
@@ -330,7 +338,11 @@ Public Class Connect
             If name.EndsWith(resourceName) Then
                 s = New StreamReader(asm.GetManifestResourceStream(name))
                 If Not s Is Nothing Then
-                    Return s.ReadToEnd
+                    Try
+                        Return s.ReadToEnd
+                    Finally
+                        s.Dispose()
+                    End Try
                 End If
             End If
         Next
@@ -904,9 +916,12 @@ Public Class Connect
                     g_oTPRibbon.InvalidateControl("PollingSource")
                     Exit Sub
                 Else
-                    ' On this path the result of ResetSession is not checked, so the switch to
-                    ' live goes ahead either way.
-                    ResetSession()
+                    ' If the reset does not succeed, the dropdown is restored and nothing is sent
+                    ' to the server.
+                    If ResetSession() = False Then
+                        g_oTPRibbon.InvalidateControl("PollingSource")
+                        Exit Sub
+                    End If
                 End If
             ElseIf UsingSimulated = False And selectedIndex = 1 Then
                 If CYVIRO.DradaVan.ShowForm("The session will need to be reset before changing to Simulated Polling. Would you like to reset the session?", MsgBoxStyle.OkCancel, "DraleZa", Nothing, "Reset") <> Windows.Forms.DialogResult.OK Then
