@@ -309,7 +309,7 @@ Public Module ControlModule
             FillParticipantListComboBox()
             ' For auto and anonymous list types, real-time registration is disabled and list
             ' editing hidden. Other types enable it unless the simulated source is in use.
-            If ParticpantListType = "auto" OrElse ParticpantListType = "anonymous" Then
+            If String.Equals(ParticpantListType, "auto", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(ParticpantListType, "anonymous", StringComparison.OrdinalIgnoreCase) Then
                 TPCommandBar.SetCommandEnabled("RTR", False)
                 TPCommandBar.SetCommandVisible("EDITPARTICIPANTLIST", False)
             Else
@@ -501,9 +501,9 @@ Public Module ControlModule
         Return TPMessageBox(Prompt, Title, Buttons, MessageBoxIcon.Warning)
     End Function
     Public Function DisplayError(ByVal Prompt As String, Optional ByVal Details As String = "", Optional ByVal Buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal Title As String = APPNAME) As DialogResult
-        ' Details are shown first in their own box, then the prompt.
-        MsgBox(Details, MsgBoxStyle.OkOnly, APPNAME)
-        Return TPMessageBox(Prompt, Title, Buttons, MessageBoxIcon.Information)
+        ' Details, when given, are shown first in their own box, then the prompt.
+        If Details <> "" Then MsgBox(Details, MsgBoxStyle.OkOnly, APPNAME)
+        Return TPMessageBox(Prompt, Title, Buttons, MessageBoxIcon.Error)
     End Function
     Public Function DisplayInfo(ByVal Prompt As String, Optional ByVal Buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal Title As String = APPNAME) As DialogResult
         Return TPMessageBox(Prompt, Title, Buttons, MessageBoxIcon.Information)
@@ -760,7 +760,9 @@ Public Module ControlModule
                                         Next
                                     End If
                                 Next
-                                InsertMultipleChoice(sOutput.Count, sTitle, sOutput, False)
+                                If Not sOutput Is Nothing Then
+                                    InsertMultipleChoice(sOutput.Count, sTitle, sOutput, False)
+                                End If
                         End Select
 
                     End If
@@ -914,7 +916,7 @@ Public Module ControlModule
                             ' SlideIndex is reported zero-based, matching what SELECTSLIDE and
                             ' SLIDEREQUEST expect. It falls back to 0 when no show is running or
                             ' the view cannot be read.
-                            oReplyMsg.Value("SlideIndex") = Common.PPApp.SlideShowWindows(1).View.Slide.SlideNumber - 1
+                            oReplyMsg.Value("SlideIndex") = Common.PPApp.SlideShowWindows(1).View.Slide.SlideIndex - 1
                         Else
                             oReplyMsg.Value("SlideIndex") = 0
                         End If
@@ -1191,6 +1193,7 @@ Public Module ControlModule
     Friend Sub ShowConditionalBranching()
         Dim oForm As New frmBranchingRules
         oForm.ShowDialog()
+        oForm.Dispose()
         oForm = Nothing
     End Sub
 
@@ -1284,10 +1287,20 @@ Public Module ControlModule
     Private Sub UpdateCoursesTimer_Elapsed(ByVal sender As Object, ByVal e As ElapsedEventArgs) Handles UpdateCoursesTimer.Elapsed
         ' The timer is disabled first so each tick is a single retry. UpdateCourses re-enables it
         ' if the reply is still unusable. With no SynchronizingObject set, this handler runs on a
-        ' thread-pool thread.
+        ' thread-pool thread, so the waits for the replies do not hold up the UI; UpdateCourses,
+        ' which refills the shared lists and the controls, and the settings load, which sets up
+        ' the keyboard hook and the pane on the first load, are handed to the pane's thread.
         UpdateCoursesTimer.Enabled = False
-        FetchCourseInfo()
-        RequestSettings()
+        Try
+            Dim oMsg As TTMessage = g_oPipeClient.GetData(g_oPipeClient.CreateMessage(Messages.ClientMessages.LoadCourses), 2000)
+            g_frmQuestionSettingsPane.BeginInvoke(New Action(Of TTMessage)(AddressOf UpdateCourses), oMsg)
+        Catch ex As Exception
+
+        End Try
+        Dim oSettings As TTMessage = g_oPipeClient.GetData(g_oPipeClient.CreateMessage(Messages.ClientMessages.RequestSettings), 2000)
+        If Not oSettings Is Nothing Then
+            g_frmQuestionSettingsPane.BeginInvoke(New Action(Of String)(AddressOf g_oSettings.Load), oSettings.Value("Settings"))
+        End If
     End Sub
 
     Public Sub ShowCountDownProperties()
