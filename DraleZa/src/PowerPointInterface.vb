@@ -18,7 +18,7 @@ Module PowerPointInterface
 
         Dim oModPres As PowerPoint.Presentation
         Dim oResponse As TTMessage = frmTPActivity.ShowPhoenixForm(oRequest)
-        If oResponse.Value("Files").Length > 0 Then
+        If oResponse IsNot Nothing AndAlso oResponse.Value("Files").Length > 0 Then
             ' A trailing CrLf gives an empty entry, which matches no extension and is skipped.
             Dim sFiles() As String = Split(oResponse.Value("Files"), vbCrLf)
             For Each spptFile As String In sFiles
@@ -166,6 +166,7 @@ Module PowerPointInterface
         oResponse = frmTPActivity.ShowPhoenixForm(oRequest)
 
         ' Copy standards information back into PowerPoint
+        If oResponse Is Nothing Then Exit Sub
         Dim oStream As New MemoryStream(System.Text.Encoding.UTF8.GetBytes(oResponse.Value("UpdatedSession")))
         ' The returned XML is read as UTF-8 into the same session, replacing its question data.
         oSession.Load(oStream, Nothing)
