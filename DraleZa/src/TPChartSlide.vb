@@ -69,6 +69,7 @@ Public MustInherit Class TPChartSlide
         'language for Office = en-GB is specified
 
         Dim bSetCulture As Boolean = Common.SetCulture()
+        Try
 
         ' Common.SetCulture is called before any datasheet access, and RestoreCulture runs only if
         ' it reports a change.
@@ -286,8 +287,10 @@ Public MustInherit Class TPChartSlide
             End If
         End If
 
-        'reset culture
-        If bSetCulture Then Common.RestoreCulture()
+        Finally
+            'reset culture
+            If bSetCulture Then Common.RestoreCulture()
+        End Try
     End Sub
     ''' <summary>
     ''' Only on PowerPoint version 12: the shape moves down 0.01 point and back, so its net position
