@@ -491,9 +491,9 @@ Module TPCommandBar
         ' The combo is filled before anything is selected, because ListIndex cannot point past an
         ' empty list.
         FillParticipantListComboBox()
-        ' This selects the first entry whenever the list is non-empty, replacing any selection
-        ' made during the fill.
-        If cboParticipantList.ListCount > 0 Then cboParticipantList.ListIndex = 1
+        ' This selects the first entry when the list is non-empty and the fill selected nothing,
+        ' keeping any selection made during the fill.
+        If cboParticipantList.ListCount > 0 AndAlso cboParticipantList.ListIndex = 0 Then cboParticipantList.ListIndex = 1
 
         btnLoadList = CType(oCB.Controls.Add(MsoControlType.msoControlButton), CommandBarButton)
         btnLoadList.Caption = "Load List"
@@ -1031,10 +1031,13 @@ Module TPCommandBar
         If ControlModule.HasData Then
             'Ask is they want to reset - if they are changing from simulated to live polling
             If UsingSimulated = True AndAlso cboPollingSource.ListIndex = 1 Then
-                ' Choosing OK resets the session and then continues on to send the live-polling
-                ' message.
+                ' Choosing OK resets the session and, if the reset succeeds, continues on to send
+                ' the live-polling message.
                 If CYVIRO.DradaVan.ShowForm("The session will need to be reset before changing to Live Polling. Would you like to reset the session?", MsgBoxStyle.OkCancel, "DraleZa", Nothing, "Reset") = DialogResult.OK Then
-                    ResetSession()
+                    If ResetSession() = False Then
+                        Ctrl.ListIndex = 2
+                        Exit Sub
+                    End If
                 Else
                     'Change the simulated polling back to its original state
                     Ctrl.ListIndex = 2
@@ -1126,6 +1129,7 @@ Module TPCommandBar
         ' Only one image is ever added to this fresh list, so index 0 is always the image just
         ' added.
         oIPD = ConvertImage.ImageToIPicture(oImageList.Images(0))
+        oImageList.Dispose()
 
         Return (oIPD)
 
@@ -1145,6 +1149,7 @@ Module TPCommandBar
         oImageList.TransparentColor = Color.Magenta
 
         oIPD = ConvertImage.ImageToIPicture(oImageList.Images(0))
+        oImageList.Dispose()
 
         Return (oIPD)
 
@@ -1187,6 +1192,8 @@ Module TPCommandBar
         Next i
 
         oIPD = ConvertImage.ImageToIPicture(oNewBitmap)
+        oNewBitmap.Dispose()
+        oBitmap.Dispose()
 
         Return (oIPD)
 
@@ -1220,6 +1227,7 @@ Module TPCommandBar
         Next i
 
         oIPD = ConvertImage.ImageToIPicture(oNewBitmap)
+        oNewBitmap.Dispose()
 
         Return (oIPD)
 
