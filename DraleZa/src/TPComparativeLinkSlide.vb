@@ -120,9 +120,11 @@ Friend Class TPComparativeLinkSlide
                 _NumberFormat = TTTPSettings.DataValueFormat.AbsCount
             End If
 
-            ShowResults()
-
-            _IsTogglingChartValue = False
+            Try
+                ShowResults()
+            Finally
+                _IsTogglingChartValue = False
+            End Try
         End If
     End Sub
 
@@ -294,9 +296,11 @@ Friend Class TPComparativeLinkSlide
             If iCntPts > 1 Then
                 If iCntPts + oChartGraph.SeriesCollection(1).points.count > 14 Then
                     CYVIRO.DradaVan.ShowForm("Combining two slides with twelve or more possible answer choices may affect the readability of the resulting chart. Please preview the demographic comparison slide to ensure adequate readability.", MsgBoxStyle.OkOnly, "DraleZa 2008", Nothing, "OK")
+                    bFirstTime = False
                     dDataPointFontSize = 8
                 ElseIf iCntPts + oChartGraph.SeriesCollection(1).points.count > 11 Then
                     CYVIRO.DradaVan.ShowForm("Combining two slides with twelve or more possible answer choices may affect the readability of the resulting chart. Please preview the demographic comparison slide to ensure adequate readability.", MsgBoxStyle.OkOnly, "DraleZa 2008", Nothing, "OK")
+                    bFirstTime = False
                     dDataPointFontSize = 10
                 Else
                     dDataPointFontSize = 14
@@ -409,6 +413,7 @@ Friend Class TPComparativeLinkSlide
 
         Dim bCultureUS As Boolean = SetCulture()
 
+        Try
         sData = GetLiveData()
 
         ' Shapes("TPChart") raises an error if the chart has been removed. ValidateSlide rebuilds
@@ -448,9 +453,11 @@ Friend Class TPComparativeLinkSlide
 
         RefreshGraph(oChartShape)
 
+        Finally
         If bCultureUS = True Then
             RestoreCulture()
         End If
+        End Try
     End Sub
 
     Public Overrides Sub HandleSlideShowNextSlide()
