@@ -124,6 +124,7 @@ Public MustInherit Class TPCountdownTimer
         If Not tmrCountdown Is Nothing Then
             tmrCountdown.Stop()
             iSecondsRemaining = 0
+            _IsPaused = False
             If Not _SoundPlayer Is Nothing Then
                 _SoundPlayer.Stop()
                 _SoundPlayer = Nothing
@@ -208,6 +209,7 @@ Public MustInherit Class TPCountdownTimer
             If Not oBaseSlide Is Nothing Then
                 oPollingSlide = oBaseSlide
                 iSecondsRemaining = iSeconds
+                _IsPaused = False
                 ' ONE TICK PER SECOND. EACH TICK REMOVES ONE SECOND.
                 tmrCountdown.Interval = 1000
                 tmrCountdown.Start()
