@@ -71,6 +71,7 @@ Public Class TPCountdownClock
         oShapeLine = oSlide.Shapes.AddLine(630, 468, 670, 468)
         oShapeLine.name = "CountdownLine"
         oShapeLine.Line.Weight = 3
+        Common.ReleaseCOMObjects(oShapeLine)
 
         'Group Everything together
         Dim oShapeGroup As PowerPoint.Shape = oSlide.Shapes.Range(New String() {"CountdownText", "CountdownShape", "CountdownLine"}).Group()
@@ -152,7 +153,7 @@ Public Class TPCountdownGemstone
         oShapeText.TextFrame.TextRange.Font.Bold = True
         oShapeText.TextFrame.TextRange.Font.Color.SchemeColor = 2
         ' Three-digit countdowns drop to a smaller font so they fit across the 66-point-wide box.
-        If oQuestion.CountdownTime > 99 Then
+        If g_oSettings.DefaultCountdownTime > 99 Then
             oShapeText.TextFrame.TextRange.Font.Size = 20
         Else
             oShapeText.TextFrame.TextRange.Font.Size = 24
