@@ -140,6 +140,7 @@ Friend Class TPDemographicSlide
     Public Overrides Sub ToggleChartValue()
         If Not _IsTogglingChartValue Then
             _IsTogglingChartValue = True
+            Try
             If Me._NumberFormat = TTTPSettings.DataValueFormat.AbsCount Then
                 If g_oSettings.TPChartValueFormat = TTTPSettings.DataValueFormat.AbsCount Then
                     _NumberFormat = TTTPSettings.DataValueFormat.Per0Dec
@@ -151,7 +152,9 @@ Friend Class TPDemographicSlide
             End If
 
             ShowResults()
-            _IsTogglingChartValue = False
+            Finally
+                _IsTogglingChartValue = False
+            End Try
         End If
     End Sub
 
@@ -337,10 +340,12 @@ Friend Class TPDemographicSlide
                 'temporary workaround for large 2-group demo reports
                 If iOfficeSerieses + ch.SeriesCollection(1).points.count > 14 Then
                     DradaVan.ShowForm("Combining two slides with twelve or more possible answer choices may affect the readability of the resulting chart. Please preview the demographic comparison slide to ensure adequate readability.", MsgBoxStyle.OkOnly, "DraleZa 2008", Nothing, "OK")
+                    bFirstTime = False
                     fFontSize = 8
 
                 ElseIf iOfficeSerieses + ch.SeriesCollection(1).points.count > 11 Then
                     DradaVan.ShowForm("Combining two slides with twelve or more possible answer choices may affect the readability of the resulting chart. Please preview the demographic comparison slide to ensure adequate readability.", MsgBoxStyle.OkOnly, "DraleZa 2008", Nothing, "OK")
+                    bFirstTime = False
                     fFontSize = 10
 
                 Else
