@@ -211,7 +211,7 @@ Public Class TPThreeDDoughnutFlash
                 oChartData.SetAttribute("isSliced", "1")
             End If
             If Colors IsNot Nothing Then
-                If Colors.Count > iLoop + 1 Then
+                If Colors.Count > iLoop Then
                     oChartData.SetAttribute("color", Colors(iLoop))
                 End If
             End If
@@ -376,7 +376,6 @@ Public Class TPThreeDPieFlash
 
         oChartSet.SetAttribute("bgColor", "FFFFFF,CCCCCC")
         oChartSet.SetAttribute("palette", "2")
-        oChartSet.SetAttribute("animation", "1")
         oChartSet.SetAttribute("pieSliceDepth", "30")
         oChartSet.SetAttribute("startingAngle", "125")
 
@@ -428,7 +427,7 @@ Public Class TPThreeDPieFlash
                 oChartData.SetAttribute("isSliced", "1")
             End If
             If Colors IsNot Nothing Then
-                If Colors.Count > iLoop + 1 Then
+                If Colors.Count > iLoop Then
                     oChartData.SetAttribute("color", Colors(iLoop))
                 End If
             End If
@@ -651,7 +650,7 @@ Public Class TPTwoDBarFlash
                 oChartData.SetAttribute("isSliced", "1")
             End If
             If Colors IsNot Nothing Then
-                If Colors.Count > iLoop + 1 Then
+                If Colors.Count > iLoop Then
                     oChartData.SetAttribute("color", Colors(iLoop))
                 End If
             End If
