@@ -310,7 +310,7 @@ Partial Public MustInherit Class TPGraph
                 iIndex = 2 'first non-Empty column
 
                 Do
-                    If oDatasheet.Cells(2, iIndex).Value.ToString = "" Then
+                    If oDatasheet.Cells(2, iIndex).Value Is Nothing OrElse oDatasheet.Cells(2, iIndex).Value.ToString = "" Then
                         'An empty value indicates the end of the data series
                         Exit Do
                     Else
