@@ -151,9 +151,9 @@ Public Class TPHorizontalGraph
 
 	Public Overrides Sub FormatChart(ByVal oQuestion As TTQuestion, ByRef oChartShape As Shape)
 		MyBase.FormatChart(oQuestion, oChartShape)
-		' Formatting runs 500 ms later on the timer. Reassigning a WithEvents field unhooks
-		' the old timer, so repeated calls lead to a single tick.
-		tmrFormat = New Timer()
+		' Formatting runs 500 ms later on the timer. Stopping and restarting the one timer
+		' resets its interval, so repeated calls lead to a single tick.
+		tmrFormat.Stop()
 		tmrFormat.Interval = 500
 		tmrFormat.Start()
 	End Sub
@@ -251,6 +251,7 @@ Public Class TPHorizontalGraph
 		'****************************************
 		'This correctly scales the graph after it has been centered on the slide
 		'****************************************
+		If oAnswerShape Is Nothing OrElse oChartShape Is Nothing Then Exit Sub
 		oChartGraph = oChartShape.OLEFormat.Object
 		oChartGraph.Axes(XlAxisType.xlValue).MinimumScaleIsAuto = False
 		' Bars start from zero, so their lengths compare counts directly.
