@@ -552,7 +552,7 @@ Public Class TPMultichoiceSlide
             ElseIf oText.TextFrame.TextRange.Paragraphs(, ).Count < iCount Then
                 iDifference = iCount - oText.TextFrame.TextRange.Paragraphs(, ).Count
                 For i = 1 To iDifference
-                    If i = 1 Then
+                    If i = 1 AndAlso oText.TextFrame.TextRange.Text = "" Then
                         oText.TextFrame.TextRange.InsertAfter("Enter Answer Text")
                     Else
                         oText.TextFrame.TextRange.InsertAfter(vbCrLf & "Enter Answer Text")
