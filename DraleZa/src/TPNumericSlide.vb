@@ -56,6 +56,8 @@ Public Class TPNumericSlide
             oNumericQ.ScoringInfo.Incorrect = Val(oSlide.Tags("IncorrectPointValue"))
         End If
 
+        oNumericQ.ScoringInfo.KeywordValueType = eValueType.Correct
+
         'values
         If oSlide.Tags("Values") <> "" Then
             ' ToUpper makes the match case-insensitive. Any other text leaves KeywordValueType
@@ -77,8 +79,6 @@ Public Class TPNumericSlide
             oNumericQ.UseCorrectAnswerIndicator = True
         End If
 
-        oNumericQ.ScoringInfo.KeywordValueType = eValueType.Correct
-
         'Minumum
         If oSlide.Tags("NRMinimum") <> "" Then
             ' This depends on the Keywords block running first: an acceptable value plus a minimum
@@ -94,6 +94,11 @@ Public Class TPNumericSlide
 
         'Maximum
         If oSlide.Tags("NRMaximum") <> "" Then
+            If oSlide.Tags("Keywords") <> "" Then
+                oNumericQ.NumericValueType = NumericResponseValueType.CorrectAndRange
+            Else
+                oNumericQ.NumericValueType = NumericResponseValueType.RangeOnly
+            End If
             oNumericQ.MaximumValue = Val(oSlide.Tags("NRMaximum"))
         End If
 
