@@ -49,7 +49,7 @@ Public Class TPOffsetGraph
                 Case 1 : iHeight = 92
                 Case 2 : iHeight = 92
                 Case 3 : iHeight = 92
-                Case 4 : iHeight = 550
+                Case 4 : iHeight = 92
                 Case 5 : iHeight = 92
                 Case 6 : iHeight = 92
                 Case 7 : iHeight = 92
@@ -152,6 +152,10 @@ Public Class TPOffsetGraph
         MyBase.FormatChart(oQuestion, oChartShape)
 
         'Timer used to format chart; avoids bouncing
+        If (tmrFormat IsNot Nothing) Then
+            tmrFormat.Stop()
+            tmrFormat.Dispose()
+        End If
         tmrFormat = New System.Windows.Forms.Timer()
         ' Assigning a new timer moves the Tick handler off the previous one, so the layout pass
         ' runs once, 500 ms after the latest call.
