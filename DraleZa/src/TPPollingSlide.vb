@@ -1897,7 +1897,7 @@ Public MustInherit Class TPPollingSlide
                 If oTPChart Is Nothing Then
                     AddEndPollAnimation()
                 Else
-                    If Not _Chart Is Nothing AndAlso Not _Chart.HasAnimation(oTPChart) Then
+                    If _Chart Is Nothing OrElse Not _Chart.HasAnimation(oTPChart) Then
                         AddEndPollAnimation()
                     End If
                 End If
