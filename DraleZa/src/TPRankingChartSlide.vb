@@ -403,6 +403,7 @@ Friend Class TPRankingChartSlide
             CloseChartGraph(oChartGraph)
         End If
         RefreshGraph(oPPTShape)
+        If bCulture Then RestoreCulture()
     End Sub
 
     ''' <summary>
