@@ -53,10 +53,10 @@ Public MustInherit Class TPResponseCounter
 
         If Not oShape Is Nothing Then
             If oShape.Visible Then
-                ' With no expected count, the participant count is not used and both sides show
-                ' responses: 7 responses reads "7 of 7".
+                ' With no expected count, responses are shown against the participant count:
+                ' 7 responses from 10 participants reads "7 of 10".
                 If iExpectedParticipantCount = 0 Then
-                    oShape.TextFrame.TextRange.Text = iResponseCount.ToString & " of " & iResponseCount.ToString
+                    oShape.TextFrame.TextRange.Text = iResponseCount.ToString & " of " & iParticipantCount.ToString
                 Else
                     oShape.TextFrame.TextRange.Text = iResponseCount.ToString & " of " & iParticipantCount.ToString
                 End If
