@@ -69,6 +69,7 @@ Public Class TPResponsesOnlyGraph
         MyBase.FormatChart(oQuestion, oPercentagesShape)
         ' The field is replaced, and WithEvents moves the Tick handler to the new timer. The tick
         ' stops the timer, so formatting runs once, about 500 ms later.
+        If tmrFormat IsNot Nothing Then tmrFormat.Dispose()
         tmrFormat = New System.Windows.Forms.Timer()
         tmrFormat.Interval = 500
         tmrFormat.Start()
