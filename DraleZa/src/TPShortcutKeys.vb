@@ -63,10 +63,10 @@ Module TPShortcutKeys
 		m_oToggleCountdown = New TTKeystrokes.TPKeyShortCuts(ControlModule.g_oSettings.ShortcutKey_ShowHideCountdownTimer)
 		m_oKeyStrokes.AddShortCut(m_oToggleCountdown)
 		
-		m_oToggleConnectionInfo = New TTKeystrokes.TPKeyShortCuts(ControlModule.g_oSettings.ShortcutKey_RepollSlide)
+		m_oToggleConnectionInfo = New TTKeystrokes.TPKeyShortCuts(ControlModule.g_oSettings.ShortcutKey_ShowHideConnectionInfo)
 		m_oKeyStrokes.AddShortCut(m_oToggleConnectionInfo)
 		
-		m_oToggleChart = New TTKeystrokes.TPKeyShortCuts(ControlModule.g_oSettings.ShortcutKey_ShowHideConnectionInfo)
+		m_oToggleChart = New TTKeystrokes.TPKeyShortCuts(ControlModule.g_oSettings.ShortcutKey_ShowHideChart)
 		m_oKeyStrokes.AddShortCut(m_oToggleChart)
 		
 		m_oTogglePresentation = New TTKeystrokes.TPKeyShortCuts(ControlModule.g_oSettings.ShortcutKey_ShowHidePresentationWindow)
