@@ -245,6 +245,7 @@ Module TPSlideObjects
                             Else
                                 bCancel = True
                             End If
+                            oForm.Dispose()
                         Else
                             bConvert = TPSlides.ConvertPowerPointSlide(oPSlide, iChartType)
                         End If
