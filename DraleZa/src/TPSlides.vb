@@ -434,6 +434,8 @@ Friend Module TPSlides
                 End If
             Next
 
+            If sCorrectAnswer = "" Then Return Nothing
+
             Dim iCorrect As Integer = CInt(Int(4 * Rnd()) + 1)
             Dim sWSAnswers(3) As String
             Dim sAnswer As String
