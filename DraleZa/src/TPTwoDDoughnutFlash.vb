@@ -167,8 +167,8 @@ Public Class TPTwoDDoughnutFlash
                 setElement.SetAttribute("isSliced", "1")
             End If
 
-            ' A color is used only when the array holds more than i + 1 entries.
-            If Not ColorArray Is Nothing AndAlso ColorArray.Count > i + 1 Then
+            ' A color is used only when the array holds an entry for index i.
+            If Not ColorArray Is Nothing AndAlso ColorArray.Count > i Then
                 setElement.SetAttribute("color", ColorArray(i))
             End If
 
