@@ -165,8 +165,8 @@ Public Class TPTwoDPieFlash
                 setElement.SetAttribute("isSliced", "1")
             End If
 
-            ' A color is applied only while the array has more than i + 1 entries.
-            If Not ColorArray Is Nothing AndAlso ColorArray.Count > i + 1 Then
+            ' A color is applied only while the array has an entry for index i.
+            If Not ColorArray Is Nothing AndAlso ColorArray.Count > i Then
                 setElement.SetAttribute("color", ColorArray(i))
             End If
 
