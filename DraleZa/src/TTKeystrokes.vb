@@ -360,12 +360,12 @@ Public Class TTKeystrokes
             Next
             Return False
         End If
-        ' Any nonzero result counts as down, including the low bit, which only means the key was
-        ' pressed since the last query.
-        CTRL_Down = (GetAsyncKeyState(VK_CONTROL) <> 0)
-        Alt_Down = (GetAsyncKeyState(VK_MENU) <> 0)
+        ' Only the high bit counts as down. The low bit only means the key was pressed since the
+        ' last query.
+        CTRL_Down = ((GetAsyncKeyState(VK_CONTROL) And &H8000) <> 0)
+        Alt_Down = ((GetAsyncKeyState(VK_MENU) And &H8000) <> 0)
         ' &H10 is also VK_SHIFT's value, so this reads the Shift key's state.
-        Shift_down = (GetAsyncKeyState(LLKHF_INJECTED) <> 0)
+        Shift_down = ((GetAsyncKeyState(LLKHF_INJECTED) And &H8000) <> 0)
         For Each oShortcut In oKeyList
             ' Modifiers must match exactly, so Ctrl+Shift+A does not fire a Ctrl+A shortcut.
             ' Numpad codes are not mapped here, unlike in HandleKeyDown.
