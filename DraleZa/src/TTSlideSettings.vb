@@ -669,7 +669,7 @@ Public Class TTSlideSettings
         ' An image can only be picked on a racing slide. The tag is written only for a file that
         ' exists and stores its full path.
         If m_oRacingSlide IsNot Nothing AndAlso m_oRacingSlide.PowerPointSlide IsNot Nothing Then
-            Dim oDlg As New OpenFileDialog
+            Using oDlg As New OpenFileDialog
 
             oDlg.Filter = "All Pictures|*.emf;*.wmf;*.jpg;*.jpeg;*.jfif;*.jpe;*.png;*.bmp;*.dib;*.rle;*.bmz;*.gif;*.gfa;*.emz;*.wmz;*.pcz;*.tif;*.tiff;*.cdr;*.cgm;*.eps;*.pct;*.pict;*.wpg"
             If oDlg.ShowDialog() = DialogResult.OK Then
@@ -678,6 +678,7 @@ Public Class TTSlideSettings
                     txtAnimatedImage.Text = oDlg.FileName
                 End If
             End If
+            End Using
         End If
     End Sub
     Private Sub cboAnimation_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboAnimation.SelectedIndexChanged
@@ -715,6 +716,7 @@ Public Class TTSlideSettings
 #Region "Chart Specific Functions"
 
     Private Sub cboChartColors_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboChartColors.SelectedIndexChanged
+        If bUpdating Then Exit Sub
         Dim sVal As String = ""
         Dim oTPPolling As TPPollingSlide
         If m_oTPSlide.IsPollingSlide Then
@@ -747,6 +749,7 @@ Public Class TTSlideSettings
     End Sub
 
     Private Sub cboChartLabels_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboChartLabels.SelectedIndexChanged
+        If bUpdating Then Exit Sub
         If m_oTPSlide.IsPollingSlide Then
             Dim oTPPolling As TPPollingSlide = CType(m_oTPSlide, TPPollingSlide)
             If oTPPolling IsNot Nothing AndAlso m_oTPChartShape IsNot Nothing Then
@@ -763,6 +766,7 @@ Public Class TTSlideSettings
         End If
     End Sub
     Private Sub cboChartValue_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboChartValue.SelectedIndexChanged
+        If bUpdating Then Exit Sub
         If m_oTPSlide.IsPollingSlide Then
             Dim oTPPolling As TPPollingSlide = CType(m_oTPSlide, TPPollingSlide)
             If oTPPolling IsNot Nothing AndAlso m_oTPChartShape IsNot Nothing Then
