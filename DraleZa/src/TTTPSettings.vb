@@ -80,18 +80,22 @@ Public Class TTTPSettings
         Public Sub LoadSetting(ByVal sData As String)
             Dim data As String() = Split(sData, ";")
             If data.Count = 6 Then
-                ' Fields are assigned in order. If a later value fails to convert, the fields
-                ' already assigned keep their new values and the rest keep their old ones. The
-                ' error is swallowed.
+                ' All values are converted before any field is assigned. If a value fails to
+                ' convert, every field keeps its old value. The error is swallowed.
                 Try
-                    WindowState = CInt(data(5))
-                    Name = data(0)
+                    Dim nState As frmSettingsPane.eTaskPaneDock = CInt(data(5))
                     ' Option Strict Off lets these string fields convert to Integer implicitly.
                     ' Non-numeric text throws into the Catch above.
-                    Top = data(1)
-                    Left = data(2)
-                    Height = data(3)
-                    Width = data(4)
+                    Dim nTop As Integer = data(1)
+                    Dim nLeft As Integer = data(2)
+                    Dim nHeight As Integer = data(3)
+                    Dim nWidth As Integer = data(4)
+                    WindowState = nState
+                    Name = data(0)
+                    Top = nTop
+                    Left = nLeft
+                    Height = nHeight
+                    Width = nWidth
                 Catch
                 End Try
             End If
