@@ -757,6 +757,9 @@ Public Class frmBranchingRules
     Private Function showValue(ByVal which As Integer) As Integer
         ' Asks for a number. which 1 is a response count of up to six digits, and which 2 is a
         ' percentage from 1 to 100. Returns 0 when cancelled.
+        If m_frmValue IsNot Nothing Then
+            m_frmValue.Dispose()
+        End If
         m_frmValue = New Form()
         m_frmValue.Width = 240
         m_frmValue.Height = 160
@@ -915,6 +918,7 @@ Public Class frmBranchingRules
         RTLAlignForm(m_frmRename)
 
         If m_frmRename.ShowDialog() = DialogResult.OK Then
+            m_tbName.Text = m_tbName.Text.Replace(",", " ").Replace(";", " ")
             ' A name made only of spaces is refused, and an unchanged name leaves the rule as it
             ' is. Both the list row and the stored rule take a new name.
             If LTrim(m_tbName.Text) = "" Then
@@ -924,6 +928,7 @@ Public Class frmBranchingRules
                 m_acrtCurrent(m_iLastRule).sName = m_tbName.Text
             End If
         End If
+        m_frmRename.Dispose()
     End Sub
     Private Sub m_bNameOK_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         m_frmRename.Close()
@@ -1203,9 +1208,9 @@ Public Class frmBranchingRules
             Else
                 m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sCompOp = 0
             End If
-            ' The first row's sub-items mirror the edited values: 5 answer, 6 value, 7 comparison.
+            ' The selected rule's row sub-items mirror the edited values: 5 answer, 6 value, 7 comparison.
             ' ValidateLastRule reads these columns.
-            lvCBRules.Items(0).SubItems(7).Text = m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sCompOp
+            lvCBRules.Items(m_iLastRule).SubItems(7).Text = m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sCompOp
 
         ElseIf m_llCompound.Links(iLinkNumber).Tag = "X-Value" Then
             ' Template 0 asks for a percentage and template 1 for a count of responses, so the
@@ -1222,7 +1227,7 @@ Public Class frmBranchingRules
             End If
 
             m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).iValue = sChoice
-            lvCBRules.Items(0).SubItems(6).Text = m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).iValue
+            lvCBRules.Items(m_iLastRule).SubItems(6).Text = m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).iValue
         ElseIf m_llCompound.Links(iLinkNumber).Tag = "Answer-Value" Then
             sChoice = showAnswers()
             If sChoice = "Nothing" Or sChoice = Nothing Then
@@ -1235,7 +1240,7 @@ Public Class frmBranchingRules
             Else
                 m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sAnswer = Split(sChoice, " ")(0)
             End If
-            lvCBRules.Items(0).SubItems(5).Text = m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sAnswer
+            lvCBRules.Items(m_iLastRule).SubItems(5).Text = m_acrtCurrent(m_iLastRule).oRule(m_iCurrentRule).sAnswer
         End If
         ' A chosen part replaces the link text with the shown choice, so every later link moves by
         ' the length difference. Example: a 12-character label replaced by "40" moves each later
@@ -1431,6 +1436,9 @@ Public Class frmBranchingRules
         ' Every close, including after Save, runs the cancel handler and clears the rules in
         ' memory; Save writes them to the slide first.
         bCancel.PerformClick()
+        If m_frmValue IsNot Nothing Then
+            m_frmValue.Dispose()
+        End If
     End Sub
 
     '/////////////////////////////////////////////////////////////////////
@@ -1717,7 +1725,7 @@ Public Class frmBranchingRules
                             m_llallone.Links(m_llallone.Links.Count - 1).Tag = "Slides"
                             m_llallone.Text = m_llallone.Text.Replace(My.Resources.Branching.Branch_SlideSelection, tempString)
                         Else
-                            If m_acrtCurrent(m_iLastRule).iDestSlideID1 < PPApp.ActivePresentation.Slides.Count Then
+                            If m_acrtCurrent(m_iLastRule).iDestSlideID1 <= PPApp.ActivePresentation.Slides.Count Then
                                 tempString = CStr(m_acrtCurrent(m_iLastRule).iDestSlideID1) & My.Resources.Branching.Branch_Slide
                                 m_llallone.Links.Add(newjk + oldPartialLine, tempString.Length)
                                 m_llallone.Links(m_llallone.Links.Count - 1).Tag = "Slides"
@@ -1725,7 +1733,7 @@ Public Class frmBranchingRules
                             Else
                                 m_llallone.Links.Add(newjk + oldPartialLine, My.Resources.Branching.Branch_SlideSelection.ToString.Length)
                                 m_llallone.Links(m_llallone.Links.Count - 1).Tag = "Slides"
-                                ' When the destination is not below the slide count, it is reset
+                                ' When the destination is above the slide count, it is reset
                                 ' to 0 and shown as the placeholder.
                                 m_acrtCurrent(m_iLastRule).iDestSlideID1 = Nothing
                             End If
@@ -2295,13 +2303,13 @@ Public Class frmBranchingRules
                                     ' "^<slide>" becomes If "^<cond>" and "^<cond>" goto
                                     ' "^<slide>", giving one more condition link per record.
                                     index = m_acrtCurrent(compCount).sTemplate.LastIndexOf(Chr(34) & Chr(94) & My.Resources.Branching.Branch_lblCond & Chr(34))
-                                    m_acrtCurrent(compCount).sTemplate = m_acrtCurrent(compCount).sTemplate.Remove(index, 12)
+                                    m_acrtCurrent(compCount).sTemplate = m_acrtCurrent(compCount).sTemplate.Remove(index, (Chr(34) & Chr(94) & My.Resources.Branching.Branch_lblCond & Chr(34)).Length)
                                     m_acrtCurrent(compCount).sTemplate = m_acrtCurrent(compCount).sTemplate.Insert(index, Chr(34) & Chr(94) & My.Resources.Branching.Branch_lblCond & Chr(34) & " and " & Chr(34) & Chr(94) & My.Resources.Branching.Branch_lblCond & Chr(34))
                                     createLabel()
                                     'or
                                 ElseIf m_acrtCurrent(compCount).oRule(ruleCount).iLogOp = 2 Then
                                     index = m_acrtCurrent(compCount).sTemplate.LastIndexOf(Chr(34) & Chr(94) & My.Resources.Branching.Branch_lblCond & Chr(34))
-                                    m_acrtCurrent(compCount).sTemplate = m_acrtCurrent(compCount).sTemplate.Remove(index, 12)
+                                    m_acrtCurrent(compCount).sTemplate = m_acrtCurrent(compCount).sTemplate.Remove(index, (Chr(34) & Chr(94) & My.Resources.Branching.Branch_lblCond & Chr(34)).Length)
                                     m_acrtCurrent(compCount).sTemplate = m_acrtCurrent(compCount).sTemplate.Insert(index, Chr(34) & Chr(94) & My.Resources.Branching.Branch_lblCond & Chr(34) & " or " & Chr(34) & Chr(94) & My.Resources.Branching.Branch_lblCond & Chr(34))
                                     createLabel()
                                 End If
@@ -2399,7 +2407,9 @@ Public Class frmBranchingRules
                     If Not m_acrtCurrent(count1).oRule(i).iTemplateID = -1 Then
                         'uses the extracted template ID correlate to this or equals 0/-1
                         'checks for a correct value based on a condition rule
-                        ValidateLastRule(count1)
+                        If Not ValidateLastRule(count1) Then
+                            Return False
+                        End If
                     Else
                         TPMessageBox(My.Resources.Branching.Branch_CompAll, "DraleZa", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, Nothing)
                         Return False
@@ -2418,6 +2428,10 @@ Public Class frmBranchingRules
                     Else
                         bCorrect = True
                     End If
+                ElseIf m_acrtCurrent(count1).sName <> Nothing Then
+                    TPMessageBox(My.Resources.Branching.Branch_DestSlideSel, "DraleZa", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, Nothing)
+                    bCorrect = False
+                    Exit For
                 Else
                     bCorrect = True
                 End If
