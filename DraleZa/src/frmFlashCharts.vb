@@ -214,7 +214,10 @@ Public Class frmFlashCharts
         If ControlModule.g_oSettings.UseSecondaryMonitor = True Then
             If Screen.AllScreens.Length > 1 Then
                 'return the first screen which is not the primary screen
-                Return Screen.AllScreens(1)
+                For Each oCandidate As Screen In Screen.AllScreens
+                    If Not oCandidate.Primary Then Return oCandidate
+                Next
+                Return Screen.PrimaryScreen
             Else
                 'secondary monitor isn't currently connected so use the primary screen
                 Return Screen.PrimaryScreen
@@ -453,6 +456,7 @@ Public Class frmFlashCharts
                 End If
                 'clear the clipboard
                 Clipboard.SetDataObject("")
+                oImage.Dispose()
                 System.Windows.Forms.Application.DoEvents()
             End If
 
