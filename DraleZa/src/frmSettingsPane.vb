@@ -34,8 +34,10 @@ Public Class frmSettingsPane
                 _TaskPaneDock = Value
                 Select Case _TaskPaneDock
                     Case eTaskPaneDock.Left
+                        bDocked = False
                         DockLeft()
                     Case eTaskPaneDock.Right
+                        bDocked = False
                         DockRight()
                 End Select
             End If
