@@ -79,10 +79,10 @@ Public Class RegisterAddIn
 	Public Function OpenSubKey(ByVal ParentKey As RegistryKey, ByVal SubKeyName As String, ByVal Writeable As Boolean, ByVal Options As RegWow64Options) As RegistryKey
 		If ParentKey Is Nothing OrElse GetRegistryKeyHandle(ParentKey).Equals(IntPtr.Zero) Then Throw New Exception("OpenSubKey: Parent key is not open")
 		Dim retval As Integer
-		' Writeable replaces the read mask with the write mask rather than adding to it.
+		' Writeable adds the write mask to the read mask.
 		Dim Rights As Integer = RegistryRights.ReadKey
 		If (Writeable) Then
-			Rights = RegistryRights.WriteKey
+			Rights = Rights Or RegistryRights.WriteKey
 		End If
 
 
@@ -93,7 +93,7 @@ Public Class RegisterAddIn
 			Dim ex As New System.ComponentModel.Win32Exception
 			Throw New System.Exception("OpenSubKey: Exception encountered opening key", ex)
 		End If
-		Return PointerToRegistryKey(CType(hKey, IntPtr), Writeable, False)
+		Return PointerToRegistryKey(CType(hKey, IntPtr), Writeable, True)
 	End Function
 
 	''' <summary>
@@ -116,7 +116,7 @@ Public Class RegisterAddIn
 			Dim ex As New System.ComponentModel.Win32Exception
 			Throw New System.Exception("WriteSubKey: Exception encountered writing key", ex)
 		End If
-		Return PointerToRegistryKey(CType(lpdwDisposition, IntPtr), Writeable, False)
+		Return PointerToRegistryKey(CType(lpdwDisposition, IntPtr), Writeable, True)
 	End Function
 
 	''' <summary>
@@ -203,6 +203,7 @@ Public Class RegisterAddIn
 				rCLSID = Registry.LocalMachine.OpenSubKey("Software\Classes\_DraleZa5.Connect")
 
 				If rCLSID IsNot Nothing Then
+					rCLSID.Close()
 					Registry.LocalMachine.DeleteSubKeyTree("Software\Classes\_DraleZa5.Connect")
 				End If
 
@@ -239,6 +240,7 @@ Public Class RegisterAddIn
 					If rTPConnect IsNot Nothing Then
 						'delete previous registration
 						DeleteSubKeyTree(rTPConnect)
+						rTPConnect.Close()
 						rTPConnect = Nothing
 					End If
 					rTPConnect = WriteSubKey(Microsoft.Win32.Registry.LocalMachine, "Software\Classes\CLSID\{e42b2f92-73e7-46a3-b49b-63b451a7dd1e}", True, RegWow64Options.KEY_WOW64_64KEY)
@@ -262,13 +264,16 @@ Public Class RegisterAddIn
 						End If
 
 						'reference to the ProgID
-						rTPConnect.CreateSubKey("ProgID").SetValue("", "_DraleZa5.Connect")
+						Dim rProgID As RegistryKey = rTPConnect.CreateSubKey("ProgID")
+						rProgID.SetValue("", "_DraleZa5.Connect")
+						rProgID.Close()
 						rTPConnect.Close()
 					End If
 				Else
 					'delete previous registration
 					rTPConnect = Registry.LocalMachine.OpenSubKey("Software\Classes\CLSID\{e42b2f92-73e7-46a3-b49b-63b451a7dd1e}")
 					If rTPConnect IsNot Nothing Then
+						rTPConnect.Close()
 						Registry.LocalMachine.DeleteSubKeyTree("Software\Classes\CLSID\{e42b2f92-73e7-46a3-b49b-63b451a7dd1e}")
 					End If
 					rTPConnect = Registry.LocalMachine.CreateSubKey("Software\Classes\CLSID\{e42b2f92-73e7-46a3-b49b-63b451a7dd1e}")
@@ -287,7 +292,9 @@ Public Class RegisterAddIn
 						End If
 
 						'reference to the ProgID
-						rTPConnect.CreateSubKey("ProgID").SetValue("", "_DraleZa5.Connect")
+						Dim rProgID As RegistryKey = rTPConnect.CreateSubKey("ProgID")
+						rProgID.SetValue("", "_DraleZa5.Connect")
+						rProgID.Close()
 						rTPConnect.Close()
 					End If
 				End If
@@ -300,6 +307,7 @@ Public Class RegisterAddIn
 				'delete previous registration
 				rCLSID = Registry.CurrentUser.OpenSubKey("Software\Classes\_DraleZa5.Connect")
 				If rCLSID IsNot Nothing Then
+					rCLSID.Close()
 					Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\_DraleZa5.Connect")
 				End If
 				'HKEY_CLASSES_ROOT\_DraleZa5.Connect
@@ -334,6 +342,7 @@ Public Class RegisterAddIn
 					If rTPConnect IsNot Nothing Then
 						'delete previous registration
 						DeleteSubKeyTree(rTPConnect)
+						rTPConnect.Close()
 						rTPConnect = Nothing
 					End If
 
@@ -353,13 +362,16 @@ Public Class RegisterAddIn
 						End If
 
 						'reference to the ProgID
-						rTPConnect.CreateSubKey("ProgID").SetValue("", "_DraleZa5.Connect")
+						Dim rProgID As RegistryKey = rTPConnect.CreateSubKey("ProgID")
+						rProgID.SetValue("", "_DraleZa5.Connect")
+						rProgID.Close()
 						rTPConnect.Close()
 					End If
 				Else
 					'delete previous registration
 					rTPConnect = Registry.CurrentUser.OpenSubKey("Software\Classes\CLSID\{e42b2f92-73e7-46a3-b49b-63b451a7dd1e}")
 					If rTPConnect IsNot Nothing Then
+						rTPConnect.Close()
 						Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\CLSID\{e42b2f92-73e7-46a3-b49b-63b451a7dd1e}")
 					End If
 					rTPConnect = Registry.CurrentUser.CreateSubKey("Software\Classes\CLSID\{e42b2f92-73e7-46a3-b49b-63b451a7dd1e}")
@@ -378,7 +390,9 @@ Public Class RegisterAddIn
 						End If
 
 						'reference to the ProgID
-						rTPConnect.CreateSubKey("ProgID").SetValue("", "_DraleZa5.Connect")
+						Dim rProgID As RegistryKey = rTPConnect.CreateSubKey("ProgID")
+						rProgID.SetValue("", "_DraleZa5.Connect")
+						rProgID.Close()
 						rTPConnect.Close()
 					End If
 				End If
@@ -588,8 +602,8 @@ Public Class RegisterAddIn
 
 	''' <summary>
 	''' Returns False unless the ProgID's CLSID value matches. It then accepts a matching
-	''' InprocServer32 path under HKLM in the default view, then in the 64-bit view, then a
-	''' CodeBase under Wow6432Node. InprocServer32 is looked up only under HKLM.
+	''' InprocServer32 path under HKCR in the default view, then under HKLM in the 64-bit view,
+	''' then a CodeBase under Wow6432Node. The last two lookups use HKLM only.
 	''' </summary>
 	ReadOnly Property IsTPRegistered() As Boolean
 		Get
@@ -606,10 +620,13 @@ Public Class RegisterAddIn
 				skKey = Registry.ClassesRoot.OpenSubKey("_DraleZa5.Connect\CLSID")
 				If skKey IsNot Nothing AndAlso skKey.GetValue("") IsNot Nothing Then
 					If skKey.GetValue("").ToString.ToUpper = "{E42B2F92-73E7-46A3-B49B-63B451A7DD1E}" Then
+						skKey.Close()
 					Else
+						skKey.Close()
 						Return False
 					End If
 				Else
+					If skKey IsNot Nothing Then skKey.Close()
 					Return False
 				End If
 			Catch ex As Exception
@@ -627,7 +644,7 @@ Public Class RegisterAddIn
 			End Try
 
 			Try
-				skKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\CLSID\{E42B2F92-73E7-46A3-B49B-63B451A7DD1E}\InprocServer32")
+				skKey = Registry.ClassesRoot.OpenSubKey("CLSID\{E42B2F92-73E7-46A3-B49B-63B451A7DD1E}\InprocServer32")
 				If skKey IsNot Nothing Then
 					If skKey.GetValue("") IsNot Nothing Then
 						strPath = skKey.GetValue("")
@@ -642,10 +659,12 @@ Public Class RegisterAddIn
 						If isRemovable AndAlso di IsNot Nothing AndAlso di.DriveType = IO.DriveType.Fixed AndAlso IO.File.Exists(strPath) Then
 							If isPPTx64 Then
 								If strPath.EndsWith("DraleZaShim_x64.dll") Then
+									skKey.Close()
 									Return True
 								End If
 							Else
 								If strPath.EndsWith("DraleZaShim_x86.dll") Then
+									skKey.Close()
 									Return True
 								End If
 							End If
