@@ -17,7 +17,8 @@ Public Class ResultsDetailOptions
 
     Private Sub InitializeOptions()
         ' A handler runs only when the assigned value differs from the control's current one, so
-        ' settings equal to the designer defaults are not passed to the report here.
+        ' settings equal to the designer defaults are not passed to the report here, except
+        ' ShowAnswers, whose handler is called directly so chkExpand follows it.
         m_IsLoading = True
         ' Must be -1 to 2, matching Name, User ID and Device ID; any other saved value throws
         ' ArgumentOutOfRangeException.
@@ -27,6 +28,7 @@ Public Class ResultsDetailOptions
 
         chkAnswers.Checked = g_oSettings.ShowAnswers
         chkExpand.Checked = g_oSettings.AnswersExpanded
+        chkAnswers_CheckedChanged(chkAnswers, System.EventArgs.Empty)
         chkTotalPoints.Checked = g_oSettings.ShowTotalPoints
         chkScore.Checked = g_oSettings.ShowScore
         m_IsLoading = False
