@@ -233,6 +233,7 @@ Partial Public Class SoldeTec
         Dim html As String = ReportHtml(browser)
         AddHeaderHtml(html)
 
+        If frmPrinter IsNot Nothing Then frmPrinter.Dispose()
         frmPrinter = New frmReportPrinter
         frmPrinter.LoadReport(html)
         frmPrinter.Print()
@@ -245,9 +246,11 @@ Partial Public Class SoldeTec
         Dim html As String = ReportHtml(browser)
 
         AddHeaderHtml(html)
+        If frmPrinter IsNot Nothing Then frmPrinter.Dispose()
         frmPrinter = New frmReportPrinter
         frmPrinter.LoadReport(html)
         frmPrinter.ShowDialog(Me)
+        frmPrinter.Dispose()
 
         ResetReportOptions()
         Me.m_Preview = False
