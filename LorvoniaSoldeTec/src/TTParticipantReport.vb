@@ -149,6 +149,7 @@ Public Class TTParticipantReport
 
         Else
 
+            m_InsertPageBreak = False
             HandleParticipant(m_SelectedParticipant)
 
         End If
@@ -382,9 +383,9 @@ Public Class TTParticipantReport
 
         For Each session In m_Course.Sessions
 
-            If session.IsExcluded = False Then
-                ' Every non-excluded session must return a grade entry for this participant,
-                ' because its members are read below.
+            If session.IsExcluded = False AndAlso Not IsNothing(session.GradeEntry(participant.ID)) Then
+                ' A session without a grade entry for this participant is skipped, because the
+                ' entry's members are read below.
                 ge = session.GradeEntry(participant.ID)
                 m_HTMLString.Append("<tr style='page-break-inside: avoid;'>")
 
