@@ -419,7 +419,7 @@ Public Class TTResultsByParticipantReport
         m_HTMLString.Append(HTMLEncode(standard.Text))
         ' Integer / Integer is floating-point division in Visual Basic, so the percentage is
         ' not truncated. For example, 3 correct of 4 graded gives 75.00%.
-        m_HTMLString.Append(" - " & Format((totalCorrect / totalQuestions * 100), DOUBLE_FORMAT_TWO_DECIMALS) & "%")
+        m_HTMLString.Append(" - " & Format(If(totalQuestions <> 0, totalCorrect / totalQuestions * 100, 0.0), DOUBLE_FORMAT_TWO_DECIMALS) & "%")
         m_HTMLString.Append("</td></tr>")
     End Sub
 
