@@ -278,12 +278,12 @@ Public Class TTTeacherQuestionListReport
         Dim maxPoints As String = ""
 
         ' Rich HTML is preferred over plain text, with the base's empty-question text as the
-        ' last fallback. The chosen string is appended as markup so formatting and images
-        ' render.
+        ' last fallback. HTML is appended as markup so formatting and images render, and
+        ' plain text is encoded.
         If Not String.IsNullOrEmpty(question.HTML) Then
             text = question.HTMLWithFullImagePaths
         ElseIf Not String.IsNullOrEmpty(question.Text) Then
-            text = question.Text
+            text = HTMLEncode(question.Text)
         Else
             text = question.Base.EmptyQuestionText
         End If
@@ -356,7 +356,7 @@ Public Class TTTeacherQuestionListReport
             If Not String.IsNullOrEmpty(question.Answers(i).HTML) Then
                 text = question.Answers(i).HTMLWithFullImagePaths
             ElseIf Not String.IsNullOrEmpty(question.Answers(i).Text) Then
-                text = question.Answers(i).Text
+                text = HTMLEncode(question.Answers(i).Text)
             Else
                 text = multiChoiceQuestion.EmptyAnswerText
             End If
