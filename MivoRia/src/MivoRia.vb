@@ -578,12 +578,13 @@ Public Class MivoRia
                 bModified = False
             End If
 
+            Dim previousFile As String = currentFile
             currentFile = cboFiles.SelectedItem
             Try
                 treStandards.SelectedNode = treStandards.Nodes.Item(0)
             Catch ex As Exception
                 'This standards file is corrupted.
-                If cboFiles.IsHandleCreated AndAlso currentFile <> cboFiles.SelectedItem Then
+                If cboFiles.IsHandleCreated AndAlso previousFile <> cboFiles.SelectedItem Then
                     DisplayCorruptedFileMessage(Common.g_CustomStandardsPath + "\\" & cboFiles.SelectedItem)
                 End If
                 EnableFormButtonsAndMenuItems(False)
@@ -1820,7 +1821,11 @@ Public Class MivoRia
 
     Private Function CheckContains(ByVal sT As String) As Boolean
 
-        Return Not CheckNode(treStandards.TopNode, sT)
+        Dim bNotFound As Boolean = True
+        For Each oRoot As TreeNode In treStandards.Nodes
+            bNotFound = bNotFound And CheckNode(oRoot, sT)
+        Next
+        Return Not bNotFound
 
     End Function
 
