@@ -532,9 +532,8 @@ Public Class frmStandardsSelection
                             Else
                                 oStandard.UpdateDate = "1/1/2000"
                             End If
-                            g_DownloadedStandards.Add(oStandard)
-
                             bWSUp = Me.DownloadStandards(oStandardsService, sAbbrev)
+                            If bWSUp Then g_DownloadedStandards.Add(oStandard)
                         End If
                     End If
                 Else
@@ -589,12 +588,20 @@ Public Class frmStandardsSelection
     End Function
 
     Private Function DownloadStandards(ByRef oWS As WSStandards.StandardsDownload, ByVal sAbbrev As String) As Boolean
+        Dim myWebResponse As Net.HttpWebResponse = Nothing
+        Dim myWebSource As Stream = Nothing
+        Dim myFileStream As FileStream = Nothing
         Try
             Dim sURL As String = oWS.DownloadPath(sAbbrev)
 
             Dim myWebRequest As Net.HttpWebRequest = Net.HttpWebRequest.Create(sURL)
-            Dim myWebResponse As Net.HttpWebResponse = myWebRequest.GetResponse()
-            Dim myWebSource As Stream = myWebResponse.GetResponseStream()
+            myWebResponse = myWebRequest.GetResponse()
+            myWebSource = myWebResponse.GetResponseStream()
+
+            Dim sPath As String = g_StandardsPath
+
+            myFileStream = New FileStream(sPath & "\" & sAbbrev, _
+                  FileMode.Create, FileAccess.Write)
 
             Dim myBuffer(10000000) As Byte
             Dim bytesRead As Integer
@@ -602,20 +609,14 @@ Public Class frmStandardsSelection
             Dim totalBytesRead As Integer = 0
 
             Do While totalBytesToRead > 0
-                Dim bytesThisTime As Integer = myWebSource.Read(myBuffer, totalBytesRead, totalBytesToRead)
+                Dim bytesThisTime As Integer = myWebSource.Read(myBuffer, 0, totalBytesToRead)
                 If bytesThisTime = 0 Then
                     Exit Do
                 Else
+                    myFileStream.Write(myBuffer, 0, bytesThisTime)
                     totalBytesRead += bytesThisTime
-                    totalBytesToRead -= bytesThisTime
                 End If
             Loop
-
-            Dim sPath As String = g_StandardsPath
-
-            Dim myFileStream As New FileStream(sPath & "\" & sAbbrev, _
-                  FileMode.OpenOrCreate, FileAccess.Write)
-            myFileStream.Write(myBuffer, 0, totalBytesRead)
 
             myWebSource.Close()
             myFileStream.Close()
@@ -630,6 +631,10 @@ Public Class frmStandardsSelection
 
         Catch ex As Exception
             Return False
+        Finally
+            If myFileStream IsNot Nothing Then myFileStream.Close()
+            If myWebSource IsNot Nothing Then myWebSource.Close()
+            If myWebResponse IsNot Nothing Then myWebResponse.Close()
         End Try
 
         Return True
@@ -650,14 +655,15 @@ Public Class frmStandardsSelection
 
                 cls.UnlockComponent("CHILKAT_UNLOCK_CODE_PLACEHOLDER")
 
-                cls.OpenZip(sFileToUnzip)
-                cls.Unzip(sDestination)
+                If Not cls.OpenZip(sFileToUnzip) Then Throw New IOException("Unable to open " & sFileToUnzip)
+                If cls.Unzip(sDestination) < 0 Then Throw New IOException("Unable to extract " & sFileToUnzip)
 
                 cls.CloseZip()
                 cls = Nothing
             End If
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -750,7 +756,7 @@ Public Class frmStandardsSelection
             Me.Refresh()
 
             Me.RemoveStandards(Update, False)
-            Me.DownloadStandards(oStandardsService, Update)
+            If Not Me.DownloadStandards(oStandardsService, Update) Then Continue For
             For Each oStandard As Standard In g_DownloadedStandards
                 If oStandard.StateCode = Update Then
                     If dStandardUpdateDates.ContainsKey(Update) Then
