@@ -582,7 +582,13 @@ Partial Public Class TTChart
                 temp = dMaxDataValue / m_oDivisor
                 temp2 = dMaxDataValue2 / m_oDivisor2
 
-                If temp > temp2 Then
+                If dMaxDataValue2 = 0 Then
+                    dBarHeight = (dValueAreaHeight / dMaxDataValue)
+                    dBarHeight2 = 0.0
+                ElseIf dMaxDataValue = 0 Then
+                    dBarHeight2 = (dValueAreaHeight / dMaxDataValue2)
+                    dBarHeight = 0.0
+                ElseIf temp > temp2 Then
                     dBarHeight = (dValueAreaHeight / dMaxDataValue)
                     dBarHeight2 = (dValueAreaHeight * (temp2 / temp)) / dMaxDataValue2
                 Else
@@ -775,10 +781,10 @@ Partial Public Class TTChart
             If bFlip = True Then
                 If Common.m_bRightToLeft Then
                     If iLoop1 < m_oDataLabels.Length Then
-                        ' The first set's label is shifted one bar width to sit over the right bar
-                        ' of the cluster.
+                        ' The first set's label is shifted one bar width to the left, over its
+                        ' mirrored bar in the cluster.
                         e.Graphics.DrawString(m_oDataLabels(iLoop1), _DisplayFont, Brushes.Black, _
-                           CSng(pnlChartDisplay.Width - (oOrigin2.X + (iLoop1 * (dBarWidth * 2)) + (iLoop1 * 2 * dExtraClusterSpace) + dExtraClusterSpace + dHorizOffset + 10) - e.Graphics.MeasureString(m_oDataLabels(iLoop1), _DisplayFont).Width + dBarWidth), _
+                           CSng(pnlChartDisplay.Width - (oOrigin2.X + (iLoop1 * (dBarWidth * 2)) + (iLoop1 * 2 * dExtraClusterSpace) + dExtraClusterSpace + dHorizOffset + 10) - e.Graphics.MeasureString(m_oDataLabels(iLoop1), _DisplayFont).Width - dBarWidth), _
                            CSng(oOrigin2.Y - m_oElements(iLoop1) * dBarHeight + yTranslationForAngle(dDepth, dClusterGap) - 1))
                     End If
 
@@ -1517,6 +1523,7 @@ Partial Public Class TTChart
                     Else
                         e.Graphics.DrawString(oChar, _DisplayFont, Brushes.Black, CSng(oOrigin2.X + (iLoop1 * dBarWidth) + (iLoop1 * 2 * dExtraClusterSpace) + dExtraClusterSpace + dHorizOffset + 10), CSng(oOrigin2.Y - m_oElements(iLoop1) * dBarHeight + yTranslationForAngle(dDepth, dClusterGap) - 1))
                     End If
+                    _DisplayFont.Dispose()
 
                 End If
             Next iLoop1
@@ -1608,6 +1615,7 @@ Partial Public Class TTChart
 
                     Dim oDrawPen As New Pen(oColor, 2) 'set the width of the line
                     e.Graphics.DrawPath(oDrawPen, oCube)
+                    oDrawPen.Dispose()
                 Else
                     Dim oLinearGradientBrush As New Drawing2D.LinearGradientBrush(oRectangleRight, oColor, oColor, Drawing2D.LinearGradientMode.Vertical)
                     Dim oDrawPoints(4) As PointF
@@ -1621,6 +1629,8 @@ Partial Public Class TTChart
                     Dim oDrawPen As New Pen(Color.Black, 2) 'set the width of the line
                     e.Graphics.DrawPath(oDrawPen, oCube)
                     e.Graphics.FillPath(oLinearGradientBrush, oCube)
+                    oDrawPen.Dispose()
+                    oLinearGradientBrush.Dispose()
                 End If
                 ' The hit rectangle runs from the top of the panel down to the bar base, so
                 ' clicking above a short bar still selects it. Here Left is the mirrored right
@@ -1659,6 +1669,7 @@ Partial Public Class TTChart
 
                     Dim oDrawPen As New Pen(oColor, 2) 'set the width of the line
                     e.Graphics.DrawPath(oDrawPen, oCube)
+                    oDrawPen.Dispose()
                 Else
                     Dim oLinearGradientBrush As New Drawing2D.LinearGradientBrush(oRectangleRight, oColor, oColor, Drawing2D.LinearGradientMode.Vertical)
                     Dim oDrawPoints(4) As PointF
@@ -1672,6 +1683,8 @@ Partial Public Class TTChart
                     Dim oDrawPen As New Pen(Color.Black, 2) 'set the width of the line
                     e.Graphics.DrawPath(oDrawPen, oCube)
                     e.Graphics.FillPath(oLinearGradientBrush, oCube)
+                    oDrawPen.Dispose()
+                    oLinearGradientBrush.Dispose()
                 End If
 
                 ' Hit area covers the bar's column from the panel top down to its base.
@@ -1748,10 +1761,12 @@ Partial Public Class TTChart
                 oCube.AddLine(oTopFront, oTopBack)
                 oCube.AddLine(oTopBack, oLeftBack)
                 e.Graphics.DrawPath(oDrawPen, oCube)
+                oDrawPen.Dispose()
+                oLinearGradientBrush.Dispose()
 
                 If Common.m_bRightToLeft Then
                     'include the 3d offset in the bar width (this is how the right end of the lines is established)
-                    oRect = New Rectangle(pnlChartDisplay.Width - oOrigin.X, 0, CInt(dWidth + (oTranslatedOrigin2.X - (pnlChartDisplay.Width - oOrigin.X))), oOrigin.Y)
+                    oRect = New Rectangle(pnlChartDisplay.Width - oOrigin.X, 0, CInt(dWidth + (oTranslatedOrigin2.X - oOrigin.X)), oOrigin.Y)
                 Else
                     'include the 3d offset in the bar width (this is how the right end of the lines is established)
                     oRect = New Rectangle(oOrigin.X, 0, CInt(dWidth + (oTranslatedOrigin2.X - oOrigin.X)), oOrigin.Y)
@@ -1760,6 +1775,7 @@ Partial Public Class TTChart
             End If
         End If
 
+        oCube.Dispose()
         Return oRect
 
     End Function
@@ -1891,7 +1907,7 @@ Partial Public Class TTChart
 
         Dim bClick As Boolean
         bClick = False
-        If m_oQuestion.BaseQuestionType = eQuestionType.MultiChoice Then
+        If m_oQuestion IsNot Nothing AndAlso m_oQuestion.BaseQuestionType = eQuestionType.MultiChoice Then
 
             Dim loop1 As Integer
             Dim oMC As MultiChoiceQuestion
