@@ -223,8 +223,8 @@ Public Class TTM2MChart
                     lblMagenta.Text = oData.Data(Index)
             End Select
         Next
-        ' The index is shown as seconds.
-        lblTime.Text = New TimeSpan(0, 0, Index).ToString
+        ' The index times the period length (milliseconds) gives the elapsed time.
+        lblTime.Text = New TimeSpan(0, 0, 0, 0, Index * oM2MQuestion.PeriodLength).ToString
     End Sub
     Private Sub chkFreeze_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkFreeze.CheckedChanged
         If chkFreeze.Checked Then
