@@ -144,8 +144,8 @@ Public Module MessagingForm
 
         Dim sTime As String
         Dim strInfoType As String
-        ' The time shown is the local time at which the line is appended.
-        sTime = Now.ToLongTimeString
+        ' The time shown is the time stamp passed in for the line.
+        sTime = TimeStamp.ToLongTimeString
         ' The chosen item selects the label: user name, user data, or the device ID by default.
         strInfoType = oForm.cboParticipantInformation.SelectedItem
 
