@@ -80,7 +80,7 @@ Partial Class TTQuestionSettings
 
         'Answer setting
         bShowingAnswersPanel = False
-        y = pnlAnswers.Location.Y + AnswersHeight + 15
+        If bShowingAnswersPanel Then y = pnlAnswers.Location.Y + AnswersHeight + 15
 
         'Polling Options
         ShowControl(pnlPollingOptionsOuter, y)
