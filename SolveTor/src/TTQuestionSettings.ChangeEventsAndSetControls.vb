@@ -555,7 +555,12 @@ Partial Public Class TTQuestionSettings
     ''' makes the panel 90 high and advances height by 95.
     ''' </summary>
     Private Sub AddPriorityRankingResponseWeights(ByRef height As Integer)
+        Dim oldRows(pnlResponseWeights.Controls.Count - 1) As Control
+        pnlResponseWeights.Controls.CopyTo(oldRows, 0)
         pnlResponseWeights.Controls.Clear()
+        For Each oldRow As Control In oldRows
+            DisposeResponseWeightRow(oldRow)
+        Next
         pnlResponseWeights.Location = New Point(pnlResponseWeights.Location.X, height)
 
         Dim PRQ As PriorityRankingQuestion = TryCast(oQuestion.Base, PriorityRankingQuestion)
@@ -573,6 +578,28 @@ Partial Public Class TTQuestionSettings
         height = height + (pnlResponseWeights.Height + 5)
         pnlResponseWeights.Visible = True
 
+    End Sub
+
+    ''' <summary>
+    ''' Releases a row built by AddResponseWeight, with its label font and combo context menu.
+    ''' </summary>
+    Private Sub DisposeResponseWeightRow(ByVal row As Control)
+        Dim owned As New List(Of IDisposable)
+        For Each child As Control In row.Controls
+            Dim cbo As ComboBox = TryCast(child, ComboBox)
+            If cbo IsNot Nothing Then
+                RemoveHandler cbo.KeyPress, AddressOf cboResponseWeight_KeyPress
+                RemoveHandler cbo.SelectedIndexChanged, AddressOf ResponseWeightChanged
+                RemoveHandler cbo.LostFocus, AddressOf ResponseWeightChanged
+                If cbo.ContextMenuStrip IsNot Nothing Then owned.Add(cbo.ContextMenuStrip)
+            ElseIf TypeOf child Is Label AndAlso child.Name.StartsWith("lblResponseWeight") Then
+                owned.Add(child.Font)
+            End If
+        Next
+        row.Dispose()
+        For Each item As IDisposable In owned
+            item.Dispose()
+        Next
     End Sub
 
     ''' <summary>
