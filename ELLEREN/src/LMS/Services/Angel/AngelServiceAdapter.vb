@@ -105,9 +105,9 @@ Namespace LMS.Services.Angel
             Dim sb As New System.Text.StringBuilder
 
             sb.Append("<UserAuthentication xmlns=""http://tempuri.org/"">")
-            sb.Append("<UserName>" + username + "</UserName>")
-            sb.Append("<UserPassword>" + password + "</UserPassword>")
-            sb.Append("<Host>" + host + "</Host>")
+            sb.Append("<UserName>" + System.Security.SecurityElement.Escape(username) + "</UserName>")
+            sb.Append("<UserPassword>" + System.Security.SecurityElement.Escape(password) + "</UserPassword>")
+            sb.Append("<Host>" + System.Security.SecurityElement.Escape(host) + "</Host>")
             sb.Append("</UserAuthentication>")
             Return sb.ToString()
         End Function
@@ -214,9 +214,9 @@ Namespace LMS.Services.Angel
         Public Function GetCourseString(ByVal host As String, ByVal username As String, ByVal password As String) As String
             Dim sb As New System.Text.StringBuilder
             sb.Append("<GetCourseList xmlns=""http://tempuri.org/"">")
-            sb.Append("<Host>" + host + "</Host>")
-            sb.Append("<UserName>" + username + "</UserName>")
-            sb.Append("<UserPassword>" + password + "</UserPassword>")
+            sb.Append("<Host>" + System.Security.SecurityElement.Escape(host) + "</Host>")
+            sb.Append("<UserName>" + System.Security.SecurityElement.Escape(username) + "</UserName>")
+            sb.Append("<UserPassword>" + System.Security.SecurityElement.Escape(password) + "</UserPassword>")
             sb.Append("</GetCourseList>")
             Return sb.ToString()
         End Function
@@ -300,9 +300,9 @@ Namespace LMS.Services.Angel
         Public Function GetParticipantString(ByVal host As String, ByVal username As String, ByVal password As String, ByVal courseid As String) As String
             Dim sb As New System.Text.StringBuilder
             sb.Append("<GetParticipantList xmlns=""http://tempuri.org/"">")
-            sb.Append("<Host>" + host + "</Host>")
-            sb.Append("<UserName>" + username + "</UserName>")
-            sb.Append("<UserPassword>" + password + "</UserPassword>")
+            sb.Append("<Host>" + System.Security.SecurityElement.Escape(host) + "</Host>")
+            sb.Append("<UserName>" + System.Security.SecurityElement.Escape(username) + "</UserName>")
+            sb.Append("<UserPassword>" + System.Security.SecurityElement.Escape(password) + "</UserPassword>")
             sb.Append("<CourseId>" + courseid + "</CourseId>")
             sb.Append("</GetParticipantList>")
             Return sb.ToString()
@@ -374,11 +374,12 @@ Namespace LMS.Services.Angel
             Dim strerrorcode As String = ""
             Try
                 Dim responsedeviceids As String
+                host = lmsType.LMSUrl
                 Dim angelserviceUrl As String = getAngelServiceurl()
                 responsedeviceids = ""
                 responsedeviceids = getresponsefromservice(angelserviceUrl, GetExportString(help.Adjusturl(lmsType.LMSUrl), lmsType.UserName, lmsType.Password, strxmlsessiondata), "ExportGrades")
                 If responsedeviceids Is Nothing Then
-                    Return False
+                    Return 1
                 End If
                 Dim xmldeviceiddoc As New XmlDocument
                 xmldeviceiddoc.XmlResolver = Nothing
@@ -395,7 +396,7 @@ Namespace LMS.Services.Angel
                     Return 0
                 ElseIf UCase(strstatus) = "FAILURE" Then
                     Dim errorcode As XmlElement = CType(xmldeviceiddoc.SelectSingleNode("/response/responsedata/error/errorcode"), XmlElement)
-                    strerrorcode = errorcode.InnerText
+                    If errorcode IsNot Nothing Then strerrorcode = errorcode.InnerText
                     If String.IsNullOrEmpty(strerrorcode) Then
                         Return 1
                     Else
@@ -415,13 +416,13 @@ Namespace LMS.Services.Angel
         Public Function GetExportString(ByVal host As String, ByVal username As String, ByVal password As String, ByVal Exportdata As String) As String
             Dim db As New System.Text.StringBuilder
             db.Append("<ExportGrades xmlns=""http://tempuri.org/"">")
-            db.Append("<Host>" + host + "</Host>")
-            db.Append("<UserName>" + username + "</UserName>")
-            db.Append("<UserPassword>" + password + "</UserPassword>")
-            ' The session XML is sent as element text, so "<" and ">" become "&lt;" and "&gt;".
-            ' "<a>" travels as "&lt;a&gt;" and comes back out as "<a>" when the server reads the
-            ' text.
-            db.Append("<ExportString>" + Replace(Replace(Exportdata, "<", "&lt;"), ">", "&gt;") + "</ExportString>")
+            db.Append("<Host>" + System.Security.SecurityElement.Escape(host) + "</Host>")
+            db.Append("<UserName>" + System.Security.SecurityElement.Escape(username) + "</UserName>")
+            db.Append("<UserPassword>" + System.Security.SecurityElement.Escape(password) + "</UserPassword>")
+            ' The session XML is sent as element text, so "&", "<" and ">" become "&amp;", "&lt;"
+            ' and "&gt;". "<a>" travels as "&lt;a&gt;" and comes back out as "<a>" when the server
+            ' reads the text.
+            db.Append("<ExportString>" + Replace(Replace(Replace(Exportdata, "&", "&amp;"), "<", "&lt;"), ">", "&gt;") + "</ExportString>")
             db.Append("</ExportGrades>")
             Return db.ToString()
         End Function
@@ -473,12 +474,13 @@ Namespace LMS.Services.Angel
                     objWebRequestWriter.Write(sb)
                 End Using
             End Using
-            Dim objWebResponse As WebResponse = objWebRequest.GetResponse
-            Dim objWebResponseStream As IO.Stream = objWebResponse.GetResponseStream()
-            Dim objWebResponseReader As New IO.StreamReader(objWebResponseStream)
-            Dim responsestring As String = objWebResponseReader.ReadToEnd()
-            objWebResponseStream.Close()
-            objWebResponse.Close()
+            Dim responsestring As String
+            Using objWebResponse As WebResponse = objWebRequest.GetResponse
+                Using objWebResponseStream As IO.Stream = objWebResponse.GetResponseStream()
+                    Dim objWebResponseReader As New IO.StreamReader(objWebResponseStream)
+                    responsestring = objWebResponseReader.ReadToEnd()
+                End Using
+            End Using
 
             ' The result element is named after the method, so "GetCourseList" is read from
             ' "GetCourseListResult".
