@@ -343,7 +343,7 @@ Public Class BlackboardServiceAdapter
         Dim pList As TTParticipantList = Nothing
         pList = objPartList
         ' The timestamp uses hyphens because colons are not allowed in Windows file names.
-        _ParticipantListName = objPartList.Name & " " & Now.ToString("dd-MM-yyyy hh-mm-ss")
+        _ParticipantListName = objPartList.Name & " " & Now.ToString("dd-MM-yyyy HH-mm-ss")
 
         Dim dlgSave As SaveFileDialog = New SaveFileDialog()
         dlgSave.Filter = "Participant List (*.temptpl)|*.temptpl"
@@ -381,11 +381,11 @@ Public Class BlackboardServiceAdapter
     End Function
 
     ''' <summary>
-    ''' This method does not set host, so it exports to the server used by the last login or lookup
-    ''' on this instance.
+    ''' This method sets host from the given descriptor, so it exports to that descriptor's server.
     ''' </summary>
     Public Function ExportSessionData(ByVal lmsType As ELLEREN.LMSDescriptor.LMSDescriptor, ByVal strxmlsessiondata As String) As String Implements ELLEREN.LMSServiceAdapter.ILMSServiceAdapter.ExportSessionData
         Dim retval As String = ""
+        host = lmsType.LMSUrl
 
         Try
             Dim xmlresults As String = ""
