@@ -12,9 +12,8 @@ Namespace LMS.Services.Canvas
 
         Private help As New ELLEREN.Helper.LMSHelper
         ''' <summary>
-        ''' Base address of the service. Most public methods set it from LMSUrl before calling
-        ''' getCanvasService. ExportSessionData does not set it, so it uses the value left by the
-        ''' previous call.
+        ''' Base address of the service. Each public method that calls getCanvasService sets it
+        ''' from LMSUrl first.
         ''' </summary>
         Private host As String = ""
         Private _Service As Canvas
@@ -194,6 +193,7 @@ Namespace LMS.Services.Canvas
                 Dim responsedata As String
                 Dim doc As XmlDocument
                 Dim hostname As String
+                host = lmsType.LMSUrl
                 hostname = getCanvasService().Url
                 responsedata = ""
                 responsedata = getCanvasService().exportGrade(lmsType.Password, strxmlsessiondata, lmsType.UserName)
@@ -207,10 +207,10 @@ Namespace LMS.Services.Canvas
                 Dim el As XmlElement
 
                 el = doc.SelectSingleNode("/canvas/response/status")
-                status = el.InnerText
                 If (el Is Nothing) Then
                     Return 1
                 End If
+                status = el.InnerText
 
                 If (UCase(status) = "SUCCESS") Then
                     Return 0
