@@ -330,6 +330,7 @@ Public Class D2LServiceAdapter
     ''' and "False" when there is no reply or no status node.
     ''' </summary>
     Public Function ExportSessionData(ByVal lmsType As LMSDescriptor.LMSDescriptor, ByVal strxmlsessiondata As String) As String Implements ILMSServiceAdapter.ExportSessionData
+        host = lmsType.LMSUrl
 
         Try
 
