@@ -164,6 +164,7 @@ Namespace LMS.Services.Moodle
             Dim deviceArr As String()
             Dim partipantTp As TTParticipant
             Dim deviceCount As Integer = 0
+            If courseParticipantArr Is Nothing Then Return partList
             For Each participant As MoodleCourseWS.courseParticipantDto In courseParticipantArr
                 fname = participant.firstName
                 lname = participant.lastName
@@ -282,7 +283,7 @@ Namespace LMS.Services.Moodle
                 exportResponse = getGradeService().exportSessionData(encryptedUsername, encryptedPassword, strxmlsessiondata)
 
                 If exportResponse Is Nothing Then
-                    Return False
+                    Return 1
                 End If
 
                 If exportResponse(0).ExportedData.error(0).code = "0" Then
