@@ -211,7 +211,7 @@ Namespace LMS.Services.Sakai
         Dim sXmlResult As String = ""
         sXmlResult = getSakaiService.exportGrade(lmsType.UserName, lmsType.password, strxmlsessiondata)
         If (sXmlResult Is Nothing) Then
-          Return False
+          Return LMSException.Type.LMSGeneral
         End If
         Dim xmlDoc As New Xml.XmlDocument
         xmlDoc.LoadXml(sXmlResult)
