@@ -35,16 +35,16 @@ Public Class WRT_ServiceAdapter
             strFileName = ""
             For Each p In oCourse.MasterList.Participants
                 _xml = _xml & "<student>"
-                _xml = _xml & "<userid>" & p.Userinfo & "</userid> "
-                _xml = _xml & "<firstname>" & p.FirstName & "</firstname>"
-                _xml = _xml & "<lastname>" & p.LastName & "</lastname>"
+                _xml = _xml & "<userid>" & System.Security.SecurityElement.Escape(p.Userinfo) & "</userid> "
+                _xml = _xml & "<firstname>" & System.Security.SecurityElement.Escape(p.FirstName) & "</firstname>"
+                _xml = _xml & "<lastname>" & System.Security.SecurityElement.Escape(p.LastName) & "</lastname>"
                 _xml = _xml & "</student>"
             Next p
             _xml = _xml & "</students>"
             _xml = _xml & "<devices>"
             For intI = 0 To oCourse.Unassigned.Count - 1
-                ' Device IDs are trimmed before sending; user IDs and names are sent as they
-                ' stand.
+                ' Device IDs are trimmed before sending; user IDs and names are not trimmed, only
+                ' escaped.
                 _xml = _xml & "<deviceid>" + oCourse.Unassigned.Participants(intI).AssignedDeviceID.Trim + "</deviceid>"
             Next
             _xml = _xml & "</devices>"
@@ -110,9 +110,8 @@ Public Class WRT_ServiceAdapter
             parsernodelist = xmldoc.SelectNodes("soap:Envelope/soap:Body/ns:getDeviceListResponse/ns:return/response/assignment", xmlnsMgr)
             Course.UpdateParticipantListFromWRT(parsernodelist)
         End If
-        ' Returns True whenever parsing gets this far, including when the service reported an
-        ' error code.
-        Return True
+        ' Returns True only when the service reported no error code.
+        Return sErrorcode = ""
     End Function
     Public Function getparticipantlistWRT(ByVal _partlist As String, ByVal Course As TTCourse, ByVal url As String) As TTParticipantList
 
@@ -140,8 +139,11 @@ Public Class WRT_ServiceAdapter
 
         End Try
 
-        ' Unlike UpdateParticipantListWRT, a bare payload is not wrapped here, so the response
-        ' must already be a full SOAP envelope.
+        ' As in UpdateParticipantListWRT, a bare payload is wrapped in the same SOAP envelope
+        ' the service returns.
+        If sResult.StartsWith("<?xml version='1.0' encoding='utf-8'?>") = False Then
+            sResult = "<?xml version='1.0' encoding='utf-8'?><soapenv:Envelope xmlns:soapenv=""http://schemas.xmlsoap.org/soap/envelope/""><soapenv:Body><ns:getDeviceListResponse xmlns:ns=""http://webreg""><ns:return>" + sResult + "</ns:return></ns:getDeviceListResponse></soapenv:Body></soapenv:Envelope>"
+        End If
         xmldoc.LoadXml(sResult)
         Dim root As XmlNode = xmldoc.DocumentElement
         xmlnsMgr = New XmlNamespaceManager(xmldoc.NameTable)
@@ -164,7 +166,7 @@ Public Class WRT_ServiceAdapter
             ' three, the device ends up registered to nobody.
             For Each courseXmlNode_Parser As XmlNode In parsernodelist
                 For Each p As TTParticipant In Course.MasterList.Participants
-                    For sc = 0 To p.DeviceCount - 1
+                    For sc = p.DeviceCount - 1 To 0 Step -1
                         If courseXmlNode_Parser.SelectSingleNode("deviceid").InnerText = p.Devices.Item(sc) Then
                             'device is assigned to another student and userid also do not match
 
