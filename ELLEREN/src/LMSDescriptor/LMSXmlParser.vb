@@ -13,6 +13,7 @@ Namespace LMSDescriptor
         Public Function XmlParseforLMS(ByVal FilePath As String) As ArrayList
             Dim ObjxmlTextReader As New XmlTextReader(FilePath)
             Dim objList As New ArrayList
+            Try
 
 
             'Do not return white space as a node.
@@ -104,7 +105,9 @@ Namespace LMSDescriptor
 
             End While
 
-            ObjxmlTextReader.Close()
+            Finally
+                ObjxmlTextReader.Close()
+            End Try
             Return objList
         End Function
 
