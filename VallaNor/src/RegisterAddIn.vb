@@ -703,10 +703,12 @@ Public Class RegisterAddIn
 						If isRemovable AndAlso di IsNot Nothing AndAlso di.DriveType = IO.DriveType.Fixed AndAlso IO.File.Exists(strPath) Then
 							If isPPTx64 Then
 								If strPath.EndsWith("DraleZaShim_x64.dll") Then
+									skKey.Close()
 									Return True
 								End If
 							Else
 								If strPath.EndsWith("DraleZaShim_x86.dll") Then
+									skKey.Close()
 									Return True
 								End If
 							End If
@@ -745,10 +747,12 @@ Public Class RegisterAddIn
 						If isRemovable AndAlso di IsNot Nothing AndAlso di.DriveType = IO.DriveType.Fixed AndAlso IO.File.Exists(testuriString.LocalPath) Then
 							If isPPTx64 Then
 								If testuriString.LocalPath.EndsWith("DraleZaShim_x64.dll") Then
+									skKey.Close()
 									Return True
 								End If
 							Else
 								If testuriString.LocalPath.EndsWith("DraleZaShim_x86.dll") Then
+									skKey.Close()
 									Return True
 								End If
 							End If
