@@ -169,6 +169,85 @@ Public Class EditorTests
                End Sub)
     End Sub
 
+    ''' <summary>A file without a header row fills the grid's own columns in order; a group value in other letter
+    ''' case takes the group's choice instead of being dropped.</summary>
+    <Fact>
+    Public Sub DroppedCsvWithoutHeaderRow_KeepsGroupValuesTypedInOtherCase()
+        Dim sFile As String = sRoot & "houses.csv"
+        RunSta(Sub()
+                   Dim l As New TTParticipantList With {.Name = "Period 2"}
+                   l.AddHeader("deviceid") : l.AddHeader(TTParticipantList.kLastName) : l.AddHeader(TTParticipantList.kFirstName)
+                   Dim house As TTParticipantHeader = l.AddGroupHeader("House")
+                   house.AddChoice("Red") : house.AddChoice("Blue")
+                   Dim frm As New frmParticipantEditor
+                   Assert.True(frm.ShowParticipantList(l, Nothing, Nothing))
+                   frm.Show()
+                   Dim g As DataGridView = Grid(frm)
+                   Dim fields As New Dictionary(Of String, String()) From {
+                       {"COLDEVICE ID(S)", {"1A2B3C", "4D5E6F"}}, {"COLLAST NAME", {"Smith", "Jones"}},
+                       {"COLFIRST NAME", {"Ann", "Bob"}}, {"COLHOUSE", {"red", "BLUE"}}}
+                   Dim cols As String() = g.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.Name.ToUpper).ToArray()
+                   File.WriteAllText(sFile, String.Join(vbCrLf, Enumerable.Range(0, 2).Select(
+                       Function(r) String.Join(",", cols.Select(Function(c) If(fields.ContainsKey(c), fields(c)(r), ""))))) & vbCrLf)
+                   WhenShown(Of Form)(Sub(f)
+                                          Answer("btnYes")
+                                          Click(f, "btnImport")
+                                      End Sub, Function(f) f.GetType().Name = "frmImportDelimitedParticipantList")
+                   Dim drop As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {sFile}), 0, 0, 0, DragDropEffects.All, DragDropEffects.All)
+                   GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {drop})
+
+                   Dim p As TTParticipant() = frm.oTTParticipantEditor.GetParticipantList().Participants.ToArray()
+                   Assert.Equal({"Smith", "Jones"}, p.Select(Function(x) x.LastName).ToArray())
+                   Assert.Equal({"Red", "Blue"}, p.Select(Function(x) x.Header("House")).ToArray())
+               End Sub)
+    End Sub
+
+    ''' <summary>Edit > Paste of tab-separated rows whose lines end in a bare line feed, as other programs copy them:
+    ''' each line fills its own row from the selected cell.</summary>
+    <Fact>
+    Public Sub Paste_RowsEndingInLineFeeds_FillOneRowEach()
+        RunSta(Sub()
+                   Dim frm As frmParticipantEditor = OpenEditor(Nothing)
+                   Dim g As DataGridView = Grid(frm)
+                   Clipboard.SetText("7A8B9C" & vbTab & "Brown" & vbTab & "Cy" & vbLf & "5A6B7C" & vbTab & "Green" & vbTab & "Di" & vbLf)
+                   g.ClearSelection()
+                   g(0, 0).Selected = True
+                   MenuItem(frm.oTTParticipantEditor, "btnEdit", "mnuPaste").PerformClick()
+                   Dim p As TTParticipant() = frm.oTTParticipantEditor.GetParticipantList().Participants.ToArray()
+                   Assert.Equal({"Brown", "Green"}, p.Select(Function(x) x.LastName).ToArray())
+                   Assert.Equal({"Cy", "Di"}, p.Select(Function(x) x.FirstName).ToArray())
+                   Assert.Equal({"7A8B9C", "5A6B7C"}, p.Select(Function(x) x.Header("deviceid")).ToArray())
+               End Sub)
+    End Sub
+
+    ''' <summary>Rows > Export > CSV: a value holding a double quote is written quoted, its quotes doubled.</summary>
+    <Fact>
+    Public Sub ExportCsv_QuotesValuesHoldingDoubleQuotes()
+        Dim sFile As String = sRoot & "export.csv"
+        RunSta(Sub()
+                   Dim frm As frmParticipantEditor = OpenEditor(Nothing)
+                   Dim g As DataGridView = Grid(frm)
+                   g(2, 1).Value = "Bob ""Bobby"""
+                   WhenShown(Of Form)(Sub(d)
+                                          Dim all As New List(Of Control)
+                                          Dim walk As Action(Of Control) = Sub(c)
+                                                                               all.Add(c)
+                                                                               For Each x As Control In c.Controls
+                                                                                   walk(x)
+                                                                               Next
+                                                                           End Sub
+                                          walk(d)
+                                          all.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = sFile
+                                          all.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
+                                      End Sub, Function(d) d.GetType().Name = "DialogForm")
+                   DirectCast(MenuItem(frm.oTTParticipantEditor, "btnRows", "mnuExport"), ToolStripMenuItem).DropDownItems("mnuExportCSV").PerformClick()
+               End Sub)
+        Dim lines As String() = File.ReadAllLines(sFile)
+        Assert.Equal("Device ID(s),Last Name,First Name", lines(0))
+        Assert.Equal("1A2B3C,Smith,Ann", lines(1))
+        Assert.Equal("4D5E6F,Jones,""Bob """"Bobby""""""", lines(2))
+    End Sub
+
     <Fact>
     Public Sub Find_SelectsTheWholeValueIgnoringCase_AndReplaceChangesIt()
         RunSta(Sub()
