@@ -68,4 +68,28 @@ Public Class MessagingTests
         RemoveHandler Messaging.SendDeviceMessage, toOne
     End Sub
 
+    <Fact>
+    Public Sub ASessionsHistoryShowsWhenEachMessageWasSent()
+        Dim s As New TTSession(TTSessionType.DraleZa)
+        Dim p = s.ParticipantList.AddParticipant()
+        p.ID = "S1"
+        p.AssignDeviceID("1A2B3C")
+        Dim sentAt As DateTime = Now.AddMinutes(-95)
+        s.AddFeedback("1A2B3C", "Could you repeat that?", sentAt)
+        s.AddFeedback("P", "Yes, page 12", sentAt.AddMinutes(1))
+        F.Run(Sub()
+                  Try
+                      Messaging.Init(F.RS)
+                      Messaging.SetSession(s)
+                      Messaging.Display()
+                      Dim frm As Form = Application.OpenForms.OfType(Of Form)().Single(Function(x) x.Name = "frmMessaging")
+                      Dim history = QuestionSettingsTests.Find(Of TextBox)(frm, "txtMsgHistory")
+                      Assert.Contains("(" & sentAt.ToLongTimeString & "):", history.Text)
+                      Assert.Contains("(" & sentAt.AddMinutes(1).ToLongTimeString & "):", history.Text)
+                  Finally
+                      Messaging.Dispose()
+                  End Try
+              End Sub)
+    End Sub
+
 End Class
