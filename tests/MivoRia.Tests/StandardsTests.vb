@@ -90,6 +90,27 @@ Public Class StandardsTests
     End Sub
 
     <Fact>
+    Public Sub Selection_KeepsTheOldDate_WhenTheOfferedUpdateCannotBeFetched()
+        File.WriteAllText(Path.Combine(Common.g_StandardsPath, "CC_Math.xml"), "<old/>")
+        Standards.g_DownloadedStandards.Add(New Standard With {.StateCode = "CC", .UpdateDate = New Date(2012, 1, 1)})
+        Standards.WriteStandardsXML()
+
+        RunUi(Sub()
+                  WhenShown(Of frmUpdateStandards)(Sub(p)
+                                                       ' The connection is lost before the update is fetched.
+                                                       oServer.Stop()
+                                                       p.btnYes.PerformClick()
+                                                   End Sub)
+                  Using f As New frmStandardsSelection
+                  End Using
+              End Sub)
+
+        ' The set is still listed with its old date, so the next start offers the update again.
+        Standards.LoadStandardsXML()
+        Assert.Equal(New Date(2012, 1, 1), Standards.g_DownloadedStandards.Single().UpdateDate)
+    End Sub
+
+    <Fact>
     Public Sub Control_TagsTheSelectedQuestion_TheSessionKeepsIt_AndRemovingItRaisesAllStandardsRemoved()
         File.Copy(Path.Combine(sSets, "CC", "CC_Math.xml"), Path.Combine(Common.g_StandardsPath, "CC_Math.xml"))
         Dim s As New TTSession(TTSessionType.DraleZa)
