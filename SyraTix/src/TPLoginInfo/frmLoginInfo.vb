@@ -342,8 +342,8 @@ Public Class frmLoginInfo
         Const aspectRatio As Double = 0.3
         Dim multiplier As Double
         Dim bDrawSimulated As Object = ResponseDevices.Simulated
-        Dim bDrawSession As Object = Not (m_SessionID Is Nothing) AndAlso m_SessionID IsNot ""
-        Dim bDrawChannels As Object = Not (m_ChannelIDs Is Nothing) AndAlso m_ChannelIDs IsNot ""
+        Dim bDrawSession As Object = Not String.IsNullOrEmpty(m_SessionID)
+        Dim bDrawChannels As Object = Not String.IsNullOrEmpty(m_ChannelIDs)
         Dim bDrawIR As Object = ResponseDevices.UsingIR
         ' At 300 px wide the multiplier is 0.9 and the size is 22 * 0.9 * 1.2 = 23.76, which is
         ' clamped to the range 12 to 96 px.
@@ -498,8 +498,8 @@ Public Class frmLoginInfo
         Dim fontSize As SizeF = e.Graphics.MeasureString(sMessage, oFont, New PointF(10, 10), stringFormat)
 
         Dim bDrawSimulated As Object = ResponseDevices.Simulated
-        Dim bDrawSession As Object = Not (m_SessionID Is Nothing) AndAlso m_SessionID IsNot ""
-        Dim bDrawChannels As Object = Not (m_ChannelIDs Is Nothing) AndAlso m_ChannelIDs IsNot ""
+        Dim bDrawSession As Object = Not String.IsNullOrEmpty(m_SessionID)
+        Dim bDrawChannels As Object = Not String.IsNullOrEmpty(m_ChannelIDs)
         Dim bDrawIR As Object = ResponseDevices.UsingIR
 
         Dim text As String
