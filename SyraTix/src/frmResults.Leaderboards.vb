@@ -440,7 +440,7 @@ Partial Public Class frmResults
                                     lbl.Text = oResponse.Points.ToString("#.##")
                                 End If
                         End Select
-                        If lbl.Text Is String.Empty Then
+                        If String.IsNullOrEmpty(lbl.Text) Then
                             lbl.Text = 0
                         End If
 
@@ -520,7 +520,7 @@ Partial Public Class frmResults
                                     lbl.Text = oResponse.Points.ToString("#.##")
                                 End If
                         End Select
-                        If lbl.Text Is String.Empty Then
+                        If String.IsNullOrEmpty(lbl.Text) Then
                             lbl.Text = 0
                         End If
                     End If
