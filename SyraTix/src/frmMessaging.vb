@@ -270,8 +270,9 @@ Public Class frmMessaging
     End Sub
 
     Private Sub frmFeedback_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Closing only hides the form, so history and recipients survive for reuse. The main
-        ' window's messaging button is deselected to match.
+        ' Closing by the user only hides the form, so history and recipients survive for reuse. The
+        ' main window's messaging button is deselected to match. Exit or shutdown closes it.
+        If e.CloseReason <> CloseReason.UserClosing Then Return
         Me.Hide()
         e.Cancel = True
         If Not IsNothing(ControlModule.m_ofrmMain) Then

@@ -297,13 +297,13 @@ Partial Public Class frmResults
     End Sub
 
     ''' <summary>
-    ''' While the main form is visible, closing only hides this window. The chart button and flag
-    ''' are cleared so they match the hidden state. With no main form, or a hidden one, the close
-    ''' goes ahead.
+    ''' While the main form is visible, closing by the user only hides this window. The chart button
+    ''' and flag are cleared so they match the hidden state. With no main form, a hidden one, or an
+    ''' exit or shutdown, the close goes ahead.
     ''' </summary>
     Private Sub frmResults_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
-        If Not IsNothing(m_ofrmMain) Then
+        If Not IsNothing(m_ofrmMain) AndAlso e.CloseReason = CloseReason.UserClosing Then
             If m_ofrmMain.Visible = True Then
                 m_ofrmMain.btnCharts.Selected = False
                 m_ofrmMain.b_ShowCharts = False

@@ -13,7 +13,7 @@ Public Module MessagingForm
     Public Event MessagesViewed()
 
     Private Sub Create()
-        If IsNothing(oForm) Then
+        If IsNothing(oForm) OrElse oForm.IsDisposed Then
             oForm = New frmMessaging
         End If
     End Sub
