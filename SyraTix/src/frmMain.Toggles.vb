@@ -317,6 +317,7 @@ Partial Public Class frmMain
             oUnsaved = New SolveTor.frmUnsavedSession
             oUnsaved.Text = "DraleZa"
             oResult = oUnsaved.ShowDialog(Me)
+            oUnsaved.Dispose()
             If oResult = DialogResult.Yes Then
                 ' A trailing question with no responses is dropped before saving.
                 If Not m_oSession.CurrentQuestion Is Nothing AndAlso m_oSession.CurrentQuestion.ResponseCount = 0 Then
@@ -395,6 +396,7 @@ Partial Public Class frmMain
                 btnResponseGrid.Enabled = Not m_Anonymous AndAlso Not m_oSession.CurrentQuestion.Anonymous
             End If
         End If
+        oCustom.Dispose()
         oCustom = Nothing
     End Sub
 
@@ -516,6 +518,7 @@ Partial Public Class frmMain
             oReg.ShowDialog()
         End If
         ResponseDevices.SetPollingObject(Nothing)
+        oReg.Dispose()
     End Sub
 
     Private Sub mnuAnonymousQuestion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAnonymousQuestion.Click

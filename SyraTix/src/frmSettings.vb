@@ -23,6 +23,7 @@ Public Class frmSettings
     Private Sub btnChangePresenterCard_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnChangePresenterCard.Click
         Dim f As New PresenterCardPair()
         f.ShowDialog()
+        f.Dispose()
         ' Read back from settings once the pairing dialog closes, whatever result it returned.
         Me.lblPresCardDeviceID.Text = g_oSettings.PresentationCardPairedDeviceId
     End Sub
