@@ -90,6 +90,32 @@ Public Class AnywhereFixture
         If oError IsNot Nothing Then Throw oError
     End Sub
 
+    ''' <summary>
+    ''' Runs a menu action on the bar's thread whose dialogs open one after another; each gets the
+    ''' next of Answers in turn.
+    ''' </summary>
+    Public Sub RunThrough(ByVal Action As Action, ByVal ParamArray Answers() As Action(Of Form))
+        Dim bDone As Boolean = False
+        Dim oError As Exception = Nothing
+        Bar.BeginInvoke(Sub()
+                            Try
+                                Action()
+                            Catch ex As Exception
+                                oError = ex
+                            End Try
+                            bDone = True
+                        End Sub)
+        Dim oLast As Form = Nothing
+        For Each Answer As Action(Of Form) In Answers
+            Dim oDialog As Form = Nothing
+            Assert.True(WaitFor(Function() Not bDone AndAlso TryGet(oDialog) AndAlso oDialog IsNot oLast, 10000), "no dialog to answer")
+            oDialog.Invoke(Sub() Answer(oDialog))
+            oLast = oDialog
+        Next
+        Assert.True(WaitFor(Function() bDone, 10000), "the dialogs didn't close")
+        If oError IsNot Nothing Then Throw oError
+    End Sub
+
     Private Function TryGet(ByRef oDialog As Form) As Boolean
         Try
             oDialog = OnUI(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Modal AndAlso x.Visible AndAlso x IsNot Bar))
@@ -193,6 +219,45 @@ Public Class AnywhereTests
         Finally
             Directory.Delete(sFolder, True)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub AFailedSaveFromTheUnsavedPromptStopsTheReset()
+        ' A fresh session, the results before it not kept.
+        F.Run(Sub() F.Bar.mnuResetSession.PerformClick(), Sub(oDialog) oDialog.DialogResult = DialogResult.No)
+        Dim oSession As TTSession = F.OnUI(Function() SyraTix.ControlModule.m_oSession)
+        F.Poll(Sub() F.Bar.mnu2Answer.PerformClick(), "1", "2")
+        Dim sFolder As String = Path.Combine(Path.GetTempPath(), "syratix-" & Guid.NewGuid().ToString("N"))
+        Dim sFile As String = Path.Combine(sFolder, "class.tpzx")
+        ' The session file can't be written: a folder stands where the archive is written first.
+        Directory.CreateDirectory(sFile & ".writing")
+        Try
+            ' Save on the prompt, a file name, then the save's error: the reset stops there.
+            F.RunThrough(Sub() F.Bar.mnuResetSession.PerformClick(),
+                         Sub(oDialog) oDialog.DialogResult = DialogResult.Yes,
+                         Sub(oDialog) FileDialogs.ChooseFile(oDialog, sFile),
+                         Sub(oDialog) oDialog.DialogResult = DialogResult.OK)
+            Assert.False(File.Exists(sFile))
+            Assert.Same(oSession, F.OnUI(Function() SyraTix.ControlModule.m_oSession))
+            Assert.Equal(New Double() {1, 1}, F.OnUI(Function() oSession.Question(0).GetResults().GetCounts()))
+        Finally
+            F.Run(Sub() F.Bar.mnuResetSession.PerformClick(), Sub(oDialog) oDialog.DialogResult = DialogResult.No)
+            Directory.Delete(sFolder, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheConnectionStripDrawsTheChannelsOfManyReceiversAtItsNarrowestWidth()
+        ' Channels as the bar lists them for 82 receivers, on a strip at its minimum width.
+        Dim sChannels As String = String.Join(", ", Enumerable.Range(1, 82))
+        F.Run(Sub()
+                  Using oStrip As New SyraTix.TPLoginInfo.frmLoginInfo With {.Message = "", .ChannelIDs = sChannels}
+                      oStrip.Width = oStrip.MinimumSize.Width
+                      Using oImage As New Bitmap(oStrip.Width, oStrip.Height)
+                          oStrip.DrawToBitmap(oImage, New Rectangle(Point.Empty, oImage.Size))
+                      End Using
+                  End Using
+              End Sub)
     End Sub
 
     <Fact>
