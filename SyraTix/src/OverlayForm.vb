@@ -124,8 +124,8 @@ Public Class OverlayForm
 
         Dim Details As Screen = Screen.PrimaryScreen
 
-        If Me.Top > Details.WorkingArea.Height - 20 Then
-            Me.Top = Details.WorkingArea.Height - 20
+        If Me.Top > Details.WorkingArea.Bottom - 20 Then
+            Me.Top = Details.WorkingArea.Bottom - 20
         End If
 
         If Me.Top < Details.WorkingArea.Top Then

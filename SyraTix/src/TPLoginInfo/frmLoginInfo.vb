@@ -263,8 +263,8 @@ Public Class frmLoginInfo
     Private Sub ValidatePosition()
         Dim scr As Screen = My.Computer.Screen
         ' Keeps at least 20 px of the strip on the working area.
-        If Me.Top > scr.WorkingArea.Height - 20 Then
-            Me.Top = scr.WorkingArea.Height - 20
+        If Me.Top > scr.WorkingArea.Bottom - 20 Then
+            Me.Top = scr.WorkingArea.Bottom - 20
         End If
         If Me.Top < scr.WorkingArea.Top Then
             Me.Top = scr.WorkingArea.Top
