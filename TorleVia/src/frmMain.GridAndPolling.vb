@@ -330,6 +330,7 @@ Partial Public Class frmMain
                     If oPart.TestSubmitStatus = TTSubmitStatus.SubmitInvalid Then
                         Dim ofrmValidate As New frmValidateVersion(oPart)
                         ofrmValidate.ShowDialog()
+                        ofrmValidate.Dispose()
                         UpdatePartGrid()
                     End If
                 End If

@@ -19,9 +19,12 @@ Partial Public Class frmMain
         bStopPollingOnTimerEnd = True
 
         Dim oTimerDialog As New frmTimer
+        Dim eResult As DialogResult = oTimerDialog.ShowDialog()
+        Dim bCommitted As Boolean = oTimerDialog.UserCommitted
+        oTimerDialog.Dispose()
 
         'If the user clicked cancel, simply return to form
-        If oTimerDialog.ShowDialog() <> DialogResult.OK Then Return
+        If eResult <> DialogResult.OK Then Return
 
         If ResponseDevices.PollingState = TTPollingState.AcceptingLogins Or ResponseDevices.PollingState = TTPollingState.PollingClosed Then
 
@@ -64,7 +67,7 @@ Partial Public Class frmMain
             SetTimerControls(oTestDuration <> Nothing)
 
             ' A committed dialog restarts the countdown even if it had been paused.
-            If bTimerCounting OrElse oTimerDialog.UserCommitted Then 'Timer is running, begin it again
+            If bTimerCounting OrElse bCommitted Then 'Timer is running, begin it again
                 bTimerCounting = True
                 oTimer.Start()
             Else 'The timer isn't running, don't start it
