@@ -819,6 +819,8 @@ Partial Public Class TPButton
             g.DrawPath(borderPen, innerPath)
             gradBrush.Dispose()
             borderPen.Dispose()
+            outerPath.Dispose()
+            innerPath.Dispose()
             ' The second pass draws a 1-pixel light inner line, one pixel inside the outer border.
             innerRect.Inflate(-1, -1)
             innerPath = RoundRectangle(innerRect, CornerRadius, RoundCorners)
@@ -830,6 +832,7 @@ Partial Public Class TPButton
             g.DrawPath(borderPen, innerPath)
             gradBrush.Dispose()
             borderPen.Dispose()
+            innerPath.Dispose()
         End If
     End Sub
 

@@ -129,6 +129,7 @@ Public Partial Class TPForm
             Dim rp As Object = RoundRectangle(r, 0, TPFormCorners.All)
             pevent.Graphics.DrawPath(p, rp)
             p.Dispose()
+            rp.Dispose()
             Return
         End If
 

@@ -40,7 +40,7 @@ Partial Public Class TPPanel
 
     <Category("Appearance"), _
         Description("Defines thw height of the PillBox."), _
-        DefaultValue(50)> _
+        DefaultValue(8)> _
     Public Property PillHeight() As Integer
         Get
             Return m_PillHeight
@@ -83,7 +83,7 @@ Partial Public Class TPPanel
     End Property
 
     <Description("Defines the top inset value of the pillbox"), _
-    DefaultValue(15), _
+    DefaultValue(0), _
     Category("Appearance")> _
     Public Property PillInset_Top() As Integer
         Get
@@ -97,7 +97,7 @@ Partial Public Class TPPanel
     End Property
 
     <Category("Appearance"), _
-        DefaultValue(30), _
+        DefaultValue(True), _
         Description("Draw the pill")> _
     Public Property DrawPill() As Boolean
         Get
@@ -263,7 +263,7 @@ Partial Public Class TPPanel
 
     <Category("Appearance"), _
     Description("Fill the entire form with the pill"), _
-    DefaultValue(30)> _
+    DefaultValue(False)> _
     Public Property FillArea() As Boolean
         Get
             Return m_FillArea
@@ -422,6 +422,7 @@ Partial Public Class TPPanel
 
             pevent.Graphics.DrawPath(borderPen, path)
             borderPen.Dispose()
+            path.Dispose()
             Exit Sub
         End If
         Dim b As New SolidBrush(Me.BackColor)
@@ -508,7 +509,9 @@ Partial Public Class TPPanel
             blend.Positions = New Single() {0.0F, 0.1F, 0.2F, 0.3F, 0.8F, 1.0F}
             blend.Factors = New Single() {0.0F, 0.9F, 0.9F, 0.1F, 0.1F, 1.0F}
             b1.Blend = blend
-            pevent.Graphics.FillPath(b1, RoundRectangle(Me.ClientRectangle, 0, TPFormCorners.All))
+            Using clientPath As GraphicsPath = RoundRectangle(Me.ClientRectangle, 0, TPFormCorners.All)
+                pevent.Graphics.FillPath(b1, clientPath)
+            End Using
             pevent.Graphics.FillPath(b2, p1G)
         Else
             b1.Dispose()
@@ -538,7 +541,9 @@ Partial Public Class TPPanel
                 End If
             End If
             pevent.Graphics.FillPath(b2, p1G)
-            pevent.Graphics.FillPath(b1, RoundRectangle(r1, 0, TPFormCorners.All))
+            Using r1Path As GraphicsPath = RoundRectangle(r1, 0, TPFormCorners.All)
+                pevent.Graphics.FillPath(b1, r1Path)
+            End Using
         End If
         Dim pillPen
         If Me.DrawPill Then
