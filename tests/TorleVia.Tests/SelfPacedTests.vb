@@ -310,4 +310,59 @@ Public Class SelfPacedTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ContinueCurrentSession_OpensLoginsAgain_NotTheTest()
+        F.ChooseFile = Path.Combine(F.Root, "Continued " & Guid.NewGuid.ToString("N") & ".tpzx")
+        Dim oMain As frmMain = F.Show(QuestionList(sName:="Continue Session"))
+        Try
+            F.Click(oMain, "TogglePolling")
+            F.Click(oMain, "TogglePolling")
+            SendTest("00A005", "V1", "1", "2", "3")
+            Assert.True(SelfPacedFixture.WaitFor(Function() F.Run(Function() ControlModule.m_oSession.CompletedTests = 1), 10000))
+            F.Click(oMain, "TogglePolling")
+            ' Save writes the session to the chosen file; the button reads Accept Logins again.
+            F.Run(Sub() oMain.BeginInvoke(Sub() F.Click(oMain, "TogglePolling")))
+            Assert.True(SelfPacedFixture.WaitFor(Function() F.Run(Function() oMain.btnPoll.ButtonText = "Accept Logins"), 10000))
+            ' Accept Logins asks what to do with the polled session; continuing it opens logins, as a new start does.
+            F.Run(Sub() oMain.BeginInvoke(Sub() F.Click(oMain, "TogglePolling")))
+            Assert.True(SelfPacedFixture.WaitFor(Function() F.Run(Function() Application.OpenForms.OfType(Of frmOpenSession).Any(Function(x) x.Visible)), 10000))
+            F.Run(Sub() Application.OpenForms.OfType(Of frmOpenSession).Single(Function(x) x.Visible).btnContinueSession.PerformClick())
+            Assert.True(SelfPacedFixture.WaitFor(Function() F.Run(Function() State() <> TTPollingState.PollingClosed), 10000))
+            Assert.Equal(TTPollingState.AcceptingLogins, State())
+            Assert.Equal(TorleVia.My.Resources.Main.StartPolling, F.Run(Function() oMain.btnPoll.ButtonText))
+        Finally
+            F.ChooseFile = Nothing
+            F.Close(oMain)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ThePollMenu_TakesABlankHoursBox_AndRemembersAnAcuityLoginChoice()
+        F.Settings.ShowLoginWindow = True
+        Dim oMain As frmMain = F.Show(QuestionList(sName:="Poll Menu"))
+        Try
+            ' A list from Acuity: its login choices leave out Off.
+            F.Run(Sub() ControlModule.m_oSession.QuestionListSource("lmsname") = "Acuity")
+            F.Run(Sub() oMain.BeginInvoke(Sub() F.Click(oMain, "TogglePolling")))
+            Assert.True(SelfPacedFixture.WaitFor(Function() F.Run(Function() Application.OpenForms.OfType(Of frmPollMenu).Any(Function(x) x.Visible)), 10000))
+            ' The presenter empties the hours box, keeps Required (Clear Previous) and no time limit, remembers the
+            ' choices and presses OK.
+            F.Run(Sub()
+                      Dim oMenu As frmPollMenu = Application.OpenForms.OfType(Of frmPollMenu).Single(Function(x) x.Visible)
+                      oMenu.tbHours.Text = ""
+                      Assert.Equal(1, oMenu.cboUserID.SelectedIndex)
+                      oMenu.chkRememberSelections.Checked = True
+                      oMenu.btnOK.PerformClick()
+                  End Sub)
+            Assert.True(SelfPacedFixture.WaitFor(Function() State() = TTPollingState.AcceptingLogins, 10000))
+            Assert.Equal(0, F.Run(Function() ControlModule.m_LocalSettings.Hours))
+            ' The remembered login choice is Required (Clear Previous) of the full list, as the session's is.
+            Assert.Equal(2, F.Run(Function() ControlModule.m_LocalSettings.UserIDLogin))
+            Assert.Equal(2, F.Settings.UserIDLogin)
+        Finally
+            F.Settings.UserIDLogin = 0
+            F.Close(oMain)
+        End Try
+    End Sub
+
 End Class
