@@ -390,9 +390,9 @@ Public Class BlackboardServiceAdapter
         Try
             Dim xmlresults As String = ""
             xmlresults = getBlackboardService().exportGradesExt(lmsType.UserName, lmsType.Password, strxmlsessiondata)
-            ' The String return type turns these values into text: no response gives "False", no
-            ' error node gives "1", and an error code of "0" gives "0".
-            If xmlresults Is Nothing Then Return False
+            ' The String return type turns these values into text: no response or no error node
+            ' gives "1", and an error code of "0" gives "0".
+            If xmlresults Is Nothing Then Return 1
             Dim xdoc As New XmlDocument
             xdoc.LoadXml(xmlresults)
             Dim xNode As XmlElement

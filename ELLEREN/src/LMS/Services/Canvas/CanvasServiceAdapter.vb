@@ -185,7 +185,7 @@ Namespace LMS.Services.Canvas
 
         ''' <summary>
         ''' The string result comes from implicit conversion: "0" when the status is SUCCESS in any
-        ''' case, "1" for any other status, and "False" when the service returns Nothing.
+        ''' case, and "1" for any other status or when the service returns Nothing.
         ''' </summary>
         Public Function ExportSessionData(ByVal lmsType As ELLEREN.LMSDescriptor.LMSDescriptor, ByVal strxmlsessiondata As String) As String Implements LMSServiceAdapter.ILMSServiceAdapter.ExportSessionData
             Dim status As String = ""
@@ -198,7 +198,7 @@ Namespace LMS.Services.Canvas
                 responsedata = ""
                 responsedata = getCanvasService().exportGrade(lmsType.Password, strxmlsessiondata, lmsType.UserName)
                 If responsedata Is Nothing Then
-                    Return False
+                    Return 1
                 End If
                 'create the document object and load the response
                 doc = New XmlDocument()

@@ -326,8 +326,8 @@ Public Class D2LServiceAdapter
     End Function
 
     ''' <summary>
-    ''' The declared return type is String, so callers get "0" on success, "1" for any other status,
-    ''' and "False" when there is no reply or no status node.
+    ''' The declared return type is String, so callers get "0" on success, and "1" for any other
+    ''' status or when there is no reply or no status node.
     ''' </summary>
     Public Function ExportSessionData(ByVal lmsType As LMSDescriptor.LMSDescriptor, ByVal strxmlsessiondata As String) As String Implements ILMSServiceAdapter.ExportSessionData
         host = lmsType.LMSUrl
@@ -339,7 +339,7 @@ Public Class D2LServiceAdapter
             resultstring = getD2LService().exportGrade(lmsType.UserName, lmsType.Password, strxmlsessiondata, lmsType.ChkLDAP)
 
             If resultstring Is Nothing Then
-                Return False
+                Return 1
             End If
 
             resultXmldoc = New XmlDocument
@@ -347,7 +347,7 @@ Public Class D2LServiceAdapter
             resultXmldoc.LoadXml(resultstring)
             Dim root As XmlElement
             root = CType(resultXmldoc.SelectSingleNode("/d2l/response/status"), XmlElement)
-            If root Is Nothing Then Return False
+            If root Is Nothing Then Return 1
             If root.InnerText = "success" Then
                 Return 0
             Else
