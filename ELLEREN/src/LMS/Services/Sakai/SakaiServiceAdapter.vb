@@ -207,6 +207,7 @@ Namespace LMS.Services.Sakai
 
 
     Function ExportSessionData(ByVal lmsType As LMSDescriptor.LMSDescriptor, ByVal strxmlsessiondata As String) As String Implements ELLEREN.LMSServiceAdapter.ILMSServiceAdapter.ExportSessionData
+      host = lmsType.LMSUrl
       Try
         Dim sXmlResult As String = ""
         sXmlResult = getSakaiService.exportGrade(lmsType.UserName, lmsType.password, strxmlsessiondata)
