@@ -153,7 +153,7 @@ Public Class TTStudentQuestionListReport
             ' showing tags.
             qText = question.HTMLWithFullImagePaths
         ElseIf Not String.IsNullOrEmpty(question.Text) Then
-            qText = question.Text
+            qText = HTMLEncode(question.Text)
         Else
             qText = question.Base.EmptyQuestionText
         End If
@@ -193,7 +193,7 @@ Public Class TTStudentQuestionListReport
             If Not String.IsNullOrEmpty(question.Answers(i).HTML) Then
                 aText = question.Answers(i).HTMLWithFullImagePaths
             ElseIf Not String.IsNullOrEmpty(question.Answers(i).Text) Then
-                aText = question.Answers(i).Text
+                aText = HTMLEncode(question.Answers(i).Text)
             Else
                 aText = baseQuestion.EmptyAnswerText
             End If
@@ -226,7 +226,7 @@ Public Class TTStudentQuestionListReport
             If Not String.IsNullOrEmpty(question.Match(i).HTML) Then
                 aText = question.Match(i).HTMLWithFullImagePaths
             ElseIf Not String.IsNullOrEmpty(question.Match(i).Text) Then
-                aText = question.Match(i).Text
+                aText = HTMLEncode(question.Match(i).Text)
             Else
                 aText = question.EmptyMatchText
             End If

@@ -412,7 +412,7 @@ Public Class TTTeacherQuestionListReport
             If Not String.IsNullOrEmpty(question.Match(i).HTML) Then
                 text = question.Match(i).HTMLWithFullImagePaths
             ElseIf Not String.IsNullOrEmpty(question.Match(i).Text) Then
-                text = question.Match(i).Text
+                text = HTMLEncode(question.Match(i).Text)
             Else
                 text = question.EmptyMatchText
             End If
