@@ -163,7 +163,7 @@ Partial Public Class frmLMS
                 Next
                 CourseId = "<ExportData>"
                 CourseId &= "<courseId>" & Trim(SplitLMSSource(0)) & "</courseId>"
-                CourseId &= "<exportobject name=""" & SessionItem.Name & """ maxscore=""" & newGradeSum & """></exportobject>"
+                CourseId &= "<exportobject name=""" & System.Security.SecurityElement.Escape(SessionItem.Name) & """ maxscore=""" & newGradeSum & """></exportobject>"
                 CourseId &= "<participants>"
                 Dim participant As TTParticipant
                 For cnt As Integer = 0 To oCourse.MasterList.Count - 1
@@ -185,15 +185,15 @@ Partial Public Class frmLMS
                     ' Only the first device is sent. The deviceid attribute is left out when the
                     ' participant has none.
                     If participant.DeviceCount > 0 Then
-                        CourseId &= "<participant userid=""" & participant.Userinfo & """ deviceid=""" & participant.Device(0) & """ score=""" & TotalScore & """></participant>"
+                        CourseId &= "<participant userid=""" & System.Security.SecurityElement.Escape(participant.Userinfo) & """ deviceid=""" & participant.Device(0) & """ score=""" & TotalScore & """></participant>"
                     Else
-                        CourseId &= "<participant userid=""" & participant.Userinfo & """ score=""" & TotalScore & """></participant>"
+                        CourseId &= "<participant userid=""" & System.Security.SecurityElement.Escape(participant.Userinfo) & """ score=""" & TotalScore & """></participant>"
                     End If
                 Next
             Else
                 CourseId = "<ExportData>"
                 CourseId &= "<courseId>" & Trim(SplitLMSSource(0)) & "</courseId>"
-                CourseId &= "<exportobject name=""" & SessionItem.Name & """ maxscore=""" & selectedSession.TotalPoints & """></exportobject>"
+                CourseId &= "<exportobject name=""" & System.Security.SecurityElement.Escape(SessionItem.Name) & """ maxscore=""" & selectedSession.TotalPoints & """></exportobject>"
                 CourseId &= "<participants>"
                 For no As Integer = 0 To selectedSession.GradeEntryCount - 1
                     objScoringOption = selectedSession.GradeEntry(no)
@@ -203,9 +203,9 @@ Partial Public Class frmLMS
                         Dim tpParticipant As TTParticipant = oCourse.MasterList.FindParticipantByID(objScoringOption.ParticipantID)
                         If tpParticipant IsNot Nothing Then
                             If tpParticipant.DeviceCount > 0 Then
-                                CourseId &= "<participant userid=""" & tpParticipant.Userinfo & """ deviceid=""" & tpParticipant.Device(0) & """ score=""" & objScoringOption.Total & """></participant>"
+                                CourseId &= "<participant userid=""" & System.Security.SecurityElement.Escape(tpParticipant.Userinfo) & """ deviceid=""" & tpParticipant.Device(0) & """ score=""" & objScoringOption.Total & """></participant>"
                             Else
-                                CourseId &= "<participant userid=""" & tpParticipant.Userinfo & """ score=""" & objScoringOption.Score & """></participant>"
+                                CourseId &= "<participant userid=""" & System.Security.SecurityElement.Escape(tpParticipant.Userinfo) & """ score=""" & objScoringOption.Score & """></participant>"
                             End If
                         End If
                     End If

@@ -73,7 +73,7 @@ Partial Public Class frmLMS
                     If cboLMS.SelectedItem.ToString() = "Angel" Then
                         _ExportSessionXmlData &= "<lessonId>" & Trim(coureslist(1)) & "</lessonId>"
                     End If
-                    _ExportSessionXmlData &= "<exportobject name=""" & SessionItem.Name & """ maxscore=""" & SessionMD.TotalPoints & """></exportobject>"
+                    _ExportSessionXmlData &= "<exportobject name=""" & System.Security.SecurityElement.Escape(SessionItem.Name) & """ maxscore=""" & SessionMD.TotalPoints & """></exportobject>"
                     _ExportSessionXmlData &= "<participants>"
                     Dim cnt As Integer
                     Dim gEntry As TTGradeEntry
@@ -85,7 +85,7 @@ Partial Public Class frmLMS
                             Dim participant As TTParticipant = oCourse.MasterList.FindParticipantByID(gEntry.ParticipantID)
                             If participant Is Nothing Then
                             Else
-                                _ExportSessionXmlData &= "<participant userid=""" & participant.Userinfo & """ score=""" & gEntry.Total & """></participant>"
+                                _ExportSessionXmlData &= "<participant userid=""" & System.Security.SecurityElement.Escape(participant.Userinfo) & """ score=""" & gEntry.Total & """></participant>"
 
                             End If
                         End If
@@ -108,12 +108,12 @@ Partial Public Class frmLMS
                 If cboLMS.SelectedItem.ToString() = "Angel" Then
                     _ExportSessionXmlData &= "<lessonId>" & Trim(coureslist(1)) & "</lessonId>"
                 End If
-                _ExportSessionXmlData &= "<exportobject name=""" & SessionItem.Name & """ maxscore=""" & _maxpoints & """></exportobject>"
+                _ExportSessionXmlData &= "<exportobject name=""" & System.Security.SecurityElement.Escape(SessionItem.Name) & """ maxscore=""" & _maxpoints & """></exportobject>"
                 _ExportSessionXmlData &= "<participants>"
                 For i As Integer = 0 To _rowCnt - 1
                     ' Column 0 of the computed table is the user id and the last column is
                     ' ComputedPoints.
-                    _ExportSessionXmlData &= "<participant" & " userid=""" & dset.Tables(0).Rows(i)(0).ToString() & """ score=""" & dset.Tables(0).Rows(i)(_colCnt - 1) & """></participant>"
+                    _ExportSessionXmlData &= "<participant" & " userid=""" & System.Security.SecurityElement.Escape(dset.Tables(0).Rows(i)(0).ToString()) & """ score=""" & dset.Tables(0).Rows(i)(_colCnt - 1) & """></participant>"
 
                 Next
 
