@@ -243,4 +243,32 @@ Public Class LmsTests
         Assert.Equal("7A7A7A", caraNow.Device(0))
     End Sub
 
+    ''' <summary>A grade export as the first call of a new adapter goes to the server of the descriptor it is given; the
+    ''' session's name holds an ampersand (escaped in the export XML, as the dialog builds it).</summary>
+    <Theory, InlineData("Angel"), InlineData("Blackboard"), InlineData("Desire2Learn"), InlineData("Sakai")>
+    Public Sub Export_OnANewAdapterStoresTheGradesOnTheDescriptorsServer(kind As String)
+        Using server = NewServer()
+            Dim adapter = LMSMangerClass.Instance().GetLMSAdapter(kind)
+            Dim d As New LMSDescriptor.LMSDescriptor With {.UserName = "tteacher", .Password = "chalk", .LMSUrl = server.Url}
+            Dim xml = "<ExportData><courseId>101</courseId><exportobject name=""Q&amp;A " & kind & """ maxscore=""2""></exportobject>" &
+                      "<participants><participant userid=""ajones"" score=""2""></participant></participants></ExportData>"
+
+            Assert.Equal("0", adapter.ExportSessionData(d, xml))
+            Dim grade = server.Store.Root.Elements("grade").Single(Function(g) g.@item = "Q&A " & kind)
+            Assert.Equal(kind, grade.@lms)
+            Assert.Equal("ajones", grade.@user)
+        End Using
+    End Sub
+
+    ''' <summary>Angel signs in with a password that holds an ampersand and an angle bracket.</summary>
+    <Fact>
+    Public Sub Angel_SignsInWithAPasswordHoldingMarkupCharacters()
+        Using server = NewServer()
+            server.Store.Root.Add(New XElement("user", New XAttribute("id", "dlee"), New XAttribute("password", "R&D<2>"),
+                                               New XAttribute("first", "Dan"), New XAttribute("last", "Lee")))
+            Dim d As New LMSDescriptor.LMSDescriptor With {.UserName = "dlee", .Password = "R&D<2>", .LMSUrl = server.Url}
+            Assert.True(LMSMangerClass.Instance().GetLMSAdapter("Angel").login(d))
+        End Using
+    End Sub
+
 End Class
