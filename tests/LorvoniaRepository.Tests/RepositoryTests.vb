@@ -290,4 +290,75 @@ Public Class RepositoryTests
         Repository.DeleteBackupData(Now.AddMinutes(1))
         Assert.Empty(Directory.GetFiles(Repository.RepositoryBackupDirectory))
     End Sub
+
+    ''' <summary>A removed course leaves the lists the course tree and the start show.</summary>
+    <Fact>
+    Public Sub RemoveCourse_TheCourseLeavesTheShownLists()
+        Dim oCourseInfo As TTCourseInfo = Repository.CreateCourse(BuildList()).Info
+        Assert.Contains(oCourseInfo, Repository.ActiveCourses)
+
+        Repository.RemoveCourse(oCourseInfo, False, False)
+
+        Assert.DoesNotContain(oCourseInfo, Repository.Courses)
+        Assert.DoesNotContain(oCourseInfo, Repository.AllCourses)
+        Assert.DoesNotContain(oCourseInfo, Repository.ActiveCourses)
+    End Sub
+
+    ''' <summary>An ignored session (a file name in lower case) is found again by its path.</summary>
+    <Fact>
+    Public Sub IgnoreSession_TheFileIsFoundByItsPath()
+        Dim s = BuildSession(Nothing, "skipped")
+        s.FileName = Repository.SessionDirectory & "skipped" & Repository.kSessionExt
+
+        Repository.IgnoreSession(s)
+
+        Dim oFile As TTRepositoryFile = Repository.FindRepositoryFileByPath(s.FileName)
+        Assert.NotNull(oFile)
+        Assert.Equal(Guid.Empty, oFile.RepositoryID)
+    End Sub
+
+    ''' <summary>The preview of an import where Ann comes with her ID and a second, ID-less participant has her
+    ''' name: Ann is matched once.</summary>
+    <Fact>
+    Public Sub PreviewImport_AnIDMatchAndTheSameNameWithoutIDMatchOnce()
+        Dim oCourse As TTCourse = Repository.CreateCourse(BuildList())
+        Dim l As New TTParticipantList()
+        l.AddHeader(TTParticipantList.kFirstName)
+        l.AddHeader(TTParticipantList.kLastName)
+        l.AddHeader(TTParticipantList.kUserID)
+        Dim oAnn = l.AddParticipant()
+        oAnn.ID = "u1-id" : oAnn.FirstName = "Ann" : oAnn.LastName = "Lee" : oAnn.Userinfo = "u1"
+        Dim oNameOnly = l.AddParticipant()
+        oNameOnly.FirstName = "Ann" : oNameOnly.LastName = "Lee"
+        Dim s As New TTSession(TTSessionType.DraleZa)
+        s.ApplyParticipantList(l)
+
+        Dim oResult = oCourse.CompareParticipantLists(s)
+
+        Assert.Equal(1, oResult.MatchesCount)
+        Assert.Equal(0, oResult.RemovedCount)
+    End Sub
+
+    ''' <summary>Dee has no device and a manual grade in a session that her new device answered: assigning the device
+    ''' to her keeps the manual grade.</summary>
+    <Fact>
+    Public Sub AssignDevice_KeepsTheManualGradeOfTheParticipantsEntry()
+        Dim oList = BuildList()
+        Dim oDee = oList.AddParticipant()
+        oDee.ID = "u4-id" : oDee.FirstName = "Dee" : oDee.LastName = "Ray" : oDee.Userinfo = "u4"
+        Dim oCourseInfo As TTCourseInfo = Repository.CreateCourse(oList).Info
+        Dim oCourse As TTCourse = oCourseInfo.OpenCourse
+        Dim s = BuildSession(oCourse.MasterList, "Lab4")
+        Dim q = CType(s.Questions(0), MultiChoiceQuestion)
+        q.AddResponse("5", "2", New Date(2024, 3, 1, 10, 0, 9))
+        q.Score()
+        s.FileName = Repository.SessionDirectory & "Lab4" & Repository.kSessionExt
+        oCourseInfo.AddSession(s)
+        oCourse(0).GradeEntry("u4-id").SetPointOverride(1.5)
+
+        Assert.True(oCourse.AssignDevice(oCourse.MasterList.FindParticipantByUserID("u4"), "5"))
+
+        Assert.True(oCourse(0).GradeEntry("u4-id").IsOverriden)
+        Assert.Equal(1.5, oCourse(0).GradeEntry("u4-id").Score)
+    End Sub
 End Class
