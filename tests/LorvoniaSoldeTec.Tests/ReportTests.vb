@@ -1,3 +1,4 @@
+Imports Lorvonia.Repository
 Imports Lorvonia.SoldeTec
 Imports Lorvonia.TTSessionLibrary
 Imports System.Text.RegularExpressions
@@ -49,6 +50,78 @@ Public Class ReportTests
                        Next
                    End Using
                End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Question lists of a question and an answer choice in plain text (no HTML) holding an angle bracket and an
+    ''' ampersand: the text shows as it is.
+    ''' </summary>
+    <Theory>
+    <InlineData("Teacher")>
+    <InlineData("Student")>
+    Public Sub QuestionList_ShowsPlainTextWithMarkupCharacters(ByVal kind As String)
+        RunSta(Sub()
+                   Dim session As TTSession = ReportSession.Build()
+                   session.Question(0).Text = "Is 3 < 5 & 7 > 2?"
+                   CType(session.Question(0), MultiChoiceQuestion).Answers(0).Text = "Yes, 3 < 5"
+                   Dim report As TTBaseSessionReport = If(kind = "Teacher", CType(New TTTeacherQuestionListReport(), TTBaseSessionReport), New TTStudentQuestionListReport())
+                   Using host As New SoldeTec(), browser As New WebBrowser()
+                       host.SetSettings(New Settings())
+                       report.SetSession(session)
+                       report.GetOptions(browser)
+                       report.InitiateReport(browser, True)
+                       Dim html As String = CStr(browser.Tag)
+                       Assert.Contains("Is 3 &lt; 5 &amp; 7 &gt; 2?", html)
+                       Assert.Contains("Yes, 3 &lt; 5", html)
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The participant report of a course whose participant joined after its session was held (no grade entry in
+    ''' it) is made for all participants, without the "cannot generate" message.
+    ''' </summary>
+    <Fact>
+    Public Sub ParticipantReport_AParticipantWhoJoinedAfterASessionIsReported()
+        Dim root As String = Path.Combine(Path.GetTempPath(), "SoldeTecTests-" & Guid.NewGuid.ToString("N")) & Path.DirectorySeparatorChar
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", root & "config")
+        Repository.SetInstallPaths()
+        Repository.ChangeSavePath(root & "docs")
+        Repository.Initialize()
+        Try
+            Dim session As TTSession = ReportSession.Build()
+            session.WorkingDirectory = root & "work" & Path.DirectorySeparatorChar
+            Directory.CreateDirectory(session.WorkingDirectory)
+            session.FileName = Repository.SessionDirectory & "Week 3 Quiz" & Repository.kSessionExt
+            Dim info As TTCourseInfo = Repository.CreateCourse(session.ParticipantList.MakeCopy()).Info
+            info.AddSession(session)
+            Dim course As TTCourse = info.OpenCourse
+            Dim dee As TTParticipant = course.MasterList.AddParticipant()
+            dee.ID = "u4-id" : dee.FirstName = "Dee" : dee.LastName = "Ray" : dee.Userinfo = "u4"
+            Assert.Null(course(0).GradeEntry("u4-id"))
+
+            Dim message As String = Nothing
+            RunSta(Sub()
+                       Using host As New SoldeTec(), browser As New WebBrowser()
+                           host.SetSettings(New Settings())
+                           WhenShown(Function(f) TypeOf f Is CYVIRO.DradaVan, Sub(f)
+                                                                                   message = f.Text
+                                                                                   f.Close()
+                                                                               End Sub)
+                           Dim report As New TTParticipantReport()
+                           report.Course = course
+                           report.InitiateReport(browser, True)
+                           Application.DoEvents()
+                       End Using
+                   End Sub)
+            Assert.Null(message)
+        Finally
+            Repository.Terminate()
+            Try
+                Directory.Delete(root, True)
+            Catch
+            End Try
+        End Try
     End Sub
 
 End Class
