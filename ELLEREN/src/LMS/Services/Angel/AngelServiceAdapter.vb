@@ -329,7 +329,7 @@ Namespace LMS.Services.Angel
             selectedParticipantList = objPartList
             ' The default file name uses dashes instead of slashes and colons, so the timestamp
             ' stays valid in a file name.
-            Me._ParticipantListName = objPartList.Name + " " + Now.ToString("dd-MM-yyyy hh-mm-ss")
+            Me._ParticipantListName = objPartList.Name + " " + Now.ToString("dd-MM-yyyy HH-mm-ss")
 
             Dim saveFile As New SaveFileDialog()
             saveFile.Filter = "Participant List (*.temptpl)|*.temptpl"

@@ -287,9 +287,9 @@ Public Class D2LServiceAdapter
     Public Sub SaveParticipantList(ByVal objPartList As TTParticipantList, Optional ByVal bSaveAsTemplate As Boolean = False)
         Dim saveparticipantList As TTParticipantList = Nothing
         saveparticipantList = objPartList
-        ' The suggested file name is the list name plus a timestamp. "hh" is a 12-hour hour with
-        ' no AM/PM marker, so a morning and an afternoon save can suggest the same name.
-        _ParticipantListName = objPartList.Name & " " & Now.ToString("dd-MM-yyyy hh-mm-ss")
+        ' The suggested file name is the list name plus a timestamp with a 24-hour hour, so a
+        ' morning and an afternoon save suggest different names.
+        _ParticipantListName = objPartList.Name & " " & Now.ToString("dd-MM-yyyy HH-mm-ss")
         '' CREATE A FILE DIALOG
         Dim SaveFileDialog1 As New System.Windows.Forms.SaveFileDialog
         SaveFileDialog1.Filter = "Participant List (*.temptpl)|*.temptpl"

@@ -217,7 +217,7 @@ Namespace LMS.Services.Moodle
             objTTParticipantList = objPartList
 
             ' Setup Name
-            _ParticipantListName = objPartList.Name + " " + Now().ToString("dd-MM-yyyy hh-mm-ss")
+            _ParticipantListName = objPartList.Name + " " + Now().ToString("dd-MM-yyyy HH-mm-ss")
 
             ' Show Dialog
             ' Prompt the user for where to save the file
