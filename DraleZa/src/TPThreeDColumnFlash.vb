@@ -222,9 +222,9 @@ Public Class TPThreeDColumnFlash
                 [set].SetAttribute("isSliced", "1")
             End If
 
-            ' A colour is set only when the array has at least i + 2 entries. Otherwise the
-            ' chart's own colour is used.
-            If Not sFusionColors Is Nothing AndAlso sFusionColors.Count > i + 1 Then
+            ' A colour is set when the array has an entry for index i. Otherwise the chart's own
+            ' colour is used.
+            If Not sFusionColors Is Nothing AndAlso sFusionColors.Count > i Then
                 [set].SetAttribute("color", sFusionColors(i))
             End If
 

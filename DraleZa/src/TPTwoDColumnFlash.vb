@@ -170,9 +170,9 @@ Public Class TPTwoDColumnFlash
                 setElement.SetAttribute("isSliced", "1")
             End If
 
-            ' A color is set only when the array has at least i + 2 entries; otherwise the chart's
+            ' A color is set when the array has an entry for index i; otherwise the chart's
             ' default applies.
-            If Not ColorArray Is Nothing AndAlso ColorArray.Count > i + 1 Then
+            If Not ColorArray Is Nothing AndAlso ColorArray.Count > i Then
                 setElement.SetAttribute("color", ColorArray(i))
             End If
 
