@@ -407,8 +407,8 @@ Public Module ControlModule
         ClearPolledPresentations()
         oMsg = ShowPhoenixForm(oMsg)
         ' Charts on the slides are reset only when the server reply says the session was actually
-        ' reset. A cancelled dialog leaves them untouched.
-        If CBool(oMsg.Value("Reset")) Then
+        ' reset. A cancelled dialog, or no reply at all, leaves them untouched.
+        If oMsg IsNot Nothing AndAlso CBool(oMsg.Value("Reset")) Then
             ResetCharts()
             Return True
         Else
