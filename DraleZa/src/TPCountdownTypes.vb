@@ -236,7 +236,7 @@ Public Class TPCountdownLetter
         oShapeText.TextFrame.TextRange.Paragraphs(1, 1).ParagraphFormat.Alignment = 2
         oShapeText.TextFrame.TextRange.Font.Name = "Old English Text MT"
         ' Three-digit counts use 18 points so they fit in the 55-point-wide box.
-        If oQuestion.CountdownTime > 99 Then
+        If g_oSettings.DefaultCountdownTime > 99 Then
             oShapeText.TextFrame.TextRange.Font.Size = 18
         Else
             oShapeText.TextFrame.TextRange.Font.Size = 24
@@ -319,7 +319,7 @@ Public Class TPCountdownSquare
         oShapeText.TextFrame.TextRange.Font.Name = "Tahoma"
         oShapeText.TextFrame.TextRange.Font.Bold = True
         ' Three-digit counts use 18 points so they fit the 50-point-wide box.
-        If oQuestion.CountdownTime > 99 Then
+        If g_oSettings.DefaultCountdownTime > 99 Then
             oShapeText.TextFrame.TextRange.Font.Size = 18
         Else
             oShapeText.TextFrame.TextRange.Font.Size = 24
