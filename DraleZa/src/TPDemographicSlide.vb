@@ -439,6 +439,7 @@ Friend Class TPDemographicSlide
         Dim bSetCulture As Boolean
 
         bSetCulture = SetCulture()
+        Try
         ' Depends on the shape name "TPChart" that PopulateSlide assigns. ValidateSlide
         ' rebuilds the chart when no shape has that name.
         shp = CType(_Slide, PowerPoint.Slide).Shapes.Item("TPChart")
@@ -468,9 +469,11 @@ Friend Class TPDemographicSlide
         ' clear clipboard
         Clipboard.SetDataObject("")
 
+        Finally
         If bSetCulture Then
             RestoreCulture()
         End If
+        End Try
     End Sub
     ''' <summary>
     ''' Choosing Yes rebuilds the chart with placeholder data and removes every other shape on
