@@ -1522,14 +1522,14 @@ Public Class frmBranchingRules
                     End If
                     ' Entries read "index text"; only the leading slide index is kept.
                     m_acrtCurrent(m_iLastRule).iDestSlideID1 = Split(tempString, " ")(0)
-                    lvCBRules.Items(0).SubItems(2).Text = m_acrtCurrent(m_iLastRule).iDestSlideID1
+                    lvCBRules.Items(m_iLastRule).SubItems(2).Text = m_acrtCurrent(m_iLastRule).iDestSlideID1
                 ElseIf m_llallone.Links(iLinkNumber).Tag = "Next" Then
                     tempString = showSlides()
                     If tempString = "Nothing" Or tempString = Nothing Then
                         Return
                     End If
                     m_acrtCurrent(m_iLastRule).iDestSlideID2 = Split(tempString, " ")(0)
-                    lvCBRules.Items(0).SubItems(3).Text = m_acrtCurrent(m_iLastRule).iDestSlideID2
+                    lvCBRules.Items(m_iLastRule).SubItems(3).Text = m_acrtCurrent(m_iLastRule).iDestSlideID2
                 ElseIf m_llallone.Links(iLinkNumber).Tag = "Condition" Then
                     'Either makes a new compound rule or
                     'returns data about an exisiting compound condition
