@@ -98,6 +98,41 @@ Public Class AuthoringTests
                   End Sub)
     End Sub
     <Fact>
+    Public Sub ARenamedRuleIsStoredAsOneRule()
+        Dim iPoll, iTarget As Integer
+        Dim oPoll As PowerPoint.Slide = Nothing
+        oHost.Run(Sub()
+                      oHost.Press("TrueFalse")
+                      oPoll = oHost.Selected
+                      iPoll = oPoll.SlideIndex
+                      oHost.Press("TrueFalse")
+                      iTarget = oHost.Selected.SlideIndex
+                      ' A rule made before: one or more responses go to the second slide.
+                      oPoll.Tags.Add("Branches", "0,0,5,1,0," & iTarget & ",0,Always;")
+                  End Sub)
+        Dim oDone As Action = oHost.Start(Sub() oHost.Press("CondtionalBranching"))
+        oHost.Dialog("Conditional Branching", Sub(f)
+                                                  Dim oSlides As ComboBox = LoadedAddIn.Find(Of ComboBox)(f, "cboSlides")
+                                                  oSlides.SelectedIndex = oSlides.Items.Cast(Of String).ToList().FindIndex(Function(s) s.StartsWith(iPoll & " "))
+                                                  LoadedAddIn.Find(Of ListView)(f, "lvCBRules").Items(0).Selected = True
+                                                  oHost.Post(AddressOf LoadedAddIn.Find(Of Button)(f, "bRenameRule").PerformClick)
+                                              End Sub)
+        ' The name the teacher gives it has a semicolon, as the rules' separator has.
+        oHost.Dialog("Rename Rule", Sub(f)
+                                        LoadedAddIn.Find(Of TextBox)(f).Text = "Low; retry"
+                                        LoadedAddIn.Button(f, "Save").PerformClick()
+                                    End Sub)
+        oHost.Dialog("Conditional Branching", Sub(f) LoadedAddIn.Find(Of Button)(f, "bOK").PerformClick())
+        oDone()
+        oHost.Run(Sub()
+                      Dim aRules As String() = oPoll.Tags("Branches").Split(";"c).Where(Function(r) r <> "").ToArray()
+                      Assert.Equal(1, aRules.Length)
+                      Assert.Equal(8, aRules(0).Split(","c).Length)
+                      Assert.Equal(iTarget.ToString(), aRules(0).Split(","c)(5))
+                      Assert.Equal("Low  retry", aRules(0).Split(","c)(7))
+                  End Sub)
+    End Sub
+    <Fact>
     Public Sub QuestionSlidesOfEveryKindHoldTheirQuestion()
         ' Ribbon button, slide type, question type.
         Dim aKinds As String(,) = {{"MultipleChoice", "MultiChoiceSlide", "SingleResponse"}, {"ShortAnswer", "ShortAnswerSlide", "ShortAnswer"},
@@ -140,6 +175,67 @@ Public Class AuthoringTests
                           End Select
                       End Sub)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub AWordScrambleWithNoLetterToHideAddsNoSlide()
+        ' Only the letters at odd places are hidden; in "R2D2" those are digits, so there is nothing to ask.
+        Dim iBefore As Integer = oHost.Run(Function() oHost.Slides.Count)
+        Dim oDone As Action = oHost.Start(Sub() oHost.Press("WordScramble"))
+        oHost.Dialog(Of CYVIRO.TTInputBox)(Sub(f)
+                                               LoadedAddIn.Find(Of TextBox)(f, "txtInput").Text = "R2D2"
+                                               LoadedAddIn.Button(f, "OK").PerformClick()
+                                           End Sub)
+        oDone()
+        Assert.Equal(iBefore, oHost.Run(Function() oHost.Slides.Count))
+    End Sub
+
+    <Fact>
+    Public Sub OlderNumericSlidesAreGradedAsTheirTagsSay()
+        oHost.Run(Sub()
+                      ' A numeric slide as the older version tagged it, converted and then graded.
+                      Dim Grade As Func(Of String(), String, eValueType) =
+                          Function(aTags, sAnswer)
+                              Dim oSlide As PowerPoint.Slide = oHost.Slides.Add(oHost.Slides.Count + 1, PowerPoint.PpSlideLayout.ppLayoutText)
+                              oSlide.Select()
+                              oSlide.Shapes(1).Name = "TPQuestion"
+                              oSlide.Shapes(1).TextFrame.TextRange.Text = "How many?"
+                              For i As Integer = 0 To aTags.Length - 1 Step 2
+                                  oSlide.Tags.Add(aTags(i), aTags(i + 1))
+                              Next
+                              Dim oConvert As New DraleZa.TPNumericSlide
+                              oConvert.Convert2008Slide(oSlide)
+                              Dim oQuestion As TTQuestion = DirectCast(oHost.ModuleCall("DraleZa.TPSlides", "LoadSlide", oSlide, True), DraleZa.TPPollingSlide).Question
+                              Dim oResponse As TTResponse = oQuestion.AddResponse("D1", sAnswer, Now)
+                              oQuestion.Score(oResponse)
+                              Return oResponse.State
+                          End Function
+                      ' A maximum alone: up to 10 is right.
+                      Assert.Equal(eValueType.Correct, Grade({"NRMaximum", "10"}, "4"))
+                      Assert.Equal(eValueType.Incorrect, Grade({"NRMaximum", "10"}, "12"))
+                      ' The exact value of a slide whose values score nothing.
+                      Assert.Equal(eValueType.NoValue, Grade({"Keywords", "7", "Values", "No Value"}, "7"))
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheCultureSetForChartsIsGivenBack()
+        oHost.Run(Sub()
+                      ' Charts are filled in the culture of Office's language, the thread's own culture is restored after.
+                      Dim oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+                      Dim oUICulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
+                      Try
+                          Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("en-US")
+                          Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                          Assert.True(CBool(oHost.ModuleCall("DraleZa.Common", "SetCulture")))
+                          Assert.Equal("en-US", Threading.Thread.CurrentThread.CurrentCulture.Name)
+                          oHost.ModuleCall("DraleZa.Common", "RestoreCulture")
+                          Assert.Equal("de-DE", Threading.Thread.CurrentThread.CurrentCulture.Name)
+                      Finally
+                          Threading.Thread.CurrentThread.CurrentCulture = oCulture
+                          Threading.Thread.CurrentThread.CurrentUICulture = oUICulture
+                      End Try
+                  End Sub)
     End Sub
 
     <Fact>
