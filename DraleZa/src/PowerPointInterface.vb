@@ -76,6 +76,7 @@ Module PowerPointInterface
         ' restored afterwards.
         If g_frmQuestionSettingsPane IsNot Nothing AndAlso Not g_frmQuestionSettingsPane.IsDisposed Then g_frmQuestionSettingsPane.TopMost = False
         oForm.ShowDialog()
+        oForm.Dispose()
         If g_frmQuestionSettingsPane IsNot Nothing AndAlso Not g_frmQuestionSettingsPane.IsDisposed Then g_frmQuestionSettingsPane.TopMost = True
 
         ' Redraws the pane for the slide being edited once the rules dialog closes.
