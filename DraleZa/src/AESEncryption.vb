@@ -100,6 +100,7 @@ Friend Class AESEncryption
         ' create the nccessary straems
         Dim memStream As MemoryStream = New MemoryStream
         Dim cryptStream As CryptoStream = New CryptoStream(memStream, CryptoTransform, CryptoStreamMode.Write)
+        Try
         ' transfor the bytes as requried
         cryptStream.Write(input, 0, input.Length)
         cryptStream.FlushFinalBlock()
@@ -115,6 +116,13 @@ Friend Class AESEncryption
 
         Return result
 
+        Finally
+            Try
+                cryptStream.Dispose()
+            Finally
+                CryptoTransform.Dispose()
+            End Try
+        End Try
     End Function
 
 #End Region

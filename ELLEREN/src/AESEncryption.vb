@@ -89,6 +89,7 @@ Friend Class AESEncryption
 
         Dim memStream As MemoryStream = New MemoryStream
         Dim cryptStream As CryptoStream = New CryptoStream(memStream, CryptoTransform, CryptoStreamMode.Write)
+        Try
         cryptStream.Write(input, 0, input.Length)
         ' FlushFinalBlock writes the last padded block. With PKCS7 padding, 20 input bytes
         ' encrypt to 32.
@@ -105,5 +106,12 @@ Friend Class AESEncryption
 
         Return result
 
+        Finally
+            Try
+                cryptStream.Dispose()
+            Finally
+                CryptoTransform.Dispose()
+            End Try
+        End Try
     End Function
 End Class

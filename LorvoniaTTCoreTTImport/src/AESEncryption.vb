@@ -81,6 +81,7 @@ Friend Class AESEncryption
         ' create the necessary streams
         Dim memStream As New MemoryStream
         Dim cryptStream As New CryptoStream(memStream, CryptoTransform, CryptoStreamMode.Write)
+        Try
         ' transform the bytes as requested
         cryptStream.Write(input, 0, input.Length)
         ' Writes the final padded block; without it the last partial block is lost. With default
@@ -95,5 +96,12 @@ Friend Class AESEncryption
         cryptStream.Close()
         ' hand back the transformed buffer
         Return result
+        Finally
+            Try
+                cryptStream.Dispose()
+            Finally
+                CryptoTransform.Dispose()
+            End Try
+        End Try
     End Function
 End Class

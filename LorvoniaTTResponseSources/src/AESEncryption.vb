@@ -98,6 +98,7 @@ Friend Class AESEncryption
 
         Dim memStream As New MemoryStream
         Dim cryptStream As New CryptoStream(memStream, CryptoTransform, CryptoStreamMode.Write)
+        Try
 
         cryptStream.Write(input, 0, input.Length)
         ' Writes the final padded block. Without it the last block would be missing from the
@@ -111,5 +112,12 @@ Friend Class AESEncryption
         cryptStream.Close()
 
         Return result
+        Finally
+            Try
+                cryptStream.Dispose()
+            Finally
+                CryptoTransform.Dispose()
+            End Try
+        End Try
     End Function
 End Class
