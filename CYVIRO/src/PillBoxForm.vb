@@ -131,7 +131,7 @@ Public Class PillBoxForm
    ''' </summary>
    <Category("Appearance"), _
    Description("Fill the entire form with the pill"), _
-   DefaultValue(30)> _
+   DefaultValue(False)> _
    Public Property FillArea() As Boolean
       Get
          Return Me.m_FillArea
@@ -187,7 +187,7 @@ Public Class PillBoxForm
 
    <Category("Appearance"), _
    Description("Defines thw height of the PillBox."), _
-   DefaultValue(50)> _
+   DefaultValue(8)> _
    Public Property PillHeight() As Integer
       Get
          Return Me.m_PillHeight
@@ -286,7 +286,7 @@ Public Class PillBoxForm
       End Set
    End Property
 
-   <DefaultValue(GetType(ContentAlignment), "MiddleCenter"), _
+   <DefaultValue(GetType(ContentAlignment), "MiddleRight"), _
        Category("Appearance"), _
        Description("The alignment of the text that will be displayed in the face of the control.")> _
        Public Property TextAlign() As ContentAlignment

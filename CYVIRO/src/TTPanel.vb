@@ -25,7 +25,7 @@ Partial Public Class TTPanel
     Private m_RoundCorners As TTFormCorners
     Private m_TextAlign As System.Drawing.ContentAlignment = Drawing.ContentAlignment.MiddleRight
 
-    <DefaultValue(50), Description("Defines thw height of the PillBox."), _
+    <DefaultValue(8), Description("Defines thw height of the PillBox."), _
     Category("Appearance")>
     Public Property PillHeight() As Int32
         Get
@@ -73,7 +73,7 @@ Partial Public Class TTPanel
     End Property
     Private m_DrawPill As Boolean = True
 
-    <DefaultValue(30), Category("Appearance"), Description("Draw the pill")> _
+    <DefaultValue(True), Category("Appearance"), Description("Draw the pill")> _
           Public Property DrawPill() As Boolean
         Get
             Return m_DrawPill
@@ -102,7 +102,7 @@ Partial Public Class TTPanel
     Private m_FillRectangle As Boolean = False
 
     <Category("Appearance"), Description("Fill the entire form with the pill"), _
-   DefaultValue(30)> _
+   DefaultValue(False)> _
       Public Property FillArea() As Boolean
         Get
             Return m_FillArea
