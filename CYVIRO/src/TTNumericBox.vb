@@ -242,6 +242,7 @@ Public Class TTNumericBox
             ' the placeholder are all skipped.
             bIgnoreChange = True
             MyBase.Text = sOriginal
+            bIgnoreChange = False
             MyBase.OnLostFocus(e)
             Exit Sub
         End If
