@@ -54,6 +54,7 @@ Public Class DESEncryption
         ' create the necessary streams
         Dim memStream As MemoryStream = New MemoryStream()
         Dim cryptStream As CryptoStream = New CryptoStream(memStream, CryptoTransform, CryptoStreamMode.Write)
+        Try
         ' transform the bytes as requested
         cryptStream.Write(input, 0, input.Length)
         ' Writes the last padded block. Without it the output loses its final block and decryption
@@ -73,6 +74,13 @@ Public Class DESEncryption
         ' hand back the encrypted buffer
         Return result
 
+        Finally
+            Try
+                cryptStream.Dispose()
+            Finally
+                CryptoTransform.Dispose()
+            End Try
+        End Try
     End Function
 
 #End Region

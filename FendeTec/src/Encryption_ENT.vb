@@ -93,6 +93,7 @@ Friend Class AESEncryption
         ' create the necessary streams
         Dim memStream As MemoryStream = New MemoryStream()
         Dim cryptStream As CryptoStream = New CryptoStream(memStream, CryptoTransform, CryptoStreamMode.Write)
+        Try
         ' transform the bytes as requested
         cryptStream.Write(input, 0, input.Length)
         ' This writes the final padded block; without it the trailing partial block is lost. With
@@ -108,6 +109,13 @@ Friend Class AESEncryption
         cryptStream.Close()
         ' hand back the encrypted buffer
         Return result
+        Finally
+            Try
+                cryptStream.Dispose()
+            Finally
+                CryptoTransform.Dispose()
+            End Try
+        End Try
     End Function
 
 End Class
@@ -159,6 +167,7 @@ Friend Class DESEncryption
         ' create the necessary streams
         Dim memStream As MemoryStream = New MemoryStream()
         Dim cryptStream As CryptoStream = New CryptoStream(memStream, CryptoTransform, CryptoStreamMode.Write)
+        Try
         ' transform the bytes as requested
         cryptStream.Write(input, 0, input.Length)
         cryptStream.FlushFinalBlock()
@@ -171,6 +180,13 @@ Friend Class DESEncryption
         cryptStream.Close()
         ' hand back the encrypted buffer
         Return result
+        Finally
+            Try
+                cryptStream.Dispose()
+            Finally
+                CryptoTransform.Dispose()
+            End Try
+        End Try
     End Function
 
 End Class
