@@ -577,6 +577,7 @@ Public MustInherit Class TPPollingSlide
     ''' new instance.
     ''' </summary>
     Public Sub StartSlideShowNextSlideTimer()
+        If tmrSlideShowNextSlide IsNot Nothing Then tmrSlideShowNextSlide.Dispose()
         tmrSlideShowNextSlide = New Timer()
         tmrSlideShowNextSlide.Interval = 500
         tmrSlideShowNextSlide.Start()
