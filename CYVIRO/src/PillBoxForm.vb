@@ -379,6 +379,7 @@ Public Class PillBoxForm
       ' 334.
       Dim r As New Rectangle(glassOverlayRect.X + Me.PillInset, glassOverlayRect.Y + Me.PillInset, glassOverlayRect.Width - Me.PillInset * 2, Me.m_PillHeight)
       Dim buttonArea As GraphicsPath = RoundRectangle(r, Me.CornerRadius, PillBoxFormCorners.All)
+      Dim clientPath As GraphicsPath = RoundRectangle(Me.ClientRectangle, 0, PillBoxFormCorners.All)
 
       ' sets the background to 50% gradient 
       Dim outerGradient As LinearGradientBrush = New LinearGradientBrush(Me.ClientRectangle, Me.BackColor, gradientStop, LinearGradientMode.Vertical)
@@ -401,11 +402,10 @@ Public Class PillBoxForm
             outerGradient.Blend = gradient
             ' The full-area fill is drawn first and the upper glass band over it, so the band must
             ' come second.
-            pevent.Graphics.FillPath(outerGradient, RoundRectangle(Me.ClientRectangle, 0, PillBoxFormCorners.All))
+            pevent.Graphics.FillPath(outerGradient, clientPath)
             pevent.Graphics.FillPath(innerGradient, glassPath)
-            innerGradient.Dispose()
-            botGradientGradient.Dispose()
          Else
+            outerGradient.Dispose()
             ' Dark takes precedence. InvertDrawGradientFill is read only when both gloss and dark
             ' are off.
             If DrawDarkGradient = True Then
@@ -418,12 +418,14 @@ Public Class PillBoxForm
                End If
             End If
 
-            pevent.Graphics.FillPath(outerGradient, RoundRectangle(Me.ClientRectangle, 0, PillBoxFormCorners.All))
+            pevent.Graphics.FillPath(outerGradient, clientPath)
 
          End If
 
-         outerGradient.Dispose()
       End If
+      outerGradient.Dispose()
+      innerGradient.Dispose()
+      botGradientGradient.Dispose()
       ' Actually draws the border
       Dim pen As Pen
       Dim borderGradientVert As New LinearGradientBrush(Me.ClientRectangle, outerBorder, borderStop, LinearGradientMode.Vertical)
@@ -446,11 +448,14 @@ Public Class PillBoxForm
          beginColor = Color.FromArgb(255, gradientStop.R, gradientStop.G, gradientStop.B)
 
          pen.Width = Me.BorderWidth
+         pen.Dispose()
          pen = New Pen(innerButtonBorder)
          pen.Alignment = Drawing2D.PenAlignment.Outset
 
          pevent.Graphics.DrawPath(pen, buttonArea)
          innerButtonBorder.Dispose()
+         pen.Dispose()
+      Else
          pen.Dispose()
       End If
 
@@ -459,7 +464,7 @@ Public Class PillBoxForm
          ' A 2 pixel white outline around the client area, followed by a 1 pixel black one.
          pen = New Pen(Color.White)
          pen.Width = 2
-         pevent.Graphics.DrawPath(pen, RoundRectangle(Me.ClientRectangle, 0, PillBoxFormCorners.All))
+         pevent.Graphics.DrawPath(pen, clientPath)
          pen.Dispose()
 
          Me.ClientRectangle.Inflate(-2, -2)
@@ -467,11 +472,15 @@ Public Class PillBoxForm
          pen = New Pen(Color.Black)
 
          pen.Width = 1.0
-         pevent.Graphics.DrawPath(pen, RoundRectangle(Me.ClientRectangle, 0, PillBoxFormCorners.All))
+         pevent.Graphics.DrawPath(pen, clientPath)
          pen.Dispose()
 
 
       End If
+      clientPath.Dispose()
+      glassPath.Dispose()
+      botGradientGlassPath.Dispose()
+      buttonArea.Dispose()
       ' End Draw the border
 
       ' Draws the text in the form
@@ -502,6 +511,8 @@ Public Class PillBoxForm
          pevent.Graphics.DrawString(FormTitle, m_titleFont, myBrush, myRectangle, myFormat)
 
       End If
+      myBrush.Dispose()
+      myFormat.Dispose()
 
    End Sub
 
@@ -538,6 +549,8 @@ Public Class PillBoxForm
       Else
             e.Graphics.DrawString(FormTitle, m_titleFont, myBrush, myRectangle, myFormat)
       End If
+      myBrush.Dispose()
+      myFormat.Dispose()
 
       MyBase.OnPaint(e)
 
@@ -645,6 +658,8 @@ Public Class PillBoxForm
       End If
 
       b.Dispose()
+      format.Dispose()
+      textFont.Dispose()
    End Sub
 
    Private Sub DrawGripperImage(ByVal g As Graphics)
@@ -654,9 +669,9 @@ Public Class PillBoxForm
       Dim im As Image = m_ResizeImage
       Dim pt As Point
 
-      ' The grip sits 2 px in from the right edge of contentRect and flush with its bottom.
-      pt.X = (contentRect.Right - im.Width) - 2
-      pt.Y = contentRect.Bottom - im.Height
+      ' The grip sits 2 px in from the right edge of the client area and flush with its bottom.
+      pt.X = (ClientRectangle.Right - im.Width) - 2
+      pt.Y = ClientRectangle.Bottom - im.Height
 
       ' Draw the image.
       g.DrawImage(m_ResizeImage, New Rectangle(pt.X, pt.Y, im.Width, m_ResizeImage.Height))
@@ -797,10 +812,16 @@ Public Class PillBoxForm
       End Get
    End Property
 
+   Private Function IsInResizeRegion(ByVal x As Integer, ByVal y As Integer) As Boolean
+      Using rgn As Region = ResizeRegion
+         Return rgn.IsVisible(x, y)
+      End Using
+   End Function
+
    Private Sub PillBoxForm_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
       If Resizable AndAlso e.Button = Windows.Forms.MouseButtons.Left Then
          ' Only a left-button press inside the grip square starts a resize drag.
-         If ResizeRegion.IsVisible(e.X, e.Y) Then m_Down = True
+         If IsInResizeRegion(e.X, e.Y) Then m_Down = True
       End If
 
    End Sub
@@ -810,7 +831,7 @@ Public Class PillBoxForm
       ' not updated while it moves.
       Dim p As Point = Me.PointToClient(Control.MousePosition)
 
-      If Resizable AndAlso ResizeRegion.IsVisible(p.X, p.Y) Then
+      If Resizable AndAlso IsInResizeRegion(p.X, p.Y) Then
          ' Right-to-left forms get the mirrored diagonal cursor.
          If Not RightToLeft = RightToLeft.No Then
             Me.Cursor = Cursors.SizeNESW

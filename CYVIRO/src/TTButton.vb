@@ -312,6 +312,11 @@ Partial Public Class TTButton
         If Me.Toggleable Then
             Me.Selected = Not Me.Selected
         End If
+        ' A DialogResult other than None is handed to the form, which closes a modal dialog.
+        Dim parentForm As Form = Me.FindForm()
+        If parentForm IsNot Nothing AndAlso Me.m_DialogResult <> System.Windows.Forms.DialogResult.None Then
+            parentForm.DialogResult = Me.m_DialogResult
+        End If
         MyBase.OnClick(EventArgs.Empty)
     End Sub
 
@@ -606,7 +611,7 @@ Partial Public Class TTButton
     Protected Overrides Function ProcessMnemonic(ByVal charCode As Char) As Boolean
         ' A mnemonic raises Click directly, without the Pressed check and without flipping
         ' Selected on a toggle button.
-        If System.Windows.Forms.Control.IsMnemonic(charCode, Me.Text) Then
+        If Me.Enabled AndAlso Me.Visible AndAlso System.Windows.Forms.Control.IsMnemonic(charCode, Me.Text) Then
             MyBase.OnClick(EventArgs.Empty)
             Return True
         End If
@@ -701,7 +706,9 @@ Partial Public Class TTButton
         If (Me.m_eDisplayMenuArrow <> Common.MenuArrow.None) Then
             ' The arrow is drawn during the background pass, so image, text, border and focus
             ' drawn in OnPaint land on top of it.
-            pevent.Graphics.DrawImage(My.Resources.Phoenix_down_arrow_b_icon9x6, Me.GetArrowLocation)
+            Using arrowImage As Image = My.Resources.Phoenix_down_arrow_b_icon9x6
+                pevent.Graphics.DrawImage(arrowImage, Me.GetArrowLocation)
+            End Using
         End If
 
         b = New Drawing2D.LinearGradientBrush(paintRect, bgcoloron, bgcoloroff, Drawing2D.LinearGradientMode.Vertical)
@@ -727,6 +734,8 @@ Partial Public Class TTButton
             paintRect.Inflate(-1, -1)
         End While
         Me.contentRect = paintRect
+        b.Dispose()
+        borderpath.Dispose()
     End Sub
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -872,8 +881,12 @@ Partial Public Class TTButton
             g.DrawString(Me.ButtonText, drawFont, foreBrush, rect, format)
         Else
             ' Disabled text uses GrayText lightened by 18 percent.
-            g.DrawString(Me.ButtonText, drawFont, New SolidBrush(LightenColor(foreBrush.Color, 18)), rect, format)
+            Using disabledBrush As New SolidBrush(LightenColor(foreBrush.Color, 18))
+                g.DrawString(Me.ButtonText, drawFont, disabledBrush, rect, format)
+            End Using
         End If
+        foreBrush.Dispose()
+        format.Dispose()
     End Sub
 
     Private Sub DrawBorder(ByVal g As Graphics)
@@ -914,6 +927,8 @@ Partial Public Class TTButton
             g.DrawPath(DimPen, borderpath)
             b2.Dispose()
             DimPen.Dispose()
+            borderpath.Dispose()
+            borderpath2.Dispose()
 
             'now draw the inner highlight
             r2.Inflate(-1, -1)
@@ -925,6 +940,9 @@ Partial Public Class TTButton
             DimPen.Width = 1
             DimPen.Alignment = Drawing2D.PenAlignment.Inset
             g.DrawPath(DimPen, borderpath)
+            b2.Dispose()
+            DimPen.Dispose()
+            borderpath.Dispose()
 
         End If
     End Sub
@@ -961,12 +979,14 @@ Partial Public Class TTButton
                         ' TextAlign.
                         Dim textWidth As Integer = CInt(g.MeasureString(Me.ButtonText, Me.Font).Width)
                         Dim offset As Integer = 5
+                        dashpath.Dispose()
                         dashpath = New Drawing2D.GraphicsPath
                         dashpath.AddLine(.X + offset, .Y + .Height - 2, ((.X + offset) + textWidth), .Y + .Height - 2)
                     End If
 
                     g.DrawPath(p, dashpath)
                     p.Dispose()
+                    dashpath.Dispose()
                 End With
             End If
         End If

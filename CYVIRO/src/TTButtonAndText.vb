@@ -118,12 +118,13 @@ Imports System.ComponentModel.Design
             If value = Me.bToggled Then Exit Property
 
             Me.bToggled = value
-            ' Lorvonia Toggled off hides the inner button's border whatever ShowBorder holds.
+            ' Untoggling restores the border to ShowBorder and clears the inverted gradient.
             If Me.bToggled Then
                 Me.oButton.ShowBorder = True
                 Me.oButton.InvertBorderGradient = True
             Else
-                Me.oButton.ShowBorder = False
+                Me.oButton.ShowBorder = Me.bShowBorder
+                Me.oButton.InvertBorderGradient = False
             End If
             Me.Invalidate()
         End Set
@@ -184,6 +185,8 @@ Imports System.ComponentModel.Design
         Else
             ControlPaint.DrawStringDisabled(g, Me.ButtonText, Me.Font, Me.BackColor, oTextRect, oTextFormat)
         End If
+        oTextFormat.Dispose()
+        oTextBrush.Dispose()
 
     End Sub
 
@@ -197,6 +200,8 @@ Imports System.ComponentModel.Design
         oBrush = New SolidBrush(oLabel.ForeColor)
         oPath.AddPolygon(aPoints)
         oGraphics.FillPath(oBrush, oPath)
+        oBrush.Dispose()
+        oPath.Dispose()
     End Sub
 
     ''' <summary>
@@ -254,11 +259,11 @@ Imports System.ComponentModel.Design
         RaiseEvent ButtonClicked()
     End Sub
 
-    Private Sub oButton_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles oButton.Enter
+    Private Sub oButton_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles oButton.MouseEnter
         RaiseEvent ButtonMouseEnter()
     End Sub
 
-    Private Sub oButton_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles oButton.Leave
+    Private Sub oButton_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles oButton.MouseLeave
         RaiseEvent ButtonMouseLeave()
     End Sub
 

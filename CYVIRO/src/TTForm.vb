@@ -129,6 +129,7 @@ Public Class TTForm
       Dim pthBorder As Drawing2D.GraphicsPath = RoundRectangle(rcBorder, 0, TPFormCorners.All)
       pevent.Graphics.DrawPath(borderPen, pthBorder)
       borderPen.Dispose()
+      pthBorder.Dispose()
       Exit Sub
     End If
 
@@ -172,7 +173,6 @@ Public Class TTForm
     Dim BackgroundBrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(Me.ClientRectangle, Me.BackColor, HighlightColor, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
     Dim _glossBrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(rcBody, HighlightColor, Me.BackColor, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
     Dim _highlightBrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(rcBody, HighlightColor, GradientStartColor, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
-    Dim _shadowBrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(rcPill, GradientStopColor, HighlightColor, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
 
     ' The start color holds over the first 30%, blends between 30% and 70%, and the end color
     ' holds over the last 30%.
@@ -189,10 +189,9 @@ Public Class TTForm
     ' gloss.
     If Me.DrawGlossGradient = True Then
       pevent.Graphics.FillPath(_glossBrush, pthOutline)
-      _glossBrush.Dispose()
       pevent.Graphics.FillPath(_highlightBrush, pthTopHalf)
-      _highlightBrush.Dispose()
     Else
+      BackgroundBrush.Dispose()
       ' Without gloss, one vertical gradient is chosen by the dark and invert flags, and invert
       ' swaps which color sits at the top.
       If Me.DrawDarkGradient = True Then
@@ -208,8 +207,16 @@ Public Class TTForm
           BackgroundBrush = New System.Drawing.Drawing2D.LinearGradientBrush(Me.ClientRectangle, HighlightColor, ShadowColor, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         End If
       End If
-      pevent.Graphics.FillPath(BackgroundBrush, RoundRectangle(Me.ClientRectangle, 0, TPFormCorners.All))
+      Using pthFill As Drawing2D.GraphicsPath = RoundRectangle(Me.ClientRectangle, 0, TPFormCorners.All)
+        pevent.Graphics.FillPath(BackgroundBrush, pthFill)
+      End Using
     End If
+    BackgroundBrush.Dispose()
+    _glossBrush.Dispose()
+    _highlightBrush.Dispose()
+    pthOutline.Dispose()
+    pthTopHalf.Dispose()
+    pthPill.Dispose()
 
     PillColor = Color.FromArgb(255, HighlightColor.R, HighlightColor.G, HighlightColor.B)
 
@@ -219,8 +226,11 @@ Public Class TTForm
     outlineBrush.Blend = _blend
     Dim penOutline As New Pen(outlineBrush)
     penOutline.Width = 1
-    pevent.Graphics.DrawPath(penOutline, RoundRectangle(Me.ClientRectangle, 0, TPFormCorners.All))
+    Using pthLine As Drawing2D.GraphicsPath = RoundRectangle(Me.ClientRectangle, 0, TPFormCorners.All)
+      pevent.Graphics.DrawPath(penOutline, pthLine)
+    End Using
     penOutline.Dispose() : penOutline = Nothing
+    outlineBrush.Dispose()
   End Sub
 
   ''' <summary>

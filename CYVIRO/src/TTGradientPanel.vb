@@ -255,8 +255,10 @@ Public Class TTGradientPanel
   Private Sub PaintGradientBackground(ByVal e As System.Windows.Forms.PaintEventArgs, ByVal panelPath As System.Drawing.Drawing2D.GraphicsPath)
 
 
-    ' With the gradient off, only the base background and any border remain.
+    ' With the gradient off, only the base background and any border remain. A gradient brush
+    ' cannot be built on an empty rectangle, so a zero-size panel gets no gradient either.
     If Not Me.m_UseGradient Then Exit Sub
+    If Me.ClientRectangle.Width <= 0 OrElse Me.ClientRectangle.Height <= 0 Then Exit Sub
 
     ' Create a new background gradient brush
     Dim b As New System.Drawing.Drawing2D.LinearGradientBrush(Me.ClientRectangle, _

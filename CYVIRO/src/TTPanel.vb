@@ -176,7 +176,7 @@ Partial Public Class TTPanel
         End Set
     End Property
 
-    <DefaultValue(GetType(Drawing.ContentAlignment), "MiddleCenter")> _
+    <DefaultValue(GetType(Drawing.ContentAlignment), "MiddleRight")> _
     <Category("Appearance")> _
     <Description("The alignment of the text that will be displayed in the face of the control.")> _
     Public Property TextAlign() As Drawing.ContentAlignment
@@ -354,6 +354,7 @@ DefaultValue(False)> _
             Dim glassBorderPath As GraphicsPath = RoundRectangle(glassBorderRect, 0, TTFormCorners.All)
             pevent.Graphics.DrawPath(glassPen, glassBorderPath)
             glassPen.Dispose()
+            glassBorderPath.Dispose()
             Return
         End If
 
@@ -390,9 +391,10 @@ DefaultValue(False)> _
         ' With FillArea on, the pill height is derived from the client height on every gradient
         ' paint and written straight into m_PillHeight without Invalidate. PillHeight then returns
         ' the derived value and keeps it after FillArea is turned off. Example: height 40 and
-        ' PillInset 15 give 40 - 30 = 10.
+        ' PillInset 15 give 40 - 30 = 10. It is kept at 1 or more, since the pill brushes cannot
+        ' be built on an empty rectangle.
         If FillArea Then
-            m_PillHeight = Me.ClientRectangle.Height - (2 * PillInset)
+            m_PillHeight = Math.Max(1, Me.ClientRectangle.Height - (2 * PillInset))
         End If
 
         ' The pill is inset from borderRect, which starts one pixel outside the client area.
@@ -445,10 +447,13 @@ DefaultValue(False)> _
             End With
             whiteGlossBrush.Blend = topBlend
 
-            pevent.Graphics.FillPath(whiteGlossBrush, RoundRectangle(Me.ClientRectangle, 0, TTFormCorners.All))
+            Using clientPath As GraphicsPath = RoundRectangle(Me.ClientRectangle, 0, TTFormCorners.All)
+                pevent.Graphics.FillPath(whiteGlossBrush, clientPath)
+            End Using
             pevent.Graphics.FillPath(lowerGrad, glassBorder)
 
         Else
+            whiteGlossBrush.Dispose()
             If DrawDarkGradient Then
                 If InvertDrawGradientFill Then
                     whiteGlossBrush = New LinearGradientBrush(Me.ClientRectangle, bottomColor, glassColorDark, LinearGradientMode.Vertical)
@@ -461,6 +466,7 @@ DefaultValue(False)> _
                     whiteGlossBrush = New LinearGradientBrush(Me.ClientRectangle, glassColorDark, glassColorLighter, LinearGradientMode.Vertical)
                     ' Only in this branch is the pill gradient replaced, so the pill outline runs
                     ' from lightest to darker.
+                    pillGradient.Dispose()
                     pillGradient = New LinearGradientBrush(pillRectangle, glassColorLightest, glassColorDarker, LinearGradientMode.Vertical)
                 Else
                     whiteGlossBrush = New LinearGradientBrush(Me.ClientRectangle, glassColorLightest, glassColorDark, LinearGradientMode.Vertical)
@@ -468,7 +474,9 @@ DefaultValue(False)> _
                 End If
             End If
             pevent.Graphics.FillPath(lowerGrad, glassBorder)
-            pevent.Graphics.FillPath(whiteGlossBrush, RoundRectangle(borderRect, 0, TTFormCorners.All))
+            Using borderPath As GraphicsPath = RoundRectangle(borderRect, 0, TTFormCorners.All)
+                pevent.Graphics.FillPath(whiteGlossBrush, borderPath)
+            End Using
 
         End If
 
@@ -506,10 +514,17 @@ DefaultValue(False)> _
             Dim borderpen As New Pen(fillb)
             borderpen.Width = 2
             pevent.Graphics.DrawPath(borderpen, border)
+            borderpen.Dispose()
+            border.Dispose()
+            fillb.Dispose()
         End If
         whiteGlossBrush.Dispose()
         lowerGrad.Dispose()
         upperGrad.Dispose()
+        pillGradient.Dispose()
+        glassBorder.Dispose()
+        glassTop.Dispose()
+        roundedPill.Dispose()
     End Sub
     ''' <summary>
     ''' Draws four quarter pies of size d in the corners, then a top strip, a full-width middle band

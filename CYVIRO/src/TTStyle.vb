@@ -44,7 +44,7 @@ Public Class TTStyle
 
     Private m_FlatStyle As Boolean = True
     ''' <summary>
-    ''' Initial radius only. Once FlatStyle is assigned, either value sets SB_SQUARE.
+    ''' Initial radius only. Once FlatStyle is assigned, flat sets SB_SQUARE and non-flat SB_ROUND.
     ''' </summary>
     Private m_ShowbarCornerRadius As Integer = SB_ROUND
     Private m_ShowbarDrawGradient As Boolean = True
@@ -172,9 +172,9 @@ Public Class TTStyle
         ' Nothing is returned unchanged. The image is drawn into a new Bitmap, so the caller's
         ' image is not modified.
         If Not oldImage Is Nothing Then
-            Dim oBitmap As New Bitmap(oldImage)
-
-            Return BitmapToHue2(oBitmap, System.Drawing.Color.White)
+            Using oBitmap As New Bitmap(oldImage)
+                Return BitmapToHue2(oBitmap, System.Drawing.Color.White)
+            End Using
         End If
 
         Return oldImage
@@ -182,9 +182,9 @@ Public Class TTStyle
 
     Public Shared Function DarkenImage(ByVal oldImage As System.Drawing.Image) As System.Drawing.Image
         If Not oldImage Is Nothing Then
-            Dim oBitmap As New Bitmap(oldImage)
-
-            Return BitmapToHue2(oBitmap, Color.Black)
+            Using oBitmap As New Bitmap(oldImage)
+                Return BitmapToHue2(oBitmap, Color.Black)
+            End Using
         End If
 
         Return oldImage
@@ -205,6 +205,7 @@ Public Class TTStyle
     Public Sub StyleControl(ByRef targetControl As Object, Optional ByVal bgColor As Object = Nothing)
         ' targetControl must be a Control, or this conversion fails.
         Dim TargetTTForm As System.Windows.Forms.Control = targetControl
+        Dim noBgColor As Boolean = (bgColor Is Nothing)
         If bgColor Is Nothing Then
             bgColor = FormBackColor
             TargetTTForm.BackColor = ControlBackColor
@@ -218,7 +219,7 @@ Public Class TTStyle
             TargetTTForm.BackColor = TextColor(TargetTTForm.ForeColor)
         End If
 
-        If TypeOf TargetTTForm Is TTTitleSeparator AndAlso bgColor Is Nothing Then
+        If TypeOf TargetTTForm Is TTTitleSeparator AndAlso noBgColor Then
             TargetTTForm.Font = New System.Drawing.Font(TargetTTForm.Font.FontFamily, 9.75, System.Drawing.FontStyle.Bold, TargetTTForm.Font.Unit)
             If TextColor(Me.FormBackColor) = Color.White Then
                 TargetTTForm.ForeColor = LightenColor(Me.FormBackColor, 90)
@@ -283,7 +284,7 @@ Public Class TTStyle
         End Get
         Set(ByVal Value As Boolean)
             ' Writes the colour fields directly, so the opaque-only check is not applied. Only
-            ' StyleChanged is raised, not BackColorChanged. Both branches use SB_SQUARE.
+            ' StyleChanged is raised, not BackColorChanged. Flat uses SB_SQUARE, non-flat SB_ROUND.
             m_FlatStyle = Value
             If m_FlatStyle Then
                 m_ShowbarCornerRadius = SB_SQUARE
@@ -292,7 +293,7 @@ Public Class TTStyle
                 m_ControlBackground = System.Drawing.SystemColors.ActiveCaption
                 m_ControlForeground = System.Drawing.Color.White
             Else
-                m_ShowbarCornerRadius = SB_SQUARE
+                m_ShowbarCornerRadius = SB_ROUND
                 m_LoginDarkGradient = False
                 m_ShowbarDrawGradient = True
                 m_ControlBackground = System.Drawing.SystemColors.ControlLightLight

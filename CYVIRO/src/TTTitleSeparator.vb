@@ -71,6 +71,7 @@ Public Class TTTitleSeparator
             pen.Width = CSng(_LineThickness)
             e.Graphics.DrawLine(pen, PointA, PointB)
             pen.Dispose()
+            linearGradient.Dispose()
         End If
     End Sub
 
