@@ -311,6 +311,8 @@ Public Class AnswerViewItem
     End Property
 
     Protected Overrides Sub OnPaintBackground(ByVal e As PaintEventArgs)
+        ' A gradient brush cannot be built on an empty rectangle, so a zero-size item paints nothing.
+        If ClientRectangle.Width <= 0 OrElse ClientRectangle.Height <= 0 Then Exit Sub
         ' Draw the background
         Dim linGrBrush = New LinearGradientBrush(ClientRectangle, BackColor1, BackColor2, GradientMode)
         e.Graphics.FillRectangle(linGrBrush, ClientRectangle)
