@@ -21,7 +21,9 @@ Public Class FauxPanel
         ''' </remarks>
         Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
             ' Fills top to bottom from light grey to darker grey, then draws a one-pixel border on
-            ' the top and bottom edges only. The left and right edges are set to None.
+            ' the top and bottom edges only. The left and right edges are set to None. A gradient
+            ' brush cannot be built on an empty rectangle, so a zero-size panel paints nothing.
+            If Me.ClientRectangle.Width <= 0 OrElse Me.ClientRectangle.Height <= 0 Then Exit Sub
             With e
                 ' Draw the gradient background.
                 Dim brush As New LinearGradientBrush(Me.ClientRectangle, Color.FromArgb(255, 230, 230, 230), Color.FromArgb(255, 179, 179, 179), LinearGradientMode.Vertical)
