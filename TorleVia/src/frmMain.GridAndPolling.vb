@@ -191,6 +191,7 @@ Partial Public Class frmMain
                 oImage = ilComplete.Images(0)
         End Select
         oImage.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
+        oImage.Dispose()
         Return ms.ToArray()
     End Function
 
