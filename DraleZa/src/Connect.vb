@@ -485,8 +485,8 @@ Public Class Connect
         Select Case control.Id
             Case Is = "EditCurrentList"
                 ' Edit is hidden for the "auto" and "anonymous" list types and shown for every
-                ' other value. The match ignores case, as the startup default is "AUTO".
-                If LCase(ParticpantListType) = "auto" Or LCase(ParticpantListType) = "anonymous" Then Return False Else Return True
+                ' other value, in any letter case.
+                If IsAutoOrAnonymousList() Then Return False Else Return True
         End Select
 
         Return True
@@ -970,7 +970,7 @@ Public Class Connect
     Public Function getEnabledRTR(ByVal control As Microsoft.Office.Core.IRibbonControl) As Boolean
         ' Real-time response is disabled for "auto" and "anonymous" lists and in simulated
         ' polling. Office reads this only when the control is invalidated.
-        If LCase(ParticpantListType) = "auto" Or LCase(ParticpantListType) = "anonymous" Then Return False
+        If IsAutoOrAnonymousList() Then Return False
         If UsingSimulated = True Then Return False
         Return True
     End Function

@@ -48,6 +48,14 @@ Public Module ControlModule
     Public Property ParticipantCount As Integer = 0
     Public Property ExpectedParticipantCount As Integer = 0
     Public Property ParticpantListType As String = ""
+
+    ''' <summary>
+    ''' True for the "auto" and "anonymous" list types in any letter case, as the startup default
+    ''' is "AUTO".
+    ''' </summary>
+    Friend Function IsAutoOrAnonymousList() As Boolean
+        Return LCase(ParticpantListType) = "auto" OrElse LCase(ParticpantListType) = "anonymous"
+    End Function
     Public Property ParticpantListName As String = ""
     Public Property DisplayWinnerBoard As Boolean = False
 
@@ -309,7 +317,7 @@ Public Module ControlModule
             FillParticipantListComboBox()
             ' For auto and anonymous list types, real-time registration is disabled and list
             ' editing hidden. Other types enable it unless the simulated source is in use.
-            If String.Equals(ParticpantListType, "auto", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(ParticpantListType, "anonymous", StringComparison.OrdinalIgnoreCase) Then
+            If IsAutoOrAnonymousList() Then
                 TPCommandBar.SetCommandEnabled("RTR", False)
                 TPCommandBar.SetCommandVisible("EDITPARTICIPANTLIST", False)
             Else

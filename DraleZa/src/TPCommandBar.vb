@@ -517,8 +517,7 @@ Module TPCommandBar
         ' The edit button is hidden for the "auto" and "anonymous" list types and shown for any
         ' other type. This has to run after btnEditParticipantList is created, or
         ' SetCommandVisible finds Nothing and does nothing.
-        If LCase(ControlModule.ParticpantListType) = "auto" OrElse _
-        LCase(ControlModule.ParticpantListType) = "anonymous" Then
+        If ControlModule.IsAutoOrAnonymousList() Then
             SetCommandVisible("EDITPARTICIPANTLIST", False)
         Else
             SetCommandVisible("EDITPARTICIPANTLIST", True)
