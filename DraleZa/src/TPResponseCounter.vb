@@ -53,13 +53,9 @@ Public MustInherit Class TPResponseCounter
 
         If Not oShape Is Nothing Then
             If oShape.Visible Then
-                ' With no expected count, responses are shown against the participant count:
-                ' 7 responses from 10 participants reads "7 of 10".
-                If iExpectedParticipantCount = 0 Then
-                    oShape.TextFrame.TextRange.Text = iResponseCount.ToString & " of " & iParticipantCount.ToString
-                Else
-                    oShape.TextFrame.TextRange.Text = iResponseCount.ToString & " of " & iParticipantCount.ToString
-                End If
+                ' Responses are shown against the participant count, with or without an expected
+                ' count: 7 responses from 10 participants reads "7 of 10".
+                oShape.TextFrame.TextRange.Text = iResponseCount.ToString & " of " & iParticipantCount.ToString
             End If
         End If
     End Sub
