@@ -31,22 +31,14 @@ Public Class frmPresentation
     Private oLoc As Point ' These three are for reverting to windowed mode
     Private oSize As Size
 
-    Private hWnd As Long
     Private Const GWL_EXSTYLE As Integer = -20
     Private Const WS_EX_APPWINDOW As Integer = &H40000
 
 
     Private Declare Function GetWindowLong Lib "user32" Alias "GetWindowLongA" _
-        (ByVal hWnd As Long, _
-         ByVal nIndex As Long) As Long
-    Private Declare Function SetWindowLong Lib "user32" Alias "SetWindowLongA" _
-        (ByVal hWnd As Long, _
-         ByVal nIndex As Long, _
-         ByVal dwNewLong As Long) As Long
-    Private Declare Function GetWindowLongInt Lib "user32" Alias "GetWindowLongA" _
         (ByVal hWnd As IntPtr, _
          ByVal nIndex As Integer) As Integer
-    Private Declare Function SetWindowLongInt Lib "user32" Alias "SetWindowLongA" _
+    Private Declare Function SetWindowLong Lib "user32" Alias "SetWindowLongA" _
         (ByVal hWnd As IntPtr, _
          ByVal nIndex As Integer, _
          ByVal dwNewLong As Integer) As Integer
@@ -249,7 +241,7 @@ Public Class frmPresentation
     Private Sub frmPresentation_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         'Not in taskbar, not in alt-tab
         Try
-            SetWindowLongInt(Me.Handle, GWL_EXSTYLE, GetWindowLongInt(Me.Handle, GWL_EXSTYLE) And Not WS_EX_APPWINDOW)
+            SetWindowLong(Me.Handle, GWL_EXSTYLE, GetWindowLong(Me.Handle, GWL_EXSTYLE) And Not WS_EX_APPWINDOW)
         Catch ex As EntryPointNotFoundException
             ' No user32 (Mono): ShowInTaskbar already keeps it off the taskbar.
         End Try
