@@ -80,7 +80,6 @@ Partial Class TTQuestionSettings
 
         'Answer setting
         bShowingAnswersPanel = False
-        If bShowingAnswersPanel Then y = pnlAnswers.Location.Y + AnswersHeight + 15
 
         'Polling Options
         ShowControl(pnlPollingOptionsOuter, y)
