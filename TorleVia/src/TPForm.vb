@@ -185,11 +185,6 @@ Public Partial Class TPForm
         ' final part of gradient in lower left
         Dim innerPathGradient As LinearGradientBrush
         innerPathGradient = New LinearGradientBrush(outerRect2, PillGradientEndColor, bottomGradientStartColor, LinearGradientMode.Vertical)
-        Dim someOtherGradient As LinearGradientBrush
-        If innerRect.Height > 0 Then
-            someOtherGradient = New LinearGradientBrush(innerRect, pillBorderColor, PillGradientEndColor, LinearGradientMode.Vertical)
-            someOtherGradient.Dispose()
-        End If
 
         ' Factor 0 up to 30%, a linear ramp to 70%, then 1: the start color holds over the top 30%
         ' and the end color over the bottom 30%. Also used by borderBrushLine.
