@@ -700,12 +700,8 @@ Public Class frmResponseGrid
                     ' Fades by 0.12 per tick. From 1.0, the ninth tick would go below 0 and is
                     ' held at 0, and then the panel is hidden.
                     dFade -= 0.12
-                    If dFade < dMinFade Then
-                        dFade = dMinFade
-                        MakeTransparent(dFade)
-                    Else
-                        MakeTransparent(dFade)
-                    End If
+                    If dFade < dMinFade Then dFade = dMinFade
+                    MakeTransparent(dFade)
                 End If
 
             End If
