@@ -274,30 +274,33 @@ ByVal e As System.EventArgs) Handles btnConnect.Click
                     httpWebRequest.ServicePoint.Expect100Continue = False
                     ' A non-success status raises WebException, which ends in the catch below.
                     Dim webresp As WebResponse = httpWebRequest.GetResponse
+                    Try
 
-                    Dim respStream As IO.Stream = webresp.GetResponseStream()
-                    Dim sr As IO.StreamReader = New IO.StreamReader(respStream)
+                        Dim respStream As IO.Stream = webresp.GetResponseStream()
+                        Dim sr As IO.StreamReader = New IO.StreamReader(respStream)
 
-                    Dim jsonResponse As String = sr.ReadToEnd()
+                        Dim jsonResponse As String = sr.ReadToEnd()
 
-                    Dim jss As JavaScriptSerializer = New JavaScriptSerializer()
-                    Dim returndata As ReturnData = jss.Deserialize(Of ReturnData)(jsonResponse)
+                        Dim jss As JavaScriptSerializer = New JavaScriptSerializer()
+                        Dim returndata As ReturnData = jss.Deserialize(Of ReturnData)(jsonResponse)
 
-                    If Not returndata Is Nothing Then
-                        ' The second value of user becomes the user name, and the access token
-                        ' fills the password field for later service calls.
-                        oDescriptor.UserName = returndata.user.Values(1).ToString
+                        If Not returndata Is Nothing Then
+                            ' The second value of user becomes the user name, and the access token
+                            ' fills the password field for later service calls.
+                            oDescriptor.UserName = returndata.user.Values(1).ToString
 
-                        oDescriptor.Password = returndata.access_token.ToString
+                            oDescriptor.Password = returndata.access_token.ToString
 
-                        Afterauthentication()
-                    Else
-                        loadImage.Visible = False
-                    End If
+                            Afterauthentication()
+                        Else
+                            loadImage.Visible = False
+                        End If
 
-                    'Clean Up 
-                    respStream.Close()
-                    webresp.Close()
+                        'Clean Up 
+                        respStream.Close()
+                    Finally
+                        webresp.Close()
+                    End Try
                 End If
 
             End If
@@ -366,12 +369,10 @@ ByVal e As System.EventArgs) Handles btnConnect.Click
 
     Public Sub ShowUpdateParticipantPanel()
 
-        If Not (cboLMS.SelectedItem.ToString = "Desire2Learn") Or Not (cboLMS.SelectedItem.ToString = "Canvas") Then
-            pnlLogin.Hide()
-
-        Else
-            pnlAltLogin.Hide()
-        End If
+        ' Desire2Learn and Canvas may have signed in through the browser panel or, without
+        ' LDAP, through the login panel; both are hidden.
+        pnlLogin.Hide()
+        pnlAltLogin.Hide()
 
 
         PnlUpdateParticipantList.Visible = True
@@ -404,12 +405,10 @@ ByVal e As System.EventArgs) Handles btnConnect.Click
         ' Blocks the UI thread for three seconds before the panels are switched.
         Threading.Thread.Sleep(3000)
 
-        If Not (cboLMS.SelectedItem.ToString = "Desire2Learn") Or Not (cboLMS.SelectedItem.ToString = "Canvas") Then
-            pnlLogin.Hide()
-
-        Else
-            pnlAltLogin.Hide()
-        End If
+        ' Desire2Learn and Canvas may have signed in through the browser panel or, without
+        ' LDAP, through the login panel; both are hidden.
+        pnlLogin.Hide()
+        pnlAltLogin.Hide()
         pnlselectcourse.BringToFront()
         Me.Text = "Import Participant List"
         pnlselectcourse.Location = New Point(12, 12)
@@ -692,8 +691,8 @@ ByVal e As System.EventArgs) Handles btnCancel.Click, btnaltloginCancel.Click
                     End If
 
                 Catch ex As LMSException
-                    ' Index -1 leaves SelectedItem as Nothing.
-                    cboLMS.SelectedIndex = -1
+                    ' Index 0 selects the placeholder entry.
+                    cboLMS.SelectedIndex = 0
                 End Try
             Else
                 chkRemInfo.Checked = False
