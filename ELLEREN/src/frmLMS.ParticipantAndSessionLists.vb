@@ -356,22 +356,28 @@ Partial Public Class frmLMS
     End Sub
 
     ''' <summary>
-    ''' This selects the first item so the KeyDown toggle has an index to work on. On an empty list,
-    ''' setting index 0 throws.
+    ''' This selects the first item so the KeyDown toggle has an index to work on. An empty list is
+    ''' left with no selection.
     ''' </summary>
     Private Sub chkCourseImport_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkCourseImport.GotFocus
-        chkCourseImport.SelectedIndex = 0
+        If chkCourseImport.Items.Count > 0 Then
+            chkCourseImport.SelectedIndex = 0
+        End If
     End Sub
 
     ''' <summary>
-    ''' The selected item is flipped, the Select-All and Import checks run against that flipped
-    ''' state, and then the item is flipped back, so the checked states end unchanged. This needs a
-    ''' selected item: with SelectedIndex at -1, GetItemChecked throws.
+    ''' For Space, the selected item is flipped, the Select-All and Import checks run against that flipped
+    ''' state, and then the item is flipped back, so the checked states end unchanged. With no item
+    ''' selected (an empty list), only the checks run, since GetItemChecked(-1) throws.
     ''' </summary>
     Private Sub chkCourseImport_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles chkCourseImport.KeyDown
-        chkcourseImport_ChangeFlag()
-        chkCourseImport_events()
-        chkcourseImport_ChangeFlag()
+        If e.KeyCode = Keys.Space AndAlso chkCourseImport.SelectedIndex >= 0 Then
+            chkcourseImport_ChangeFlag()
+            chkCourseImport_events()
+            chkcourseImport_ChangeFlag()
+        Else
+            chkCourseImport_events()
+        End If
     End Sub
 
     Private Sub chkCourseImport_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles chkCourseImport.MouseDoubleClick
