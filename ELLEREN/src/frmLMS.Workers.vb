@@ -213,7 +213,8 @@ Partial Public Class frmLMS
                     Dim wrt As WRT_ServiceAdapter = New WRT_ServiceAdapter()
                     ' The server name is the trimmed text of txtServerName at the moment the
                     ' work runs.
-                    ok = wrt.UpdateParticipantListWRT(_partlist, _course, Trim(form.txtServerName.Text))
+                    Dim serverName As String = CStr(form.Invoke(New Func(Of String)(Function() form.txtServerName.Text)))
+                    ok = wrt.UpdateParticipantListWRT(_partlist, _course, Trim(serverName))
                 Else
 
                     Return
@@ -278,14 +279,14 @@ Partial Public Class frmLMS
                             New HostSpec("https", CType(form.strparameters("portaladdress").ToString(), String), CInt(CType(form.strparameters("port").ToString(), String))),
                             form.resultUri)
 
-                        form.browserAltLogin.Navigate(form.uri.ToString())
+                        form.Invoke(New Action(Sub() form.browserAltLogin.Navigate(form.uri.ToString())))
                     ElseIf (form._CurrentLMS = "Canvas") Then
                         ' Example: redirecturi R, authtype A, clientid C and responsetype T
                         ' give "R/A?client_id=C&response_type=T&redirect_uri=R". The values
                         ' are joined as given.
                         Dim myUrl As String = form.strparameters("redirecturi").ToString() & "/" & form.strparameters("authtype").ToString() & "?client_id=" & form.strparameters("clientid").ToString() & "&response_type=" & form.strparameters("responsetype").ToString() & "&redirect_uri=" & form.strparameters("redirecturi").ToString()
                         form.uri = New Uri(myUrl)
-                        form.browserAltLogin.Navigate(form.uri.ToString())
+                        form.Invoke(New Action(Sub() form.browserAltLogin.Navigate(form.uri.ToString())))
                     End If
                 Catch exp As LMSException
                     ex = exp
