@@ -192,11 +192,11 @@ Public Class DradaVan
 
         Dim promptSize As Size = GetPromptSize(sText)
 
-        ' A prompt narrower than the minimum gets the minimum width and a fixed client height
-        ' of 80.
+        ' A prompt narrower than the minimum gets the minimum width and a client height of at
+        ' least 80.
         If promptSize.Width < FormMinSize Then
             Me.Width = FormMinSize
-            Me.Height = (Me.Height - Me.ClientRectangle.Height) + 80
+            Me.Height = (Me.Height - Me.ClientRectangle.Height) + Math.Max(80, promptSize.Height + 65 + If(_Supression, 30, 0))
         Else
 
             ' Frame width plus prompt plus a 30 margin. Example: a prompt 400 wide gives the
