@@ -524,8 +524,11 @@ Public Class TTChart
             PopulateChartData(oQuestion, Nothing, oParticipants)
             DrawChart(oChartGraphics)
             oChartGraphics.Flush()
+            oChartGraphics.Dispose()
         Else
             ' ungraphable types return Nothing, so callers must check the result.
+            oChartGraphics.Dispose()
+            oBmp.Dispose()
             oBmp = Nothing
         End If
 
@@ -623,8 +626,8 @@ Public Class TTChart
         Dim oBorderPath As New GraphicsPath ' GraphicsPath for the background border
         Dim oPoint As Point
 
-        ' bars, labels and colours are all indexed by this count. oColors holds ten entries, so at
-        ' most ten answers can be drawn.
+        ' bars, labels and colours are all indexed by this count. oColors holds ten entries, which
+        ' repeat past the tenth answer.
         iCount = m_oElements.Length
 
         ' dMaxVal starts at zero, so a series of all zero counts keeps it at zero.
@@ -749,6 +752,7 @@ Public Class TTChart
         ' empty results stop here, after the labels are built. ReDim oDataLabels(-1) above yields
         ' an empty array, not an error.
         If iCount < 1 Then
+            oBorderPath.Dispose()
             Exit Sub
         End If
 
@@ -1056,15 +1060,19 @@ Public Class TTChart
                 End If
 
                 oGraphics.DrawPath(oBorderPen, oBorderPath)
+                oBorderPen.Dispose()
 
                 ' the fill is drawn after the outline and covers its inner half.
-                oGraphics.FillPath(New SolidBrush(Color.LightGray), oBorderPath)
+                Using oFloorBrush As New SolidBrush(Color.LightGray)
+                    oGraphics.FillPath(oFloorBrush, oBorderPath)
+                End Using
 
             Else
                 oBorderPath.AddLine(oOriginPoint, New Point(oOriginPoint.X + dTotalGraphWidth, oOriginPoint.Y))
                 Dim oBorderPen As New Pen(Color.Black, 2)
 
                 oGraphics.DrawPath(oBorderPen, oBorderPath)
+                oBorderPen.Dispose()
             End If
         End If
 
@@ -1079,7 +1087,7 @@ Public Class TTChart
             If bFlip Then
                 ' bar x starts a slot of width dScale + 2 × gap and is inset by one gap. Example:
                 ' bar 0 is at 5 + 16.64 and bar 1 at 5 + 133.12 + 33.28 + 16.64 = 188.04.
-                oCurrentSeriesPath = DrawRect(m_oElements(x) * dScaleFactor, dScale, oColors(x), New Point(CInt(oOriginPoint.X + (x * dScale) + (x * 2 * dTotalSpaceWidth) + dTotalSpaceWidth), oOriginPoint.Y - 1), dRenderAngle, dDepthOffset, oGraphics)
+                oCurrentSeriesPath = DrawRect(m_oElements(x) * dScaleFactor, dScale, oColors(x Mod oColors.Length), New Point(CInt(oOriginPoint.X + (x * dScale) + (x * 2 * dTotalSpaceWidth) + dTotalSpaceWidth), oOriginPoint.Y - 1), dRenderAngle, dDepthOffset, oGraphics)
                 oSeriesPaths.Add(oCurrentSeriesPath)
             End If
         Next
@@ -1155,6 +1163,8 @@ Public Class TTChart
 
                     Next
                 End If
+                oRotateMatrix.Dispose()
+                oFormat.Dispose()
                 oOriginPoint.Y = oOriginPoint.Y + oPoint.Y
             End If
         End If
@@ -1175,6 +1185,7 @@ Public Class TTChart
         Next
 
         oLabelBrush.Dispose()
+        oBorderPath.Dispose()
 
         ' pending window messages, including other paints, can be processed here before the draw
         ' returns.
@@ -1550,10 +1561,14 @@ Public Class TTChart
                 ' (0.3). At 300 px the main peak draws 300 px and the linked peak 150 px.
                 If d1 > d2 Then
                     dScaleFactor = dChartBottom / dMaxVal
-                    dYScaleFactor = (dChartBottom * (d2 / d1)) / dMaxVal2
+                    If dMaxVal2 > 0.0 Then
+                        dYScaleFactor = (dChartBottom * (d2 / d1)) / dMaxVal2
+                    End If
                 Else
                     dYScaleFactor = (dChartBottom) / dMaxVal2
-                    dScaleFactor = (dChartBottom * (d1 / d2)) / dMaxVal
+                    If dMaxVal > 0.0 Then
+                        dScaleFactor = (dChartBottom * (d1 / d2)) / dMaxVal
+                    End If
                 End If
             End If
         Else
@@ -1854,6 +1869,10 @@ Public Class TTChart
             oRet = New Rectangle(oOrigin.X, 0, dWidth + (oPoint.X - oOrigin.X), oOrigin.Y)
         End If
 
+        oPath.Dispose()
+        If oBorderPen IsNot Nothing Then oBorderPen.Dispose()
+        If oBrush IsNot Nothing Then oBrush.Dispose()
+
         Return oRet
 
     End Function
@@ -2093,6 +2112,8 @@ Public Class TTChart
                             cmsRightClick.Enabled = True
                             btnToggle.Visible = True
                             btnEditMode.Visible = True
+                            btnEditMode.Enabled = True
+                            btnChangeDisplay.Enabled = Not m_bEditMode
                         Else
                             cmsToggle.Enabled = True
                             cmsRightClick.Enabled = False
