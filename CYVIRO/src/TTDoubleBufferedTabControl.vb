@@ -16,7 +16,12 @@ Public Class TTDoubleBufferedTabControl
 
         Dim r As Rectangle = pevent.ClipRectangle
         r.Height = r.Height + 3
-        Graphics.FromImage(buffer).Clear(SystemColors.Control)
+        If buffer Is Nothing Then
+            buffer = New Bitmap(Me.Width, Me.Height)
+        End If
+        Using g As Graphics = Graphics.FromImage(buffer)
+            g.Clear(SystemColors.Control)
+        End Using
         If r.Width > 0 Then
             If r.Height > 0 Then
                 Me.DrawToBitmap(buffer, New Rectangle(0, 0, Me.Width, r.Height))
@@ -31,6 +36,9 @@ Public Class TTDoubleBufferedTabControl
         MyBase.OnResize(e)
         If Me.Width > 0 And Me.Height > 0 Then
             ' Buffer matches the control size; a zero-size resize keeps the previous one.
+            If buffer IsNot Nothing Then
+                buffer.Dispose()
+            End If
             buffer = New Bitmap(Me.Width, Me.Height)
         End If
     End Sub
