@@ -2,13 +2,14 @@ Public Class TTExceptionForm
     Inherits TTForm
 
     Public Shared Function Display(ByVal oEx As Exception, Optional ByVal Message As String = Nothing) As DialogResult
-        Dim oForm As New TTExceptionForm()
-        ' Overwrites the "Label" placeholder set in the constructor, so the label is blank when
-        ' Message is omitted.
-        oForm.lblError.Text = Message
-        oForm.txtDetails.Text = oEx.Message + vbCrLf + "Occurred at : " + vbCrLf + oEx.StackTrace
-        ' Returns OK when the user chose Quit and Cancel when they chose Continue.
-        Return oForm.ShowDialog()
+        Using oForm As New TTExceptionForm()
+            ' Overwrites the "Label" placeholder set in the constructor, so the label is blank when
+            ' Message is omitted.
+            oForm.lblError.Text = Message
+            oForm.txtDetails.Text = oEx.Message + vbCrLf + "Occurred at : " + vbCrLf + oEx.StackTrace
+            ' Returns OK when the user chose Quit and Cancel when they chose Continue.
+            Return oForm.ShowDialog()
+        End Using
     End Function
 
     Private Sub btnDetails_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDetails.Click
