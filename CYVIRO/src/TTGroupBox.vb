@@ -205,7 +205,9 @@ Public Class TTGroupBox
     ' path.
     e.Graphics.DrawPath(drawPen, path)
     If Not _DrawGradientBox Then
-      e.Graphics.FillPath(New SolidBrush(_BoxColor), path)
+      Using fillBrush As New SolidBrush(_BoxColor)
+        e.Graphics.FillPath(fillBrush, path)
+      End Using
     Else
       Dim _boxBrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(drawRectAdjust, _GradientColor1, _GradientColor2, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
       Dim _blend As New System.Drawing.Drawing2D.Blend
@@ -217,6 +219,7 @@ Public Class TTGroupBox
       End With
       _boxBrush.Blend = _blend
       e.Graphics.FillPath(_boxBrush, path)
+      _boxBrush.Dispose()
     End If
     ' Erases the frame line behind the caption in the background color. A Transparent BackColor
     ' takes the parent's color instead, so a parent must exist.
@@ -230,7 +233,12 @@ Public Class TTGroupBox
     End If
 
     ' The caption is centered in textRect and shortened with an ellipsis when it does not fit.
-    e.Graphics.DrawString(Me.Text, Me.Font, New SolidBrush(Me.ForeColor), textRect, drawFormat)
+    Using textBrush As New SolidBrush(Me.ForeColor)
+      e.Graphics.DrawString(Me.Text, Me.Font, textBrush, textRect, drawFormat)
+    End Using
+    drawFormat.Dispose()
+    path.Dispose()
+    drawPen.Dispose()
 
   End Sub
 #End Region
