@@ -95,6 +95,7 @@ Public Class TTInputBox
         Dim g As Graphics = Me.CreateGraphics()
         ' Text wider than 400 pixels wraps; a measured width of 380 gives a 390-wide label.
         Dim msSize As SizeF = g.MeasureString(Description, Me.lblDescription.Font, 400)
+        g.Dispose()
         Me.lblDescription.Width = CType(msSize.Width + 10, Integer)
         Me.lblDescription.Height = CType(msSize.Height, Integer)
         Me.lblDescription.Text = Description
