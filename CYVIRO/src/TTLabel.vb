@@ -26,4 +26,8 @@ Public Class TTLabel
         End If
     End Sub
 
+    Private Sub handleDisposed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Disposed
+        tpStyle = Nothing
+    End Sub
+
 End Class
