@@ -9,6 +9,7 @@ Public Class TTNumericBox
     Private bAllowNoValue As Boolean = False
     Private bRevertOnBlank As Boolean = False
     Private sOriginal As String = ""
+    Private bOriginalPlaceholder As Boolean = False
     Private sPlaceholder As String = ""
     Private bPlaceholderValue As Boolean = False
     Private bUsePlaceholder As Boolean = True
@@ -92,6 +93,7 @@ Public Class TTNumericBox
 
         End Get
         Set(value As String)
+            bPlaceholderValue = False
             MyBase.Text = value
             If value = "" And bUsePlaceholder Then
                 bPlaceholderValue = True
@@ -238,10 +240,16 @@ Public Class TTNumericBox
 
     Protected Overrides Sub OnLostFocus(e As System.EventArgs)
         If Trim(MyBase.Text) = "" AndAlso bRevertOnBlank Then
-            ' Restores the text captured in OnGotFocus as it was. Validation, blank handling and
-            ' the placeholder are all skipped.
-            bIgnoreChange = True
-            MyBase.Text = sOriginal
+            ' Restores the text captured in OnGotFocus as it was. Validation and blank handling are
+            ' skipped; a hint shown at focus is shown again.
+            If MyBase.Text <> sOriginal Then
+                bIgnoreChange = True
+                MyBase.Text = sOriginal
+            End If
+            If bOriginalPlaceholder Then
+                bPlaceholderValue = True
+                MyBase.ForeColor = Color.Gray
+            End If
             bIgnoreChange = False
             MyBase.OnLostFocus(e)
             Exit Sub
@@ -283,6 +291,7 @@ Public Class TTNumericBox
     Protected Overrides Sub OnGotFocus(e As EventArgs)
         ' Captured before the placeholder is cleared, for RevertOnBlank to restore.
         sOriginal = MyBase.Text
+        bOriginalPlaceholder = bPlaceholderValue
         If bPlaceholderValue Then
             bPlaceholderValue = False
             MyBase.Text = ""
@@ -345,7 +354,7 @@ Public Class TTNumericBox
         ' The culture's decimal separator is read once and kept for later calls.
         If strDecSeparator = "" Then strDecSeparator = Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator
         'Used to handle pasting text
-        If Not IsNumeric(MyBase.Text) Then
+        If Not IsNumeric(MyBase.Text) AndAlso MyBase.Text <> "-" Then
             SelectionStart = 0
             SelectionLength = Text.Length
         End If
@@ -386,8 +395,8 @@ Public Class TTNumericBox
             ' The separator is blocked when decimals are off or one is already present.
             Return InStr(MyBase.Text, strDecSeparator) <> 0
         End If
-        ' Only digits and Backspace get through.
-        Return pstrChar <> vbBack AndAlso IIf(IsNumeric(pstrChar), False, True)
+        ' Only digits and control keys (Backspace, clipboard shortcuts) get through.
+        Return Not Char.IsControl(pstrChar) AndAlso IIf(IsNumeric(pstrChar), False, True)
     End Function
 
     Protected Overrides Sub OnKeyPress(e As System.Windows.Forms.KeyPressEventArgs)
