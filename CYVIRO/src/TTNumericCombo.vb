@@ -141,6 +141,7 @@ Public Class TTNumericCombo
         ElseIf IsNumeric(Me.Text) Then
             Me.Text = Val(Me.Text)
         End If
+        bIgnoreChange = False
 
         MyBase.OnLostFocus(e)
     End Sub
