@@ -72,7 +72,7 @@ Public Class TTPercentBox
                 Case Keys.Subtract
                     ' A leading "-" is added only when the minimum allows negatives and none is
                     ' present yet.
-                    If dMin > 0 Then
+                    If dMin >= 0 Then
                     ElseIf Me.Text.StartsWith("-") Then
                     Else
                         Me.SelectionStart = 0
@@ -91,7 +91,7 @@ Public Class TTPercentBox
                     ' Delete resets the whole value to 0 rather than removing one character.
                     Me.Text = 0
                     Me.SelectAll()
-                Case Keys.Back
+                Case Keys.Prior
                     Me.Text = Val(Me.Text) + 10
                     Me.SelectAll()
                 Case Keys.Next
@@ -108,7 +108,7 @@ Public Class TTPercentBox
                     Me.Text = Val(Me.Text) - 1
                     Me.SelectAll()
                 Case Keys.Left
-                    Me.Text = Val(Me.Text) + 10
+                    Me.Text = Val(Me.Text) - 10
                     Me.SelectAll()
                 Case Keys.Right
                     Me.Text = Val(Me.Text) + 10
