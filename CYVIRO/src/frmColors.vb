@@ -91,7 +91,6 @@ Public Class frmColors
         For Each lbl In Me.Controls
             ' Tag holds a string and index is an Integer, so this late-bound compare converts
             ' numerically: tag "36" matches 36. Hidden swatches stay in Controls and still match.
-            ' Where two swatches share a tag (both carry "50"), the first in Controls order wins.
             If lbl.Tag = index Then
                 Return lbl.BackColor
             End If
