@@ -63,8 +63,6 @@ Public Class frmEULA
     End Sub
 
     Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click
-        Dim fntVerdana9Point As New Font("Tahoma", 8, GraphicsUnit.Point)
-
         Dim objPdfConverter As PdfConverter = New PdfConverter
         Dim pdfViewer1 As PdfViewer
         Try
@@ -98,6 +96,7 @@ Public Class frmEULA
             End If
             objPdfConverter.SavePdfFromHtmlStringToFile(strHtml, strPrintFileName)
         Catch exx As Exception
+            DradaVan.ShowForm(exx.Message, MsgBoxStyle.OkOnly, "DraleZa", Me)
             Exit Sub
         End Try
 
