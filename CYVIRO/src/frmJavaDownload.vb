@@ -8,6 +8,7 @@ Public Class frmJavaDownload
         form.Message = message
         ' Blocks until the user closes the dialog.
         form.ShowDialog()
+        form.Dispose()
         form = Nothing
     End Sub
 
