@@ -3,9 +3,11 @@ Imports System.Windows.Forms
 Public Class frmPDFErrorPrompt
 
     Public Shared Sub DisplayPrompt(Optional ByVal owner As IWin32Window = Nothing)
-        Dim prompt As New frmPDFErrorPrompt
-        ' The dialog is modal. With no owner given, it centres on the active window.
-        prompt.ShowDialog(owner)
+        Using prompt As New frmPDFErrorPrompt
+            ' The dialog is modal. With no owner given, it centres on the active window.
+            prompt.ShowDialog(owner)
+            If prompt.pbIcon.Image IsNot Nothing Then prompt.pbIcon.Image.Dispose()
+        End Using
     End Sub
 
 
