@@ -25,7 +25,7 @@ Module Centering
         Dim wCreatorVersion As Int16
     End Structure
 
-    Public Delegate Function CenteringHookDelegate(ByVal lMsg As Int64, ByVal wParam As Int64, ByVal lParam As Int64) As Int64
+    Public Delegate Function CenteringHookDelegate(ByVal lMsg As Int32, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
 
     Public Const GWL_HINSTANCE = (-6)
     Public Const SWP_NOSIZE = &H1
@@ -40,7 +40,9 @@ Module Centering
 
     Public Declare Function UnhookWindowsHookEx Lib "user32" (ByVal hHook As Int64) As Int64
 
-    Public Declare Function GetWindowLong Lib "user32" Alias "GetWindowLongA" (ByVal hwnd As Int64, ByVal nIndex As Int64) As Int64
+    Public Declare Function GetWindowLong Lib "user32" Alias "GetWindowLongA" (ByVal hwnd As IntPtr, ByVal nIndex As Int32) As Int32
+
+    Private Declare Function GetWindowLongPtr Lib "user32" Alias "GetWindowLongPtrA" (ByVal hwnd As IntPtr, ByVal nIndex As Int32) As IntPtr
 
     Public Declare Function GetCurrentThreadId Lib "kernel32" () As Int64
 
@@ -83,7 +85,7 @@ Module Centering
     ''' CBT hook callback. HCBT_ACTIVATE arrives just before a window is activated, and wParam then
     ''' holds that window's handle.
     ''' </summary>
-    Public Function CenteringHandler(ByVal lMsg As Int64, ByVal wParam As Int64, ByVal lParam As Int64) As Int64
+    Public Function CenteringHandler(ByVal lMsg As Int32, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
         If (lMsg = HCBT_ACTIVATE) Then
             Dim i_X As Int64 'horizontal position 
             Dim i_Y As Int64 'vertical position 
@@ -106,7 +108,7 @@ Module Centering
             ' is centered.
             UnhookWindowsHookEx(hHook)
         End If
-        CenteringHandler = 0
+        CenteringHandler = IntPtr.Zero
     End Function
 
     Public Sub CenterToPowerPoint(ByVal oForm As System.Windows.Forms.Form)
@@ -138,11 +140,16 @@ Module Centering
         'Set up the windows hook
         Dim lHmod, lThreadID As Int64
 
-        lHmod = GetWindowLong(oParent.Handle, GWL_HINSTANCE)
+        If IntPtr.Size = 8 Then
+            lHmod = GetWindowLongPtr(oParent.Handle, GWL_HINSTANCE).ToInt64()
+        Else
+            lHmod = GetWindowLong(oParent.Handle, GWL_HINSTANCE)
+        End If
         lThreadID = GetCurrentThreadId()
 
         Dim CenteringHook As CenteringHookDelegate = AddressOf Centering.CenteringHandler
-        hHook = SetWindowsHookEx(WH_CBT, CenteringHook, lHmod, lThreadID)
+        callback = CenteringHook
+        hHook = SetWindowsHookEx(WH_CBT, callback, lHmod, lThreadID)
     End Sub
 End Module
 
@@ -151,7 +158,11 @@ Public Class DialogPosition
 
     Public ReadOnly Property Handle() As IntPtr Implements IWin32Window.Handle
         Get
-            Return System.Diagnostics.Process.GetProcessById(6048).MainWindowHandle
+            Dim apps() As System.Diagnostics.Process = System.Diagnostics.Process.GetProcessesByName("POWERPNT")
+            If apps.Length > 0 Then
+                Return apps(0).MainWindowHandle
+            End If
+            Return IntPtr.Zero
         End Get
     End Property
 
