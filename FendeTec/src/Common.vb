@@ -127,8 +127,7 @@ Module Common
             ' came from.
             m_oSession.RepositoryID = Guid.Empty
             m_oSession.MetaData = Nothing
-            Repository.SaveSessionFile(m_oSession, Nothing, oSavePrompt.FileName, True)
-            Return True
+            Return Repository.SaveSessionFile(m_oSession, Nothing, oSavePrompt.FileName, True)
         End If
         Return False
     End Function
@@ -359,7 +358,7 @@ Module Common
             'flip the image of the button
             If TypeOf WinControl Is CYVIRO.TTButton Then
                 With CType(WinControl, CYVIRO.TTButton)
-                    .Image = FlipImage(.Image)
+                    If .Image IsNot Nothing Then .Image = FlipImage(.Image)
                 End With
             End If
             ' Controls docked Fill, Top or Bottom span the full width, so they are not moved.
