@@ -30,6 +30,7 @@ Module Messaging
         RemoveHandler SolveTor.MessagingForm.MessagingForm.Closing, AddressOf ClosingHandler
         RemoveHandler SolveTor.MessagingForm.MessagingForm.Showing, AddressOf ShowingHandler
         RemoveHandler g_oResponseSource.NewFeedback, AddressOf FeedbackHandler
+        RemoveHandler SolveTor.MessagingForm.MessagingForm.MessagesViewed, AddressOf MessagesViewedHandler
         SolveTor.MessagingForm.MessagingForm.Dispose()
 
     End Sub
