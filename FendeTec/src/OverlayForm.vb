@@ -302,6 +302,8 @@ Public Class OverlayForm
         ' Re-docking happens after drawing, so a docked edge stays pinned when the text grows or
         ' shrinks.
         If bDidResize = True Then SetPosition(Me.eVert, Me.eHorz)
+        SFormat.Dispose()
+        TextFont.Dispose()
 
     End Sub
 
