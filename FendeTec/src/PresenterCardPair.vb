@@ -18,7 +18,7 @@ Public Class PresenterCardPair
             lblPresCardPairCurChanValue.Text = ResponseDevices.Channels
         End If
         lblPresCardPairDeviceId.Text = sDeviceId
-        ' Pair stays off until a device ID is known; an ID saved by Clear equals the none text and
+        ' Pair stays off until a device ID is known; an ID that equals the none text also
         ' counts as unpaired.
         If sCurrentDeviceId Is String.Empty OrElse sCurrentDeviceId = My.Resources.Main.PresCardForm_None Then btnPresPair.Enabled = False
 
@@ -48,9 +48,9 @@ Public Class PresenterCardPair
     End Sub
     Private Sub btnClearPairedDevice_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClearPairedDevice.Click
         lblPresCardPairDeviceId.Text = My.Resources.Main.PresCardForm_None
-        ' Stores the none text rather than an empty string, which the constructor check treats as
+        ' Stores an empty string, which the constructor check treats as
         ' unpaired.
-        SaveChanges(My.Resources.Main.PresCardForm_None)
+        SaveChanges(String.Empty)
         Me.Close()
     End Sub
     Private Sub btnPresPair_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPresPair.Click
