@@ -35,7 +35,7 @@ Friend Module SettingsIO
     Friend Sub ReflectionSaveProperties(ByVal oPropertyInfo() As System.Reflection.PropertyInfo, ByVal oRoot As XmlNode, ByVal oSettings As iTTTPSettings)
         ' Fonts and colours are written in their TypeConverter string form so the same converters
         ' can read them back.
-        Dim ToFont As TypeConverter = TypeDescriptor.GetConverter((New Font("Tahoma", 16)).GetType)
+        Dim ToFont As TypeConverter = TypeDescriptor.GetConverter(GetType(Font))
         Dim ToColor As TypeConverter = TypeDescriptor.GetConverter(Color.White.GetType)
         For Each oPropInfo As PropertyInfo In oPropertyInfo
             ' Read-only properties are never written.
