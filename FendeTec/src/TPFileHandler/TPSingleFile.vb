@@ -201,8 +201,11 @@ Public Class TPSingleFile
             oWrite.Close()
             Return True
         Catch ex As Exception
-            oWrite.WriteEndDocument()
-            oWrite.Flush()
+            Try
+                oWrite.WriteEndDocument()
+                oWrite.Flush()
+            Catch
+            End Try
             oWrite.Close()
             Return False
         End Try
