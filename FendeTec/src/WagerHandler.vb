@@ -25,7 +25,9 @@ Public Class WagerHandler
         ' "2" becomes "3", which is a 50% wager.
         If BulletStyle = eBulletStyle.Zero Then
             'remap the response to 1 greater because NM style has 0 for no response...
-            Response = Response + 1
+            Dim dKey As Double
+            If Not Double.TryParse(Response, dKey) Then Exit Sub
+            Response = (dKey + 1).ToString()
         End If
         Dim dWager As Double
         ' Keys 1 to 5 give 0, 0.25, 0.5, 0.75 and 1, the same order as the Answer labels. Any
