@@ -360,6 +360,8 @@ Public Class frmAnonymousQuestion
         ' With centre alignment the text is centred on this X, which is 5 pixels left of the
         ' middle.
         e.Graphics.DrawString(_Message, F, Brushes.Black, CInt(Me.Width / 2 - 5), 10, s)
+        F.Dispose()
+        s.Dispose()
     End Sub
 
 #End Region
