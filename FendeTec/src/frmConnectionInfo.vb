@@ -286,8 +286,8 @@ Public Class frmConnectionInfo
     Private Sub ValidatePosition()
         Dim audModule As Screen = GetScreen()
 
-        If Me.Top > audModule.WorkingArea.Height - 20 Then
-            Me.Top = audModule.WorkingArea.Height - 20
+        If Me.Top > audModule.WorkingArea.Bottom - 20 Then
+            Me.Top = audModule.WorkingArea.Bottom - 20
         End If
 
         If Me.Top < audModule.WorkingArea.Top Then
@@ -384,6 +384,8 @@ Public Class frmConnectionInfo
         End If
 
         e.Graphics.DrawString(_Message, NewFont, Brushes.Black, CInt(Me.Width / 2 - 5), 10, mySF)
+        mySF.Dispose()
+        NewFont.Dispose()
     End Sub
 
     ' This is overridden because when the form loads a second time it tries to take focus.
