@@ -134,20 +134,20 @@ Public Class frmDataSlicing
         End If
     End Sub
 
-    Private Sub TabControl1_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.TabIndexChanged
-        If TabControl1.TabIndex = 0 Then
+    Private Sub TabControl1_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
+        If TabControl1.SelectedIndex = 0 Then
             ' Questions
             If trvQuestions.SelectedNode Is Nothing Then
                 btnSelect.Enabled = False
             Else
-                btnSelect.Enabled = (trvQuestions.SelectedNode.Level > 0)
+                btnSelect.Enabled = (trvQuestions.SelectedNode.Level >= 0)
             End If
         Else
             ' Groups
             If trvHeaders.SelectedNode Is Nothing Then
                 btnSelect.Enabled = False
             Else
-                btnSelect.Enabled = (trvHeaders.SelectedNode.Level > 0)
+                btnSelect.Enabled = (trvHeaders.SelectedNode.Level >= 0)
             End If
         End If
     End Sub
