@@ -58,7 +58,9 @@ Public Class frmDataSlicingBar
 
         End If
         ' Clears and refills the list, so it must run before the index is set.
+        oForm.bSupressDemographicChange = True
         oForm.PopulateDemographics(oForm._Demo)
+        oForm.bSupressDemographicChange = False
 
         ' Item 0 is "None", so Index -1 selects None. An index past the last group throws.
         oForm.cboDemographic.SelectedIndex = Index + 1
