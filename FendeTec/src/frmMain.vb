@@ -40,9 +40,10 @@ Partial Class frmMain
             fullScreenshot = New Bitmap(screenBounds.Width, screenBounds.Height)
 
             'using the Graphics object.
-            Dim g As Graphics = Graphics.FromImage(fullScreenshot)
-            ' The source corner can be negative when a screen sits left of or above the primary.
-            g.CopyFromScreen(topLeftX, topLeftY, 0, 0, windowSize, CopyPixelOperation.SourceCopy)
+            Using g As Graphics = Graphics.FromImage(fullScreenshot)
+                ' The source corner can be negative when a screen sits left of or above the primary.
+                g.CopyFromScreen(topLeftX, topLeftY, 0, 0, windowSize, CopyPixelOperation.SourceCopy)
+            End Using
             Return fullScreenshot
 
         Catch ex As Exception
