@@ -62,7 +62,7 @@ Friend Partial Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Returns False only when the user picks Cancel; True means the caller may go on.
+    ''' Returns False when the user picks Cancel or cancels the save; True means the caller may go on.
     ''' </summary>
     Public Function CheckForUnsavedData() As Boolean
         Dim iResult As DialogResult
@@ -83,7 +83,10 @@ Friend Partial Class frmMain
                     m_oSession.CurrentQuestion.Remove()
                 End If
 
-                SaveSession(False)
+                If Not SaveSession(False) Then
+                    'User pressed cancel save as.
+                    Return False
+                End If
             ElseIf iResult = Windows.Forms.DialogResult.Cancel Then
                 Return False
             End If
