@@ -34,11 +34,12 @@ Public Class frmParticipantList
             End If
         Next
         If oCurrent IsNot Nothing AndAlso nIndex = -1 Then
-            ' When no course matches the current list, an extra entry is appended whose Value is a
-            ' course name String, not a TTCourse. The cast at OK then yields Nothing, so no master
-            ' roster is taken from it.
-            oItem = New Collections.DictionaryEntry(Lorvonia.Repository.Repository.Course(Lorvonia.Repository.Repository.CourseCount - 1).CourseID, Lorvonia.Repository.Repository.Course(Lorvonia.Repository.Repository.CourseCount - 1).Name)
+            ' When no course matches the current list, an extra entry is appended whose Value is the
+            ' current list's name, not a TTCourse. The cast at OK then yields Nothing, so no master
+            ' roster is taken from it and the current list is kept.
+            oItem = New Collections.DictionaryEntry(oCurrent.GUID, oCurrent.Name)
             aryList.Add(oItem)
+            f._ParticipantList = oCurrent
             nIndex = aryList.Count - 1
         End If
         f.cboCourse.DataSource = aryList
@@ -84,22 +85,23 @@ Public Class frmParticipantList
             Catch ex As Exception
                 ' Failed to load in the file
                 MsgBox("Failed to load file: " & ex.Message, MsgBoxStyle.Critical, "Error")
+                Return
             Finally
                 If Not IsNothing(sr) Then
                     sr.Close()
                 End If
             End Try
-            ' Only ".tplx" is parsed as XML. The case-sensitive test sends ".TPLX" and ".tpl" to
-            ' the branch that clears the list.
-            If dlgOpenPList.FileName.EndsWith(".tplx") Then
+            ' Only ".tplx" is parsed as XML, in any letter case. Other files leave the list as it
+            ' was and keep the dialog open.
+            If dlgOpenPList.FileName.EndsWith(".tplx", System.StringComparison.OrdinalIgnoreCase) Then
                 xmlFile = Xml.XmlReader.Create(New IO.StringReader(xmlString))
                 tblPList.Load(xmlFile, "participantlist")
                 Me._ParticipantList = tblPList
             Else
-                Me._ParticipantList = Nothing
+                MsgBox("Failed to load file: " & dlgOpenPList.FileName, MsgBoxStyle.Critical, "Error")
+                Return
             End If
-            ' This returns OK even for cleared lists, so Display returns Nothing instead of the
-            ' current list.
+            ' This returns OK once a list has been loaded.
             Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()
         End If
