@@ -83,14 +83,14 @@ Public Class frmParticipantMonitor
 
     'Create a new question detail view based on a participant who was selected.
     Private Sub InitQuestionDetailsGrid()
-        ' With nothing selected, the details grid keeps its current rows.
-        If dgvParticipants.SelectedRows.Count > 0 Then
+        ' With nothing selected, or a row not yet tagged, the details grid keeps its current rows.
+        If dgvParticipants.SelectedRows.Count > 0 AndAlso dgvParticipants.SelectedRows(0).Tag IsNot Nothing Then
             Dim itmParticipant As TTParticipant
             Dim itmQuestion As TTQuestion
             Dim itmResponse As TTResponse
             ' The row Tag from InitParticipantGrid, the formatted device ID, is the key into the
             ' session's participant list.
-            itmParticipant = CType(m_oSession.Participants(dgvParticipants.SelectedRows(0).Tag), TTParticipant)
+            itmParticipant = m_oSession.ParticipantList.Participants(CStr(dgvParticipants.SelectedRows(0).Tag))
             With dgvQuestionDetails
                 .Rows.Clear()
                 For Each itmQuestion In m_oSession.Questions
