@@ -215,7 +215,7 @@ Public Class TTImportTKY
                                 oMQ.Match(x).UnsetOverride()
                             Else
                                 oMC.Answers(iAnswer).ValueType = eValueType.correct
-                                oMC.Answers(x).UnsetPoints()
+                                oMC.Answers(iAnswer).UnsetPoints()
                             End If
                         End If
                         x += 1
@@ -345,7 +345,7 @@ Public Class TTImportTKY
                     ' the answers and key values that were loaded earlier.
                     If (oResponse IsNot Nothing) Then oQuestion.Score(oResponse)
                 Next
-            Case Else : Debugger.Break()
+            Case Else : If (Debugger.IsAttached) Then Debugger.Break()
         End Select
     End Sub
     Protected Sub LoadAttribute(ByVal oAttr As XmlNode)
