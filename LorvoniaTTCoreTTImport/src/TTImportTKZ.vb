@@ -323,7 +323,7 @@ Public Class TTImportTKZ
                                 oM.Match(iID).UnsetOverride()
                             Else
                                 oMC.Answers(iIndex).ValueType = eValueType.Correct
-                                oMC.Answers(iID).UnsetPoints()
+                                oMC.Answers(iIndex).UnsetPoints()
                             End If
                         End If
                         iID += 1
@@ -605,7 +605,7 @@ Public Class TTImportTKZ
                         Case "Last Name" : sValue = "lastname"
                         Case "First Name" : sValue = "firstname"
                         Case "User ID" : sValue = "userid"
-                        Case "Initial Points" : sValue = "ïnitialpoints"
+                        Case "Initial Points" : sValue = "initialpoints"
                         Case "Voting Weight" : sValue = "votingweight"
                         Case Else : sValue = oheader.InnerText
                     End Select
