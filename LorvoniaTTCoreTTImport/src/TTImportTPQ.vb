@@ -35,6 +35,7 @@ Public Class TTImportTPQ
                         Case "E" 'Essay
                             oQuestion = oSession.AddQuestion(eQuestionType.Essay)
                     End Select
+                    If oQuestion Is Nothing Then Continue For
                     ' Every loaded type except essay is set to show results.
                     If oQuestion.TPQuestionType <> eQuestionType.Essay Then oQuestion.ShowResults = True
                     LoadQuestion(oNode)
@@ -77,6 +78,7 @@ Public Class TTImportTPQ
                         Case "E" 'Essay
                             oQuestion = oSession.AddQuestion(eQuestionType.Essay)
                     End Select
+                    If oQuestion Is Nothing Then Continue For
                     If oQuestion.TPQuestionType <> eQuestionType.Essay Then oQuestion.ShowResults = True
                     LoadQuestionFromSession(oNode)
                     If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
@@ -235,6 +237,8 @@ Public Class TTImportTPQ
                         ' the question's keyword value type and score.
                         If oValue.Attributes("value").Value = "Correct" Then '1 is Correct
                             oNR.ScoringInfo.KeywordValueType = eValueType.Correct
+                        ElseIf oValue.Attributes("value").Value = "Incorrect" Then '-1 is Incorrect
+                            oNR.ScoringInfo.KeywordValueType = eValueType.Incorrect
                         ElseIf oValue.Attributes("value").Value = "No Value" Or oValue.Attributes("value").Value = "" Then
                             oNR.ScoringInfo.KeywordValueType = eValueType.NoValue
                         Else
@@ -427,6 +431,8 @@ Public Class TTImportTPQ
                         End If
                         If oValue.Attributes("value").Value = "Correct" Then '1 is Correct
                             oNR.ScoringInfo.KeywordValueType = eValueType.Correct
+                        ElseIf oValue.Attributes("value").Value = "Incorrect" Then '-1 is Incorrect
+                            oNR.ScoringInfo.KeywordValueType = eValueType.Incorrect
                         ElseIf oValue.Attributes("value").Value = "No Value" Or oValue.Attributes("value").Value = "" Then
                             oNR.ScoringInfo.KeywordValueType = eValueType.NoValue
                         Else
