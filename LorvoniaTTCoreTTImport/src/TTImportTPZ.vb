@@ -296,7 +296,7 @@ Public Class TTImportTPZ
                             ' attribute.
                             oQuestion.ScoringInfo.KeywordValue = oQuestion.ScoringInfo.Correct
                         Case "incorrect"
-                            oQuestion.ScoringInfo.KeywordValueType = eValueType.NOVALUE
+                            oQuestion.ScoringInfo.KeywordValueType = eValueType.INCORRECT
                             oQuestion.ScoringInfo.KeywordValue = 0
                         Case Else
                             ' A numeric keyword value also replaces the question's Correct value,
@@ -456,7 +456,7 @@ Public Class TTImportTPZ
             Case "ppt"  ' No longer supported
 
             Case Else
-                Debugger.Break()
+                If Debugger.IsAttached Then Debugger.Break()
         End Select
 
     End Sub
@@ -639,7 +639,7 @@ Public Class TTImportTPZ
                         Case "User ID"
                             oStdField = "userid"
                         Case "Initial Points"
-                            oStdField = "ïnitialpoints"
+                            oStdField = "initialpoints"
                         Case "Voting Weight"
                             oStdField = "votingweight"
                         Case Else
