@@ -38,6 +38,8 @@ Public Class RENRENOViewer
     ''' Currently using backupBrowser
     ''' </summary>
     Private m_UsingBackupBrowser As Boolean = False
+    ' Set when the backup browser has finished loading the HTML last given to it.
+    Private m_BackupLoaded As Boolean = False
     ''' <summary>
     ''' GenerateBrowser a report, no response will reset the browser to the default state
     ''' 60 seconds is default due to 26 seconds roughly
@@ -355,6 +357,7 @@ Public Class RENRENOViewer
         backupWebBrowser.Visible = True
         ' Assigning DocumentText raises DocumentCompleted once loading finishes; that is where
         ' queued printing happens.
+        m_BackupLoaded = False
         backupWebBrowser.DocumentText = html
 
         Return True
@@ -380,7 +383,7 @@ Public Class RENRENOViewer
     ''' </summary>
     Public Sub Print(Optional ByVal showPrintDialog As Boolean = True)
 
-        If IsNothing(m_PDFViewerControl) Then Exit Sub
+        If IsNothing(m_PDFViewerControl) AndAlso Not m_UsingBackupBrowser Then Exit Sub
 
         If Not m_UsingBackupBrowser Then
             If showPrintDialog Then
@@ -388,8 +391,15 @@ Public Class RENRENOViewer
             Else
                 m_PDFViewerControl.Print()
             End If
+        ElseIf m_BackupLoaded Then
+            ' The document has already loaded, so print it now.
+            If showPrintDialog Then
+                backupWebBrowser.ShowPrintDialog()
+            Else
+                backupWebBrowser.Print()
+            End If
         Else
-            ' Nothing prints here; the task waits until the browser next raises DocumentCompleted.
+            ' Still loading; the task waits until the browser next raises DocumentCompleted.
             m_BackupPrintTask = New PrintTask
             m_BackupPrintTask.ShowPrintDialog = showPrintDialog
         End If
@@ -425,6 +435,7 @@ Public Class RENRENOViewer
     ''' Event fired when browser is done loading the html string and we are ready to print
     ''' </summary>
     Private Sub backupWebBrowser_DocumentCompleted(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles backupWebBrowser.DocumentCompleted
+        m_BackupLoaded = True
         ' Completions with no queued task, including the initial blank page and plain fallback
         ' display, print nothing.
         If IsNothing(m_BackupPrintTask) Then Exit Sub
