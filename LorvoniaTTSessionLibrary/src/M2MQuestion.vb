@@ -275,6 +275,42 @@ Public Class M2MQuestion : Inherits TTQuestion
         srData.Read()
     End Sub
 
+    Private Sub LoadTags(ByVal srData As System.Xml.XmlReader)
+        Dim sName As String = ""
+        Dim iTime As Integer = 0
+        Dim sDescription As String = ""
+
+        srData.Read()
+        EatWhiteSpace(srData)
+        While Not ((srData.NodeType = XmlNodeType.EndElement) AndAlso (srData.Name = "tags"))
+            Select Case srData.Name
+                Case "tag"
+                    If srData.NodeType = XmlNodeType.EndElement Then
+                        ' Tags are stored as milliseconds, so convert back to a period.
+                        Dim oTag As New M2MTag(sName, iTime \ Me.PeriodLength)
+                        oTag.Description = sDescription
+                        oTags.Add(oTag)
+                    ElseIf srData.NodeType = XmlNodeType.Element Then
+                        sName = ""
+                        iTime = 0
+                        sDescription = ""
+                    End If
+                    srData.Read()
+                Case "name"
+                    sName = XMLMethods.XMLUnEscape(XMLMethods.ReadXMLString(srData))
+                Case "time"
+                    iTime = XMLMethods.ReadXMLInteger(srData)
+                Case "description"
+                    sDescription = XMLMethods.XMLUnEscape(XMLMethods.ReadXMLString(srData))
+                Case Else
+                    XMLMethods.DestroyUnknownNode(srData)
+            End Select
+            EatWhiteSpace(srData)
+        End While
+
+        srData.Read()
+    End Sub
+
     ''' <summary>
     ''' Always returns True, even for nodes passed to the base loader.
     ''' </summary>
@@ -286,6 +322,11 @@ Public Class M2MQuestion : Inherits TTQuestion
                 Me.PeriodCount = XMLMethods.ReadXMLInteger(srData)
             Case "responsehistory"
                 LoadM2MHistory(srData)
+            Case "m2mdata"
+                Me.LegacyData = XMLMethods.XMLUnEscape(XMLMethods.ReadXMLString(srData))
+                Me.IsLegacy = True
+            Case "tags"
+                LoadTags(srData)
             Case Else
                 MyBase.LoadChild(srData)
         End Select
