@@ -546,10 +546,10 @@ Public Class MatchingQuestion
                         End If
                     End If
 
-                    ' Characters past the last match, or naming an answer index at or beyond
-                    ' the answer count, are not tallied. Scoring, by contrast, voids the whole
+                    ' Characters past the last match, or naming an answer index below zero or at
+                    ' or beyond the answer count, are not tallied. Scoring, by contrast, voids the whole
                     ' response.
-                    If ((counter2 < oMatches.Count) AndAlso counter < oAnswers.Count) Then
+                    If ((counter2 < oMatches.Count) AndAlso counter >= 0 AndAlso counter < oAnswers.Count) Then
 
                         'This is the mutlichoice that is currently being tallied up
                         If (oMatches(counter2).Answer Is oAnswers(counter)) Then
@@ -643,7 +643,7 @@ Public Class MatchingQuestion
                         End If
                     End If
 
-                    If ((counter2 < oMatches.Count) AndAlso counter < oAnswers.Count) Then
+                    If ((counter2 < oMatches.Count) AndAlso counter >= 0 AndAlso counter < oAnswers.Count) Then
 
                         'This is the mutlichoice that is currently being tallied up
                         If (oMatches(counter2).Answer Is oAnswers(counter)) Then
