@@ -454,8 +454,11 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
             Next
 
             For Each oResp In oResponses.Values
+                If oResp.Invalid OrElse oResp.Response Is Nothing OrElse oResp.Response.Length = 0 Then Continue For
+                Dim oLookup As TTAnswer = AnswerLookup(CInt(oResp.Response.Substring(0, 1)))
+                If oLookup Is Nothing Then Continue For
                 oPart = oResp.Responder.Participant
-                oPart.Header(sTempName) = AnswerLookup(CInt(oResp.Response.Substring(0, 1))).Text
+                oPart.Header(sTempName) = oLookup.Text
 
             Next
 
@@ -525,8 +528,9 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
     Private Function AddSingleResponse(ByVal DeviceID As String, ByVal Response As String,
                                        ByVal TimeStamp As DateTime) As TTResponse
         ' A single-response question takes exactly one valid key. Anything longer, or outside
-        ' Valid, goes to DealWithInvalid.
-        If Response.Length > 1 Then Return DealWithInvalid(DeviceID, Response, TimeStamp)
+        ' Valid, goes to DealWithInvalid. An empty response clears a known device's answer
+        ' (self-paced tests send one to clear it); from a new device it is invalid too.
+        If Response.Length > 1 OrElse (Response = "" AndAlso Not oResponses.ContainsKey(DeviceID)) Then Return DealWithInvalid(DeviceID, Response, TimeStamp)
         If Not Valid.Contains(Response) Then Return DealWithInvalid(DeviceID, Response, TimeStamp)
 
         Dim oResp As TTResponse
@@ -962,7 +966,11 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
                 For index = 0 To oResp.Response.Length - 1
                     response = Microsoft.VisualBasic.Val(oResp.Response(index))
                     counts(response) += oResp.VotingWeight
-                    cumulativeDeviationSquares += response * oResp.VotingWeight
+                    If response = 0 AndAlso BulletStyle <> eBulletStyle.Zero Then
+                        cumulativeDeviationSquares += 10 * oResp.VotingWeight
+                    Else
+                        cumulativeDeviationSquares += response * oResp.VotingWeight
+                    End If
                     NumberofResponses += oResp.VotingWeight
                 Next
                 If oResp.State = eValueType.Correct Then
@@ -1072,7 +1080,11 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
             For index = 0 To oResp.Response.Length - 1
                 response = Microsoft.VisualBasic.Val(oResp.Response(index))
                 counts(response) += oResp.VotingWeight
-                cumulativeDeviationSquares += response * oResp.VotingWeight
+                If response = 0 AndAlso BulletStyle <> eBulletStyle.Zero Then
+                    cumulativeDeviationSquares += 10 * oResp.VotingWeight
+                Else
+                    cumulativeDeviationSquares += response * oResp.VotingWeight
+                End If
                 iResponseCount += oResp.VotingWeight
             Next
             If oResp.State = eValueType.Correct Then
