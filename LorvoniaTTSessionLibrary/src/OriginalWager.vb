@@ -62,9 +62,10 @@ Public Class OriginalWager
         'then apply the wager
         Dim i As Integer = 0
         Dim dReturn As Double = 0.0
-        If oPoints.ContainsKey(oResponse.Responder.DeviceID) Then
-            dReturn = oPoints.Item(oResponse.Responder.DeviceID)
-        ElseIf oWagers.ContainsKey(oResponse.Responder.DeviceID) Then
+        Dim sDeviceID As String = LTrimZeros(oResponse.Responder.DeviceID)
+        If oPoints.ContainsKey(sDeviceID) Then
+            dReturn = oPoints.Item(sDeviceID)
+        ElseIf oWagers.ContainsKey(sDeviceID) Then
             ' Walks the parent's questions from the start until it reaches this question, so
             ' _Question must be in that list.
             Dim oBQ As TTQuestion = _Question.Parent.Question(i)
@@ -91,7 +92,7 @@ Public Class OriginalWager
             End If
 
             ' Cached here, so later changes to the stake do not change points already worked out.
-            oPoints.Add(oResponse.Responder.DeviceID, dReturn)
+            oPoints.Add(sDeviceID, dReturn)
         End If
 
         ' The speed factor is the share of the question's time still left: answering 10 s before
@@ -149,7 +150,7 @@ Public Class OriginalWager
                     If srData.NodeType = XmlNodeType.EndElement Then
                         'Add the default wager
                         oWagers.Add(sDeviceID, dPercentage)
-                        oPoints.Add(sDeviceID, dPoints)
+                        If dPoints <> 0 Then oPoints.Add(sDeviceID, dPoints)
                     End If
 
                     ' Values are reset on both the start and end tags, so one entry's fields never
