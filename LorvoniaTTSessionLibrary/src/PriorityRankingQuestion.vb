@@ -163,7 +163,7 @@ Public Class PriorityRankingQuestion
                 iValue = Val(oResponse.Response(i))
                 iResults(iValue) += ResponseWeight(i) * oResponse.VotingWeight
                 iResponses += ResponseWeight(i) * oResponse.VotingWeight
-                dMean += iValue * ResponseWeight(i) * oResponse.VotingWeight
+                dMean += If(BulletStyle <> eBulletStyle.Zero AndAlso iValue = 0, 10, iValue) * ResponseWeight(i) * oResponse.VotingWeight
             Next
             If oResponse.State = eValueType.Correct Then oResults.TotalCorrect += oResponse.VotingWeight
         Next
@@ -175,10 +175,10 @@ Public Class PriorityRankingQuestion
         For i = 0 To Valid.Length - 1
             If Answers IsNot Nothing AndAlso oAnswers.Count > i Then
                 oResult = New TTResult(oAnswers.Item(i).Text)
+                oResult.ValueType = oAnswers.Item(i).ValueType
             Else
                 oResult = New TTResult(CStr(i))
             End If
-            oResult.ValueType = oAnswers.Item(i).ValueType
             If BulletStyle = eBulletStyle.Zero Then
                 iResponseType = i
                 oResult.Count = iResults(i)
@@ -244,7 +244,7 @@ Public Class PriorityRankingQuestion
                 iValue = Val(oResponse.Response(i))
                 iResults(iValue) += ResponseWeight(i) * oResponse.VotingWeight
                 iResponses += ResponseWeight(i) * oResponse.VotingWeight
-                dMean += iValue * ResponseWeight(i) * oResponse.VotingWeight
+                dMean += If(BulletStyle <> eBulletStyle.Zero AndAlso iValue = 0, 10, iValue) * ResponseWeight(i) * oResponse.VotingWeight
             Next
             If oResponse.State = eValueType.Correct Then oResults.TotalCorrect += oResponse.VotingWeight
         Next
@@ -256,10 +256,10 @@ Public Class PriorityRankingQuestion
         For i = 0 To Valid.Length - 1
             If Answers IsNot Nothing AndAlso oAnswers.Count > i Then
                 oResult = New TTResult(oAnswers.Item(i).Text)
+                oResult.ValueType = oAnswers.Item(i).ValueType
             Else
                 oResult = New TTResult(CStr(i))
             End If
-            oResult.ValueType = oAnswers.Item(i).ValueType
             If BulletStyle = eBulletStyle.Zero Then
                 iResponseType = i
                 oResult.Count = iResults(i)
