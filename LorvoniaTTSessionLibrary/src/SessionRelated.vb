@@ -156,7 +156,7 @@ Partial Public Class TTVersionedMultiChoiceQuestion
             Next
 
             oResults.Participants = Parent.ParticipantCount
-            oResults.Responders = Parent.ParticipantCount
+            oResults.Responders = oInternalResults.Responders
             oResults.Responses = oInternalResults.Responses
             oResults.Title = oInternalResults.Title
 
@@ -187,8 +187,8 @@ Partial Public Class TTVersionedMultiChoiceQuestion
 
     ''' <summary>
     ''' For each of the ten slots, gives the base index of the answer at that version position.
-    ''' Slots past the base answer count, and answers not found in the base, map to themselves, so
-    ''' the result can be passed to MapAnswers.
+    ''' Slots past this version's answer count, and answers not found in the base, map to
+    ''' themselves, so the result can be passed to MapAnswers.
     ''' </summary>
     Public ReadOnly Property AnswerMap As Integer()
         Get
@@ -199,7 +199,7 @@ Partial Public Class TTVersionedMultiChoiceQuestion
             Do
                 oMap(iIndex) = -1
 
-                If iIndex < oMCBase.AnswerCount Then
+                If iIndex < oAnswers.Count Then
                     Dim oAnswer As TTAnswer = oAnswers(iIndex)
 
                     For iBaseIndex As Integer = 0 To oMCBase.AnswerCount - 1
@@ -555,7 +555,7 @@ Public Class TTVersionedQuestion
         Set(ByVal value As String)
             If oBase.HTML <> value Then
                 oBase.HTML = value
-                NotifyPropertyChanged("Text")
+                NotifyPropertyChanged("HTML")
             End If
         End Set
     End Property
@@ -615,7 +615,7 @@ Public Class TTVersionedQuestion
     Public ReadOnly Property Index As Integer
         Get
             Dim i As Integer = 0
-            For Each oQuestion As TTQuestion In Parent.Questions
+            For Each oQuestion As ITTQuestion In Parent.Questions
                 If oQuestion Is Me Then
                     Return i
                 End If
@@ -641,7 +641,9 @@ Public Class TTVersionedQuestion
     End Function
 
     Public Overridable Function RemoveResponse(DeviceID As String) As Boolean
-        Return oBase.RemoveResponse(DeviceID)
+        Dim bRemoved As Boolean = oBase.RemoveResponse(DeviceID)
+        oResponses.Remove(DeviceID)
+        Return bRemoved
     End Function
 
     Public ReadOnly Property ResponseCount As Integer Implements ITTQuestion.ResponseCount
