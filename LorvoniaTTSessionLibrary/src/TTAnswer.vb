@@ -116,7 +116,7 @@ Public Class TTAnswer
     End Property
 
     Public Sub AddFile(ByVal sFile As String)
-        If Not oFiles.Contains(Trim(sFile)) Then
+        If Not oFiles.Contains(Replace(Trim(sFile), "\", "/")) Then
             ' Paths are stored with forward slashes. DeleteFile applies the same trim and
             ' conversion, so either separator removes the entry.
             oFiles.Add(Replace(Trim(sFile), "\", "/"))
