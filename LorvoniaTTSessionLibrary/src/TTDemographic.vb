@@ -323,7 +323,7 @@ Public Class TTDemographic
 
     Public ReadOnly Property DemographicGroupOptions(ByVal index As Integer) As TTDemographicGroupOption
         Get
-            If index >= oGroupOptions.Count Then
+            If index < 0 OrElse index >= oGroupOptions.Count Then
                 Return (Nothing)
             End If
 
