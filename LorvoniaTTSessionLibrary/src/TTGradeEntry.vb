@@ -33,7 +33,7 @@ Public Class TTGradeEntry
             If value = _AssignedDevice Then Exit Property
             ' The old device key is dropped first so the lookup does not keep the previous device
             ' pointing at this entry.
-            If oParent.oDeviceLookup.ContainsKey(_AssignedDevice) Then
+            If oParent.oDeviceLookup.ContainsKey(_AssignedDevice) AndAlso oParent.oDeviceLookup.Item(_AssignedDevice) Is Me Then
                 oParent.oDeviceLookup.Remove(_AssignedDevice)
             End If
 
