@@ -96,6 +96,9 @@ Public Class TTParticipant
     Public ReadOnly Property TotalCorrect() As Integer
         Get
             Dim iNumberCorrect As Integer = 0
+            If Responses Is Nothing Then
+                Return 0
+            End If
             For Each oResponse As TTResponse In Responses
                 If oResponse.Question.IsGraded Then
                     If oResponse.State = eValueType.Correct Then
@@ -215,8 +218,8 @@ Public Class TTParticipant
     '               TTResponse.Points
     '---------------------------------------------------------------------------
     Public Function RunningPoints() As Double
-        ' The result includes InitialPoints, because CalculatedPoints adds them.
-        Return CalculatedPoints()
+        ' CalculatedPoints adds InitialPoints, so they are taken off again here.
+        Return CalculatedPoints() - InitialPoints
     End Function
 
     Public ReadOnly Property CalculatedPoints() As Double
@@ -748,7 +751,8 @@ Public Class TTParticipant
         End Get
         Set(ByVal Value As String)
             If Not _ID Is Nothing AndAlso _ID <> "" AndAlso _
-                Parent.oParticipantIDLookup.ContainsKey(_ID) Then
+                Parent.oParticipantIDLookup.ContainsKey(_ID) AndAlso _
+                Parent.oParticipantIDLookup(_ID) Is Me Then
                 Parent.oParticipantIDLookup.Remove(_ID)
             End If
             ' A new ID is indexed only if no other participant already holds it. _ID is set

@@ -2784,7 +2784,7 @@ Partial Public Class TTSession
         For Each tPart In tList
             iIndex += 1
             tResult = New TTResult(tPart.GrabDisplayString(iParticipantDisplay))
-            tResult.Count = tPart.RunningPoints()
+            tResult.Count = tPart.CalculatedPoints
             oResults.AddResult(iIndex, tResult)
         Next
         oResults.Participants = _ParticipantList.Count
