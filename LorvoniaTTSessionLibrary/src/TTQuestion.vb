@@ -290,8 +290,8 @@ Public MustInherit Class TTQuestion
                 If _Group IsNot Nothing Then
                     _Group.oQuestions.Remove(Me)
                 End If
+                _Group = value
                 If value IsNot Nothing Then
-                    _Group = value
                     value.oQuestions.Add(Me)
                 End If
                 NotifyPropertyChanged("Group")
@@ -666,7 +666,7 @@ Public MustInherit Class TTQuestion
         Return sHTML.ToString
     End Function
     Public Sub AddFile(ByVal sFile As String)
-        If Not oFiles.Contains(Trim(sFile)) Then
+        If Not oFiles.Contains(Replace(Trim(sFile), "\", "/")) Then
             ' Stored paths are trimmed and use forward slashes. DeleteFile applies the same steps,
             ' so "a\b.png" removes "a/b.png".
             oFiles.Add(Replace(Trim(sFile), "\", "/"))
@@ -726,6 +726,7 @@ Public MustInherit Class TTQuestion
         If oSource.Group IsNot Nothing Then
             If Not IsNothing(_Group) Then
                 _Group.oQuestions.Remove(Me)
+                _Group = Nothing
             End If
 
             ' The source's group is matched by ID among this session's groups. When no group
@@ -1111,7 +1112,11 @@ Public MustInherit Class TTQuestion
                     ' Graded mode judges correctness by Points greater than zero, not by State.
                     If (Not correctRespondersOnly OrElse (correctRespondersOnly AndAlso Me.Responses(i).Points > 0)) Then
                         times(i) = Me.Responses(i).Time
-                        responders(i) = Me.Responses(i).Responder.DeviceID
+                        If Anonymous Then
+                            responders(i) = ""
+                        Else
+                            responders(i) = Me.Responses(i).Responder.DeviceID
+                        End If
                     Else
                         times(i) = Nothing
                         responders(i) = Nothing
@@ -1170,9 +1175,11 @@ Public MustInherit Class TTQuestion
         Temp.Clear()
         For Each Response As TTResponse In oResponses.Values
             ' This makes the participant of the response one who got the answer correct.
-            Dim result = New TTResult(Response.Responder.Participant.GrabDisplayString(iParticipantDisplay))
-            result.Count = Response.Points
-            Temp.Add(result)
+            If Response.Responder IsNot Nothing Then
+                Dim result = New TTResult(Response.Responder.Participant.GrabDisplayString(iParticipantDisplay))
+                result.Count = Response.Points
+                Temp.Add(result)
+            End If
         Next
         ' sort the results based on participant
         Temp.Sort(New TTResult.TTResultComparer)
@@ -1401,6 +1408,11 @@ Public MustInherit Class TTQuestion
         Dim strText As String = ""
         Dim strSource As String = ""
 
+        ' An empty standards element has no end tag, so it is consumed here.
+        If (srData.IsEmptyElement) Then
+            srData.Read()
+            Exit Sub
+        End If
         srData.Read()
         EatWhiteSpace(srData)
 
