@@ -91,7 +91,7 @@ Public Class TTResults
         Dim oRes As New TTResults
         Dim oResult As TTResult
         Dim oNewList As New List(Of TTResult)
-        Dim iCount As Integer
+        Dim iCount As Double
 
         oRes.Participants = Participants
         oRes.Responders = Responders
@@ -102,6 +102,7 @@ Public Class TTResults
         oRes.Mean = Mean
         oRes.Median = Median
         oRes.StandardDeviation = StandardDeviation
+        oRes.Variance = Variance
         oRes.IsCaseSensitive = IsCaseSensitive
 
         For Each oResult In oResults
