@@ -829,6 +829,10 @@ Partial Public Class TTSession
 
         'find the session node'
         Do Until srData.Name = "session"
+            If srData.EOF Then
+                PublicMethods.RestoreCultureInfo()
+                Return False
+            End If
             ' Elements before the session node are skipped whole, and other nodes are stepped over
             ' one at a time.
             If srData.NodeType = XmlNodeType.Element Then
@@ -1334,7 +1338,7 @@ Partial Public Class TTSession
             For Each oParticipant In answerList
                 iTotalScore += oParticipant.TotalPoints
             Next
-            If CalculatedPoints = 0 Or answerList.Count = 0 Then
+            If TotalPoints = 0 Or answerList.Count = 0 Then
                 Return 0
             Else
                 ' For example, 120 points over 2 active participants with TotalPoints of 100 gives
@@ -2386,11 +2390,11 @@ Partial Public Class TTSession
 
     Public Function AddResponder(sDeviceID As String, sFirstName As String, sLastName As String, sUserId As String) As TTResponder
         sDeviceID = PublicMethods.LTrimZeros(sDeviceID)
-        If _Responders.ContainsKey(sDeviceID) Then
+        If _Responders.ContainsKey(UCase(sDeviceID)) Then
             ' Only key sessions refresh an existing responder's user data. Other types return it
             ' unchanged.
-            If SessionType = TTSessionType.TorleVia Then _Responders(sDeviceID).AddUserData(sFirstName, sLastName, sUserId)
-            Return _Responders(sDeviceID)
+            If SessionType = TTSessionType.TorleVia Then _Responders(UCase(sDeviceID)).AddUserData(sFirstName, sLastName, sUserId)
+            Return _Responders(UCase(sDeviceID))
         End If
         'EXISTING RESPONDERS NEVER GET REPLACED!
         If _UnassignedAnonymousResponders.Count > 0 Then
@@ -2428,11 +2432,11 @@ Partial Public Class TTSession
     Public Function RemoveResponder(sDeviceID As String) As Boolean
         sDeviceID = PublicMethods.LTrimZeros(sDeviceID)
         Dim oPart As TTParticipant
-        If _Responders.ContainsKey(sDeviceID) Then
+        If _Responders.ContainsKey(UCase(sDeviceID)) Then
             'short circuit clear responses for the participant'
             oPart = ParticipantList.Participants(sDeviceID)
             If oPart IsNot Nothing Then oPart.ClearResponses()
-            _Responders.Remove(sDeviceID)
+            _Responders.Remove(UCase(sDeviceID))
             Return True
         Else
             Return False
@@ -2482,7 +2486,7 @@ Partial Public Class TTSession
     End Property
 
     Public Function AddVersion(versionID As String) As TTVersion
-        If _Versions.ContainsKey(versionID) Then Return _Versions(versionID)
+        If _Versions.ContainsKey(UCase(versionID)) Then Return _Versions(UCase(versionID))
         _Versions.Add(UCase(versionID), New TTVersion(Me)) ''parent is me'
         Dim oNewV As TTVersion = Version(UCase(versionID))
         oNewV.Code = versionID
