@@ -376,8 +376,10 @@ Partial Public Class TTSessionMetaData
     ''' </summary>
     Public Sub RemoveGradeEntry(ByVal oGE As TTGradeEntry)
         oGradeEntries.Remove(oGE)
-        ' Only the ID lookup is updated here, and only when the entry has a participant ID.
+        ' The ID lookup is updated only when the entry has a participant ID, and the device
+        ' lookup only when its key still points at this entry.
         If oGE.ParticipantID <> "" Then oIDLookup.Remove(oGE.ParticipantID)
+        If oGE.AssignedDevice <> "" AndAlso oDeviceLookup.ContainsKey(oGE.AssignedDevice) AndAlso oDeviceLookup(oGE.AssignedDevice) Is oGE Then oDeviceLookup.Remove(oGE.AssignedDevice)
         MakeDirty()
     End Sub
 #End Region
@@ -809,7 +811,7 @@ Partial Public Class TTSessionMetaData
 
         ' Other elements are skipped whole with their children, leaving the reader on the
         ' sessionmetadata start tag for Load.
-        Do While xReader.Name <> "sessionmetadata"
+        Do While xReader.Name <> "sessionmetadata" AndAlso Not xReader.EOF
             If xReader.NodeType = XmlNodeType.Element Then
                 xReader.ReadOuterXml()
             Else
@@ -817,6 +819,7 @@ Partial Public Class TTSessionMetaData
             End If
 
         Loop
+        If xReader.EOF Then Return False
         Load(xReader)
         Return True
     End Function
