@@ -322,7 +322,10 @@ Public Class TTVersion
                     ' A malformed GUID string makes the Guid constructor throw a FormatException.
                     oQuestion = _Session.FindQuestionByID(New Guid(sQuestionID))
 
-                    If oQuestion Is Nothing Then Stop 'debug locator
+                    If oQuestion Is Nothing Then
+                        oVersionedMCQuestion = Nothing
+                        Exit Select
+                    End If
 
                     oVersionedQuestion = AddQuestion(oQuestion)
                     oVersionedMCQuestion = Nothing
@@ -331,6 +334,10 @@ Public Class TTVersion
                     If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then oVersionedMCQuestion = oVersionedQuestion
 
                 Case "answermap"
+                    If oQuestion Is Nothing Then
+                        XMLMethods.DestroyUnknownNode(srData)
+                        Exit Select
+                    End If
                     ' Ten slots, positions 0 to 9, start as the identity order. Each <answer>
                     ' overwrites the next slot with the original index of the answer whose ID
                     ' matches. Slots not listed keep their default. For example, a map listing
