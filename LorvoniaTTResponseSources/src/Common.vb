@@ -150,7 +150,7 @@ Public Sub BuildCharacterMappings()
         caNXTRussianMap(iCnt) = " "
     Next iCnt
     'Now the RF mapping
-    caXRMap(125) = "e"      'testing
+    caXRMap(125) = "}"
     caXRMap(126) = "√"
     caXRMap(127) = "á"
     caXRMap(128) = "é"
