@@ -39,7 +39,12 @@ Friend Class HIDDevices
     ''' serial.
     ''' </summary>
     Friend Sub Remove(ByVal oReceiver As HIDReceiver)
-        oReceivers.Remove(oReceiver)
+        oLock.WaitOne()
+        Try
+            oReceivers.Remove(oReceiver)
+        Finally
+            oLock.Release()
+        End Try
     End Sub
 
     Public ReadOnly Property ReceiverCount() As Integer
@@ -130,6 +135,7 @@ Friend Class HIDDevices
                 End If
             Next
         Catch ex As Exception
+            Return False
         Finally
             oLock.Release()
         End Try
@@ -195,7 +201,11 @@ Friend Class HIDDevices
         Try
             oLock.WaitOne()
             For Each oReceiver As HIDReceiver In oReceivers
-                oReceiver.StartPolling()
+                Try
+                    oReceiver.StartPolling()
+                Catch ex As Exception
+
+                End Try
             Next
         Catch ex As Exception
         Finally
@@ -219,7 +229,11 @@ Friend Class HIDDevices
         Try
             oLock.WaitOne()
             For Each oReceiver As HIDReceiver In oReceivers
-                oReceiver.EndPolling()
+                Try
+                    oReceiver.EndPolling()
+                Catch ex As Exception
+
+                End Try
             Next
         Catch ex As Exception
         Finally
