@@ -309,7 +309,9 @@ Namespace Global.Lorvonia.TTResponseSources
             End If
 
             If m_oiPadData IsNot Nothing Then
-                m_oiPadData.Clear()
+                SyncLock m_oiPadData
+                    m_oiPadData.Clear()
+                End SyncLock
             End If
 
             If tcpClient IsNot Nothing Then
@@ -358,6 +360,11 @@ Namespace Global.Lorvonia.TTResponseSources
 
                 If tcpListener IsNot Nothing Then
                     tcpListener.Stop()
+                End If
+
+                If tmrProcessiPadData IsNot Nothing Then
+                    tmrProcessiPadData.Stop()
+                    tmrProcessiPadData.Dispose()
                 End If
 
                 tmrProcessiPadData = New System.Timers.Timer
@@ -447,6 +454,7 @@ Namespace Global.Lorvonia.TTResponseSources
                 Try
                     Dim iBytesRead As Integer
                     Dim bytesNetwork As Byte()
+                    Dim sPending As String = ""
 
                     bActive = True
                     tcpListener = New System.Net.Sockets.TcpListener(System.Net.IPAddress.Any, iLocalPort)
@@ -497,7 +505,15 @@ Namespace Global.Lorvonia.TTResponseSources
                                         Exit While
                                     End If
 
-                                    m_oiPadData.Add(New iPhoneData(System.Text.Encoding.ASCII.GetString(bytesNetwork, 0, iBytesRead)))
+                                    sPending &= System.Text.Encoding.ASCII.GetString(bytesNetwork, 0, iBytesRead)
+                                    Dim iLength As Integer = NextMessageLength(sPending)
+                                    While iLength > 0
+                                        SyncLock m_oiPadData
+                                            m_oiPadData.Add(New iPhoneData(sPending.Substring(0, iLength)))
+                                        End SyncLock
+                                        sPending = sPending.Substring(iLength)
+                                        iLength = NextMessageLength(sPending)
+                                    End While
 
                                 End If
 
@@ -540,6 +556,39 @@ Namespace Global.Lorvonia.TTResponseSources
 
         End Sub
 
+        Private Function NextMessageLength(ByVal sBuffer As String) As Integer
+
+            'Returns the length of the first complete top-level element in the buffer, or 0 if none is complete yet.
+            Dim iDepth As Integer = 0
+            Dim i As Integer = 0
+            While i < sBuffer.Length
+                If sBuffer.Chars(i) = "<"c Then
+                    Dim j As Integer = i + 1
+                    Dim cQuote As Char = ControlChars.NullChar
+                    While j < sBuffer.Length AndAlso (cQuote <> ControlChars.NullChar OrElse sBuffer.Chars(j) <> ">"c)
+                        If cQuote = ControlChars.NullChar Then
+                            If sBuffer.Chars(j) = """"c OrElse sBuffer.Chars(j) = "'"c Then cQuote = sBuffer.Chars(j)
+                        ElseIf sBuffer.Chars(j) = cQuote Then
+                            cQuote = ControlChars.NullChar
+                        End If
+                        j += 1
+                    End While
+                    If j >= sBuffer.Length Then Return 0
+                    Dim bDeclaration As Boolean = (sBuffer.Chars(i + 1) = "?"c OrElse sBuffer.Chars(i + 1) = "!"c)
+                    If sBuffer.Chars(i + 1) = "/"c Then
+                        iDepth -= 1
+                    ElseIf Not bDeclaration AndAlso sBuffer.Chars(j - 1) <> "/"c Then
+                        iDepth += 1
+                    End If
+                    If iDepth <= 0 AndAlso Not bDeclaration Then Return j + 1
+                    i = j
+                End If
+                i += 1
+            End While
+            Return 0
+
+        End Function
+
         Private Sub tmrProcessiPadData_Tick( _
              ByVal sender As System.Object, _
              ByVal e As EventArgs _
@@ -557,9 +606,11 @@ Namespace Global.Lorvonia.TTResponseSources
 
                 While m_oiPadData.Count > 0
 
-                    oTempData = m_oiPadData.Item(0)
+                    SyncLock m_oiPadData
+                        oTempData = m_oiPadData.Item(0)
+                        m_oiPadData.RemoveAt(0)
+                    End SyncLock
                     Dim sReceivedID As String = oTempData.Data
-                    m_oiPadData.RemoveAt(0)
 
                     Try
                         oXMLDoc = New System.Xml.XmlDocument
