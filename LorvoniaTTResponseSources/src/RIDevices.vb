@@ -147,7 +147,7 @@ Friend Class RIDevices
 	End Function
 	''' <summary>
 	''' Rebuilds the receiver list from scratch. Returns False as soon as a built receiver reports
-	''' Disabled; receivers after it are not built and _Initialized keeps its old value. Otherwise
+	''' Disabled or building one throws; receivers after it are not built and _Initialized keeps its old value. Otherwise
 	''' returns True, even when no device was found.
 	''' </summary>
 	Private Function Initialize() As Boolean
@@ -189,7 +189,7 @@ Friend Class RIDevices
                     End If
                 Next
             Catch
-
+                Return False
             Finally
                 oLock.Release()
             End Try
@@ -271,7 +271,11 @@ Friend Class RIDevices
             Try
                 oLock.WaitOne()
                 For Each oReciever As iReceiver In _Receivers
-                    oReciever.StartUserDataPolling()
+                    Try
+                        oReciever.StartUserDataPolling()
+                    Catch ex As Exception
+
+                    End Try
                 Next
             Catch e As Exception
 
@@ -279,7 +283,7 @@ Friend Class RIDevices
                 oLock.Release()
             End Try
             ' Also reached when a receiver threw inside the loop. In that case the receivers after
-            ' it were not started.
+            ' it are still started.
             _PollOpen = True
         End If
     End Sub
@@ -288,7 +292,11 @@ Friend Class RIDevices
             Try
                 oLock.WaitOne()
                 For Each oReciever As iReceiver In _Receivers
-                    oReciever.StartCorrectPolling(sAnswers)
+                    Try
+                        oReciever.StartCorrectPolling(sAnswers)
+                    Catch ex As Exception
+
+                    End Try
                 Next
             Catch e As Exception
 
@@ -405,13 +413,13 @@ Friend Class RIDevices
 			bMsg(11 + iPtr) = (DeviceIndex Mod 10 + &H30S)
 			DeviceIndex = Math.Floor(DeviceIndex / 10)
 		Next
-		' Time fields are characters offset from '0'. Here "/" is floating division, and the
-		' result is rounded when it is converted to Byte.
-		bMsg(17) = (iTotalSeconds / 36000 + &H30S)
-		bMsg(18) = (iTotalSeconds / 3600 Mod 10 + &H30S)
-		bMsg(19) = (iTotalSeconds / 60 Mod 6 + &H30S)
-		bMsg(20) = (iTotalSeconds / 60 Mod 10 + &H30S)
-		bMsg(21) = (iTotalSeconds Mod 6 + &H30S)
+		' Time fields are characters offset from '0'. Here "\" is integer division, so each
+		' digit is truncated rather than rounded.
+		bMsg(17) = (iTotalSeconds \ 36000 + &H30S)
+		bMsg(18) = (iTotalSeconds \ 3600 Mod 10 + &H30S)
+		bMsg(19) = (iTotalSeconds \ 600 Mod 6 + &H30S)
+		bMsg(20) = (iTotalSeconds \ 60 Mod 10 + &H30S)
+		bMsg(21) = (iTotalSeconds \ 10 Mod 6 + &H30S)
 		bMsg(22) = (iTotalSeconds Mod 10 + &H30S)
 		For iPtr = 0 To 12
 			bMsg(23 + iPtr) = &H20S
@@ -438,14 +446,14 @@ Friend Class RIDevices
 		bMsg(10) += 16
 		If bNameVerify Then bMsg(10) += 2
 		If bTimed Then bMsg(10) += 1
-		bMsg(11) = (TotalQuestions / 100 + &H30S)
-		bMsg(12) = (TotalQuestions / 10 Mod 10 + &H30S)
+		bMsg(11) = (TotalQuestions \ 100 + &H30S)
+		bMsg(12) = (TotalQuestions \ 10 Mod 10 + &H30S)
 		bMsg(13) = (TotalQuestions Mod 10 + &H30S)
-		bMsg(14) = (iTotalSeconds / 36000 + &H30S)
-		bMsg(15) = (iTotalSeconds / 3600 Mod 10 + &H30S)
-		bMsg(16) = (iTotalSeconds / 60 Mod 6 + &H30S)
-		bMsg(17) = (iTotalSeconds / 60 Mod 10 + &H30S)
-		bMsg(18) = (iTotalSeconds Mod 6 + &H30S)
+		bMsg(14) = (iTotalSeconds \ 36000 + &H30S)
+		bMsg(15) = (iTotalSeconds \ 3600 Mod 10 + &H30S)
+		bMsg(16) = (iTotalSeconds \ 600 Mod 6 + &H30S)
+		bMsg(17) = (iTotalSeconds \ 60 Mod 10 + &H30S)
+		bMsg(18) = (iTotalSeconds \ 10 Mod 6 + &H30S)
 		bMsg(19) = (iTotalSeconds Mod 10 + &H30S)
 		For iPtr = 0 To 15
 			bMsg(20 + iPtr) = &H20S
@@ -471,14 +479,14 @@ Friend Class RIDevices
 		bMsg(10) += 16
 		If bNameVerify Then bMsg(10) += 2
 		If bTimed Then bMsg(10) += 1
-		bMsg(11) = (TotalQuestions / 100 + &H30S)
-		bMsg(12) = (TotalQuestions / 10 Mod 10 + &H30S)
+		bMsg(11) = (TotalQuestions \ 100 + &H30S)
+		bMsg(12) = (TotalQuestions \ 10 Mod 10 + &H30S)
 		bMsg(13) = (TotalQuestions Mod 10 + &H30S)
-		bMsg(14) = (iTotalSeconds / 36000 + &H30S)
-		bMsg(15) = (iTotalSeconds / 3600 Mod 10 + &H30S)
-		bMsg(16) = (iTotalSeconds / 60 Mod 6 + &H30S)
-		bMsg(17) = (iTotalSeconds / 60 Mod 10 + &H30S)
-		bMsg(18) = (iTotalSeconds Mod 6 + &H30S)
+		bMsg(14) = (iTotalSeconds \ 36000 + &H30S)
+		bMsg(15) = (iTotalSeconds \ 3600 Mod 10 + &H30S)
+		bMsg(16) = (iTotalSeconds \ 600 Mod 6 + &H30S)
+		bMsg(17) = (iTotalSeconds \ 60 Mod 10 + &H30S)
+		bMsg(18) = (iTotalSeconds \ 10 Mod 6 + &H30S)
 		bMsg(19) = (iTotalSeconds Mod 10 + &H30S)
 		For iPtr = 0 To 15
 			bMsg(20 + iPtr) = &H20S
@@ -536,11 +544,11 @@ Friend Class RIDevices
 		bMsg(11) = (Math.Floor(TotalQuestions / 100) + &H30S)
 		bMsg(12) = (Math.Floor(TotalQuestions / 10) Mod 10 + &H30S)
 		bMsg(13) = (TotalQuestions Mod 10 + &H30S)
-		bMsg(14) = (iTotalSeconds / 36000 + &H30S)
-		bMsg(15) = (iTotalSeconds / 3600 Mod 10 + &H30S)
-		bMsg(16) = (iTotalSeconds / 60 Mod 6 + &H30S)
-		bMsg(17) = (iTotalSeconds / 60 Mod 10 + &H30S)
-		bMsg(18) = (iTotalSeconds Mod 6 + &H30S)
+		bMsg(14) = (iTotalSeconds \ 36000 + &H30S)
+		bMsg(15) = (iTotalSeconds \ 3600 Mod 10 + &H30S)
+		bMsg(16) = (iTotalSeconds \ 600 Mod 6 + &H30S)
+		bMsg(17) = (iTotalSeconds \ 60 Mod 10 + &H30S)
+		bMsg(18) = (iTotalSeconds \ 10 Mod 6 + &H30S)
 		bMsg(19) = (iTotalSeconds Mod 10 + &H30S)
 		For iPtr = 0 To 15
 			bMsg(20 + iPtr) = &H20S
