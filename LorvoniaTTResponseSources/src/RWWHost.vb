@@ -114,8 +114,17 @@ Friend Class RWWHost
             Return Me.sServerURL
         End Get
         Set(ByVal Value As String)
+            Value = LCase(Value)
+            If Not Value.StartsWith("http://") Then
+                If Not Value.StartsWith("https://") Then
+                    Value = "http://" + Value
+                End If
+            End If
+            If Not Value.EndsWith("/") Then
+                Value &= "/"
+            End If
             Me.sServerURL = Value
-            Me.oMasterHost.Url = Me.sServerURL
+            Me.oMasterHost.Url = Me.sServerURL & kService
         End Set
     End Property
     Public Sub ChangeSessionFlags()
@@ -364,7 +373,9 @@ Friend Class RWWHost
                 Dim oResp As ResponseStruct
                 Dim p() As String
                 Dim u As String
-                oDataGram = Data.Dequeue
+                SyncLock Data
+                    oDataGram = Data.Dequeue
+                End SyncLock
 
                 'Process only what we need to.
 
@@ -453,13 +464,13 @@ Friend Class RWWHost
     Public Sub AcceptDevice(ByVal DeviceID As String)
         'Accepts the device ID implicitly with the web host
         Try
+            Me.oSessionHost.AcceptDevice(sSessionID, sTicket, DeviceID)
             If Not Me.oCurrentDevices.Contains(DeviceID) Then
                 Me.oCurrentDevices.Add(DeviceID, DeviceID)
             End If
             If Not Me.oAllDevices.Contains(DeviceID) Then
                 Me.oAllDevices.Add(DeviceID, DeviceID)
             End If
-            Me.oSessionHost.AcceptDevice(sSessionID, sTicket, DeviceID)
         Catch
         End Try
     End Sub
@@ -745,7 +756,9 @@ Friend Class RWWHost
             Dim oData As WebPadData
             oData = Me.oSessionHost.EndPolling(Me.sSessionID, Me.sTicket)
             If oData.Result = "" Then
-                Data.Enqueue(oData)
+                SyncLock Data
+                    Data.Enqueue(oData)
+                End SyncLock
             End If
             Update()
             Me.iPollingMode = RWWHostService.PollingMode.Closed
@@ -958,7 +971,9 @@ Friend Class RWWHost
 #Region "Returned Data type Validation"
         If oData.Result = "" Then
             'no error
-            Data.Enqueue(oData)
+            SyncLock Data
+                Data.Enqueue(oData)
+            End SyncLock
         Else
             Select Case oData.Result
                 Case B_MSG_NO_SESSION
