@@ -54,9 +54,9 @@ Public Class RemotePollMonitor
            bEnabled = True
 		' Holds connection ids released by dropped clients; acceptCallback reuses these before
 		' issuing new ones.
-		oFreedConnIds = New Collections.ArrayList     ' Initialises the collection
+		oFreedConnIds = Collections.ArrayList.Synchronized(New Collections.ArrayList)     ' Initialises the collection
 
-		ClientSockets = New Collections.ArrayList
+		ClientSockets = Collections.ArrayList.Synchronized(New Collections.ArrayList)
 		m_iBackL = 5
 		
 		' The next new connection id; ids start at 1.
@@ -316,7 +316,7 @@ Public Class RemotePollMonitor
 		If AllConnections Then
 			' Replacing the list drops the ids queued in the loop above, so numbering restarts
 			' at 1 after a full shutdown.
-			oFreedConnIds = New Collections.ArrayList     ' Reinitialise the collection
+			oFreedConnIds = Collections.ArrayList.Synchronized(New Collections.ArrayList)     ' Reinitialise the collection
 			iCounter = 1
 			Try
 				m_sHost.Shutdown(SocketShutdown.Both)
@@ -401,9 +401,12 @@ Public Class RemotePollMonitor
                        ' source, with the port number as text.
                        Common.m_oResponseSource.RaiseErrorMessage(TTResponseSourceCodes.RemotePollPortInUse, CStr(m_iPort))
                End Select
-               Return True
+               Return False
            Catch ex As Exception
-               Return True
+               Dim ea As ErrorEventArgs = New ErrorEventArgs
+               ea.description = ex.Message
+               RaiseEvent OnError(ea)
+               Return False
            End Try
 
            Return bReturn
@@ -457,6 +460,7 @@ Public Class RemotePollMonitor
                    ' id is issued. For example, with ids 1, 2 and 3 live and iCounter at 4, id 2
                    ' drops and is queued. The next client gets 2 and iCounter stays 4; the one
                    ' after gets 4 and iCounter becomes 5.
+                   SyncLock oFreedConnIds.SyncRoot
                    If (oFreedConnIds.Count > 0) Then
                        sOld = False
                        iConnId = Cint(oFreedConnIds(0))
@@ -464,11 +468,13 @@ Public Class RemotePollMonitor
                    Else
                        sOld = True
                    End If
+                   End SyncLock
 
-                   ' Add the handler to the client handling collection
+                   ' Start the handler, then add it to the client handling collection, so
+                   ' Reclaim never sees a handler without its thread
                    Dim ch As ClientHandler = New ClientHandler(handler, Me, iConnId)
-                   ClientSockets.Add(ch)
                    ch.Start()
+                   ClientSockets.Add(ch)
 
                    ' Fire the event
                    Dim cea As New ConnectedEventArgs
@@ -574,9 +580,15 @@ Public Class RemotePollMonitor
            For i = 0 To ClientSockets.Count - 1
                Dim ch As ClientHandler = CType(ClientSockets(i), ClientHandler)
                If (ch.iConnID = ConnectionId) Then
+                   ch.disCon = True
                    Send(ch.ClientSocket, "<disconnect />")
                    ch.ClientSocket.Disconnect(False)
                    ch.clientSocket.Close()
+                   Dim dea As New DisconnectedEventArgs
+                   dea.connectionId = ConnectionId
+                   dea.description = "OK"
+                   dea.statusCode = 0
+                   RaiseEvent OnDisconnected(dea)
                    oFreedConnIds.Add(ConnectionId)
                    Exit Sub
                End If
@@ -802,7 +814,7 @@ Public Class RemotePollMonitor
 			ContinueProcess = False
 			' Disconnect the client. We wont worry if this fails
 			Send(Me.ClientSocket, "<disconnect />")
-			If Not ClientThread Is Nothing And ClientThread.IsAlive Then ClientThread.Join()
+			If Not ClientThread Is Nothing AndAlso ClientThread.IsAlive Then ClientThread.Join()
 		End Sub
 		
 		' ============================
@@ -816,7 +828,7 @@ Public Class RemotePollMonitor
 			Get
 				' True while the Process thread runs; Reclaim removes the handler once this
 				' turns False.
-				If Not ClientThread Is Nothing And ClientThread.IsAlive Then
+				If Not ClientThread Is Nothing AndAlso ClientThread.IsAlive Then
 					Return True
 				Else
 					Return False
