@@ -1,7 +1,7 @@
 Imports Lorvonia.TTSessionLibrary
 
 ''' <summary>
-''' Codes are grouped by range: 0 to 3 general, 1001 to 1006 generic and validation, the 1100s
+''' Codes are grouped by range: 0 to 3 general, 1000 to 1006 generic and validation, the 1100s
 ''' login, the 1200s account, the 2000s receiver, the 3000s remote poll. New codes belong in their
 ''' block.
 ''' </summary>
@@ -12,7 +12,7 @@ Public Enum TTResponseSourceCodes
     MultipleIRDevicesDetected = 3
 
     'Generic
-    CommunicationFailure = 2     'This is unable to talk to an IR dongle or RP
+    CommunicationFailure = 1000     'This is unable to talk to an IR dongle or RP
     BadURL = 1001
 
     'Validation
