@@ -137,6 +137,7 @@ Public Class TTChannelManager
         For i As Integer = oInfo.iSlot + 1 To 9
             If oInfo.Channel = iaPreferredChannels(i) Then
                 iaPreferredChannels(i) = iaPreferredChannels(oInfo.iSlot)
+                Common.m_oSettings(i) = iaPreferredChannels(oInfo.iSlot)
                 Exit For
             End If
         Next
@@ -163,51 +164,54 @@ Public Class TTChannelManager
         Next
 
         Searcher.Query = New WqlObjectQuery("Select * FROM Win32_PnPEntity")
-        Searcher.[Get]()
+        Searcher.[Get]().Dispose()
 
-        For Each MO As ManagementObject In Searcher.Get()
-            Dim DeviceID As String
+        Using oResults As ManagementObjectCollection = Searcher.Get()
+            For Each MO As ManagementObject In oResults
+                Dim DeviceID As String
 
-            If CStr(MO.Properties("DeviceID").Value).StartsWith("USB\VID_0403&PID_DB12") Then
-                DeviceID = MO.Properties("DeviceID").Value.ToString
-            ElseIf CStr(MO.Properties("DeviceID").Value).StartsWith("HID\VID_0403&PID_DB10") Then
-                DeviceID = MO.Properties("DeviceID").Value.ToString
-            ElseIf CStr(MO.Properties("DeviceID").Value).StartsWith("HID\VID_0403&PID_DB13") Then
-                DeviceID = MO.Properties("DeviceID").Value.ToString
-            ElseIf CStr(MO.Properties("DeviceID").Value).StartsWith("HID\VID_04D8&PID_FEAF") Then
-                DeviceID = MO.Properties("DeviceID").Value.ToString
-            ElseIf CStr(MO.Properties("DeviceID").Value).StartsWith("HID\VID_2047&PID_FFBF") Then
-                DeviceID = MO.Properties("DeviceID").Value.ToString
-            ElseIf CStr(MO.Properties("DeviceID").Value).StartsWith("HID\VID_2047&PID_FFBE") Then
-                DeviceID = MO.Properties("DeviceID").Value.ToString
-            ElseIf CStr(MO.Properties("DeviceID").Value).StartsWith("HID\VID_04D8&PID_FF2A") Then
-                DeviceID = MO.Properties("DeviceID").Value.ToString
-            ElseIf CStr(MO.Properties("DeviceID").Value).StartsWith("HID\VID_2798&PID_0002") Then
-                DeviceID = MO.Properties("DeviceID").Value.ToString
-            ElseIf CStr(MO.Properties("DeviceID").Value).StartsWith("HID\VID_2798&PID_0001") Then
-                DeviceID = MO.Properties("DeviceID").Value.ToString
-            Else
-                Try
-                    If CStr(MO.Properties("Caption").Value).StartsWith("Responsive Innovations") Then
-                        DeviceID = MO.Properties("DeviceID").Value.ToString
-                    Else
-                        DeviceID = ""
-                    End If
-                Catch
-                    DeviceID = ""
-                End Try
-
-            End If
-
-            If DeviceID <> "" Then
-                If oDevices.ContainsKey(DeviceID) Then
-                    oDevices(DeviceID) = True
+                If CStr(MO.Properties("DeviceID").Value).StartsWith("USB\VID_0403&PID_DB12") Then
+                    DeviceID = MO.Properties("DeviceID").Value.ToString
+                ElseIf CStr(MO.Properties("DeviceID").Value).StartsWith("HID\VID_0403&PID_DB10") Then
+                    DeviceID = MO.Properties("DeviceID").Value.ToString
+                ElseIf CStr(MO.Properties("DeviceID").Value).StartsWith("HID\VID_0403&PID_DB13") Then
+                    DeviceID = MO.Properties("DeviceID").Value.ToString
+                ElseIf CStr(MO.Properties("DeviceID").Value).StartsWith("HID\VID_04D8&PID_FEAF") Then
+                    DeviceID = MO.Properties("DeviceID").Value.ToString
+                ElseIf CStr(MO.Properties("DeviceID").Value).StartsWith("HID\VID_2047&PID_FFBF") Then
+                    DeviceID = MO.Properties("DeviceID").Value.ToString
+                ElseIf CStr(MO.Properties("DeviceID").Value).StartsWith("HID\VID_2047&PID_FFBE") Then
+                    DeviceID = MO.Properties("DeviceID").Value.ToString
+                ElseIf CStr(MO.Properties("DeviceID").Value).StartsWith("HID\VID_04D8&PID_FF2A") Then
+                    DeviceID = MO.Properties("DeviceID").Value.ToString
+                ElseIf CStr(MO.Properties("DeviceID").Value).StartsWith("HID\VID_2798&PID_0002") Then
+                    DeviceID = MO.Properties("DeviceID").Value.ToString
+                ElseIf CStr(MO.Properties("DeviceID").Value).StartsWith("HID\VID_2798&PID_0001") Then
+                    DeviceID = MO.Properties("DeviceID").Value.ToString
                 Else
-                    oDevices.Add(DeviceID, True)
-                    rv = True
+                    Try
+                        If CStr(MO.Properties("Caption").Value).StartsWith("Responsive Innovations") Then
+                            DeviceID = MO.Properties("DeviceID").Value.ToString
+                        Else
+                            DeviceID = ""
+                        End If
+                    Catch
+                        DeviceID = ""
+                    End Try
+
                 End If
-            End If
-        Next
+
+                If DeviceID <> "" Then
+                    If oDevices.ContainsKey(DeviceID) Then
+                        oDevices(DeviceID) = True
+                    Else
+                        oDevices.Add(DeviceID, True)
+                        rv = True
+                    End If
+                End If
+            Next
+        End Using
+        Searcher.Dispose()
 
         Dim i As Integer = 0
         While i < oDevices.Count
@@ -479,7 +483,7 @@ Public Class TTChannelManager
             oRS.iCapacity = 5
         End If
 
-        Return True
+        Return rv
     End Function
 
     Friend Sub SwapPreferredChannel(ByVal iSlot As Integer, ByVal Channel As Integer)
