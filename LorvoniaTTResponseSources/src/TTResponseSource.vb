@@ -29,7 +29,7 @@ Public Class TTResponseSource
     Public Shared ReadOnly Property ObtainKey() As String
         Get
             If sKey Is Nothing Then
-                Dim oGuid As New Guid
+                Dim oGuid As Guid = Guid.NewGuid
                 sKey = oGuid.ToString.Replace("-", "")
             End If
 
@@ -1018,7 +1018,7 @@ Public Class TTResponseSource
         ' is no enforced list.
         If bEnforceList AndAlso oPList IsNot Nothing Then
             iCount = 0
-            ReDim PartList(oPList.Count)
+            ReDim PartList(oPList.Count - 1)
 
             For Each oPart In oPList.Participants
                 PartList(iCount) = New RWWHostService.PartStruc
@@ -1093,11 +1093,11 @@ Public Class TTResponseSource
         ' logs in again only if IsLoggedIn is False.
         If oRWHost Is Nothing Then
 
-            oRWHost = New RWWHost(URL, "", iSessionFlags)
-
             If RWWHost.IsValidURL(URL) = False Then
                 Return TTResponseSourceCodes.BadURL
             End If
+
+            oRWHost = New RWWHost(URL, "", iSessionFlags)
 
             sResponse = oRWHost.Login(User, Password, EventCode)
 
