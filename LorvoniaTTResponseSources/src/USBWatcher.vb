@@ -80,8 +80,8 @@ Friend Class USBWatcher
             'WMI, dammit!!!!!!  Please remember:  Caption in the WMI is "Description" in Device Manager!
             HIDQuery = New WqlEventQuery("__InstanceDeletionEvent", New TimeSpan(0, 0, RENEWTIME), _
                 "TargetInstance isa ""Win32_PnPEntity""")
-            ' Deletions go to the same handler as arrivals, and that handler does not tell the
-            ' two apart.
+            ' Deletions go to the same handler as arrivals, and that handler tells the two apart
+            ' by the sending watcher.
             WatchHIDDisp.Query = HIDQuery
             WatchHIDDisp.Scope = Watcher.Scope
             lease = CType(WatchHIDDisp.InitializeLifetimeService(), System.Runtime.Remoting.Lifetime.ILease)
@@ -199,7 +199,11 @@ Friend Class USBWatcher
         ' handler is swallowed.
         Try
             _NeedsUpdate = True
-            RaiseEvent DeviceInserted(sName, sData)
+            If sender Is WatchHIDDisp Then
+                RaiseEvent DeviceRemoved(sName, sData)
+            Else
+                RaiseEvent DeviceInserted(sName, sData)
+            End If
         Catch ex As Exception
 
         End Try
