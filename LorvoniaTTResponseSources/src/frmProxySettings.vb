@@ -48,6 +48,7 @@ Public Class frmProxySettings
             oWebRequest.Proxy = oProxy
             oWebResponse = oWebRequest.GetResponse
             If oWebResponse.GetResponseStream IsNot Nothing Then
+                oWebResponse.Close()
                 oWebResponse = Nothing
                 GC.Collect()
                 Return True
