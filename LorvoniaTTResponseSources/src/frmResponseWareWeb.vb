@@ -414,5 +414,6 @@ Friend Class frmResponseWareWeb
     Private Sub btnProxy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnProxy.Click
         Dim ofrmProxySettings As New frmProxySettings
         ofrmProxySettings.ShowDialog()
+        ofrmProxySettings.Dispose()
     End Sub
 End Class
