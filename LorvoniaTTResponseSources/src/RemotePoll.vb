@@ -50,8 +50,8 @@ Public Class RemotePoll
 
     Public Sub New()
         bEnabled = True
-        oFreedConnIds = New System.Collections.ArrayList
-        ClientSockets = New System.Collections.ArrayList
+        oFreedConnIds = System.Collections.ArrayList.Synchronized(New System.Collections.ArrayList)
+        ClientSockets = System.Collections.ArrayList.Synchronized(New System.Collections.ArrayList)
 
         m_iBackL = 5
         iCounter = 1
@@ -330,7 +330,7 @@ Public Class RemotePoll
 
         If AllConnections Then
 
-            oFreedConnIds = New System.Collections.ArrayList
+            oFreedConnIds = System.Collections.ArrayList.Synchronized(New System.Collections.ArrayList)
             iCounter = 1
             Try
                 m_sHost.Shutdown(SocketShutdown.Both)
@@ -453,6 +453,7 @@ Public Class RemotePoll
 
                 ' bManaged records whether the id came from iCounter, so that the counter is only
                 ' advanced for fresh ids.
+                SyncLock oFreedConnIds.SyncRoot
                 If oFreedConnIds.Count > 0 Then
                     bManaged = False
                     connectionId = oFreedConnIds.Item(0)
@@ -460,6 +461,7 @@ Public Class RemotePoll
                 Else
                     bManaged = True
                 End If
+                End SyncLock
 
                 '/// Create new client handler
                 Dim objClientHandler As New ClientHandler(sockClient, Me, connectionId)
