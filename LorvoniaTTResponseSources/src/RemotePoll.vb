@@ -598,7 +598,8 @@ Public Class RemotePoll
 
     ''' <summary>
     ''' Sends "&lt;disconnect /&gt;" before closing so the client can tell a deliberate close from a
-    ''' drop. The id is put on the freed list here. The handler entry itself is left for Reclaim.
+    ''' drop. OnDisconnected is raised and the id put on the freed list here, and disCon keeps Reclaim
+    ''' from doing either again. The handler entry itself is left for Reclaim.
     ''' </summary>
     Public Sub Disconnect(ByVal ConnectionId As Integer)
 
@@ -607,9 +608,15 @@ Public Class RemotePoll
             Dim oHandler As ClientHandler
             oHandler = ClientSockets(I)
             If oHandler.iConnID = ConnectionId Then
+                oHandler.disCon = True
                 Send(oHandler.ClientSocket, "<disconnect />")
                 oHandler.ClientSocket.Disconnect(False)
                 oHandler.ClientSocket.Close()
+                Dim oDiscEventArgs As New DisconnectedEventArgs
+                oDiscEventArgs.connectionId = ConnectionId
+                oDiscEventArgs.description = "OK"
+                oDiscEventArgs.statusCode = 0
+                RaiseEvent OnDisconnected(oDiscEventArgs)
                 oFreedConnIds.Add(ConnectionId)
                 Exit For
             End If
