@@ -465,10 +465,10 @@ Public Class RemotePoll
 
                 '/// Create new client handler
                 Dim objClientHandler As New ClientHandler(sockClient, Me, connectionId)
-                ClientSockets.Add(objClientHandler)
 
-                '/// Start processing client on new thread
+                '/// Start processing client on new thread, before Reclaim can see the handler
                 objClientHandler.Start()
+                ClientSockets.Add(objClientHandler)
 
                 '/// Fire OnConnect Event
                 Dim objHandler As ConnectedEventArgs = New ConnectedEventArgs
@@ -822,7 +822,7 @@ Public Class RemotePoll
             Send(ClientSocket, "vp2KILL_]")
             Send(ClientSocket, "<disconnect />")
 
-            If ClientThread Is Nothing = False And ClientThread.IsAlive Then
+            If ClientThread Is Nothing = False AndAlso ClientThread.IsAlive Then
                 ClientThread.Join()
 
             End If
@@ -836,7 +836,7 @@ Public Class RemotePoll
         Public ReadOnly Property Alive As Boolean
 
             Get
-                If ClientThread Is Nothing = False And ClientThread.IsAlive Then
+                If ClientThread Is Nothing = False AndAlso ClientThread.IsAlive Then
                     Return True
                 Else
                     Return False
