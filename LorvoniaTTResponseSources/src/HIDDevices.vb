@@ -189,7 +189,11 @@ Friend Class HIDDevices
         Try
             oLock.WaitOne()
             For Each oReceiver As HIDReceiver In oReceivers
-                oReceiver.StartCorrectPolling(sValid)
+                Try
+                    oReceiver.StartCorrectPolling(sValid)
+                Catch ex As Exception
+
+                End Try
             Next
         Catch ex As Exception
         Finally
