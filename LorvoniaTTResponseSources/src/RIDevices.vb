@@ -311,7 +311,11 @@ Friend Class RIDevices
             Try
                 oLock.WaitOne()
                 For Each oReciever As iReceiver In _Receivers
-                    oReciever.EndPolling()
+                    Try
+                        oReciever.EndPolling()
+                    Catch ex As Exception
+
+                    End Try
                 Next
             Catch e As Exception
 
