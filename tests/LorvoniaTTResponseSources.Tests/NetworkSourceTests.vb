@@ -149,6 +149,16 @@ Public Class ResponseWareTests
     End Sub
 
     <Fact>
+    Public Sub AMistypedAddressDoesNotStickToTheNextStart()
+        Try
+            Assert.Equal(TTResponseSourceCodes.BadURL, oRS.RWWStart("bad host", "demo", "demo123"))
+            Assert.Equal(TTResponseSourceCodes.Success, oRS.RWWStart(F.Settings.RWWURL, "demo", "demo123"))
+        Finally
+            oRS.RWWStop()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LoginFailuresGiveTheServersReason()
         Assert.Equal(TTResponseSourceCodes.LoginInvalid, oRS.RWWLogin(F.Settings.RWWURL, "demo", "wrong"))
         Assert.Equal(TTResponseSourceCodes.AccountNotLicensed, oRS.RWWLogin(F.Settings.RWWURL, "expired", "expired123"))
@@ -216,6 +226,33 @@ Public Class RemoteConnectionTests
                                                       End Function, 5000))
             oClient.GetStream().Write(Encoding.ASCII.GetBytes("<connect name=""iPad"" />"), 0, 23)
             Assert.True(ResponseSourceFixture.WaitFor(Function() sName = "iPad", 5000))
+            oClient.Close()
+        Finally
+            oPresenterWare.AcceptData = False
+            RemoveHandler oPresenterWare.Connect, oHandler
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PresenterWareCarriesOutTwoCommandsThatArriveTogether()
+        Dim oPresenterWare As TTPresenterWare = F.RS.PresenterWare
+        Dim iConnects As Integer = 0
+        Dim oHandler As TTPresenterWare.ConnectEventHandler = Sub(ByRef oNode As XmlNode) Interlocked.Increment(iConnects)
+        AddHandler oPresenterWare.Connect, oHandler
+        oPresenterWare.LocalPort = FreePort()
+        oPresenterWare.AcceptData = True
+        Try
+            Dim oClient As TcpClient = Nothing
+            Assert.True(ResponseSourceFixture.WaitFor(Function()
+                                                          Try
+                                                              oClient = New TcpClient("127.0.0.1", oPresenterWare.LocalPort)
+                                                          Catch ex As SocketException
+                                                          End Try
+                                                          Return oClient IsNot Nothing
+                                                      End Function, 5000))
+            Dim baCommands As Byte() = Encoding.ASCII.GetBytes("<connect name=""iPad"" /><connect name=""iPad"" />")
+            oClient.GetStream().Write(baCommands, 0, baCommands.Length)
+            Assert.True(ResponseSourceFixture.WaitFor(Function() iConnects = 2, 5000))
             oClient.Close()
         Finally
             oPresenterWare.AcceptData = False
