@@ -1068,7 +1068,7 @@ Public MustInherit Class TTQuestion
         Temp.Clear()
         For Each Response As TTResponse In oResponses.Values
             ' This makes the participant of the response one who got the answer correct.
-            If (Not bCorrectOnly) OrElse (Not IsGraded) OrElse (Response.State = eValueType.Correct) Then
+            If Response.Responder IsNot Nothing AndAlso ((Not bCorrectOnly) OrElse (Not IsGraded) OrElse (Response.State = eValueType.Correct)) Then
                 Dim result = New TTResult(Response.Responder.Participant.GrabDisplayString(iParticipantDisplay))
                 result.Count = (Response.Time - StartTime).TotalMilliseconds / 1000
                 Temp.Add(result)
