@@ -527,7 +527,7 @@ Partial Public Class TTSessionMetaData
         Dim iIndex As Integer = 0
         While iIndex < oGradeEntries.Count
             If oGradeEntries.Item(iIndex)._ParticipantID = "" Then
-                If oDeviceLookup.ContainsKey(oGradeEntries(iIndex).AssignedDevice) Then
+                If oDeviceLookup.ContainsKey(oGradeEntries(iIndex).AssignedDevice) AndAlso oDeviceLookup(oGradeEntries(iIndex).AssignedDevice) Is oGradeEntries(iIndex) Then
                     oDeviceLookup.Remove(oGradeEntries(iIndex).AssignedDevice)
                 End If
 
