@@ -779,7 +779,7 @@ Public Class TTParticipant
         Parent.oParticipants.Remove(Me)
         If Not _ID Is Nothing AndAlso _
             Parent.oParticipantIDLookup.ContainsKey _
-            (_ID) Then
+            (_ID) AndAlso Parent.oParticipantIDLookup(_ID) Is Me Then
             Parent.oParticipantIDLookup.Remove(_ID)
         End If
         If Parent.oParticipantDeviceLookup.ContainsKey _
