@@ -276,6 +276,7 @@ Public Class TTParticipantList
         ' ReadOuterXml consumes a whole non-matching element with its children, so a
         ' participantlist nested inside another element is never picked up.
         Do While Not xreader.Name = "participantlist"
+            If xreader.EOF Then Return False
             If xreader.NodeType = Xml.XmlNodeType.Element Then
                 xreader.ReadOuterXml()
             Else

@@ -274,6 +274,7 @@ Public Class TTRankingData
         Dim xReader As Xml.XmlReader = System.Xml.XmlReader.Create(oStream)
 
         Do While (xReader.Name <> "rankingdata")
+            If xReader.EOF Then Return Me
             If (xReader.NodeType = Xml.XmlNodeType.Element) Then
                 xReader.ReadOuterXml()
             Else

@@ -302,6 +302,7 @@ Partial Public Class TTSession
 
         'find the session node'
         Do Until srData.Name = "questionlist"
+            If srData.EOF Then Return False
             ' Elements before questionlist are skipped whole.
             If srData.NodeType = XmlNodeType.Element Then
                 srData.ReadOuterXml()
