@@ -98,6 +98,14 @@ Public Class ParticipantTests
     End Sub
 
     <Fact>
+    Public Sub Leaderboards_OfAnAnonymisedQuestion_ListNoOne()
+        Dim q = ScoredSession().Question(0)
+        q.MakeAnonymous()
+        Assert.Empty(q.GetParticipantLeaderboard(5, eParticipantDisplay.Device).Results)
+        Assert.Empty(q.GetFastestResponders2(5, False, eParticipantDisplay.Device).Results)
+    End Sub
+
+    <Fact>
     Public Sub Demographics_SplitResultsByGroup()
         Dim s = ScoredSession()
         Dim demos = s.BuildDemographics()

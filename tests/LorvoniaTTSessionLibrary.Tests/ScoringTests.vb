@@ -83,6 +83,22 @@ Public Class ScoringTests
     End Sub
 
     <Fact>
+    Public Sub MultiResponse_CountsTheTenthKeyAsTenInTheMean()
+        Dim s As New TTSession(TTSessionType.DraleZa)
+        Dim q As MultiChoiceQuestion = CType(s.AddQuestion(eQuestionType.MultiResponse), MultiChoiceQuestion)
+        For i = 1 To 10
+            q.AddAnswer(CStr(i), eValueType.Incorrect)
+        Next
+        q.ResponseLimit = 2
+        q.AddResponse("1", "0", T0)
+        q.AddResponse("2", "9", T0)
+
+        Dim r = q.GetResults()
+        Assert.Equal(9.5, r.Mean, 6)
+        Assert.Equal(0.25, r.Variance, 6)
+    End Sub
+
+    <Fact>
     Public Sub Version_RoutesResponsesToTheBaseQuestion_AndRemovesThemEverywhere()
         Dim s As New TTSession(TTSessionType.TorleVia)
         Dim q = MakeMC(s, "Color?")

@@ -87,6 +87,37 @@ Public Class SessionXmlTests
     End Sub
 
     <Fact>
+    Public Sub M2MTags_SurviveSaveAndLoad()
+        Dim s As New TTSession(TTSessionType.DraleZa)
+        Dim q As M2MQuestion = CType(s.AddQuestion(eQuestionType.M2M), M2MQuestion)
+        q.PeriodLength = 2000
+        q.AddTag("Intro", 7)
+        Dim ms = s.Save()
+        ms.Position = 0
+        Dim loaded As New TTSession()
+        Assert.True(loaded.Load(ms))
+        Assert.Equal(7, CType(loaded.Question(0), M2MQuestion).FindTag("Intro").Period)
+    End Sub
+
+    <Fact>
+    Public Sub Wager_SavedBeforeScoring_IsAppliedAfterLoad()
+        Dim s As New TTSession(TTSessionType.DraleZa)
+        Dim q1 = ScoringTests.MakeMC(s, "Color?")
+        q1.AddResponse("1", "2", ScoringTests.T0)
+        q1.Score()
+        Dim q2 = ScoringTests.MakeMC(s, "Again?")
+        q2.Wager = New OriginalWager(q2)
+        q2.Wager("1") = 0.5
+        q2.AddResponse("1", "2", ScoringTests.T0)
+        Dim ms = s.Save()
+        ms.Position = 0
+        Dim loaded As New TTSession()
+        Assert.True(loaded.Load(ms))
+        loaded.Question(1).Score()
+        Assert.Equal(150.0, loaded.Question(1).Responses("1").Points)
+    End Sub
+
+    <Fact>
     Public Sub ExtractQuestionList_CopiesQuestionAndAnswerFilesWithoutResponses()
         Dim root = IO.Path.Combine(IO.Path.GetTempPath(), "tt021-" & Guid.NewGuid().ToString("N"))
         Try
