@@ -2500,12 +2500,12 @@ Partial Public Class TTSession
 
     ''used to SWAP Out a Version with a MatchingVersion from MVDataCache!
     Public Function ReplaceVersion(oOldVersion As TTVersion, oNewVersion As TTVersion, sCode As String) As Boolean
-        If _Versions.ContainsKey(sCode) Then
+        If _Versions.ContainsKey(UCase(sCode)) Then
             'BE SURE TO REMOVE THE CODE FROM BOTH VERSIONS'
-            _Versions.Remove(oNewVersion.Code)
+            _Versions.Remove(UCase(oNewVersion.Code))
             _VersionList.Remove(oNewVersion)
             oNewVersion.Code = sCode
-            _Versions(sCode) = oNewVersion
+            _Versions(UCase(sCode)) = oNewVersion
             _VersionList(_VersionList.IndexOf(oOldVersion)) = oNewVersion
             RaiseEvent VersionChanged(oNewVersion)
             Return True
@@ -2516,14 +2516,14 @@ Partial Public Class TTSession
 
     Public Function RenameVersion(oVersion As TTVersion, sCode As String) As Boolean
         'find a match with the version code'
-        If _Versions.ContainsKey(oVersion.Code) AndAlso Not (_Versions.ContainsKey(sCode)) Then
+        If _Versions.ContainsKey(UCase(oVersion.Code)) AndAlso Not (_Versions.ContainsKey(UCase(sCode))) Then
             'NO SWAPS ... RESPONDERS ARE NOT MOVED ON VERSION SWAPS'
             'BE SURE TO REMOVE THE CODE FROM BOTH VERSIONS'
             If oVersion.HasResponses Then Return False
             ' The version object stays in _VersionList; only its lookup key and Code change.
             ' Versions with responses cannot be renamed.
-            _Versions.Remove(oVersion.Code)
-            _Versions.Add(sCode, oVersion)
+            _Versions.Remove(UCase(oVersion.Code))
+            _Versions.Add(UCase(sCode), oVersion)
             oVersion.Code = sCode
             RaiseEvent VersionChanged(oVersion)
             Return True
@@ -2533,10 +2533,10 @@ Partial Public Class TTSession
 
     Public Function RemoveVersion(oVersion As TTVersion, Optional bRemoveUniqueQuestions As Boolean = False) As Boolean
         'find a match with the version code'
-        If _Versions.ContainsKey(oVersion.Code) Then
+        If _Versions.ContainsKey(UCase(oVersion.Code)) Then
             ' A version with responses is never removed.
             If oVersion.HasResponses Then Return False
-            _Versions.Remove(oVersion.Code)
+            _Versions.Remove(UCase(oVersion.Code))
             _VersionList.Remove(oVersion)
 
 
