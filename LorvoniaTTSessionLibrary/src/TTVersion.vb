@@ -63,7 +63,7 @@ Public Class TTVersion
             For Each p As TTParticipant In vecResponders
                 dblScores += p.TotalPoints
             Next p
-            If CalculatedPoints = 0 Or vecResponders.Count = 0 Then Return 0
+            If BaseSession.TotalPoints = 0 Or vecResponders.Count = 0 Then Return 0
             ' This is the mean points per responder as a fraction of the session's total points.
             ' For example, responders with 15 and 5 points against a total of 20 give 20 / 2 / 20
             ' = 0.5.
