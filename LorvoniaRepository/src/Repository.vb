@@ -458,14 +458,14 @@ Public Module Repository
         oIDLookup.Clear()
         ' Everything before the sessionfiles element is skipped. Any element other than
         ' sessionfiles is consumed whole by ReadOuterXml.
-        While Not oReader.Name = "sessionfiles"
+        While Not oReader.Name = "sessionfiles" AndAlso Not oReader.EOF
             If oReader.NodeType = XmlNodeType.Element Then
                 oReader.ReadOuterXml()
             Else
                 oReader.Read()
             End If
         End While
-        If Not oReader.IsEmptyElement Then
+        If Not oReader.EOF AndAlso Not oReader.IsEmptyElement Then
             oReader.Read()
             While oReader.NodeType <> XmlNodeType.EndElement AndAlso oReader.Name <> "sessionfiles"
                 Dim Path As String = ""
@@ -878,7 +878,7 @@ Public Module Repository
             Dim oStream As FileStream = File.OpenRead(m_oRepositoryDataDirectory + "RepositoryList.xml")
             Dim oReader As XmlReader = XmlReader.Create(oStream)
 
-            While Not oReader.Name = "repository"
+            While Not oReader.Name = "repository" AndAlso Not oReader.EOF
                 If oReader.NodeType = XmlNodeType.Element Then
                     oReader.ReadOuterXml()
                 Else
@@ -887,7 +887,7 @@ Public Module Repository
             End While
             oReader.Read()
 
-            While oReader.NodeType <> XmlNodeType.EndElement AndAlso oReader.Name <> "repository"
+            While Not oReader.EOF AndAlso oReader.NodeType <> XmlNodeType.EndElement AndAlso oReader.Name <> "repository"
                 Dim oCourseInfo As TTCourseInfo
                 Select Case oReader.Name
                     Case "courses"
@@ -1356,7 +1356,7 @@ Public Module Repository
         Try
             If File.Exists(QuestionListTemplatesDirectory + "QuestionListTemplates.xml") Then
                 Dim oReader As XmlReader = XmlReader.Create(QuestionListTemplatesDirectory + "QuestionListTemplates.xml")
-                While Not oReader.Name = "questionlisttemplates"
+                While Not oReader.Name = "questionlisttemplates" AndAlso Not oReader.EOF
                     If oReader.NodeType = XmlNodeType.Element Then
                         oReader.ReadOuterXml()
                     Else
@@ -1364,7 +1364,7 @@ Public Module Repository
                     End If
                 End While
                 oReader.Read()
-                While Not oReader.NodeType = XmlNodeType.EndElement AndAlso Not oReader.Name = "questionlisttemplates"
+                While Not oReader.EOF AndAlso Not oReader.NodeType = XmlNodeType.EndElement AndAlso Not oReader.Name = "questionlisttemplates"
                     Dim oTemplate As TTQuestionListTemplate
                     Select Case oReader.Name
                         Case "questionlisttemplate"

@@ -1982,6 +1982,7 @@ Public Class TTCourse
         Dim srData As XmlReader = XmlReader.Create(oStream)
         Try
             While Not srData.Name = "course"
+                If srData.EOF Then Exit Sub
                 If srData.NodeType = XmlNodeType.Element Then srData.ReadOuterXml() Else srData.Read()
             End While
             Dim s As String = srData.GetAttribute("datecreated")
