@@ -98,6 +98,9 @@ Partial Public Class frmLMS
                 Dim _colCnt As Integer
 
                 dset = CalculatePoints(SessionItem)
+                If dset Is Nothing Then
+                    Return Nothing
+                End If
 
                 _rowCnt = dset.Tables(0).Rows.Count
                 _colCnt = dset.Tables(0).Columns.Count
@@ -171,8 +174,8 @@ Partial Public Class frmLMS
             userIdColumn.ColumnName = ("UserID")
             SessionDataTable.Columns.Add(userIdColumn)
             Dim SessionMD As TTSessionMetaData = Nothing
-            ' Rows come only from the first session in oCourse.Sessions, whether or not that
-            ' session is excluded. Later sessions can only fill columns for users already listed
+            ' Rows start from the first session in oCourse.Sessions, whether or not that
+            ' session is excluded. Later sessions add a row for a user not already listed
             ' here.
             For Each ttsessionmd As TTSessionMetaData In oCourse.Sessions
                 SessionMD = ttsessionmd
@@ -236,11 +239,16 @@ Partial Public Class frmLMS
                                     _CurrPoints = gEntry.Total
                                 End If
 
-                                Dim rowFilter() As DataRow = SessionDataTable.Select("userid = '" & participant.Userinfo & "'")
+                                Dim rowFilter() As DataRow = SessionDataTable.Select("userid = '" & Replace(participant.Userinfo, "'", "''") & "'")
                                 ' sessionIdx is always 0, so only the first row with this Userinfo
                                 ' gets the score. A participant who had no row built from the
-                                ' first session makes rowFilter empty, and indexing it throws. The
-                                ' Catch then shows a message box and the function returns Nothing.
+                                ' first session gets a new row here, with zero for earlier sessions.
+                                If rowFilter.Length = 0 Then
+                                    Dim newRow As DataRow = SessionDataTable.NewRow()
+                                    newRow("userid") = participant.Userinfo
+                                    SessionDataTable.Rows.Add(newRow)
+                                    rowFilter = New DataRow() {newRow}
+                                End If
                                 rowFilter(sessionIdx)(SessionName) = _CurrPoints
                             End If
                         End If
@@ -482,9 +490,9 @@ Partial Public Class frmLMS
 
     Public Function CheckURLExist(ByVal WRTURL As String) As Boolean
         Dim result As Boolean = False
+        Dim response As HttpWebResponse = Nothing
         Try
             Dim request As WebRequest
-            Dim response As HttpWebResponse
             Dim sp As ServicePoint
             Dim strURL As String = help.AdjustServerName(Trim(WRTURL))
             If Not strURL Is Nothing Then
@@ -539,6 +547,8 @@ Partial Public Class frmLMS
         Catch ex As Exception
             result = False
             Return result
+        Finally
+            If response IsNot Nothing Then response.Close()
         End Try
     End Function
 
@@ -626,7 +636,7 @@ Partial Public Class frmLMS
         ''' marker for export.
         ''' </summary>
         Public Overrides Function ToString() As String
-            Return String.Format(m_name)
+            Return m_name
         End Function
 
     End Class
