@@ -205,7 +205,7 @@ Partial Public Class frmLMS
                             If tpParticipant.DeviceCount > 0 Then
                                 CourseId &= "<participant userid=""" & System.Security.SecurityElement.Escape(tpParticipant.Userinfo) & """ deviceid=""" & tpParticipant.Device(0) & """ score=""" & objScoringOption.Total & """></participant>"
                             Else
-                                CourseId &= "<participant userid=""" & System.Security.SecurityElement.Escape(tpParticipant.Userinfo) & """ score=""" & objScoringOption.Score & """></participant>"
+                                CourseId &= "<participant userid=""" & System.Security.SecurityElement.Escape(tpParticipant.Userinfo) & """ score=""" & objScoringOption.Total & """></participant>"
                             End If
                         End If
                     End If
