@@ -413,16 +413,15 @@ Public Class RENRENOViewer
     ''' <param name="endPage">Last page to print</param>
     Public Sub Print(ByVal startPage As UInt32, ByVal endPage As UInt32)
 
-        If IsNothing(m_PDFViewerControl) Then Exit Sub
+        If IsNothing(m_PDFViewerControl) AndAlso Not m_UsingBackupBrowser Then Exit Sub
 
         If Not m_UsingBackupBrowser Then
             ' CInt throws OverflowException for page numbers above Integer.MaxValue, e.g.
             ' 3000000000.
             m_PDFViewerControl.PrintPages(CInt(startPage), CInt(endPage))
         Else
-            ' The page range is dropped in browser mode, and the task's default shows the print
-            ' dialog.
-            m_BackupPrintTask = New PrintTask
+            ' The page range is dropped in browser mode, and the print dialog is shown.
+            Print()
         End If
 
     End Sub
