@@ -364,8 +364,7 @@ Public Class TTImportTKZ
                         oFITBResponse.AddKeyword(oChild2.InnerText)
                     Next
                 End If
-            ' The value attribute decides how keyword matches score. "incorrect" is treated the
-            ' same as "no value".
+            ' The value attribute decides how keyword matches score.
             Case "keywords"
                 If oQuestion.TPQuestionType = eQuestionType.Numeric OrElse oQuestion.TPQuestionType = eQuestionType.ShortAnswer Then
                     Dim v As String = oChild.Attributes("value").InnerText
@@ -377,7 +376,7 @@ Public Class TTImportTKZ
                             oQuestion.ScoringInfo.KeywordValueType = eValueType.Correct
                             oQuestion.ScoringInfo.KeywordValue = oQuestion.ScoringInfo.Correct
                         Case "incorrect"
-                            oQuestion.ScoringInfo.KeywordValueType = eValueType.NoValue
+                            oQuestion.ScoringInfo.KeywordValueType = eValueType.Incorrect
                             oQuestion.ScoringInfo.KeywordValue = 0
                         Case Else
                             ' A number sets both the keyword value and the correct points, so
@@ -464,9 +463,9 @@ Public Class TTImportTKZ
                     End If
                 Next
             Case Else
-                ' Any other element name reaches Debugger.Break and is not loaded into the
-                ' question.
-                Diagnostics.Debugger.Break()
+                ' Any other element name is not loaded into the question; it breaks only under a
+                ' debugger.
+                If Diagnostics.Debugger.IsAttached Then Diagnostics.Debugger.Break()
         End Select
     End Sub
     Protected Sub LoadAttribute(ByVal oAttr As XmlNode)
