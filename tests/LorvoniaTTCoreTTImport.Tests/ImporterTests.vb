@@ -71,6 +71,18 @@ Public Class ImporterTests
     End Sub
 
     <Fact>
+    Public Sub TPQ_UnknownSlideIsSkippedAndIncorrectNumericValueKept()
+        Dim s = New TTImportTPQ().LoadQuestionListXML(Doc(
+            <slides>
+                <slide type="P"><question>Rank these.</question></slide>
+                <slide type="N"><question>2 + 2?</question><answers><acceptable value="Incorrect">5</acceptable></answers></slide>
+            </slides>))
+
+        Assert.Equal(1, s.QuestionCount)
+        Assert.Equal(eValueType.Incorrect, s.Question(0).ScoringInfo.KeywordValueType)
+    End Sub
+
+    <Fact>
     Public Sub TKY_AnswerKeyScoresItsResponses()
         Dim counts As New QuestionTypeCounts()
         Dim s = New TTImportTKY().LoadAnswerKeyXML(Doc(
@@ -167,6 +179,21 @@ Public Class ImporterTests
         Assert.Equal(0.0, q1.Responses("102").Points)
         Assert.Equal({"apple", "pear"}, CType(s.Question(1), ShortAnswerQuestion).Keywords.ToArray())
         Assert.Equal(eQuestionType.Essay, s.Question(2).TPQuestionType)
+    End Sub
+
+    <Fact>
+    Public Sub TPZ_InitialPointsHeaderAndIncorrectKeywords()
+        Dim s = New TTImportTPZ().LoadSessionXML(Doc(
+            <session xmlversion="2008" name="Period 2">
+                <participantlist plistversion="2">
+                    <headeritems><item type="field">Last Name</item><item type="field">Initial Points</item></headeritems>
+                    <participants><participant id="101"><lastname>Smith</lastname><initialpoints>50</initialpoints></participant></participants>
+                </participantlist>
+                <questions><question type="F"><text>Not a fruit</text><keywords value="incorrect">apple</keywords></question></questions>
+            </session>))
+
+        Assert.NotNull(s.ParticipantList.Header("initialpoints"))
+        Assert.Equal(eValueType.Incorrect, s.Question(0).ScoringInfo.KeywordValueType)
     End Sub
 
     <Fact>
