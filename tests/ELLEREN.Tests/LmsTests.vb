@@ -210,6 +210,47 @@ Public Class LmsTests
         End Using
     End Sub
 
+    ''' <summary>The course's total points go out for a participant whose user id holds an apostrophe.</summary>
+    <Fact>
+    Public Sub Sync_ExportsTotalPointsOfAUserIdWithAnApostrophe()
+        Using server = NewServer()
+            server.Store.Root.Add(New XElement("user", New XAttribute("id", "d.o'neil"), New XAttribute("first", "Dan"),
+                                               New XAttribute("last", "O'Neil"), New XAttribute("devices", "7C7C7C")))
+            server.Store.Root.Elements("course").First().Add(New XElement("student", New XAttribute("user", "d.o'neil")))
+            Dim adapter = LMSMangerClass.Instance().GetLMSAdapter("Blackboard")
+            Dim d As New LMSDescriptor.LMSDescriptor With {.UserName = "tteacher", .Password = "chalk", .LMSUrl = server.Url}
+            Assert.True(adapter.login(d))
+            Dim inst = adapter.getInstitutions(d)(0).Name
+            Dim lmsCourse = adapter.GetCourse(d, inst)(0)
+            Dim info = Repository.CreateCourse(adapter.getParticipantList(d, inst, lmsCourse.Name, lmsCourse.Id)).Info
+            Dim s As New TTSession(TTSessionType.DraleZa) With {.Name = "Quiz Totals"}
+            s.ApplyParticipantList(info.OpenCourse.MasterList)
+            Dim q = CType(s.AddQuestion(eQuestionType.SingleResponse), MultiChoiceQuestion)
+            q.AddAnswer("Red", eValueType.Correct)
+            q.AddResponse("7C7C7C", "1", Now)
+            q.Score()
+            Assert.True(Repository.SaveSessionFile(s, s.MetaData, Path.Combine(Home, s.Name)))
+            info.AddSession(s)
+
+            Dim total As String = Nothing
+            RunUI(Sub()
+                      Using f As New frmLMS("Sync", info.OpenCourse)
+                          f.Show()
+                          total = Language.DISPLAYTEXT("TotalPoints")
+                          SignIn(f, "Blackboard", server, "chalk")
+                          Ctl(Of RadioButton)(f, "RDBSession").Checked = True
+                          Dim sessions = Ctl(Of CheckedListBox)(f, "chklstboxexportsession")
+                          Dim i = sessions.Items.Cast(Of Object)().Select(Function(x) x.ToString()).ToList().IndexOf(total)
+                          sessions.SetItemChecked(i, True)
+                          sessions.SelectedIndex = i
+                          Ctl(Of Button)(f, "btnUpdateParticipant").PerformClick()
+                          Ctl(Of Button)(f, "btnExportSession").PerformClick()
+                      End Using
+                  End Sub)
+            Assert.Contains(server.Store.Root.Elements("grade"), Function(g) g.@item = total AndAlso g.@user = "d.o'neil")
+        End Using
+    End Sub
+
     <Fact>
     Public Sub WebRegistrationTool_AssignsRegisteredDevicesToParticipants()
         ' Cara is on the roster without a device; her device answered in a session, so it is unassigned.
