@@ -151,7 +151,7 @@ Public Class OverlayForm
         ' This clamps against the primary screen's working area and keeps at least 20 pixels of
         ' the form reachable at each edge.
         Dim oScreen As Screen = Screen.PrimaryScreen
-        If Me.Top > oScreen.WorkingArea.Height - 20 Then Me.Top = oScreen.WorkingArea.Height - 20
+        If Me.Top > oScreen.WorkingArea.Bottom - 20 Then Me.Top = oScreen.WorkingArea.Bottom - 20
         If Me.Top < oScreen.WorkingArea.Top Then Me.Top = oScreen.WorkingArea.Top
         If Me.Left + Me.Width < oScreen.WorkingArea.Left + 20 Then Me.Left = oScreen.WorkingArea.Left - Me.Width + 20
         If Me.Left > oScreen.WorkingArea.Left + oScreen.WorkingArea.Width - 20 Then Me.Left = oScreen.WorkingArea.Left + oScreen.WorkingArea.Width - 20
