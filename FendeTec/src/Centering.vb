@@ -38,17 +38,17 @@ Module Centering
 
     <MarshalAs(UnmanagedType.FunctionPtr)> Private callback As CenteringHookDelegate
 
-    Public Declare Function UnhookWindowsHookEx Lib "user32" (ByVal hHook As Int64) As Int64
+    Public Declare Function UnhookWindowsHookEx Lib "user32" (ByVal hHook As IntPtr) As Int32
 
     Public Declare Function GetWindowLong Lib "user32" Alias "GetWindowLongA" (ByVal hwnd As IntPtr, ByVal nIndex As Int32) As Int32
 
     Private Declare Function GetWindowLongPtr Lib "user32" Alias "GetWindowLongPtrA" (ByVal hwnd As IntPtr, ByVal nIndex As Int32) As IntPtr
 
-    Public Declare Function GetCurrentThreadId Lib "kernel32" () As Int64
+    Public Declare Function GetCurrentThreadId Lib "kernel32" () As Int32
 
-    Public Declare Function SetWindowsHookEx Lib "user32" Alias "SetWindowsHookExA" (ByVal idHook As Int64, ByVal lpfn As CenteringHookDelegate, ByVal hmod As Int64, ByVal dwThreadId As Int64) As Int64
+    Public Declare Function SetWindowsHookEx Lib "user32" Alias "SetWindowsHookExA" (ByVal idHook As Int32, ByVal lpfn As CenteringHookDelegate, ByVal hmod As IntPtr, ByVal dwThreadId As Int32) As IntPtr
 
-    Public Declare Function SetWindowPos Lib "user32" (ByVal hwnd As Int64, ByVal hWndInsertAfter As Int64, ByVal x As Int64, ByVal y As Int64, ByVal cx As Int64, ByVal cy As Int64, ByVal wFlags As Int64) As Int64
+    Public Declare Function SetWindowPos Lib "user32" (ByVal hwnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal x As Int32, ByVal y As Int32, ByVal cx As Int32, ByVal cy As Int32, ByVal wFlags As Int32) As Int32
 
     Public Declare Function GetWindowRect Lib "user32" (ByVal hwnd As IntPtr, ByRef lpRect As RECT) As Integer
 
