@@ -215,6 +215,25 @@ Public Class CoreTests
     End Sub
 
     <Fact>
+    Public Sub TheParticipantMonitorShowsTheAnswersOfTheChosenParticipant()
+        F.PollSlide(NewSlide, CoreFixture.Question(eQuestionType.SingleResponse, "Chosen?", "Yes", "No"), {"AA7101", "AA7102"}, "1", "2")
+        F.Post(ClientMessages.ShowParticipantMonitor)
+        Dim oMonitor As frmParticipantMonitor = F.OpenForm(Of frmParticipantMonitor)()
+        Dim oAnswers As New List(Of String)
+        For Each sDevice As String In {"AA7102", "AA7101"}
+            oAnswers.Add(F.OnUI(Function()
+                                    Dim oParticipants As DataGridView = CoreFixture.Find(Of DataGridView)(oMonitor, "dgvParticipants")
+                                    oParticipants.CurrentCell = oParticipants.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(2).Value) = sDevice).Cells(0)
+                                    Dim oDetails As DataGridView = CoreFixture.Find(Of DataGridView)(oMonitor, "dgvQuestionDetails")
+                                    Return CStr(oDetails.Rows(oDetails.Rows.Count - 1).Cells(1).Value)
+                                End Function))
+        Next
+        ' Each participant's own key, as the second participant was chosen first.
+        Assert.Equal({"2", "1"}, oAnswers)
+        F.Post(ClientMessages.ShowParticipantMonitor)
+    End Sub
+
+    <Fact>
     Public Sub DataSlicingSendsTheResultsOfAGroup()
         Dim oDevices As String() = {"AB8001", "AB8002", "AB8003"}
         Dim sSlide As String = NewSlide()
