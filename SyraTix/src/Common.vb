@@ -295,7 +295,7 @@ Module Common
                 Dim oImg = DirectCast(item, CYVIRO.TTButton)
                 ' The image is flipped in place on every pass. Aligning the same container twice
                 ' flips the button images back.
-                oImg.Image = FlipImage(oImg.Image)
+                If oImg.Image IsNot Nothing Then oImg.Image = FlipImage(oImg.Image)
             End If
             ' Controls docked Fill, Top or Bottom span the full width, so only the remaining
             ' controls are moved and re-anchored.
