@@ -330,9 +330,9 @@ Partial Public Class frmMain
                     oQuestion.AddToParticipantList()
                 End If
             Next
-            Repository.SaveSessionFile(m_oSession, Nothing, m_oSession.FileName, True)
+            Dim bSaved As Boolean = Repository.SaveSessionFile(m_oSession, Nothing, m_oSession.FileName, True)
             m_oSession.Name = sTestName
-            Return True
+            Return bSaved
         End If
         Return False
     End Function
