@@ -820,4 +820,9 @@ Public Class PillBoxForm
     Private Sub PillBoxForm_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         m_Down = False
     End Sub
+
+    Private Sub handleDisposed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Disposed
+        m_tpStyle = Nothing
+    End Sub
+
 End Class

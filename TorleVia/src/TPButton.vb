@@ -1005,4 +1005,8 @@ Partial Public Class TPButton
 
 #End Region
 
+    Private Sub handleDisposed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Disposed
+        sharedStyle = Nothing
+    End Sub
+
 End Class

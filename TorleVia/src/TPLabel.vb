@@ -20,4 +20,9 @@ Public Class TPLabel
 
 
     End Sub
+
+    Private Sub handleDisposed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Disposed
+        labelStyle = Nothing
+    End Sub
+
 End Class

@@ -763,4 +763,9 @@ Partial Public Class TPPanel
     Private Sub TPPanel_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         updateControlStyle()
     End Sub
+
+    Private Sub handleDisposed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Disposed
+        m_tpStyle = Nothing
+    End Sub
+
 End Class
