@@ -388,9 +388,9 @@ Public Class TTNumericBox
         End If
 
 
-        ' Backspace is not range-checked here; the shortened text is clamped by ValidateValue
-        ' on text change or on lost focus.
-        If pstrChar <> vbBack Then
+        ' Control keys (Backspace, clipboard shortcuts) are not range-checked here; shortened or
+        ' pasted text is clamped by ValidateValue on text change or on lost focus.
+        If Not Char.IsControl(pstrChar) Then
 
             If IsNumeric(pstrChar) Then
 
@@ -417,7 +417,7 @@ Public Class TTNumericBox
                 Return True
             End If
         Else
-            'If it is a backspace, allow it
+            'If it is a control key, such as Backspace, allow it
             Return False
         End If
 
