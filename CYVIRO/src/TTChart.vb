@@ -549,7 +549,10 @@ Public Class TTChart
             PopulateChartData(oQuestion, oLinkedQuestion)
             DrawDualCharts(oChartGraphics)
             oChartGraphics.Flush()
+            oChartGraphics.Dispose()
         Else
+            oChartGraphics.Dispose()
+            oBmp.Dispose()
             oBmp = Nothing
         End If
 
@@ -1313,6 +1316,7 @@ Public Class TTChart
         End If
 
         If iCount < 1 Then
+            oBorderPath.Dispose()
             Exit Sub
         End If
 
@@ -1592,14 +1596,18 @@ Public Class TTChart
                 End If
 
                 oGraphics.DrawPath(oBorderPen, oBorderPath)
+                oBorderPen.Dispose()
 
-                oGraphics.FillPath(New SolidBrush(Color.LightGray), oBorderPath)
+                Using oFloorBrush As New SolidBrush(Color.LightGray)
+                    oGraphics.FillPath(oFloorBrush, oBorderPath)
+                End Using
 
             Else
                 oBorderPath.AddLine(oStartPoint, New Point(oStartPoint.X + dTotalGraphWidth, oStartPoint.Y))
                 Dim oBorderPen As New Pen(Color.Black, 2)
 
                 oGraphics.DrawPath(oBorderPen, oBorderPath)
+                oBorderPen.Dispose()
 
 
             End If
@@ -1709,6 +1717,8 @@ Public Class TTChart
 
                 Next
             End If
+            oRotateMatrix.Dispose()
+            oFormat.Dispose()
 
             oStartPoint.Y = oStartPoint.Y + oPoint.Y
         End If
@@ -1734,6 +1744,7 @@ Public Class TTChart
                 End If
             End If
         Next
+        oBorderPath.Dispose()
     End Sub
 
     ''' <summary>
