@@ -1173,5 +1173,9 @@ Partial Public Class TTButton
         tpStyle.UpdateFont(Me)
     End Sub
 
+    Private Sub handleDisposed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Disposed
+        tpStyle = Nothing
+    End Sub
+
 
 End Class

@@ -571,6 +571,10 @@ DefaultValue(False)> _
         updateControlStyle()
     End Sub
 
+    Private Sub handleDisposed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Disposed
+        m_tpStyle = Nothing
+    End Sub
+
     Private Sub updateControlStyle()
         For Each ctrl As Control In Controls
         Next
