@@ -230,9 +230,9 @@ Public Class TTNumericCombo
             Return False
         End If
 
-        ' Digits and backspace are accepted, since the function's default return is False; any
-        ' other character is rejected.
-        If pstrChar <> vbBack Then
+        ' Digits and control keys (Backspace, clipboard shortcuts) are accepted, since the
+        ' function's default return is False; any other character is rejected.
+        If Not Char.IsControl(pstrChar) Then
             NumbersOnly = IIf(IsNumeric(pstrChar), False, True)
         End If
     End Function
