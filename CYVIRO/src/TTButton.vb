@@ -50,7 +50,7 @@ Partial Public Class TTButton
         Me.SetStyle(ControlStyles.DoubleBuffer Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.ResizeRedraw Or ControlStyles.UserPaint Or ControlStyles.StandardClick Or ControlStyles.SupportsTransparentBackColor, True)
 
         ' This reads the field while the control is still being built. Setting DisplayMenuArrow
-        ' later only invalidates and does not change Selectable.
+        ' later updates Selectable as well.
         If Me.DisplayMenuArrow <> Common.MenuArrow.None Then
             Me.SetStyle(ControlStyles.Selectable, False)
         Else
@@ -175,6 +175,7 @@ Partial Public Class TTButton
         End Get
         Set(ByVal Value As Common.MenuArrow)
             Me.m_eDisplayMenuArrow = Value
+            Me.SetStyle(ControlStyles.Selectable, Value = Common.MenuArrow.None)
             Me.Invalidate()
         End Set
     End Property
@@ -353,7 +354,7 @@ Partial Public Class TTButton
         End Get
     End Property
 
-    <System.ComponentModel.Category("Appearance"), System.ComponentModel.Description("Defines the radius of the controls RoundedCorners."), System.ComponentModel.DefaultValue(8)> _
+    <System.ComponentModel.Category("Appearance"), System.ComponentModel.Description("Defines the radius of the controls RoundedCorners."), System.ComponentModel.DefaultValue(7)> _
     Public Property CornerRadius() As Integer
         Get
             Return Me.m_CornerRadius
