@@ -317,7 +317,6 @@ DefaultValue(False)> _
         If Not m_tpStyle.DrawGradiant Then
             MyBase.OnPaintBackground(pevent)
             If m_DrawCustomBorder Then
-                Dim pen As New Pen(m_BorderColor)
                 Windows.Forms.ControlPaint.DrawBorder(pevent.Graphics, Me.ClientRectangle, _
                                                       m_BorderColor, ButtonBorderStyle.Solid)
             End If
@@ -398,11 +397,11 @@ DefaultValue(False)> _
         End If
 
         ' The pill is inset from borderRect, which starts one pixel outside the client area.
-        ' Example: client 100 wide with PillInset 15 gives X = 14 and width 102 - 30 = 72. A zero
-        ' or negative width or height here makes the LinearGradientBrush constructors on
-        ' pillRectangle throw.
+        ' Example: client 100 wide with PillInset 15 gives X = 14 and width 102 - 30 = 72. The
+        ' width is kept at 1 or more on a narrower panel, since the LinearGradientBrush
+        ' constructors on pillRectangle throw on a zero or negative width.
         Dim pillRectangle As New Rectangle(borderRect.X + PillInset, borderRect.Y + PillInset, _
-        borderRect.Width - (PillInset * 2), m_PillHeight)
+        Math.Max(1, borderRect.Width - (PillInset * 2)), m_PillHeight)
         ' Updated on every gradient paint only, so it reflects the last such paint. The flat and
         ' transparent paths leave it unchanged.
         PillRect = pillRectangle
