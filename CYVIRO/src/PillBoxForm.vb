@@ -447,9 +447,9 @@ Public Class PillBoxForm
 
          beginColor = Color.FromArgb(255, gradientStop.R, gradientStop.G, gradientStop.B)
 
-         pen.Width = Me.BorderWidth
          pen.Dispose()
          pen = New Pen(innerButtonBorder)
+         pen.Width = Me.BorderWidth
          pen.Alignment = Drawing2D.PenAlignment.Outset
 
          pevent.Graphics.DrawPath(pen, buttonArea)
@@ -467,12 +467,15 @@ Public Class PillBoxForm
          pevent.Graphics.DrawPath(pen, clientPath)
          pen.Dispose()
 
-         Me.ClientRectangle.Inflate(-2, -2)
+         Dim innerBorderRect As Rectangle = Me.ClientRectangle
+         innerBorderRect.Inflate(-2, -2)
 
          pen = New Pen(Color.Black)
 
          pen.Width = 1.0
-         pevent.Graphics.DrawPath(pen, clientPath)
+         Using innerBorderPath As GraphicsPath = RoundRectangle(innerBorderRect, 0, PillBoxFormCorners.All)
+            pevent.Graphics.DrawPath(pen, innerBorderPath)
+         End Using
          pen.Dispose()
 
 
