@@ -54,4 +54,35 @@ Public Class ChartTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub GetChartBitmap_ChartsMoreThanTenAnswers_AndAComparisonWithAnUnansweredQuestion()
+        RunSta(AddressOf DrawWideAndComparedCharts)
+    End Sub
+
+    Private Sub DrawWideAndComparedCharts()
+        Dim s As New TTSession(TTSessionType.DraleZa)
+        ' Twelve different numbers give twelve bars.
+        Dim nq As TTQuestion = s.AddQuestion(eQuestionType.Numeric)
+        For i As Integer = 1 To 12
+            nq.AddResponse(CStr(i), CStr(i), T0)
+        Next
+
+        Dim q As MultiChoiceQuestion = CType(s.AddQuestion(eQuestionType.SingleResponse), MultiChoiceQuestion)
+        q.AddAnswer("Red", eValueType.Incorrect)
+        q.AddAnswer("Green", eValueType.Correct)
+        q.AddResponse("1", "2", T0)
+        Dim unanswered As MultiChoiceQuestion = CType(s.AddQuestion(eQuestionType.SingleResponse), MultiChoiceQuestion)
+        unanswered.AddAnswer("Red", eValueType.Incorrect)
+        unanswered.AddAnswer("Green", eValueType.Correct)
+
+        Using chart As New TTChart()
+            Assert.NotNull(chart.GetChartBitmap(nq, 400, 200))
+
+            ' The comparative report's chart, in percent: the answered question's bar is drawn.
+            chart.DualChartColors(1) = CorrectGreen
+            Dim bmp As Bitmap = chart.GetChartBitmap(q, unanswered, 300, 200)
+            Assert.True(CountPixels(bmp, CorrectGreen) > 100, "no bar for the answered question")
+        End Using
+    End Sub
+
 End Class

@@ -44,6 +44,27 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub DradaVan_NarrowPromptOfSeveralLines_KeepsTheCheckBoxBelowTheText()
+        RunSta(Sub()
+                   Dim prompt As String = "Polling has started." & vbCrLf & "Responses are counted." & vbCrLf & "Close the bar to stop." & vbCrLf & "Results follow."
+                   Dim suppress As Boolean = False
+                   Dim textBottom, boxTop, boxBottom, buttonTop As Integer
+                   WhenShown(Of DradaVan)(Sub(f)
+                                              Dim lbl As Control = Find(Of Control)(f, "lblPrompt")
+                                              Dim chk As CheckBox = Find(Of CheckBox)(f, "chkSupress")
+                                              textBottom = lbl.Top + TextRenderer.MeasureText(prompt, lbl.Font).Height
+                                              boxTop = chk.Top
+                                              boxBottom = chk.Bottom
+                                              buttonTop = Find(Of Control)(f, "btnOK").Top
+                                              Click(f, "btnOK")
+                                          End Sub)
+                   Assert.Equal(DialogResult.OK, DradaVan.ShowFormWithSuppression(suppress, prompt))
+                   Assert.True(boxTop >= textBottom, "the check box covers the prompt")
+                   Assert.True(buttonTop >= boxBottom, "the button covers the check box")
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TTInputBox_ReturnsTheTypedText_AndNothingOnCancel()
         RunSta(Sub()
                    WhenShown(Of TTInputBox)(Sub(f)
