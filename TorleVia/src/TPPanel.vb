@@ -469,8 +469,8 @@ Partial Public Class TPPanel
         End If
         ' r3 is the pill box. Example: a 300 by 200 client with PillInset 15, PillInset_Top 0 and
         ' PillHeight 8 gives r3 = (14, 14, 272, 8). Every pill brush below is built on r3, so its
-        ' width and height must stay above zero.
-        Dim r3 As Rectangle = New Rectangle(r1.X + Me.PillInset, r1.Y + PillInset + PillInset_Top, r1.Width - PillInset * 2, m_PillHeight)
+        ' width and height must stay above zero; the width is kept at 1 or more on a narrow panel.
+        Dim r3 As Rectangle = New Rectangle(r1.X + Me.PillInset, r1.Y + PillInset + PillInset_Top, Math.Max(1, r1.Width - PillInset * 2), m_PillHeight)
         ' Public copy of the pill box from the last paint. It is empty until the panel has painted
         ' once.
         Me.PillRect = r3
