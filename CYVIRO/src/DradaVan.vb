@@ -276,10 +276,11 @@ Public Class DradaVan
         tlblText.MaximumSize = New Size(580, 0)
         tlblText.AutoSize = True '- to allow width to be calculated
         ' AutoSize only gives a real size once the label is on a form; the label is removed
-        ' again right after measuring.
+        ' again and disposed right after measuring.
         Me.Controls.Add(tlblText)
         Dim promptSize As Size = tlblText.Size
         Me.Controls.Remove(tlblText)
+        tlblText.Dispose()
 
         Return promptSize
 
