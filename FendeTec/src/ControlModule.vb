@@ -357,8 +357,8 @@ Module ControlModule
 
     ''' <summary>
     ''' Returns True only when a list was loaded and placed in TPShowBar.m_oParticipantList. Cancel,
-    ''' or an extension that matches neither case, returns False. The extension test is
-    ''' case-sensitive, so ".TPLX" does not match.
+    ''' an unreadable file, or an extension that matches neither case, returns False. The extension
+    ''' test ignores letter case, so ".TPLX" matches.
     ''' </summary>
     Private Function BrowseParticipantList() As Boolean
 
@@ -378,6 +378,7 @@ Module ControlModule
                 sFileContent = sFileContent & oStream.ReadToEnd
             Catch ex As Exception
                 MsgBox("Failed to load file: " & ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Error")
+                Return False
             Finally
                 If Not (IsNothing(oStream)) Then oStream.Close()
             End Try
@@ -385,7 +386,7 @@ Module ControlModule
 
             ' A .tplx file is read as XML under a "participantlist" element and keeps its own GUID
             ' and name.
-            If ofd.FileName.EndsWith(".tplx") Then
+            If ofd.FileName.EndsWith(".tplx", StringComparison.OrdinalIgnoreCase) Then
                 Dim oXMLReader As Xml.XmlReader = _
                     Xml.XmlReader.Create(New IO.StringReader(sFileContent))
                 Plist.Load(oXMLReader, "participantlist")
@@ -398,7 +399,7 @@ Module ControlModule
                 ' entry's id.
                 _LastParticipantListType = ShowGUID(Plist.GUID)
                 Return True
-            ElseIf ofd.FileName.EndsWith(".tpl") Then
+            ElseIf ofd.FileName.EndsWith(".tpl", StringComparison.OrdinalIgnoreCase) Then
                 Dim oImport As New Lorvonia.TTCore.TTImport.TTImportTPZ
                 Dim oDOC As New Xml.XmlDocument
                 oDOC.LoadXml(sFileContent)
