@@ -371,13 +371,13 @@ Public Class PillBoxForm
       If Me.FillArea = True Then
          ' This writes the backing field itself, so PillHeight keeps returning the computed value
          ' after the paint. With height 77 and inset 15: 77 - 30 = 47.
-         Me.m_PillHeight = Me.ClientRectangle.Height - (2 * (Me.PillInset))
+         Me.m_PillHeight = Math.Max(1, Me.ClientRectangle.Height - (2 * (Me.PillInset)))
       End If
 
       ' The pill is inset from the glass rectangle on the left, right and top. Its height is
       ' PillHeight, not the inset. With width 362 and inset 15: X = 14, Y = 14, width 364 - 30 =
       ' 334.
-      Dim r As New Rectangle(glassOverlayRect.X + Me.PillInset, glassOverlayRect.Y + Me.PillInset, glassOverlayRect.Width - Me.PillInset * 2, Me.m_PillHeight)
+      Dim r As New Rectangle(glassOverlayRect.X + Me.PillInset, glassOverlayRect.Y + Me.PillInset, Math.Max(1, glassOverlayRect.Width - Me.PillInset * 2), Me.m_PillHeight)
       Dim buttonArea As GraphicsPath = RoundRectangle(r, Me.CornerRadius, PillBoxFormCorners.All)
       Dim clientPath As GraphicsPath = RoundRectangle(Me.ClientRectangle, 0, PillBoxFormCorners.All)
 

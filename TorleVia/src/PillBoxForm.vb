@@ -407,11 +407,11 @@ Public Class PillBoxForm
 
         ' With FillArea on, this overwrites the stored pill height, so PillHeight then reads the
         ' computed value. For a height of 77 and inset 15, the pill is 77 - 30 = 47 high.
-        If FillArea Then m_PillHeight = ClientRectangle.Height() - (2 * PillInset)
+        If FillArea Then m_PillHeight = Math.Max(1, ClientRectangle.Height() - (2 * PillInset))
 
         ' The pill is inset from the widened band. For a client width of 362 and inset 15, X = 14
         ' and width = 364 - 30 = 334.
-        Dim pillRectanle As New Rectangle(gradientRect.X + PillInset, gradientRect.Y + PillInset, gradientRect.Width - (PillInset * 2), m_PillHeight)
+        Dim pillRectanle As New Rectangle(gradientRect.X + PillInset, gradientRect.Y + PillInset, Math.Max(1, gradientRect.Width - (PillInset * 2)), m_PillHeight)
         Dim pillPath As GraphicsPath = RoundRectangle(pillRectanle, m_CornerRadius, PillBoxFormCorners.All)
 
         Dim formGradientBrush As New LinearGradientBrush(ClientRectangle, BackColor, fiftyPercent, LinearGradientMode.Vertical)
