@@ -280,17 +280,6 @@ Friend Class RWWHost
         'Integrate the defaultFlags parameter with SessionFlags variable
         Me.oSessionFlags = defaultFlags
 
-        'Parse out url ending at the header directory.  This allows the
-        'user to specify just the server name, or the full address.
-        URL = LCase(URL)
-        If Not URL.StartsWith("http://") Then
-            If Not URL.StartsWith("https://") Then
-                URL = "http://" + URL
-            End If
-        End If
-        If Not URL.EndsWith("/") Then
-            URL &= "/"
-        End If
         'Set up communication
         'Terminal host first
         oMasterHost = New WebPadHost
@@ -298,8 +287,9 @@ Friend Class RWWHost
         If Me.oProxy IsNot Nothing Then
             Me.oMasterHost.Proxy = Me.oProxy
         End If
-        sServerURL = URL
-        oMasterHost.Url = sServerURL & kService
+        'ServerURL parses out the url ending at the header directory.  This allows the
+        'user to specify just the server name, or the full address.
+        Me.ServerURL = URL
         'Then session host
         Try
             Me.oRPMonitorHost = New RPMonitor.WebStatus
