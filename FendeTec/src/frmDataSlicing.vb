@@ -134,7 +134,7 @@ Public Class frmDataSlicing
         End If
     End Sub
 
-    Private Sub TabControl1_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
+    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
         If TabControl1.SelectedIndex = 0 Then
             ' Questions
             If trvQuestions.SelectedNode Is Nothing Then
