@@ -411,8 +411,8 @@ Public Class PillBoxForm
 
         ' The pill is inset from the widened band. For a client width of 362 and inset 15, X = 14
         ' and width = 364 - 30 = 334.
-        Dim pillRectanle As New Rectangle(gradientRect.X + PillInset, gradientRect.Y + PillInset, Math.Max(1, gradientRect.Width - (PillInset * 2)), m_PillHeight)
-        Dim pillPath As GraphicsPath = RoundRectangle(pillRectanle, m_CornerRadius, PillBoxFormCorners.All)
+        Dim pillRectangle As New Rectangle(gradientRect.X + PillInset, gradientRect.Y + PillInset, Math.Max(1, gradientRect.Width - (PillInset * 2)), m_PillHeight)
+        Dim pillPath As GraphicsPath = RoundRectangle(pillRectangle, m_CornerRadius, PillBoxFormCorners.All)
 
         Dim formGradientBrush As New LinearGradientBrush(ClientRectangle, BackColor, fiftyPercent, LinearGradientMode.Vertical)
         Dim fullGradientWhiteToFade As New LinearGradientBrush(gradientRect, fiftyPercent, twentyPercent, LinearGradientMode.Vertical)
@@ -471,7 +471,7 @@ Public Class PillBoxForm
         borderGradientBrush.Dispose()
 
         If DrawPill Then
-            Dim innerPen As New LinearGradientBrush(pillRectanle, onePercent, fiftyPercent, LinearGradientMode.Vertical)
+            Dim innerPen As New LinearGradientBrush(pillRectangle, onePercent, fiftyPercent, LinearGradientMode.Vertical)
             topStart = Color.FromArgb(255, fiftyPercent.R, fiftyPercent.G, fiftyPercent.B)
 
             borderPen.Width = BorderWidth
