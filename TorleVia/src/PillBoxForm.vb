@@ -767,7 +767,7 @@ Public Class PillBoxForm
     ''' Restyling on each visibility change applies the theme to controls added before the form is
     ''' shown.
     ''' </summary>
-    Private Sub TPPanel_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
+    Private Sub PillBoxForm_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
         updateControlStyle()
     End Sub
 
