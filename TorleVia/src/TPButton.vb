@@ -994,7 +994,7 @@ Partial Public Class TPButton
         End If
     End Sub
 
-    Private Sub CustomButton_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub TPButton_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         ' The shared font is applied once the control loads and again on every style change.
         sharedStyle.UpdateFont(Me)
     End Sub
