@@ -196,7 +196,7 @@ Module ControlModule
         End If
     End Sub
 
-    Private Sub m_oSession_PartipantInfoChanged(ByVal oParticipant As TTSessionLibrary.TTParticipant) Handles m_oSession.ParticipantInfoChanged
+    Private Sub m_oSession_ParticipantInfoChanged(ByVal oParticipant As TTSessionLibrary.TTParticipant) Handles m_oSession.ParticipantInfoChanged
 
 
         If Not m_ofrmProgress Is Nothing Then
