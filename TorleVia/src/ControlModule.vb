@@ -210,7 +210,7 @@ Module ControlModule
 
     End Sub
 
-    Private Sub m_oSession_VersionCountChanged(ByVal oVersion As TTSessionLibrary.TTVersion) Handles m_oSession.VersionChanged
+    Private Sub m_oSession_VersionChanged(ByVal oVersion As TTSessionLibrary.TTVersion) Handles m_oSession.VersionChanged
         If m_ofrmProgress IsNot Nothing Then
             m_ofrmProgress.InitOverallGrid()
         End If
