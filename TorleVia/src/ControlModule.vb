@@ -130,7 +130,7 @@ Module ControlModule
             If Not Char.IsControl(SpecialCharString(i)) Then
                 oStringBuilder.Append(SpecialCharString(i).ToString())
             Else
-                oStringBuilder.Append(CStr(" "))
+                oStringBuilder.Append(" ")
             End If
 
         Next
@@ -314,18 +314,18 @@ Module ControlModule
     ''' Placeholders start at {1}.
     ''' </summary>
     Public Function DisplayString(ByVal Message As String, ByVal Param1 As String) As String
-        Return Message.Replace(CStr("{1}"), Param1)
+        Return Message.Replace("{1}", Param1)
     End Function
 
     Public Function DisplayString(ByVal Message As String, ByVal Param1 As String, ByVal Param2 As String) As String
-        Return Message.Replace(CStr("{1}"), Param1).Replace(CStr("{2}"), Param2)
+        Return Message.Replace("{1}", Param1).Replace("{2}", Param2)
     End Function
 
     ''' <summary>
     ''' Replacements run in order, so a "{2}" inside Param1 is replaced by Param2 as well.
     ''' </summary>
     Public Function DisplayString(ByVal Message As String, ByVal Param1 As String, ByVal Param2 As String, ByVal Param3 As String) As String
-        Return Message.Replace(CStr("{1}"), Param1).Replace(CStr("{2}"), Param2).Replace(CStr("{3}"), Param3)
+        Return Message.Replace("{1}", Param1).Replace("{2}", Param2).Replace("{3}", Param3)
     End Function
 
     Private Sub m_oCountdownPlayPause_ShortCutPressed() Handles m_oCountdownPlayPause.ShortCutPressed
