@@ -150,24 +150,24 @@ Module ControlModule
     ''' so that short tail joins the previous line.
     ''' </summary>
     Friend Function SplitToolTip(ByVal sOrig As String) As String
-        Dim sDest As String, sNew As String, sStrToSearch As String, sLane As String
+        Dim sDest As String, sNew As String, sStrToSearch As String, sLine As String
         Const Inc As Integer = 70
         sStrToSearch = " "
         sDest = vbCrLf
-        sLane = ""
+        sLine = ""
         Dim tmpString As String = Nothing
         sNew = sOrig
         For Each sCur As String In sNew.Split(CChar(sStrToSearch))
-            sLane = sLane & sCur & sStrToSearch
-            If Len(sLane) > Inc Then
-                tmpString = tmpString & sLane & sDest
-                sLane = ""
+            sLine = sLine & sCur & sStrToSearch
+            If Len(sLine) > Inc Then
+                tmpString = tmpString & sLine & sDest
+                sLine = ""
             End If
         Next sCur
-        If Len(sLane) < Inc \ 8 AndAlso tmpString IsNot Nothing Then
+        If Len(sLine) < Inc \ 8 AndAlso tmpString IsNot Nothing Then
             tmpString = tmpString.Substring(0, tmpString.Length - 2)
         End If
-        Return tmpString + sLane
+        Return tmpString + sLine
     End Function
 
     Private Sub m_oSession_ParticipantListChanged() Handles m_oSession.ParticipantListChanged
