@@ -155,19 +155,19 @@ Module ControlModule
         sStrToSearch = " "
         sDest = vbCrLf
         sLine = ""
-        Dim tmpString As String = Nothing
+        Dim sResult As String = Nothing
         sNew = sOrig
         For Each sCur As String In sNew.Split(CChar(sStrToSearch))
             sLine = sLine & sCur & sStrToSearch
             If Len(sLine) > Inc Then
-                tmpString = tmpString & sLine & sDest
+                sResult = sResult & sLine & sDest
                 sLine = ""
             End If
         Next sCur
-        If Len(sLine) < Inc \ 8 AndAlso tmpString IsNot Nothing Then
-            tmpString = tmpString.Substring(0, tmpString.Length - 2)
+        If Len(sLine) < Inc \ 8 AndAlso sResult IsNot Nothing Then
+            sResult = sResult.Substring(0, sResult.Length - 2)
         End If
-        Return tmpString + sLine
+        Return sResult + sLine
     End Function
 
     Private Sub m_oSession_ParticipantListChanged() Handles m_oSession.ParticipantListChanged
