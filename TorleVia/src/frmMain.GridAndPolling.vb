@@ -221,16 +221,16 @@ Partial Public Class frmMain
         ElseIf m_oSession.IsAutoList = True Or m_oSession.ParticipantList.Name = "" Then
             gbPartList.Text = My.Resources.Main.AutoList
         Else
-            Dim sTemp As String
-            sTemp = m_oSession.ParticipantList.Name
+            Dim sListName As String
+            sListName = m_oSession.ParticipantList.Name
             ' Long list names are cut to 60 characters and then padded. A 75-character name shows
             ' its first 60 characters followed by "...     ".
-            If sTemp.Length > 60 Then
-                sTemp = sTemp.Substring(0, 60)
-                sTemp = sTemp & "...     "
+            If sListName.Length > 60 Then
+                sListName = sListName.Substring(0, 60)
+                sListName = sListName & "...     "
             End If
 
-            gbPartList.Text = sTemp
+            gbPartList.Text = sListName
         End If
 
         InitializeParticipantData()   'set up data columns in table
