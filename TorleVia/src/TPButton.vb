@@ -368,9 +368,8 @@ Partial Public Class TPButton
 
     Protected Overrides Sub OnKeyDown(ByVal kevent As KeyEventArgs)
         MyBase.OnKeyDown(kevent)
-        ' KeyValue 32 is the space key. Enter is left to the form's default-button handling
-        ' through IButtonControl.
-        If kevent.KeyValue = 32 Then
+        ' Enter is left to the form's default-button handling through IButtonControl.
+        If kevent.KeyValue = Keys.Space Then
             ' While space is held, keyPressed makes mouse enter, leave and move leave the state
             ' alone.
             keyPressed = True
@@ -381,7 +380,7 @@ Partial Public Class TPButton
 
     Protected Overrides Sub OnKeyUp(ByVal kevent As KeyEventArgs)
         MyBase.OnKeyUp(kevent)
-        If kevent.KeyValue = 32 Then
+        If kevent.KeyValue = Keys.Space Then
             ' The click fires only if the state is still Pressed when space is released.
             If ButtonState = CustomButtonState.Pressed Then
                 PerformClick()
