@@ -472,9 +472,7 @@ Public Class frmProgressMonitor
                             If Not oQuestion Is Nothing Then
                                 oResponse = oParticipant.ValidVersionRef.Questions(e.ColumnIndex - 10).Responses(oParticipant.AssignedDeviceID)
                                 If Not oResponse Is Nothing Then
-                                    Dim sResponsetemp() As String
-                                    sResponsetemp = oResponse.Answers(True, False, True)
-                                    sResponse = Join(sResponsetemp, ", ")
+                                    sResponse = Join(oResponse.Answers(True, False, True), ", ")
                                 End If
                             End If
                         Else
@@ -482,9 +480,7 @@ Public Class frmProgressMonitor
                             If Not oQuestion Is Nothing Then
                                 oResponse = ControlModule.m_oSession.Question(e.ColumnIndex - 10).Responses(oParticipant.AssignedDeviceID)
                                 If Not oResponse Is Nothing Then
-                                    Dim sResponsetemp() As String
-                                    sResponsetemp = oResponse.Answers(False, False, True)
-                                    sResponse = Join(sResponsetemp, ", ")
+                                    sResponse = Join(oResponse.Answers(False, False, True), ", ")
                                 End If
                             End If
                         End If
