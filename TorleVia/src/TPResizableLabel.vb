@@ -141,7 +141,7 @@ Public Class TPResizableLabel
     Private Sub TPResizableLabel_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Dim flag As Boolean = False
         Dim iCount As Integer
-        Dim oStr As StringFormat = New StringFormat
+        Dim oFormat As StringFormat = New StringFormat
         Dim totalLabelSize As SizeF
 
 
@@ -154,14 +154,14 @@ Public Class TPResizableLabel
         End If
 
 
-        oStr.Alignment = StringAlignment.Center
+        oFormat.Alignment = StringAlignment.Center
 
         If (eAlignment = LabelTextAlignment.MiddleLeft) Then
-            oStr.Alignment = StringAlignment.Near
-            oStr.LineAlignment = StringAlignment.Center
+            oFormat.Alignment = StringAlignment.Near
+            oFormat.LineAlignment = StringAlignment.Center
         Else
-            oStr.Alignment = StringAlignment.Center
-            oStr.LineAlignment = StringAlignment.Center
+            oFormat.Alignment = StringAlignment.Center
+            oFormat.LineAlignment = StringAlignment.Center
         End If
 
 
@@ -180,9 +180,9 @@ Public Class TPResizableLabel
         If fontBrush IsNot Nothing Then fontBrush.Dispose()
         fontBrush = New SolidBrush(oColor)
         If (eAlignment = LabelTextAlignment.MiddleLeft) Then
-            totalLabelSize = e.Graphics.MeasureString(testString, oFont, New PointF(0, 1000), oStr)
+            totalLabelSize = e.Graphics.MeasureString(testString, oFont, New PointF(0, 1000), oFormat)
         Else
-            totalLabelSize = e.Graphics.MeasureString(testString, oFont, New PointF(1000, 1000), oStr)
+            totalLabelSize = e.Graphics.MeasureString(testString, oFont, New PointF(1000, 1000), oFormat)
         End If
         iCount = 0
         Dim initialFontSize As Integer = CInt(oFont.Size)
@@ -220,10 +220,10 @@ Public Class TPResizableLabel
         If (eAlignment = LabelTextAlignment.MiddleLeft) Then
             ' MiddleLeft text starts 5 px from the left; other alignments are centred on Width/2 -
             ' 5.
-            e.Graphics.DrawString(sText, oFont, fontBrush, 5.0F, CInt(Me.Height / 2), oStr)
+            e.Graphics.DrawString(sText, oFont, fontBrush, 5.0F, CInt(Me.Height / 2), oFormat)
 
         Else
-            e.Graphics.DrawString(sText, oFont, fontBrush, CInt(Me.Width / 2 - 5), CInt(Me.Height / 2), oStr)
+            e.Graphics.DrawString(sText, oFont, fontBrush, CInt(Me.Width / 2 - 5), CInt(Me.Height / 2), oFormat)
         End If
 
 
