@@ -290,15 +290,15 @@ Public Class frmNewLMS
 
     Private ReadOnly oRequired As New List(Of Control)
 
-    Private Sub SetTextBoxValue(ByVal oTextBox As TextBox, ByVal oValue As String)
+    Private Sub SetTextBoxValue(ByVal oTextBox As TextBox, ByVal sValue As String)
         ' Nothing means the service does not use this field. The box is disabled and left out of
         ' the required list.
-        If oValue Is Nothing Then
+        If sValue Is Nothing Then
             oTextBox.Enabled = False
             oTextBox.Text = ""
         Else
             oTextBox.Enabled = True
-            oTextBox.Text = oValue
+            oTextBox.Text = sValue
 
             oRequired.Add(oTextBox)
 
