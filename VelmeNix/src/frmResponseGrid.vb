@@ -663,8 +663,8 @@ Public Class frmResponseGrid
             Refresh()
         End If
         Try
-            Dim bTemp As Boolean
-            bTemp = bNeedsRefresh
+            Dim bSavedNeedsRefresh As Boolean
+            bSavedNeedsRefresh = bNeedsRefresh
 
             If bHasChanged Then
                 'We need to snap back to our proper size
@@ -708,7 +708,7 @@ Public Class frmResponseGrid
             ' SnapBackSize and MakeTransparent can repaint, and painting clears bNeedsRefresh.
             ' Restoring the saved flag keeps a pending Toggle repaint for the check at the end of
             ' the tick.
-            bNeedsRefresh = bTemp
+            bNeedsRefresh = bSavedNeedsRefresh
         Catch ex As Exception
         End Try
 
