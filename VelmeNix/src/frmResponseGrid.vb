@@ -52,7 +52,7 @@ Public Class frmResponseGrid
     Private WithEvents oPartList As TTParticipantList
     Private sTemplateMessage As String = "Johnathon Longname" & vbCrLf & "GuestID_5000"
 
-    Private type As TTQuestion.eResponseGrid = TTQuestion.eResponseGrid.ResponseGrid
+    Private eGridType As TTQuestion.eResponseGrid = TTQuestion.eResponseGrid.ResponseGrid
     Private bNeedsRefresh As Boolean = False
     Private bResizing As Boolean = False
     Private bParticipantAdded As Boolean = False
@@ -186,10 +186,10 @@ Public Class frmResponseGrid
 #Region "  Form customizations  "
     Public Property ResponseGridType() As TTQuestion.eResponseGrid
         Get
-            Return type
+            Return eGridType
         End Get
         Set(ByVal value As TTQuestion.eResponseGrid)
-            type = value
+            eGridType = value
             Me.SetTitle()
             ' A response table always shows participant numbers.
             If value = TTQuestion.eResponseGrid.ResponseTable Then
@@ -200,7 +200,7 @@ Public Class frmResponseGrid
     End Property
 
     Private Sub SetTitle()
-        Select Case type
+        Select Case eGridType
             Case TTQuestion.eResponseGrid.NonresponseGrid
                 Me.Text = My.Resources.NonresponseGrid
             Case TTQuestion.eResponseGrid.ResponseTable
@@ -518,7 +518,7 @@ Public Class frmResponseGrid
         Dim oBrush As Brush
         Dim oFore As Brush
         Dim pen As Pen
-        If Me.type <> TTQuestion.eResponseGrid.NonresponseGrid Then
+        If Me.eGridType <> TTQuestion.eResponseGrid.NonresponseGrid Then
             If oData.State = 0 Then
                 oBrush = oBaseBrush
                 oFore = New SolidBrush(oBaseFore)
