@@ -353,24 +353,24 @@ Public Class frmResponseGrid
         Dim oMin As New Size
         ' The minimum size is the larger of the control panel and one cell with its gap, plus the
         ' window frame (Width minus ClientSize.Width).
-        If pnlControls.Width + 4 > iCellWidth + 5 Then
+        If pnlControls.Width + 4 > iCellWidth + kMINSPACE Then
             oMin.Width = pnlControls.Width + 4 + Me.Width - Me.ClientSize.Width
         Else
-            oMin.Width = iCellWidth + 5 + Me.Width - Me.ClientSize.Width
+            oMin.Width = iCellWidth + kMINSPACE + Me.Width - Me.ClientSize.Width
         End If
 
-        If pnlControls.Height + 4 > iCellHeight + 5 Then
+        If pnlControls.Height + 4 > iCellHeight + kMINSPACE Then
             oMin.Height = pnlControls.Height + 4 + Me.Height - Me.ClientSize.Height
         Else
-            oMin.Height = iCellHeight + 5 + Me.Height - Me.ClientSize.Height
+            oMin.Height = iCellHeight + kMINSPACE + Me.Height - Me.ClientSize.Height
         End If
         Me.MinimumSize = oMin
 
 
         ' Each cell takes its width plus a 5 pixel gap, e.g. client width 569 with 100 pixel cells
         ' gives 569 \ 105 = 5 columns. At least one row and column are always kept.
-        iColumns = Me.ClientSize.Width \ (5 + iCellWidth)
-        iRows = Me.ClientSize.Height \ (5 + iCellHeight)
+        iColumns = Me.ClientSize.Width \ (kMINSPACE + iCellWidth)
+        iRows = Me.ClientSize.Height \ (kMINSPACE + iCellHeight)
         If iColumns < 1 Then iColumns = 1
         If iRows < 1 Then iRows = 1
 
@@ -513,8 +513,8 @@ Public Class frmResponseGrid
 
         iDisplayIndex = oData.Index - iStart
 
-        iStartX = (iDisplayIndex Mod iColumns) * (iCellWidth + 5) + 2.5
-        iStartY = (iDisplayIndex \ iColumns) * (iCellHeight + 5) + 2.5
+        iStartX = (iDisplayIndex Mod iColumns) * (iCellWidth + kMINSPACE) + 2.5
+        iStartY = (iDisplayIndex \ iColumns) * (iCellHeight + kMINSPACE) + 2.5
         Dim oBrush As Brush
         Dim oFore As Brush
         Dim pen As Pen
@@ -634,7 +634,7 @@ Public Class frmResponseGrid
         Dim iHeightDiff As Integer = (Me.Height - Me.ClientSize.Height)
         ' Sizes the window to exactly fit whole cells plus the frame, so no partial row or column
         ' is left.
-        Me.Size = New Size((iColumns * (iCellWidth + 5)) + iWidthDiff, (iRows * (iCellHeight + 5)) + iHeightDiff)
+        Me.Size = New Size((iColumns * (iCellWidth + kMINSPACE)) + iWidthDiff, (iRows * (iCellHeight + kMINSPACE)) + iHeightDiff)
         bHasChanged = False
         Me.Refresh()
     End Sub
