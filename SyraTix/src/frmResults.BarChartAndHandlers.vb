@@ -376,30 +376,30 @@ Partial Public Class frmResults
 
         If m_IsSessionEditor Then Return
 
-        Dim iAnwser As Integer
+        Dim iAnswer As Integer
 
         ' In edit mode either mouse button toggles the clicked answer straight away. Outside edit
         ' mode only a right click acts, and it opens a menu instead.
         If m_bEditMode = True Then
             If (e.Button = Windows.Forms.MouseButtons.Right OrElse e.Button = Windows.Forms.MouseButtons.Left) Then
-                ' If no bar matches, the loop ends with iAnwser equal to Count, so the index is
+                ' If no bar matches, the loop ends with iAnswer equal to Count, so the index is
                 ' used only when bSeriesClicked is set. The left-to-right test uses
                 ' Rectangle.Contains, which excludes the right and bottom edges. The right-to-left
                 ' test includes both ends.
-                For iAnwser = 0 To oSeriesPaths.Count - 1
+                For iAnswer = 0 To oSeriesPaths.Count - 1
                     If m_bRightToLeft = False Then
-                        If oSeriesPaths.Item(iAnwser).Contains(e.X, e.Y) = True Then
+                        If oSeriesPaths.Item(iAnswer).Contains(e.X, e.Y) = True Then
                             bSeriesClicked = True
                             Exit For
                         End If
-                    ElseIf (e.X <= oSeriesPaths.Item(iAnwser).Left And e.X >= oSeriesPaths.Item(iAnwser).Left - oSeriesPaths.Item(iAnwser).Width And (e.Y >= oSeriesPaths.Item(iAnwser).Top And e.Y <= oSeriesPaths.Item(iAnwser).Bottom)) Then
+                    ElseIf (e.X <= oSeriesPaths.Item(iAnswer).Left And e.X >= oSeriesPaths.Item(iAnswer).Left - oSeriesPaths.Item(iAnswer).Width And (e.Y >= oSeriesPaths.Item(iAnswer).Top And e.Y <= oSeriesPaths.Item(iAnswer).Bottom)) Then
                         bSeriesClicked = True
                         Exit For
                     End If
                 Next
                 If (bSeriesClicked = True) Then
                     ' iAnswerCorrect is 1-based, and ToggleCorIncor subtracts 1 to index Answers.
-                    iAnswerCorrect = iAnwser + 1
+                    iAnswerCorrect = iAnswer + 1
                     ToggleCorIncor()
                 End If
             End If
@@ -414,13 +414,13 @@ Partial Public Class frmResults
                         If m_oQuestion.Base.GroupAssignment Then
                             Exit Sub
                         End If
-                        For iAnwser = 0 To oSeriesPaths.Count - 1
+                        For iAnswer = 0 To oSeriesPaths.Count - 1
                             If m_bRightToLeft = False Then
-                                If oSeriesPaths.Item(iAnwser).Contains(e.X, e.Y) = True Then
+                                If oSeriesPaths.Item(iAnswer).Contains(e.X, e.Y) = True Then
                                     bSeriesClicked = True
                                     Exit For
                                 End If
-                            ElseIf (e.X <= oSeriesPaths.Item(iAnwser).Left And e.X >= oSeriesPaths.Item(iAnwser).Left - oSeriesPaths.Item(iAnwser).Width And (e.Y >= oSeriesPaths.Item(iAnwser).Top And e.Y <= oSeriesPaths.Item(iAnwser).Bottom)) Then
+                            ElseIf (e.X <= oSeriesPaths.Item(iAnswer).Left And e.X >= oSeriesPaths.Item(iAnswer).Left - oSeriesPaths.Item(iAnswer).Width And (e.Y >= oSeriesPaths.Item(iAnswer).Top And e.Y <= oSeriesPaths.Item(iAnswer).Bottom)) Then
                                 bSeriesClicked = True
                                 Exit For
                             End If
@@ -428,15 +428,15 @@ Partial Public Class frmResults
                         If (bSeriesClicked = True) Then
                             ' The answer index is stored before the menu opens. The menu item's
                             ' click then toggles that same answer.
-                            iAnswerCorrect = iAnwser + 1
+                            iAnswerCorrect = iAnswer + 1
                             If Not m_oQuestion Is Nothing Then
-                                If DirectCast(m_oQuestion, ITTMultiChoiceQuestion).Answers(iAnwser).IsCorrect = True Then
-                                    cmsRightClick.Items.Item(0).Text = DisplayString(My.Resources.Main.MarkIncorrect, iAnwser + 1)
+                                If DirectCast(m_oQuestion, ITTMultiChoiceQuestion).Answers(iAnswer).IsCorrect = True Then
+                                    cmsRightClick.Items.Item(0).Text = DisplayString(My.Resources.Main.MarkIncorrect, iAnswer + 1)
                                 Else
-                                    cmsRightClick.Items.Item(0).Text = DisplayString(My.Resources.Main.MarkCorrect, iAnwser + 1)
+                                    cmsRightClick.Items.Item(0).Text = DisplayString(My.Resources.Main.MarkCorrect, iAnswer + 1)
                                 End If
                             Else
-                                cmsRightClick.Items.Item(0).Text = DisplayString(My.Resources.Main.MarkCorrect, iAnwser + 1)
+                                cmsRightClick.Items.Item(0).Text = DisplayString(My.Resources.Main.MarkCorrect, iAnswer + 1)
                             End If
                             If m_bRightToLeft = False Then
                                 cmsRightClick.Show(Me, New Point(e.X, e.Y))
