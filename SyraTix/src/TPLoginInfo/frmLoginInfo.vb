@@ -26,7 +26,7 @@ Public Class frmLoginInfo
     Dim sessionLabel As String
     Dim channelLabel As String
     Dim irLabel As String
-    Dim simlulatedLabel As String
+    Dim simulatedLabel As String
     Dim noResponseSourceLabel As String
     Dim moved As Boolean = False
     Dim m_SessionID As String
@@ -315,7 +315,7 @@ Public Class frmLoginInfo
         sessionLabel = My.Resources.Main.SessionID + " "
         channelLabel = My.Resources.Main.Channels + " "
         irLabel = My.Resources.Main.IROnly
-        simlulatedLabel = My.Resources.Main.Simulated
+        simulatedLabel = My.Resources.Main.Simulated
         noResponseSourceLabel = My.Resources.Main.NoResponseSource
     End Sub
     Private Sub frmLoginInfo_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDoubleClick
@@ -511,7 +511,7 @@ Public Class frmLoginInfo
         ' added in front of a channel or IR line. With no session and no source, the
         ' no-response-source label is shown.
         If bDrawSimulated Then
-            text = simlulatedLabel
+            text = simulatedLabel
         ElseIf bDrawChannels Then
             If bDrawSession Then
                 text = sessionLabel & m_SessionID & vbCrLf & channelLabel & m_ChannelIDs
