@@ -505,7 +505,7 @@ Public Class frmLoginInfo
         Dim text As String
         Dim lX, lY As Object
         lX = CInt((Me.Width / 2) - 5)
-        lY = CInt(5 + (CInt(Me.ClientRectangle.Height / 2) - iSize))
+        lY = 5 + (CInt(Me.ClientRectangle.Height / 2) - iSize)
 
         ' Simulated mode wins over everything, then channels, then IR-only. The session ID is only
         ' added in front of a channel or IR line. With no session and no source, the
