@@ -99,9 +99,9 @@ Partial Public Class frmResults
                 m_oAxisLabels = oTR.GetAnswers
                 m_oElements = oTR.GetCounts
             End If
-            Dim sTemp As String = m_oQuestion.Text
-            If (sTemp = "") Then sTemp = m_oQuestion.Base.EmptyQuestionText
-            Me.Text = ReplaceSpecialChars(DisplayString(My.Resources.Main.ResultsFor, sTemp))
+            Dim sQuestionText As String = m_oQuestion.Text
+            If (sQuestionText = "") Then sQuestionText = m_oQuestion.Base.EmptyQuestionText
+            Me.Text = ReplaceSpecialChars(DisplayString(My.Resources.Main.ResultsFor, sQuestionText))
 
             Select Case m_Settings.AWChartValueFormat
                 Case ITTChartSettings.DataValueFormat.AbsCount
