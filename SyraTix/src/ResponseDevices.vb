@@ -1672,7 +1672,7 @@ Partial Friend Module ResponseDevices
     End Sub
 
     Private Sub SendRPQnA(Optional ByVal CID As Integer = -1)
-        Dim bBal As Boolean = False
+        Dim bBulletFormat As Boolean = False
         If Not ControlModule.m_oSession Is Nothing Then
             If Not ControlModule.m_oSession.CurrentQuestion Is Nothing Then
                 Dim oQuestion As String = ControlModule.m_oSession.CurrentQuestion.Text
@@ -1704,16 +1704,16 @@ Partial Friend Module ResponseDevices
                 End Select
 
                 If oMCQuestion IsNot Nothing AndAlso oMCQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.Normal Then
-                    bBal = True
+                    bBulletFormat = True
                 End If
                 If CID = -1 Then
                     For i = 1 To m_iRPConnectionsAllocated
                         If m_oRPHost.Connected(i) Then
-                            Send(i, kvLinksQuestionAnswers & kVPadParameterDelimiter & strQuestion & kVPadParameterDelimiter & kvLinksSlideIDDelimiter & kVPadParameterDelimiter & ControlModule.m_oSession.CurrentQuestion.GUID.ToString & kVPadParameterDelimiter & OType & kVPadParameterDelimiter & m_iPollIndex & kVPadParameterDelimiter & bBal & kVPadCommandDelimiter, False)
+                            Send(i, kvLinksQuestionAnswers & kVPadParameterDelimiter & strQuestion & kVPadParameterDelimiter & kvLinksSlideIDDelimiter & kVPadParameterDelimiter & ControlModule.m_oSession.CurrentQuestion.GUID.ToString & kVPadParameterDelimiter & OType & kVPadParameterDelimiter & m_iPollIndex & kVPadParameterDelimiter & bBulletFormat & kVPadCommandDelimiter, False)
                         End If
                     Next
                 Else
-                    Send(CID, kvLinksQuestionAnswers & kVPadParameterDelimiter & strQuestion & kVPadParameterDelimiter & kvLinksSlideIDDelimiter & kVPadParameterDelimiter & ControlModule.m_oSession.CurrentQuestion.GUID.ToString & kVPadParameterDelimiter & OType & kVPadParameterDelimiter & m_iPollIndex & kVPadParameterDelimiter & bBal & kVPadCommandDelimiter, False)
+                    Send(CID, kvLinksQuestionAnswers & kVPadParameterDelimiter & strQuestion & kVPadParameterDelimiter & kvLinksSlideIDDelimiter & kVPadParameterDelimiter & ControlModule.m_oSession.CurrentQuestion.GUID.ToString & kVPadParameterDelimiter & OType & kVPadParameterDelimiter & m_iPollIndex & kVPadParameterDelimiter & bBulletFormat & kVPadCommandDelimiter, False)
                 End If
             End If
         End If
