@@ -1675,8 +1675,7 @@ Partial Friend Module ResponseDevices
         Dim bBulletFormat As Boolean = False
         If Not ControlModule.m_oSession Is Nothing Then
             If Not ControlModule.m_oSession.CurrentQuestion Is Nothing Then
-                Dim oQuestion As String = ControlModule.m_oSession.CurrentQuestion.Text
-                Dim strQuestion As String = Replace(oQuestion, vbCrLf, " ")
+                Dim strQuestion As String = Replace(ControlModule.m_oSession.CurrentQuestion.Text, vbCrLf, " ")
                 Dim i As Integer
                 Dim oMCQuestion As MultiChoiceQuestion = TryCast(ControlModule.m_oSession.CurrentQuestion, MultiChoiceQuestion)
                 'If the question has an answer
