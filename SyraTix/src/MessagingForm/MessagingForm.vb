@@ -95,7 +95,7 @@ Public Module MessagingForm
             oForm.AddRecipient(Sender, Participant)
 
             'if this is an empty message or a question mark then we make this message about chat or ask a question
-            If CStr(Message) = "" OrElse CStr(Message) = "?" Then
+            If Message = "" OrElse Message = "?" Then
                 ' An empty message or a lone "?" is replaced by a "has a question" line, so the
                 ' body becomes that text instead of the raw input.
                 sResource = My.Resources.Main.DevHasQues
