@@ -53,7 +53,7 @@ Public Module MessagingForm
         Dim MsgTimes As String = Now.ToLongTimeString
         ' The selected label is matched against the name and user-data field captions. When
         ' neither matches, entries keep the device wording.
-        Dim ParticiantCol As String = CStr(oForm.cboParticipantInformation.SelectedItem)
+        Dim ParticipantCol As String = CStr(oForm.cboParticipantInformation.SelectedItem)
 
         'first check who the user is from and set the user name or user data properly
         If Sender = "" Then
@@ -69,7 +69,7 @@ Public Module MessagingForm
                 ' or lacks the selected field, so Destination stays the raw device ID.
                 sResource = My.Resources.Main.YouSaidSpecDev
                 If Not (Participant Is Nothing) Then
-                    Select Case ParticiantCol
+                    Select Case ParticipantCol
                         Case My.Resources.Main.FieldUserName 'display string name if we have the full string name
                             If (Participant.FirstName <> "") Or (Participant.LastName <> "") Then
                                 sResource = My.Resources.Main.YouSaidSpecUserName
@@ -100,7 +100,7 @@ Public Module MessagingForm
                 ' body becomes that text instead of the raw input.
                 sResource = My.Resources.Main.DevHasQues
                 If Not (Participant Is Nothing) Then
-                    Select Case ParticiantCol
+                    Select Case ParticipantCol
                         Case My.Resources.Main.FieldUserName 'display string name if we have the full string name
                             If (Participant.FirstName <> "") Or (Participant.LastName <> "") Then
                                 sResource = My.Resources.Main.UserNameHasQues
@@ -125,7 +125,7 @@ Public Module MessagingForm
             ' rules as above.
             sResource = My.Resources.Main.DevIDSays
             If Not (Participant Is Nothing) Then
-                Select Case ParticiantCol
+                Select Case ParticipantCol
                     Case My.Resources.Main.FieldUserName 'display string name if we have the full string name
                         If (Participant.FirstName <> "") Or (Participant.LastName <> "") Then
                             sResource = My.Resources.Main.UserNameSays
