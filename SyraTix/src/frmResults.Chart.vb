@@ -280,9 +280,8 @@ Partial Public Class frmResults
             ' mAdjustedValue is the depth of the 3D face, a third of the bar width. It stays 0 for
             ' flat charts.
             mAdjustedValue = (mWidth * dBarChartSizingRatio)
-            Dim temp As Double = dChartContainerWidth
             Dim oTempPoint As Point = TranslatePoint(oZeroPoint, dAngle, mAdjustedValue)
-            dChartContainerWidth = temp - Math.Abs(oTempPoint.X) + 2
+            dChartContainerWidth = dChartContainerWidth - Math.Abs(oTempPoint.X) + 2
         End If
 
         If (iDataCount * mWidth) < dChartContainerWidth Then
