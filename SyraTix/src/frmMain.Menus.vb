@@ -565,7 +565,7 @@ Partial Public Class frmMain
         ' Application's message queue doesn't wind up with a bunch
         ' of useless messages, even though it is invisible.
         If Not IsNothing(m_oGrid) Then
-            CType(m_oGrid, Form).Close()
+            m_oGrid.Close()
         End If
 
         If Not oResultsForm Is Nothing Then
