@@ -342,7 +342,7 @@ Partial Public Class frmResults
         If iSelectedDemographic = -1 Then Return
 
         ' Wraps from the last group back to 1, never to 0. From "None" (index 0), Next goes to 1.
-        If iSelectedDemographic = CInt(cmsDemographics.Items.Count - 1) Then
+        If iSelectedDemographic = cmsDemographics.Items.Count - 1 Then
             iSelectedDemographic = 1
         Else
             iSelectedDemographic += 1
