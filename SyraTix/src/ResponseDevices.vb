@@ -195,7 +195,7 @@ Partial Friend Module ResponseDevices
 
             Dim oResponse As Lorvonia.TTSessionLibrary.TTResponse
             oResponse = ControlModule.m_oSession.CurrentQuestion.AddResponse(DeviceID, Response, Now())
-            DirectCast(ControlModule.m_ofrmMain.lblResponses, Label).Text = ControlModule.m_oSession.CurrentQuestion.ResponseCount
+            ControlModule.m_ofrmMain.lblResponses.Text = ControlModule.m_oSession.CurrentQuestion.ResponseCount
             If Not ControlModule.m_oGrid Is Nothing Then
                 If Not oResponse Is Nothing Then
                     ControlModule.m_oGrid.Toggle(oResponse.Responder.Participant.Key, oResponse.Response)
@@ -627,7 +627,7 @@ Partial Friend Module ResponseDevices
 
         ' Question-specific stuff..
 
-        DirectCast(ControlModule.m_ofrmMain.lblResponses, Label).Text = "0"
+        ControlModule.m_ofrmMain.lblResponses.Text = "0"
 
         Dim sAnswerText As String()
         sAnswerText = Nothing
@@ -746,7 +746,7 @@ Partial Friend Module ResponseDevices
         If bPollingFromQuestionList Then
             If TTQuestionInfo.QuestionInfo.Index = ControlModule.m_oTest.QuestionCount Then
                 ControlModule.m_ofrmMain.bPopulatingQuestionListCombo = True
-                DirectCast(ControlModule.m_ofrmMain.cmbQuestionList, ComboBox).SelectedIndex = DirectCast(ControlModule.m_ofrmMain.cmbQuestionList, ComboBox).Items.Count - 1
+                ControlModule.m_ofrmMain.cmbQuestionList.SelectedIndex = ControlModule.m_ofrmMain.cmbQuestionList.Items.Count - 1
                 ControlModule.m_ofrmMain.bPopulatingQuestionListCombo = False
             Else
                 TTQuestionInfo.QuestionInfo.NextQuestion()
