@@ -292,10 +292,10 @@ Module Common
                 'this condition is for arabic as it doesn't handle images in the toolbar well.
                 '      It cant handle the RTL triditonal for flips, so we have to
                 '      swap the images manually here
-                Dim oImg = DirectCast(item, CYVIRO.TTButton)
+                Dim oButton = DirectCast(item, CYVIRO.TTButton)
                 ' The image is flipped in place on every pass. Aligning the same container twice
                 ' flips the button images back.
-                If oImg.Image IsNot Nothing Then oImg.Image = FlipImage(oImg.Image)
+                If oButton.Image IsNot Nothing Then oButton.Image = FlipImage(oButton.Image)
             End If
             ' Controls docked Fill, Top or Bottom span the full width, so only the remaining
             ' controls are moved and re-anchored.
