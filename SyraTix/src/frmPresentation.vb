@@ -13,7 +13,7 @@ Imports Lorvonia.TTSessionLibrary
 Public Class frmPresentation
 
     Private Declare Function SetWindowPos Lib "user32.dll" (ByVal hWnd As IntPtr, _
-        ByVal hWndIntertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, _
+        ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, _
         ByVal cx As Integer, ByVal cy As Integer, ByVal uFlags As Integer) As Boolean
 
 
