@@ -123,7 +123,7 @@ Public Class frmCountdown
         Me.Close()
     End Sub
 
-    Private Sub MainForm_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
+    Private Sub frmCountdown_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
         FormDrag = e.Button = Windows.Forms.MouseButtons.Left AndAlso TitleBar.IsVisible(e.X, e.Y)
 
         If FormDrag Then
