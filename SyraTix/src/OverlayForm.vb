@@ -273,7 +273,7 @@ Public Class OverlayForm
 
     Private Sub OverlayForm_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
 
-        Dim TestFont As New Font("Tahoma", iSize, FontStyle.Regular, GraphicsUnit.Pixel)
+        Dim oMessageFont As New Font("Tahoma", iSize, FontStyle.Regular, GraphicsUnit.Pixel)
 
         Dim bMoved As Boolean = False
 
@@ -291,7 +291,7 @@ Public Class OverlayForm
         oSF.Alignment = StringAlignment.Center
 
         With Me
-            NewSize = e.Graphics.MeasureString(sMessage, TestFont, New PointF(10, 10), oSF)
+            NewSize = e.Graphics.MeasureString(sMessage, oMessageFont, New PointF(10, 10), oSF)
             ' The size follows the measured text plus 20 px of padding. For example, 200 x 43
             ' gives 220 x 63. A docked form whose size changed is re-docked after drawing so it
             ' stays against its edge.
@@ -315,8 +315,8 @@ Public Class OverlayForm
             e.Graphics.FillRectangle(Brushes.DarkGray, CInt(Me.Width / 2 - 5), Me.Height - 12, 10, 10)
         End If
 
-        e.Graphics.DrawString(Me.Message, TestFont, Brushes.Black, CInt(Me.Width / 2 - 5), 10, oSF)
-        TestFont.Dispose()
+        e.Graphics.DrawString(Me.Message, oMessageFont, Brushes.Black, CInt(Me.Width / 2 - 5), 10, oSF)
+        oMessageFont.Dispose()
         oSF.Dispose()
 
         If bMoved Then
