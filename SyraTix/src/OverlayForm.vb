@@ -91,24 +91,24 @@ Public Class OverlayForm
     ''' </summary>
     Private Sub InternalSetPosition(ByVal Vertical As eTopOrBottom, ByVal Horizontal As eLeftOrRight)
 
-        Dim Details As Screen = Screen.FromControl(Me)
+        Dim oScreen As Screen = Screen.FromControl(Me)
 
         Select Case Vertical
             Case eTopOrBottom.Top
-                Me.Top = Details.Bounds.Top
+                Me.Top = oScreen.Bounds.Top
             Case eTopOrBottom.Bottom
-                Me.Top = Details.Bounds.Bottom - Me.Height
+                Me.Top = oScreen.Bounds.Bottom - Me.Height
         End Select
 
         Select Case Horizontal
             Case eLeftOrRight.Left
-                Me.Left = Details.Bounds.Left
+                Me.Left = oScreen.Bounds.Left
             Case eLeftOrRight.Right
-                Me.Left = Details.Bounds.Right - Me.Width
+                Me.Left = oScreen.Bounds.Right - Me.Width
             Case eLeftOrRight.Center
                 ' For example, Left 0, Right 1920 and Width 360 give 780. The Double result of /
                 ' is rounded when assigned.
-                Me.Left = (Details.Bounds.Left + Details.Bounds.Right - Me.Width) / 2
+                Me.Left = (oScreen.Bounds.Left + oScreen.Bounds.Right - Me.Width) / 2
         End Select
 
         bLocked = True
@@ -122,22 +122,22 @@ Public Class OverlayForm
     ''' </summary>
     Private Sub ValidatePosition()
 
-        Dim Details As Screen = Screen.PrimaryScreen
+        Dim oScreen As Screen = Screen.PrimaryScreen
 
-        If Me.Top > Details.WorkingArea.Bottom - 20 Then
-            Me.Top = Details.WorkingArea.Bottom - 20
+        If Me.Top > oScreen.WorkingArea.Bottom - 20 Then
+            Me.Top = oScreen.WorkingArea.Bottom - 20
         End If
 
-        If Me.Top < Details.WorkingArea.Top Then
-            Me.Top = Details.WorkingArea.Top
+        If Me.Top < oScreen.WorkingArea.Top Then
+            Me.Top = oScreen.WorkingArea.Top
         End If
 
-        If Me.Left + Me.Width < Details.WorkingArea.Left + 20 Then
-            Me.Left = Details.WorkingArea.Left - Me.Width + 20
+        If Me.Left + Me.Width < oScreen.WorkingArea.Left + 20 Then
+            Me.Left = oScreen.WorkingArea.Left - Me.Width + 20
         End If
 
-        If Me.Left > Details.WorkingArea.Left + Details.WorkingArea.Width - 20 Then
-            Me.Left = Details.WorkingArea.Left + Details.WorkingArea.Width - 20
+        If Me.Left > oScreen.WorkingArea.Left + oScreen.WorkingArea.Width - 20 Then
+            Me.Left = oScreen.WorkingArea.Left + oScreen.WorkingArea.Width - 20
         End If
 
     End Sub
