@@ -99,11 +99,9 @@ Public Class frmLoginInfo
 #Region "Properties"
     Private ReadOnly Property ResizeRegion() As Region
         Get
-            Dim regMain As Region
             ' 20 by 20 px square in the bottom-right corner, matching the size grip.
             Dim rctMain As New Rectangle(Me.Width - 20, Me.Height - 20, 20, 20)
-            regMain = New Region(rctMain)
-            Return regMain
+            Return New Region(rctMain)
         End Get
     End Property
     Private Property BackgroundMode() As Boolean
