@@ -513,7 +513,7 @@ Partial Public Class frmMain
         ' routed away again once it closes.
         ResponseDevices.SetPollingObject(oReg)
         If (Not m_ofrmMain Is Nothing AndAlso Not m_ofrmMain.IsDisposed) Then
-            oReg.ShowDialog(CType(m_ofrmMain, IWin32Window))
+            oReg.ShowDialog(m_ofrmMain)
         Else
             oReg.ShowDialog()
         End If
