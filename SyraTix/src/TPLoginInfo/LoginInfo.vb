@@ -16,17 +16,16 @@ Public Module LoginInfo
             oLoginInfo.oChannelManager = ResponseDevices.ChannelManager
         End If
 
-        ' oSession holds Channels and oChannels holds Session. A Nothing value skips its
-        ' assignment, so the form keeps its earlier text.
-        Dim oSession = ResponseDevices.Channels
-        Dim oChannels = ResponseDevices.Session
+        ' A Nothing value skips its assignment, so the form keeps its earlier text.
+        Dim sChannels = ResponseDevices.Channels
+        Dim sSession = ResponseDevices.Session
 
-        If oSession IsNot Nothing Then
-            oLoginInfo.ChannelIDs = CStr(oSession)
+        If sChannels IsNot Nothing Then
+            oLoginInfo.ChannelIDs = CStr(sChannels)
         End If
 
-        If oChannels IsNot Nothing Then
-            oLoginInfo.SessionID = CStr(oChannels)
+        If sSession IsNot Nothing Then
+            oLoginInfo.SessionID = CStr(sSession)
         End If
 
         oLoginInfo.UsingIR = ResponseDevices.UsingIR
