@@ -21,11 +21,11 @@ Public Module LoginInfo
         Dim sSession = ResponseDevices.Session
 
         If sChannels IsNot Nothing Then
-            oLoginInfo.ChannelIDs = CStr(sChannels)
+            oLoginInfo.ChannelIDs = sChannels
         End If
 
         If sSession IsNot Nothing Then
-            oLoginInfo.SessionID = CStr(sSession)
+            oLoginInfo.SessionID = sSession
         End If
 
         oLoginInfo.UsingIR = ResponseDevices.UsingIR
