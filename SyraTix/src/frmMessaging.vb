@@ -269,7 +269,7 @@ Public Class frmMessaging
         MessagingForm.RaiseMessagesViewedEvent()
     End Sub
 
-    Private Sub frmFeedback_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmMessaging_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Closing by the user only hides the form, so history and recipients survive for reuse. The
         ' main window's messaging button is deselected to match. Exit or shutdown closes it.
         If e.CloseReason <> CloseReason.UserClosing Then Return
@@ -290,7 +290,7 @@ Public Class frmMessaging
 
     End Sub
 
-    Private Sub frmFeedback_Resize(sender As Object, e As System.EventArgs) Handles Me.Resize
+    Private Sub frmMessaging_Resize(sender As Object, e As System.EventArgs) Handles Me.Resize
         Me.Refresh()
     End Sub
 
