@@ -461,7 +461,7 @@ Partial Public Class frmMain
     End Sub
 #End Region
 
-    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click
+    Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click
         ' The flag is set before Close so the close is recorded as coming from the Exit menu item.
         _ExitMenuItemClicked = True
         Me.Close()
