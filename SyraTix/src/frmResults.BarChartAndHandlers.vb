@@ -468,7 +468,7 @@ Partial Public Class frmResults
         End If
     End Sub
 
-    Private Sub pnlFIBChart_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlFIBNumericChart.Paint
+    Private Sub pnlFIBNumericChart_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlFIBNumericChart.Paint
         If Not Me.m_oQuestion Is Nothing Then
             If (Me.m_oQuestion.TPQuestionType = eQuestionType.Shortanswer OrElse Me.m_oQuestion.TPQuestionType = eQuestionType.DemographicQuestionWithText) Then
                 Call DrawRect(e, Me.pnlFIBNumericChart)
