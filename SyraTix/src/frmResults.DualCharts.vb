@@ -61,7 +61,7 @@ Partial Public Class frmResults
         Dim nScaledMax2 As Double
         Dim nNewRatio As Double
         Dim nNewRatio2 As Double
-        Dim nTempBar As Double
+        Dim nPreviousBarSpacing As Double
         Dim oPerspectivePath As System.Drawing.Pen
         Dim oCubePath As System.Drawing.Pen
         Dim oSeriesPath As System.Drawing.Pen
@@ -303,16 +303,16 @@ Partial Public Class frmResults
             ' move.
             If (ptZero.X + nPerspectiveLength + nBarSpacing < 0) And (nBarSpacing > 0) Then
                 'checks for room for labels
-                nTempBar = nBarSpacing
+                nPreviousBarSpacing = nBarSpacing
                 nBarSpacing = ((nChartWidth - (nClusters * 2 * nBarClusterWidth) + nPerspectiveLength + nBarSpacing) / (nClusters * 2.0))
 
                 If nBarSpacing < 0 Then
                     nBarSpacing = 0
                 End If
 
-                nChartWidth = nChartWidth - (nClusters * 2.0 * (nTempBar - nBarSpacing))
+                nChartWidth = nChartWidth - (nClusters * 2.0 * (nPreviousBarSpacing - nBarSpacing))
 
-                ptZero.X = ptZero.X + (nClusters * 2.0 * (nTempBar - nBarSpacing))
+                ptZero.X = ptZero.X + (nClusters * 2.0 * (nPreviousBarSpacing - nBarSpacing))
             End If
 
 
