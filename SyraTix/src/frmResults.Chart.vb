@@ -20,7 +20,7 @@ Partial Public Class frmResults
 
         Dim strValue As Char
 
-        Dim dTemp As Double
+        Dim dDiagLabelOffset As Double
         Dim dPreviousBarWidth As Double
         Dim dBarChartSizingRatio As Double
         Dim bDrawOutLine As Boolean
@@ -314,21 +314,21 @@ Partial Public Class frmResults
         ' defined max height and bar sizes. If not, decrement until they do.
         If bDrawLabels = True Then
 
-            ' dTemp is mDiagLabelHeight / √2, the horizontal and vertical share of the label
+            ' dDiagLabelOffset is mDiagLabelHeight / √2, the horizontal and vertical share of the label
             ' height once the label is turned 45 degrees. Example: a padded height of 45 gives
             ' about 31.8.
-            dTemp = System.Math.Sqrt(System.Math.Pow(mDiagLabelHeight, 2) / 2)
+            dDiagLabelOffset = System.Math.Sqrt(System.Math.Pow(mDiagLabelHeight, 2) / 2)
             If m_bRightToLeft Then
                 oMaxHeightPoint = TranslatePoint(oZeroPoint, 90, mDiagLabelWidth)
             Else
                 oMaxHeightPoint = TranslatePoint(oZeroPoint, 45, mDiagLabelWidth)
             End If
             If bFlip Then
-                oMaxHeightPoint.Y -= dTemp
+                oMaxHeightPoint.Y -= dDiagLabelOffset
             Else
-                oMaxHeightPoint.Y += dTemp
+                oMaxHeightPoint.Y += dDiagLabelOffset
             End If
-            oMaxHeightPoint.X += dTemp
+            oMaxHeightPoint.X += dDiagLabelOffset
 
             ' While the top of the labels extends passed the allocated graphing area, decrease
             ' the diagonal label width and reposition.
@@ -341,11 +341,11 @@ Partial Public Class frmResults
                     oMaxHeightPoint = TranslatePoint(oZeroPoint, 45, mDiagLabelWidth)
                 End If
                 If bFlip Then
-                    oMaxHeightPoint.Y -= dTemp
+                    oMaxHeightPoint.Y -= dDiagLabelOffset
                 Else
-                    oMaxHeightPoint.Y += dTemp
+                    oMaxHeightPoint.Y += dDiagLabelOffset
                 End If
-                oMaxHeightPoint.X += dTemp
+                oMaxHeightPoint.X += dDiagLabelOffset
             End While
 
             ' This is the horizontal offset of a label anchor from its bar. A negative sum with
@@ -378,11 +378,11 @@ Partial Public Class frmResults
                     oMaxHeightPoint = TranslatePoint(oZeroPoint, 45, mDiagLabelWidth)
                 End If
                 If bFlip Then
-                    oMaxHeightPoint.Y -= dTemp
+                    oMaxHeightPoint.Y -= dDiagLabelOffset
                 Else
-                    oMaxHeightPoint.Y += dTemp
+                    oMaxHeightPoint.Y += dDiagLabelOffset
                 End If
-                oMaxHeightPoint.X += dTemp
+                oMaxHeightPoint.X += dDiagLabelOffset
 
                 dTranslationForLabel = mWidth + xTranslationForAngle(dAngle, mAdjustedValue) / 2 - (oMaxHeightPoint.X)
             End While
@@ -621,7 +621,7 @@ Partial Public Class frmResults
 
             If m_bRightToLeft Then
                 ' This is recomputed from the final, possibly shrunk, label width, without the
-                ' dTemp offsets that the fitting loops added.
+                ' dDiagLabelOffset offsets that the fitting loops added.
                 oMaxHeightPoint = TranslatePoint(oZeroPoint, 90, mDiagLabelWidth)
             Else
                 oMaxHeightPoint = TranslatePoint(oZeroPoint, 45, mDiagLabelWidth)
@@ -656,9 +656,9 @@ Partial Public Class frmResults
                         mGraphics.Reset()
                         oMatrix.Reset()
 
-                        oTextStringF = New RectangleF((pnlChart.Width - (oTransform.X - (mWidth * 0.5) + (I * mWidth) + (I * 2 * mBarWidth) + (mBarWidth) + (dTranslationForLabel) + dTemp)), oTransform.Y + oMaxHeightPoint.Y, mDiagLabelWidth, mDiagLabelHeight)
+                        oTextStringF = New RectangleF((pnlChart.Width - (oTransform.X - (mWidth * 0.5) + (I * mWidth) + (I * 2 * mBarWidth) + (mBarWidth) + (dTranslationForLabel) + dDiagLabelOffset)), oTransform.Y + oMaxHeightPoint.Y, mDiagLabelWidth, mDiagLabelHeight)
                         mGraphics.AddString(m_oAxisLabels(I), DataLabelsFont.FontFamily, DataLabelsFont.Style, DataLabelsFont.Size, oTextStringF, oStringFormat)
-                        oMatrix.RotateAt(45, New Point((pnlChart.Width - (oTransform.X - (mWidth * 0.5) + (I * mWidth) + (I * 2 * mBarWidth) + (mBarWidth) + (dTranslationForLabel) + dTemp)), oTransform.Y + oMaxHeightPoint.Y))
+                        oMatrix.RotateAt(45, New Point((pnlChart.Width - (oTransform.X - (mWidth * 0.5) + (I * mWidth) + (I * 2 * mBarWidth) + (mBarWidth) + (dTranslationForLabel) + dDiagLabelOffset)), oTransform.Y + oMaxHeightPoint.Y))
                         mGraphics.Transform(oMatrix)
                         e.Graphics.FillPath(Brushes.Black, mGraphics)
                     Next
@@ -667,10 +667,10 @@ Partial Public Class frmResults
                         mGraphics.Reset()
                         oMatrix.Reset()
 
-                        oTextStringF = New RectangleF((oTransform.X - (mWidth * 0.5) + (I * mWidth) + (I * 2 * mBarWidth) + (mBarWidth) + (dTranslationForLabel) + dTemp), oTransform.Y, mDiagLabelWidth, mDiagLabelHeight)
+                        oTextStringF = New RectangleF((oTransform.X - (mWidth * 0.5) + (I * mWidth) + (I * 2 * mBarWidth) + (mBarWidth) + (dTranslationForLabel) + dDiagLabelOffset), oTransform.Y, mDiagLabelWidth, mDiagLabelHeight)
                         mGraphics.AddString(m_oAxisLabels(I), DataLabelsFont.FontFamily, DataLabelsFont.Style, DataLabelsFont.Size, oTextStringF, oStringFormat)
 
-                        oMatrix.RotateAt(-45, New Point(oTransform.X - (mWidth * 0.5) + (I * mWidth) + (I * 2 * mBarWidth) + (mBarWidth) + (dTranslationForLabel) + dTemp, oTransform.Y))
+                        oMatrix.RotateAt(-45, New Point(oTransform.X - (mWidth * 0.5) + (I * mWidth) + (I * 2 * mBarWidth) + (mBarWidth) + (dTranslationForLabel) + dDiagLabelOffset, oTransform.Y))
                         mGraphics.Transform(oMatrix)
                         e.Graphics.FillPath(Brushes.Black, mGraphics)
                     Next
@@ -685,11 +685,11 @@ Partial Public Class frmResults
                         oMatrix.Reset()
 
                         ' Flat charts give each label box half the padded height.
-                        oTextStringF = New RectangleF((pnlChart.Width - (oTransform.X - (mWidth * 0.5) + (I * mWidth) + (I * 2 * mBarWidth) + (mBarWidth) + (dTranslationForLabel) + dTemp)), oTransform.Y + oMaxHeightPoint.Y, mDiagLabelWidth, mDiagLabelHeight / 2)
+                        oTextStringF = New RectangleF((pnlChart.Width - (oTransform.X - (mWidth * 0.5) + (I * mWidth) + (I * 2 * mBarWidth) + (mBarWidth) + (dTranslationForLabel) + dDiagLabelOffset)), oTransform.Y + oMaxHeightPoint.Y, mDiagLabelWidth, mDiagLabelHeight / 2)
 
                         mGraphics.AddString(m_oAxisLabels(I), DataLabelsFont.FontFamily, DataLabelsFont.Style, DataLabelsFont.Size, oTextStringF, oStringFormat)
 
-                        oMatrix.RotateAt(45, New Point((pnlChart.Width - (oTransform.X - (mWidth * 0.5) + (I * mWidth) + (I * 2 * mBarWidth) + (mBarWidth) + (dTranslationForLabel) + dTemp)), oTransform.Y + oMaxHeightPoint.Y))
+                        oMatrix.RotateAt(45, New Point((pnlChart.Width - (oTransform.X - (mWidth * 0.5) + (I * mWidth) + (I * 2 * mBarWidth) + (mBarWidth) + (dTranslationForLabel) + dDiagLabelOffset)), oTransform.Y + oMaxHeightPoint.Y))
                         mGraphics.Transform(oMatrix)
                         e.Graphics.FillPath(Brushes.Black, mGraphics)
                     Next
@@ -698,10 +698,10 @@ Partial Public Class frmResults
                         mGraphics.Reset()
                         oMatrix.Reset()
 
-                        oTextStringF = New RectangleF(oTransform.X - (mWidth * 0.5) + (I * mWidth) + (I * 2 * mBarWidth) + (mBarWidth) + (dTranslationForLabel) + dTemp, oTransform.Y, mDiagLabelWidth, mDiagLabelHeight / 2)
+                        oTextStringF = New RectangleF(oTransform.X - (mWidth * 0.5) + (I * mWidth) + (I * 2 * mBarWidth) + (mBarWidth) + (dTranslationForLabel) + dDiagLabelOffset, oTransform.Y, mDiagLabelWidth, mDiagLabelHeight / 2)
                         mGraphics.AddString(m_oAxisLabels(I), DataLabelsFont.FontFamily, DataLabelsFont.Style, DataLabelsFont.Size, oTextStringF, oStringFormat)
 
-                        oMatrix.RotateAt(-45, New Point(oTransform.X - (mWidth * 0.5) + (I * mWidth) + (I * 2 * mBarWidth) + (mBarWidth) + (dTranslationForLabel) + dTemp, oTransform.Y))
+                        oMatrix.RotateAt(-45, New Point(oTransform.X - (mWidth * 0.5) + (I * mWidth) + (I * 2 * mBarWidth) + (mBarWidth) + (dTranslationForLabel) + dDiagLabelOffset, oTransform.Y))
                         mGraphics.Transform(oMatrix)
                         e.Graphics.FillPath(Brushes.Black, mGraphics)
                     Next
