@@ -33,7 +33,7 @@ Partial Public Class frmResults
     Public Sub DrawText()
         ' This is read once per build. While polling, every answer and count label is created with
         ' no text.
-        Dim bDoNotPolling As Boolean = Not ResponseDevices.IsPolling
+        Dim bNotPolling As Boolean = Not ResponseDevices.IsPolling
         Dim iAnsLabel As Integer = 0
         Dim iCountLabel As Integer = 0
         Dim iRow As Integer
@@ -63,7 +63,7 @@ Partial Public Class frmResults
                     lbl.TextAlign = ContentAlignment.MiddleLeft
                     ' Rows past the available axis labels or counts stay blank.
                     If iAnsLabel <= m_oAxisLabels.Length - 1 Then
-                        If bDoNotPolling Then
+                        If bNotPolling Then
                             lbl.Text = Trim(m_oAxisLabels(iAnsLabel))
                         End If
                     End If
@@ -71,7 +71,7 @@ Partial Public Class frmResults
                     oCountLabels(iCountLabel) = lbl
                     lbl.TextAlign = ContentAlignment.MiddleRight
                     If iCountLabel <= m_oElements.Length - 1 Then
-                        If bDoNotPolling Then
+                        If bNotPolling Then
                             lbl.Text = m_oElements(iCountLabel)
                         End If
                     End If
@@ -136,10 +136,10 @@ Partial Public Class frmResults
     Public Sub UpdateText()
         ' This refreshes the text and font of the labels made by DrawText. Labels not yet created
         ' are skipped, so it can run before DrawText.
-        Dim bDoNotPolling As Boolean = Not ResponseDevices.IsPolling
+        Dim bNotPolling As Boolean = Not ResponseDevices.IsPolling
         Dim iIndex As Integer
 
-        If bDoNotPolling Then
+        If bNotPolling Then
             For iIndex = 0 To 5
                 If Not oAnswerLabels(iIndex) Is Nothing AndAlso Not oCountLabels(iIndex) Is Nothing Then
                     ' Fonts are reapplied each time so a changed TableFont reaches labels that
