@@ -2107,89 +2107,89 @@ Partial Friend Module ResponseDevices
         Dim xmlRoot As XmlElement = xmlDoc.CreateElement("availableslides")
         xmlDoc.AppendChild(xmlRoot)
 
-        Dim sSlide As XmlElement
-        Dim sTitle As XmlElement
+        Dim xmlSlide As XmlElement
+        Dim xmlTitle As XmlElement
 
         If m_oPresenterware.oClient.Authenticated Then
-            sSlide = xmlDoc.CreateElement("slide")
-            sSlide.SetAttribute("id", "1")
-            sTitle = xmlDoc.CreateElement("title")
-            sTitle.InnerText = "2 Answers"
-            xmlRoot.AppendChild(sSlide)
-            sSlide.AppendChild(sTitle)
-            sSlide = xmlDoc.CreateElement("slide")
-            sSlide.SetAttribute("id", "2")
-            sTitle = xmlDoc.CreateElement("title")
-            sTitle.InnerText = "3 Answers"
-            xmlRoot.AppendChild(sSlide)
-            sSlide.AppendChild(sTitle)
-            sSlide = xmlDoc.CreateElement("slide")
-            sSlide.SetAttribute("id", "3")
-            sTitle = xmlDoc.CreateElement("title")
-            sTitle.InnerText = "4 Answers"
-            xmlRoot.AppendChild(sSlide)
-            sSlide.AppendChild(sTitle)
-            sSlide = xmlDoc.CreateElement("slide")
-            sSlide.SetAttribute("id", "4")
-            sTitle = xmlDoc.CreateElement("title")
-            sTitle.InnerText = "5 Answers"
-            xmlRoot.AppendChild(sSlide)
-            sSlide.AppendChild(sTitle)
-            sSlide = xmlDoc.CreateElement("slide")
-            sSlide.SetAttribute("id", "5")
-            sTitle = xmlDoc.CreateElement("title")
-            sTitle.InnerText = "6 Answers"
-            xmlRoot.AppendChild(sSlide)
-            sSlide.AppendChild(sTitle)
-            sSlide = xmlDoc.CreateElement("slide")
-            sSlide.SetAttribute("id", "6")
-            sTitle = xmlDoc.CreateElement("title")
-            sTitle.InnerText = "7 Answers"
-            xmlRoot.AppendChild(sSlide)
-            sSlide.AppendChild(sTitle)
-            sSlide = xmlDoc.CreateElement("slide")
-            sSlide.SetAttribute("id", "7")
-            sTitle = xmlDoc.CreateElement("title")
-            sTitle.InnerText = "8 Answers"
-            xmlRoot.AppendChild(sSlide)
-            sSlide.AppendChild(sTitle)
-            sSlide = xmlDoc.CreateElement("slide")
-            sSlide.SetAttribute("id", "8")
-            sTitle = xmlDoc.CreateElement("title")
-            sTitle.InnerText = "9 Answers"
-            xmlRoot.AppendChild(sSlide)
-            sSlide.AppendChild(sTitle)
-            sSlide = xmlDoc.CreateElement("slide")
-            sSlide.SetAttribute("id", "9")
-            sTitle = xmlDoc.CreateElement("title")
-            sTitle.InnerText = "10 Answers"
-            xmlRoot.AppendChild(sSlide)
-            sSlide.AppendChild(sTitle)
-            sSlide = xmlDoc.CreateElement("slide")
-            sSlide.SetAttribute("id", "10")
-            sTitle = xmlDoc.CreateElement("title")
-            sTitle.InnerText = "Short Answer"
-            xmlRoot.AppendChild(sSlide)
-            sSlide.AppendChild(sTitle)
-            sSlide = xmlDoc.CreateElement("slide")
-            sSlide.SetAttribute("id", "11")
-            sTitle = xmlDoc.CreateElement("title")
-            sTitle.InnerText = "Numeric Response"
-            xmlRoot.AppendChild(sSlide)
-            sSlide.AppendChild(sTitle)
-            sSlide = xmlDoc.CreateElement("slide")
-            sSlide.SetAttribute("id", "12")
-            sTitle = xmlDoc.CreateElement("title")
-            sTitle.InnerText = "Essay"
-            xmlRoot.AppendChild(sSlide)
-            sSlide.AppendChild(sTitle)
+            xmlSlide = xmlDoc.CreateElement("slide")
+            xmlSlide.SetAttribute("id", "1")
+            xmlTitle = xmlDoc.CreateElement("title")
+            xmlTitle.InnerText = "2 Answers"
+            xmlRoot.AppendChild(xmlSlide)
+            xmlSlide.AppendChild(xmlTitle)
+            xmlSlide = xmlDoc.CreateElement("slide")
+            xmlSlide.SetAttribute("id", "2")
+            xmlTitle = xmlDoc.CreateElement("title")
+            xmlTitle.InnerText = "3 Answers"
+            xmlRoot.AppendChild(xmlSlide)
+            xmlSlide.AppendChild(xmlTitle)
+            xmlSlide = xmlDoc.CreateElement("slide")
+            xmlSlide.SetAttribute("id", "3")
+            xmlTitle = xmlDoc.CreateElement("title")
+            xmlTitle.InnerText = "4 Answers"
+            xmlRoot.AppendChild(xmlSlide)
+            xmlSlide.AppendChild(xmlTitle)
+            xmlSlide = xmlDoc.CreateElement("slide")
+            xmlSlide.SetAttribute("id", "4")
+            xmlTitle = xmlDoc.CreateElement("title")
+            xmlTitle.InnerText = "5 Answers"
+            xmlRoot.AppendChild(xmlSlide)
+            xmlSlide.AppendChild(xmlTitle)
+            xmlSlide = xmlDoc.CreateElement("slide")
+            xmlSlide.SetAttribute("id", "5")
+            xmlTitle = xmlDoc.CreateElement("title")
+            xmlTitle.InnerText = "6 Answers"
+            xmlRoot.AppendChild(xmlSlide)
+            xmlSlide.AppendChild(xmlTitle)
+            xmlSlide = xmlDoc.CreateElement("slide")
+            xmlSlide.SetAttribute("id", "6")
+            xmlTitle = xmlDoc.CreateElement("title")
+            xmlTitle.InnerText = "7 Answers"
+            xmlRoot.AppendChild(xmlSlide)
+            xmlSlide.AppendChild(xmlTitle)
+            xmlSlide = xmlDoc.CreateElement("slide")
+            xmlSlide.SetAttribute("id", "7")
+            xmlTitle = xmlDoc.CreateElement("title")
+            xmlTitle.InnerText = "8 Answers"
+            xmlRoot.AppendChild(xmlSlide)
+            xmlSlide.AppendChild(xmlTitle)
+            xmlSlide = xmlDoc.CreateElement("slide")
+            xmlSlide.SetAttribute("id", "8")
+            xmlTitle = xmlDoc.CreateElement("title")
+            xmlTitle.InnerText = "9 Answers"
+            xmlRoot.AppendChild(xmlSlide)
+            xmlSlide.AppendChild(xmlTitle)
+            xmlSlide = xmlDoc.CreateElement("slide")
+            xmlSlide.SetAttribute("id", "9")
+            xmlTitle = xmlDoc.CreateElement("title")
+            xmlTitle.InnerText = "10 Answers"
+            xmlRoot.AppendChild(xmlSlide)
+            xmlSlide.AppendChild(xmlTitle)
+            xmlSlide = xmlDoc.CreateElement("slide")
+            xmlSlide.SetAttribute("id", "10")
+            xmlTitle = xmlDoc.CreateElement("title")
+            xmlTitle.InnerText = "Short Answer"
+            xmlRoot.AppendChild(xmlSlide)
+            xmlSlide.AppendChild(xmlTitle)
+            xmlSlide = xmlDoc.CreateElement("slide")
+            xmlSlide.SetAttribute("id", "11")
+            xmlTitle = xmlDoc.CreateElement("title")
+            xmlTitle.InnerText = "Numeric Response"
+            xmlRoot.AppendChild(xmlSlide)
+            xmlSlide.AppendChild(xmlTitle)
+            xmlSlide = xmlDoc.CreateElement("slide")
+            xmlSlide.SetAttribute("id", "12")
+            xmlTitle = xmlDoc.CreateElement("title")
+            xmlTitle.InnerText = "Essay"
+            xmlRoot.AppendChild(xmlSlide)
+            xmlSlide.AppendChild(xmlTitle)
         End If
 
         Dim Bytes() As Byte = System.Text.Encoding.ASCII.GetBytes(xmlDoc.InnerXml)
         m_oPresenterware.Send(Bytes)
         xmlDoc = Nothing
-        sSlide = Nothing
-        sTitle = Nothing
+        xmlSlide = Nothing
+        xmlTitle = Nothing
         Bytes = Nothing
         xmlRoot = Nothing
     End Sub
