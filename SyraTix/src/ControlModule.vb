@@ -49,7 +49,7 @@ Module ControlModule
     Public Sub Initialize()
         ' g_oResponseSource and g_oSettings must both be assigned before Initialize is called.
         ResponseDevices.Initialize(ControlModule.g_oResponseSource)
-        IntializeShortcutKeys()
+        InitializeShortcutKeys()
         SetBackupFile()
     End Sub
 
@@ -57,7 +57,7 @@ Module ControlModule
     ''' Assigning new instances to the WithEvents fields moves the Handles bindings onto them.
     ''' g_oSettings must be set before this runs.
     ''' </summary>
-    Private Sub IntializeShortcutKeys()
+    Private Sub InitializeShortcutKeys()
         m_oKeyStrokes = TTKeystrokes.Keystrokes
         m_oCountdownShowHide = New TTKeystrokes.TPKeyShortCuts(g_oSettings.ShortcutKey_ShowHideCountdownTimer)
         m_oKeyStrokes.AddShortCut(m_oCountdownShowHide)
@@ -100,7 +100,7 @@ Module ControlModule
         ' The old shortcuts are cleared first so the previous key bindings do not stay registered
         ' next to the new ones.
         m_oKeyStrokes.Clear()
-        IntializeShortcutKeys()
+        InitializeShortcutKeys()
     End Sub
 
     Public Sub Dispose()
