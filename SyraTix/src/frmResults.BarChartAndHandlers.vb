@@ -580,7 +580,7 @@ Partial Public Class frmResults
 
         ' Format codes: 0, 1 and 2 are percentage decimal places and 3 is the absolute count. Each
         ' Check routine leaves exactly one of the four items checked.
-        CType(m_Settings, TTChart.ITTChartSettings).AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.Per0Dec
+        m_Settings.AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.Per0Dec
         PercentageNoDecimalPlacesToolStripMenuItem.Checked = True
         PercentageOneDecimalPlaceToolStripMenuItem.Checked = False
         PercentageTwoDecimalPlacesToolStripMenuItem.Checked = False
@@ -599,7 +599,7 @@ Partial Public Class frmResults
 
     Private Sub CheckPercentageOneDecimalPlaceToolStripMenuItem()
 
-        CType(m_Settings, TTChart.ITTChartSettings).AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.Per1Dec
+        m_Settings.AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.Per1Dec
         PercentageNoDecimalPlacesToolStripMenuItem.Checked = False
         PercentageOneDecimalPlaceToolStripMenuItem.Checked = True
         PercentageTwoDecimalPlacesToolStripMenuItem.Checked = False
@@ -618,7 +618,7 @@ Partial Public Class frmResults
 
     Private Sub CheckPercentageTwoDecimalPlacesToolStripMenuItem()
 
-        CType(m_Settings, TTChart.ITTChartSettings).AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.Per2Dec
+        m_Settings.AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.Per2Dec
         PercentageNoDecimalPlacesToolStripMenuItem.Checked = False
         PercentageOneDecimalPlaceToolStripMenuItem.Checked = False
         PercentageTwoDecimalPlacesToolStripMenuItem.Checked = True
@@ -636,7 +636,7 @@ Partial Public Class frmResults
 
     Private Sub CheckAbsoluteCountToolStripMenuItem()
 
-        CType(m_Settings, TTChart.ITTChartSettings).AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.AbsCount
+        m_Settings.AWChartValueFormat = TTChart.ITTChartSettings.DataValueFormat.AbsCount
         PercentageNoDecimalPlacesToolStripMenuItem.Checked = False
         PercentageOneDecimalPlaceToolStripMenuItem.Checked = False
         PercentageTwoDecimalPlacesToolStripMenuItem.Checked = False
