@@ -1022,7 +1022,7 @@ Public Class TTResultsByQuestionReport
             bulletStyleAdjust = 0
         End If
         For i As Integer = 0 To counts.Length - 1
-            sum = sum + ((i + bulletStyleAdjust) * CType(counts(i), Double))
+            sum = sum + ((i + bulletStyleAdjust) * counts(i))
             responses = responses + counts(i)
         Next
         mean = sum / responses
@@ -1180,7 +1180,7 @@ Public Class TTResultsByQuestionReport
 
         For i As Integer = 0 To counts.Length - 1
             responses = Math.Round(responses + counts(i))
-            variance += (Math.Pow((results.Result(i).Name - mean), 2.0) * CType(counts(i), Double))
+            variance += (Math.Pow((results.Result(i).Name - mean), 2.0) * counts(i))
         Next
 
         variance = (variance / responses)
@@ -1190,7 +1190,7 @@ Public Class TTResultsByQuestionReport
     Protected Function CalculateStandDev(ByVal question As ITTQuestion) As Double
         ' Standard deviation is the square root of the variance above, so it is also a population
         ' figure. For example, the square root of 0.6875 is about 0.83.
-        Return Math.Pow(CalculateVariance(CType(question, ITTQuestion)), 0.5)
+        Return Math.Pow(CalculateVariance(question), 0.5)
     End Function
 
     Private Function CalculateDifficultyIndex(ByVal topPartipantsCorrectCount As Integer, ByVal totalResponseCount As Integer) As Double
@@ -1221,7 +1221,7 @@ Public Class TTResultsByQuestionReport
         For i As Integer = 0 To results.Results.Count - 1
             result = results.Result(i)
 
-            If IsInRange(CType(question, NumericResponseQuestion), result.Name) Then
+            If IsInRange(question, result.Name) Then
                 valuesInRange = valuesInRange + result.Count
             End If
         Next
