@@ -134,7 +134,7 @@ Public Class TTComparativeResultsReport : Inherits TTBaseSessionReport
             Case eQuestionType.SingleResponse, eQuestionType.PriorityRanking
                 ' Only multiple choice, yes/no and ranking questions list their answer
                 ' choices; other types show just the question text.
-                AddAnswerChoices(CType(DirectCast(question, ITTQuestion), ITTMultiChoiceQuestion))
+                AddAnswerChoices(CType(question, ITTMultiChoiceQuestion))
         End Select
     End Sub
 
