@@ -320,11 +320,11 @@ Public Class TTImportTKY
                 oQuestion.StartTime = ModifiedDate
                 oQuestion.EndTime = ModifiedDate
                 For Each oResp As XmlNode In oChild.ChildNodes
-                    Dim sID As String = CType(oResp.Attributes("id").Value, String)
+                    Dim sID As String = oResp.Attributes("id").Value
                     Dim sResp As String
                     Dim oResponse As TTResponse
                     If (bIsTrueFalse = True) Then
-                        sResp = CType(oResp.InnerText, String)
+                        sResp = oResp.InnerText
                         ' Only these exact upper-case spellings map to the true/false values;
                         ' any other text goes through GetAnswerIndex.
                         Select Case sResp
@@ -484,7 +484,7 @@ Public Class TTImportTKY
     Private Function LoadParticipant(ByVal oPart As XmlElement) As Boolean
 
         If oPart.HasAttribute("id") Then
-            oParticipant.Register(LTrimZeros(CType(oPart.Attributes("id").Value, String)))
+            oParticipant.Register(LTrimZeros(oPart.Attributes("id").Value))
         End If
         For Each node As XmlNode In oPart.ChildNodes
             Select Case node.Name
