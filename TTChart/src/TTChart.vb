@@ -376,7 +376,7 @@ Partial Public Class TTChart
         End If
 
         '-------Now we want to find dExtraClusterSpare-------
-        If CInt(iSeriesCount * 2) * dBarWidth < dValueAreaWidth Then
+        If (iSeriesCount * 2) * dBarWidth < dValueAreaWidth Then
             ' Gap per bar-pair slot: (727 - 8 x 72.7) / 8 = 18.2, a half gap on each side of every
             ' cluster.
             dExtraClusterSpace = (dValueAreaWidth - (iSeriesCount * 2 * dBarWidth)) / (iSeriesCount * 2)
@@ -458,10 +458,10 @@ Partial Public Class TTChart
             Loop
             If bFlip = True Then
                 dValueAreaHeight -= Math.Abs(oZeroPoint.Y)
-                oOrigin2.Y = CInt(oOrigin2.Y + oZeroPoint.Y)
+                oOrigin2.Y = oOrigin2.Y + oZeroPoint.Y
             Else
                 dValueAreaHeight -= oZeroPoint.Y
-                oOrigin2.Y = CInt(oOrigin2.Y + oZeroPoint.Y)
+                oOrigin2.Y = oOrigin2.Y + oZeroPoint.Y
             End If
         Else
             dValueAreaHeight -= dTallestFromAngledLabels
@@ -1178,10 +1178,10 @@ Partial Public Class TTChart
             ' to the bars.
             If bFlip = True Then
                 dValueAreaHeight -= Math.Abs(oZeroPoint.Y)
-                oOrigin2.Y = CInt(oOrigin2.Y + oZeroPoint.Y)
+                oOrigin2.Y = oOrigin2.Y + oZeroPoint.Y
             Else
                 dValueAreaHeight -= oZeroPoint.Y
-                oOrigin2.Y = CInt(oOrigin2.Y + oZeroPoint.Y)
+                oOrigin2.Y = oOrigin2.Y + oZeroPoint.Y
             End If
         Else
             dValueAreaHeight -= dTallestFromAngledLabels
