@@ -915,13 +915,10 @@ Partial Public Class TTChart
             Select Case Common.m_oSettings.AWChartValueFormat
                 Case ITTChartSettings.DataValueFormat.AbsCount
                     Dim oCountPlaces As Integer
-                    Dim temp As Integer
 
                     ' Labels are padded to the digit count of the largest value so they line up:
                     ' with a maximum of 120, a count of 7 becomes "  7".
-                    temp = CInt(dMaxDataValue)
-
-                    oCountPlaces = temp.ToString.Length
+                    oCountPlaces = CInt(dMaxDataValue).ToString.Length
                     Dim loop3 As Integer
 
                     For iLoop2 = 0 To m_oElements.Length - 1 '---note: we're iterating through answers here, not eResponses
