@@ -577,10 +577,10 @@ Partial Public Class TTChart
                 ' larger share fills the height and the other is scaled by the ratio. Example: 30
                 ' of 100 (0.3) against 10 of 20 (0.5) gives the second set's top bar the full
                 ' height and the first set's top bar 0.3 / 0.5 = 60% of it.
-                Dim temp As Double
-                Dim temp2 As Double
-                temp = dMaxDataValue / m_oDivisor
-                temp2 = dMaxDataValue2 / m_oDivisor2
+                Dim dMaxShare As Double
+                Dim dMaxShare2 As Double
+                dMaxShare = dMaxDataValue / m_oDivisor
+                dMaxShare2 = dMaxDataValue2 / m_oDivisor2
 
                 If dMaxDataValue2 = 0 Then
                     dBarHeight = (dValueAreaHeight / dMaxDataValue)
@@ -588,12 +588,12 @@ Partial Public Class TTChart
                 ElseIf dMaxDataValue = 0 Then
                     dBarHeight2 = (dValueAreaHeight / dMaxDataValue2)
                     dBarHeight = 0.0
-                ElseIf temp > temp2 Then
+                ElseIf dMaxShare > dMaxShare2 Then
                     dBarHeight = (dValueAreaHeight / dMaxDataValue)
-                    dBarHeight2 = (dValueAreaHeight * (temp2 / temp)) / dMaxDataValue2
+                    dBarHeight2 = (dValueAreaHeight * (dMaxShare2 / dMaxShare)) / dMaxDataValue2
                 Else
                     dBarHeight2 = (dValueAreaHeight / dMaxDataValue2)
-                    dBarHeight = (dValueAreaHeight * (temp / temp2)) / dMaxDataValue
+                    dBarHeight = (dValueAreaHeight * (dMaxShare / dMaxShare2)) / dMaxDataValue
                 End If
 
             End If
