@@ -919,14 +919,14 @@ Partial Public Class TTChart
                     ' Labels are padded to the digit count of the largest value so they line up:
                     ' with a maximum of 120, a count of 7 becomes "  7".
                     oCountPlaces = CInt(dMaxDataValue).ToString.Length
-                    Dim loop3 As Integer
+                    Dim iPadCount As Integer
 
                     For iLoop2 = 0 To m_oElements.Length - 1 '---note: we're iterating through answers here, not eResponses
                         m_oDataLabels(iLoop2) = CStr(CInt(m_oElements(iLoop2)))
 
-                        loop3 = oCountPlaces - m_oDataLabels(iLoop2).Length
-                        If loop3 > 0 Then
-                            For i As Integer = 0 To loop3 - 1
+                        iPadCount = oCountPlaces - m_oDataLabels(iLoop2).Length
+                        If iPadCount > 0 Then
+                            For i As Integer = 0 To iPadCount - 1
                                 m_oDataLabels(iLoop2) = " " & m_oDataLabels(iLoop2)
                             Next
                         End If
