@@ -1014,11 +1014,11 @@ Public Class TTResultsByQuestionReport
         ' Get counts by assignment
         counts = question.GetResults(m_Participants).GetCounts
         Dim bulletStyleAdjust As Integer = 1
-        Dim chargedMC As MultiChoiceQuestion = question.Base
+        Dim mcQuestion As MultiChoiceQuestion = question.Base
         ' The answer at index i scores i + 1, or just i for zero-based bullets. With counts [2, 1,
         ' 1] and one-based bullets, the sum is 1*2 + 2*1 + 3*1 = 7 over 4 responses, giving a mean
         ' of 1.75. With no responses the result is NaN (0/0).
-        If chargedMC.BulletStyle = eBulletStyle.Zero Then
+        If mcQuestion.BulletStyle = eBulletStyle.Zero Then
             bulletStyleAdjust = 0
         End If
         For i As Integer = 0 To counts.Length - 1
@@ -1069,8 +1069,8 @@ Public Class TTResultsByQuestionReport
 
         Dim bulletStyleAdjust As Integer = 1
 
-        Dim chargedMC As MultiChoiceQuestion = question.Base
-        If chargedMC.BulletStyle = eBulletStyle.Zero Then
+        Dim mcQuestion As MultiChoiceQuestion = question.Base
+        If mcQuestion.BulletStyle = eBulletStyle.Zero Then
             bulletStyleAdjust = 0
         End If
 
@@ -1150,8 +1150,8 @@ Public Class TTResultsByQuestionReport
         counts = question.GetResults(m_Participants).GetCounts
 
         Dim bulletStyleAdjust As Integer = 1
-        Dim chargedMC As MultiChoiceQuestion = question.Base
-        If chargedMC.BulletStyle = eBulletStyle.Zero Then
+        Dim mcQuestion As MultiChoiceQuestion = question.Base
+        If mcQuestion.BulletStyle = eBulletStyle.Zero Then
             bulletStyleAdjust = 0
         End If
 
