@@ -108,7 +108,7 @@ Public Class TTDemographicReport
             'Whether the current demographic has selected options or not
             Dim hasSelectedOptions As Boolean = False
             'Whether the loop found selected options in any demographic at all
-            Dim hasSecObSelected As Boolean = False
+            Dim hasAnySelectedOptions As Boolean = False
             'Goes through all the demographics
             For Each demographic As TTDemographic In Me.m_Demographics
                 'Creates participant list for this demographic
@@ -135,12 +135,12 @@ Public Class TTDemographicReport
                     hasSelectedOptions = False
 
                     'This has found selected options in a demographic
-                    hasSecObSelected = True
+                    hasAnySelectedOptions = True
                 End If
             Next
 
             'If no selected options were found at all
-            If hasSecObSelected = False Then
+            If hasAnySelectedOptions = False Then
                 ' Demographics were given but no option was selected anywhere. Nothing makes
                 ' DisplayReport show the no-participants message instead of unfiltered results.
                 Me.m_Participants = Nothing
