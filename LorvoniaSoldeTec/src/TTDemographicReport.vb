@@ -112,7 +112,7 @@ Public Class TTDemographicReport
             'Goes through all the demographics
             For Each demographic As TTDemographic In Me.m_Demographics
                 'Creates participant list for this demographic
-                Dim tmpParticipants As New List(Of TTParticipant)
+                Dim demographicParticipants As New List(Of TTParticipant)
 
                 'Goes through all the options
                 For Each demoGroupOption As TTDemographicGroupOption In demographic.DemographicGroupOptions
@@ -122,14 +122,14 @@ Public Class TTDemographicReport
                         hasSelectedOptions = True
 
                         'Adds all the participants from this option inclusively
-                        tmpParticipants = TTDemographic.MergeInclusive(demoGroupOption.Participants, tmpParticipants)
+                        demographicParticipants = TTDemographic.MergeInclusive(demoGroupOption.Participants, demographicParticipants)
                     End If
                 Next
 
                 'If there are selected options under this demographic
                 If hasSelectedOptions = True Then
                     'Adds all the participants from this demographic exclusively
-                    Me.m_Participants = TTDemographic.MergeExclusive(tmpParticipants, Me.m_Participants)
+                    Me.m_Participants = TTDemographic.MergeExclusive(demographicParticipants, Me.m_Participants)
 
                     'Resets the hasSelectedOptions boolean
                     hasSelectedOptions = False
