@@ -126,11 +126,11 @@ Public Class TTImportRTF
 
                         'For .QuestionCorrectAnswer - Remove spaces from answer selection
                         Dim aAns() As String = Split(UCase(oData.QuestionCorrectAnswer(I)), ",")
-                        Dim as1 As String
-                        For Each as1 In aAns
+                        Dim sAns As String
+                        For Each sAns In aAns
                             ' Entries are trimmed, so "A, C" gives indexes 0 and 2; an empty
                             ' entry, as from a trailing comma, makes AscW throw.
-                            j = AscW(Trim(as1)) - 65
+                            j = AscW(Trim(sAns)) - 65
                             o.Answers(j).ValueType = eValueType.Correct
                         Next
                         ' One response allowed per correct letter, e.g. "A, C" allows 2.
