@@ -389,7 +389,7 @@ Partial Public Class SoldeTec
                 exportHTML += "</body></html>"
                 ' Holds the composed HTML text, not a path. It is written to htmlPath for the Java
                 ' helper.
-                Dim filePath1 As String = exportHTML.ToString()
+                Dim htmlText As String = exportHTML.ToString()
 
                 name = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) + "\Lorvonia\Reports\"
                 ' File names come from the report's title element with spaces removed, so two
@@ -424,11 +424,11 @@ Partial Public Class SoldeTec
                 Dim Writer As New System.IO.StreamWriter(htmlPath, False, System.Text.Encoding.UTF8)
 
                 If File.Exists(htmlPath) Then
-                    Writer.Write(filePath1)
+                    Writer.Write(htmlText)
                     Writer.Close()
                 Else
                     MkDir(htmlPath)
-                    Writer.Write(filePath1)
+                    Writer.Write(htmlText)
                     Writer.Close()
                 End If
                 Dim locationOfJar As String = AppDomain.CurrentDomain.BaseDirectory + "Integratorgraph.jar"
