@@ -530,8 +530,7 @@ Partial Public Class SoldeTec
     Private Function ReturnHTML(ByVal InputHTML As String, ByVal StartTag As String, ByVal EndTag As String) As String
         Dim StartTagLoc As Integer = InputHTML.IndexOf(StartTag) + StartTag.Length
         Dim EndTagLoc As Integer = InputHTML.IndexOf(EndTag) - StartTagLoc
-        Dim NewHTML As String = InputHTML.Substring(StartTagLoc, EndTagLoc)
-        Return NewHTML
+        Return InputHTML.Substring(StartTagLoc, EndTagLoc)
     End Function
 
     ''' <summary>
