@@ -143,12 +143,12 @@ Partial Public Class TTParticipantEditor
         If TtDataGridView1.Item(iColumnIndex, iRowIndex).Value Is Nothing Then
             bInvalid = False
         Else
-            Dim dDeviceID As Double
-            Dim strDeviceID As String = Trim(CType(TtDataGridView1.Item(iColumnIndex, iRowIndex).Value, String))
+            Dim dInitialPoints As Double
+            Dim strInitialPoints As String = Trim(CType(TtDataGridView1.Item(iColumnIndex, iRowIndex).Value, String))
 
-            If IsNumeric(strDeviceID) Then
-                dDeviceID = CType(strDeviceID, Double)
-                If dDeviceID >= -100000000.0 AndAlso dDeviceID <= 100000000.0 Then
+            If IsNumeric(strInitialPoints) Then
+                dInitialPoints = CType(strInitialPoints, Double)
+                If dInitialPoints >= -100000000.0 AndAlso dInitialPoints <= 100000000.0 Then
                     bInvalid = False
                 Else
                     bInvalid = True
