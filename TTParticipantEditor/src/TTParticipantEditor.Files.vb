@@ -421,7 +421,7 @@ Partial Public Class TTParticipantEditor
             TtDataGridView1.EndEdit()
         End If
 
-        ' PPT-2179, Check for the column with the duplicate device id set, if found disallow saving
+        ' Check for the column with the duplicate device id set, if found disallow saving
 
         ' Gotta find the ID column first...
         For iRow = 0 To TtDataGridView1.ColumnCount - 1
@@ -803,7 +803,6 @@ Partial Public Class TTParticipantEditor
         End If
 
         If bInvalid Then
-            ' PPT-3066
             TtDataGridView1.Item(iColumnIndex, iRowIndex).Tag = New DevIDCellState(False, False, True, False, False)
         Else
             TtDataGridView1.Item(iColumnIndex, iRowIndex).Tag = New DevIDCellState(False, False, False, False, False)
