@@ -189,7 +189,7 @@ Partial Public Class TTParticipantEditor
     ''' Called when form is closing
     ''' </summary>
     ''' <history>
-    '''   2/19/10   Created GWEB-3032.
+    '''   2/19/10   Created.
     ''' </history>
     Public Function Close() As Boolean
         ' True means the control may close. With no unsaved edits it closes without asking.
