@@ -441,7 +441,7 @@ Partial Public Class TTParticipantEditor
 
     Private Function HasDuplicateIDsCell(ByVal iColumnIndex As Integer, ByVal iRowIndex As Integer) As Boolean
         Dim iDevIndex As Integer
-        Dim tempString As String = ""
+        Dim deviceString As String = ""
         Dim valueString As String = ""
         ' Returns False for an empty cell and for a list without repeats.
         HasDuplicateIDsCell = False
@@ -450,12 +450,12 @@ Partial Public Class TTParticipantEditor
             ' Device IDs are stored upper-cased with every space removed. The normalized text is
             ' written back before the duplicate check, so the cell changes even when no duplicate
             ' is found.
-            tempString = UCase(Trim(CType(TtDataGridView1.Item(iColumnIndex, iRowIndex).Value, String)))
+            deviceString = UCase(Trim(CType(TtDataGridView1.Item(iColumnIndex, iRowIndex).Value, String)))
             'Remove any spaces in the device string.
-            tempString = Replace(tempString, " ", "", 1, -1, CompareMethod.Binary)
+            deviceString = Replace(deviceString, " ", "", 1, -1, CompareMethod.Binary)
             'Add new list to cell.
             ' Written only when it differs: Mono raises CellValueChanged on every set, which would call this again.
-            If Not tempString.Equals(TtDataGridView1.Item(iColumnIndex, iRowIndex).Value) Then TtDataGridView1.Item(iColumnIndex, iRowIndex).Value = tempString
+            If Not deviceString.Equals(TtDataGridView1.Item(iColumnIndex, iRowIndex).Value) Then TtDataGridView1.Item(iColumnIndex, iRowIndex).Value = deviceString
             If TtDataGridView1.Rows(iRowIndex).Cells(iColumnIndex).Value IsNot Nothing Then
                 ' Only a semicolon list is rebuilt; a single ID keeps just the normalization
                 ' above. Blank entries are dropped, repeats are kept once and flagged, and the
