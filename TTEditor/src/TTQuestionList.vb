@@ -141,7 +141,7 @@ Public Class TTQuestionList : Inherits UserControl
         oQuestionList = oList
 
         For iMarker = 1 To oQuestionList.Questions.Count
-            oQuestion = CType(oQuestionList.Question(iMarker - 1), ITTQuestion)
+            oQuestion = oQuestionList.Question(iMarker - 1)
             oItem = lstViewQuestions.Items.Add(iMarker & ".")
             oItem.Tag = oQuestion
             ' Index 1 is the 35 x 16 image added as "both". MouseClick splits it into a chart part
