@@ -279,7 +279,7 @@ Partial Public Class TTParticipantEditor
         Dim iRow, iCol As Integer
         Dim objStrBuilder As New StringBuilder
         Dim sLine As String = ""
-        Dim objReader As StreamWriter
+        Dim objWriter As StreamWriter
 
         ' Display a dialog box and get a result
         Dim saveFileDialog1 As New SaveFileDialog
@@ -328,17 +328,17 @@ Partial Public Class TTParticipantEditor
                 objStrBuilder.AppendLine()
             Next
 
-            objReader = New StreamWriter(saveFileDialog1.FileName.ToString())
-            objReader.Write(objStrBuilder.ToString())
-            objReader.Flush()
-            objReader.Close()
+            objWriter = New StreamWriter(saveFileDialog1.FileName.ToString())
+            objWriter.Write(objStrBuilder.ToString())
+            objWriter.Flush()
+            objWriter.Close()
         End If
     End Sub
 
     Private Sub ExportHTML()
         Dim iRow, iCol As Integer
         Dim objStrBuilder As New StringBuilder
-        Dim objReader As StreamWriter
+        Dim objWriter As StreamWriter
 
         ' Display a dialog box and get a result
         Dim saveFileDialog1 As New SaveFileDialog
@@ -375,10 +375,10 @@ Partial Public Class TTParticipantEditor
             objStrBuilder.AppendLine("</table>")
             objStrBuilder.AppendLine("</html>")
 
-            objReader = New StreamWriter(saveFileDialog1.FileName.ToString())
-            objReader.Write(objStrBuilder.ToString())
-            objReader.Flush()
-            objReader.Close()
+            objWriter = New StreamWriter(saveFileDialog1.FileName.ToString())
+            objWriter.Write(objStrBuilder.ToString())
+            objWriter.Flush()
+            objWriter.Close()
         End If
     End Sub
 
