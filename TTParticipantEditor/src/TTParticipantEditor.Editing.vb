@@ -16,46 +16,46 @@ Partial Public Class TTParticipantEditor
 
     Private Sub SortColumn(Optional ByVal iColumnIndex As Integer = -1)
         Dim SortDirection As ListSortDirection
-        Dim SortColumnIndex As DataGridViewColumn = Nothing
-        Dim CurrentSortColumnIndex As DataGridViewColumn = Nothing
+        Dim oSortColumn As DataGridViewColumn = Nothing
+        Dim oCurrentSortColumn As DataGridViewColumn = Nothing
 
         ' With -1, a column is sorted only when exactly one column is selected. Otherwise nothing
         ' is sorted, but the old glyph may still be cleared and rows renumbered.
         If iColumnIndex = -1 Then
             If TtDataGridView1.Columns.GetColumnCount(DataGridViewElementStates.Selected) = 1 Then
-                SortColumnIndex = TtDataGridView1.SelectedColumns(0)
+                oSortColumn = TtDataGridView1.SelectedColumns(0)
             End If
         Else
             If TtDataGridView1.Columns(iColumnIndex) IsNot Nothing Then
-                SortColumnIndex = TtDataGridView1.Columns(iColumnIndex)
+                oSortColumn = TtDataGridView1.Columns(iColumnIndex)
             End If
         End If
 
         If TtDataGridView1.SortedColumn IsNot Nothing Then
-            CurrentSortColumnIndex = TtDataGridView1.SortedColumn
+            oCurrentSortColumn = TtDataGridView1.SortedColumn
         End If
 
-        If CurrentSortColumnIndex IsNot Nothing Then
+        If oCurrentSortColumn IsNot Nothing Then
             ' Sorting the same column again while it is ascending switches it to descending. Every
             ' other case sorts ascending and clears the old glyph first.
-            If CurrentSortColumnIndex Is SortColumnIndex AndAlso TtDataGridView1.SortOrder = SortOrder.Ascending Then
+            If oCurrentSortColumn Is oSortColumn AndAlso TtDataGridView1.SortOrder = SortOrder.Ascending Then
                 SortDirection = ListSortDirection.Descending
             Else
                 SortDirection = ListSortDirection.Ascending
                 'Remove sort glyph
-                CurrentSortColumnIndex.HeaderCell.SortGlyphDirection = SortOrder.None
+                oCurrentSortColumn.HeaderCell.SortGlyphDirection = SortOrder.None
             End If
         Else
             SortDirection = ListSortDirection.Ascending
         End If
 
-        If SortColumnIndex IsNot Nothing Then
-            TtDataGridView1.Sort(SortColumnIndex, SortDirection)
+        If oSortColumn IsNot Nothing Then
+            TtDataGridView1.Sort(oSortColumn, SortDirection)
 
             If SortDirection = ListSortDirection.Ascending Then
-                SortColumnIndex.HeaderCell.SortGlyphDirection = SortOrder.Ascending
+                oSortColumn.HeaderCell.SortGlyphDirection = SortOrder.Ascending
             Else
-                SortColumnIndex.HeaderCell.SortGlyphDirection = SortOrder.Descending
+                oSortColumn.HeaderCell.SortGlyphDirection = SortOrder.Descending
             End If
         End If
 
