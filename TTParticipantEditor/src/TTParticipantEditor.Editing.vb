@@ -451,9 +451,9 @@ Partial Public Class TTParticipantEditor
 
     Private Function FillPListFromGrid() As TTParticipantList
         Dim bEmptyRow As Boolean
-        Dim pr As TTParticipantList
+        Dim oPList As TTParticipantList
 
-        Dim pd As TTParticipant
+        Dim oParticipant As TTParticipant
 
         Dim row As Integer
         Dim col As Integer
@@ -469,8 +469,8 @@ Partial Public Class TTParticipantEditor
         Dim sCellValue As String
         Dim iGroupCtr As Integer
 
-        pr = New TTParticipantList
-        pr.Name = ParticipantListName
+        oPList = New TTParticipantList
+        oPList.Name = ParticipantListName
 
         ' Header keys are stored by actual column index, not display position, because the row
         ' loop below walks cells by actual index.
@@ -497,7 +497,7 @@ Partial Public Class TTParticipantEditor
                     ' GroupColumnState, and its choices are added in that order.
                     oGroupColumnState = CType(TtDataGridView1.Columns(oActualColumnIndexList(iDisplayCol)).Tag, GroupColumnState)
                     If Not oGroupColumnState Is Nothing Then
-                        oGroupHeader = pr.AddGroupHeader(oGroupColumnState.HeaderName, oGroupColumnState.IsTeam)
+                        oGroupHeader = oPList.AddGroupHeader(oGroupColumnState.HeaderName, oGroupColumnState.IsTeam)
                         For iGroupCtr = 0 To oGroupColumnState.Choices.Count - 1
                             oGroupHeader.AddChoice(oGroupColumnState.Choices(iGroupCtr))
                         Next
@@ -506,7 +506,7 @@ Partial Public Class TTParticipantEditor
                 Else  'If the column is not a combobox column
                     ' Header text is turned into the internal key, so it must match
                     ' LookupInternalHeader exactly. Unknown text is passed through as it stands.
-                    oGroupHeader = pr.AddHeader(LookupInternalHeader(TtDataGridView1.Columns.Item(oActualColumnIndexList(iDisplayCol)).HeaderText))
+                    oGroupHeader = oPList.AddHeader(LookupInternalHeader(TtDataGridView1.Columns.Item(oActualColumnIndexList(iDisplayCol)).HeaderText))
                 End If
             End If
 
@@ -530,13 +530,13 @@ Partial Public Class TTParticipantEditor
                 bEmptyRow = False
                 ' The participant is added before the row's cells are read, so a row that turns
                 ' out to be blank is removed again below.
-                pd = pr.AddParticipant
+                oParticipant = oPList.AddParticipant
 
                 'Loop over the columns and add the headers.
                 For col = 0 To TtDataGridView1.ColumnCount - 1
                     If aHeaderList(col) <> "" Then
                         sCellValue = TtDataGridView1.Item(col, row).Value
-                        pd.Header(aHeaderList(col)) = sCellValue
+                        oParticipant.Header(aHeaderList(col)) = sCellValue
 
                         ' bEmptyRow becomes True once any mapped cell in the row has text, and
                         ' stays True for the rest of the row.
@@ -552,14 +552,14 @@ Partial Public Class TTParticipantEditor
                 If bEmptyRow = False Then 'Blank rows no longer count, so ignore them.
                     ' A row with no text in its mapped cells is dropped only when the participant
                     ' has no ID.
-                    If pd.ID Is Nothing OrElse pd.ID.Length = 0 Then
+                    If oParticipant.ID Is Nothing OrElse oParticipant.ID.Length = 0 Then
                         'Only remove it if it is added since it has no id.
-                        pd.Remove()
+                        oParticipant.Remove()
                     End If
                 End If
             End If
         Next
-        Return pr
+        Return oPList
     End Function
 
     ''' <summary>
