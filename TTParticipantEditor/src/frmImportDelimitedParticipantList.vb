@@ -78,7 +78,7 @@ Friend Class frmImportDelimitedParticipantList
     End Sub
 
     Private Sub ParseFile()
-        Dim obj As DataGridViewComboBoxColumn
+        Dim comboCol As DataGridViewComboBoxColumn
         Dim cellVal As String
         Dim rowIndex As Integer = mStartingRow
         Try
@@ -128,10 +128,10 @@ Friend Class frmImportDelimitedParticipantList
                     If cols.Count > oGroupColList(i) Then
                         cellVal = cols(oGroupColList(i))
 
-                        obj = DirectCast(gridViewImportPreview.Columns(oGroupColList(i)), DataGridViewComboBoxColumn)
-                        For x As Integer = 0 To obj.Items.Count - 1
-                            If cellVal.ToUpper = obj.Items(x).ToString.ToUpper Then
-                                cols(oGroupColList(i)) = obj.Items(x).ToString
+                        comboCol = DirectCast(gridViewImportPreview.Columns(oGroupColList(i)), DataGridViewComboBoxColumn)
+                        For x As Integer = 0 To comboCol.Items.Count - 1
+                            If cellVal.ToUpper = comboCol.Items(x).ToString.ToUpper Then
+                                cols(oGroupColList(i)) = comboCol.Items(x).ToString
                                 Exit For
                             End If
                         Next
