@@ -149,9 +149,9 @@ Partial Public Class TTParticipantEditor
         Dim oNewRowArray() As DataGridViewRow
         Dim oMyNewRow As DataGridViewRow
         Dim iCol, iRow, iItem As Integer
-        Dim cboName As List(Of String)
+        Dim oChoiceList As List(Of String)
 
-        cboName = New List(Of String)
+        oChoiceList = New List(Of String)
 
         TtDataGridView1.Rows.Clear()
         TtDataGridView1.Columns.Clear()
@@ -161,7 +161,7 @@ Partial Public Class TTParticipantEditor
 
         If Not oPList Is Nothing Then
             For iCol = 0 To oPList.HeaderCount - 1
-                cboName.Clear()
+                oChoiceList.Clear()
 
                 iItem = -1
 
@@ -170,12 +170,12 @@ Partial Public Class TTParticipantEditor
                 If oPList.Headers(iCol).Group Then
                     If DisplayControls Then
                         For iItem = 0 To oPList.Headers(iCol).ChoiceCount - 1
-                            cboName.Add(oPList.Headers(iCol).Choice(iItem))
+                            oChoiceList.Add(oPList.Headers(iCol).Choice(iItem))
                         Next
                         If oPList.Headers(iCol).Team Then
-                            AddComboBoxColumn(oPList.Headers(iCol).Name, cboName, True)
+                            AddComboBoxColumn(oPList.Headers(iCol).Name, oChoiceList, True)
                         Else
-                            AddComboBoxColumn(oPList.Headers(iCol).Name, cboName, False)
+                            AddComboBoxColumn(oPList.Headers(iCol).Name, oChoiceList, False)
                         End If
                     Else
                         AddTextBoxColumn(LookupDisplayHeader(oPList.Headers(iCol).Name))
