@@ -367,8 +367,8 @@ Public Class TTImportTKZ
             ' The value attribute decides how keyword matches score.
             Case "keywords"
                 If oQuestion.TPQuestionType = eQuestionType.Numeric OrElse oQuestion.TPQuestionType = eQuestionType.ShortAnswer Then
-                    Dim v As String = oChild.Attributes("value").InnerText
-                    Select Case v.ToLower
+                    Dim sVal As String = oChild.Attributes("value").InnerText
+                    Select Case sVal.ToLower
                         Case "no value", ""
                             oQuestion.ScoringInfo.KeywordValueType = eValueType.NoValue
                             oQuestion.ScoringInfo.KeywordValue = 0
@@ -381,7 +381,7 @@ Public Class TTImportTKZ
                         Case Else
                             ' A number sets both the keyword value and the correct points, so
                             ' "2.5" gives 2.5 to each.
-                            Dim dVal As Double = CDbl(v)
+                            Dim dVal As Double = CDbl(sVal)
                             oQuestion.ScoringInfo.KeywordValueType = eValueType.Correct
                             oQuestion.ScoringInfo.KeywordValue = dVal
                             oQuestion.ScoringInfo.Correct = dVal
@@ -430,36 +430,36 @@ Public Class TTImportTKZ
                 oQuestion.EndTime = ModifiedDate
                 For Each orChild As XmlNode In oChild.ChildNodes
                     Dim sID As String = orChild.Attributes("id").Value
-                    Dim oRe As TTResponse
+                    Dim oResponse As TTResponse
                     ' True/false responses map "TRUE" and "T" to 1 and "FALSE" and "F" to 2.
                     ' Anything else goes through GetAnswerIndex.
                     If bIsTrueFalse Then
-                        Dim Val As String = orChild.InnerText
-                        If Val = "TRUE" Then
-                            Val = CStr(1)
-                        ElseIf Val = "FALSE" Then
-                            Val = CStr(2)
-                        ElseIf Val = "T" Then
-                            Val = CStr(1)
-                        ElseIf Val = "F" Then
-                            Val = CStr(2)
+                        Dim sResp As String = orChild.InnerText
+                        If sResp = "TRUE" Then
+                            sResp = CStr(1)
+                        ElseIf sResp = "FALSE" Then
+                            sResp = CStr(2)
+                        ElseIf sResp = "T" Then
+                            sResp = CStr(1)
+                        ElseIf sResp = "F" Then
+                            sResp = CStr(2)
                         Else
-                            Val = GetAnswerIndex(Val)
+                            sResp = GetAnswerIndex(sResp)
                         End If
-                        oRe = oQuestion.AddResponse(sID, Val, ModifiedDate)
+                        oResponse = oQuestion.AddResponse(sID, sResp, ModifiedDate)
                     Else
 
                         ' Multiple-choice responses are converted from letters to digits. Other
                         ' types keep the raw text.
                         If oQuestion.BaseQuestionType = eQuestionType.SingleResponse Then
-                            oRe = oQuestion.AddResponse(sID, GetAnswerIndex(orChild.InnerText), ModifiedDate)
+                            oResponse = oQuestion.AddResponse(sID, GetAnswerIndex(orChild.InnerText), ModifiedDate)
                         Else
-                            oRe = oQuestion.AddResponse(sID, orChild.InnerText, ModifiedDate)
+                            oResponse = oQuestion.AddResponse(sID, orChild.InnerText, ModifiedDate)
                         End If
                     End If
                     ' A response is scored only when AddResponse returned an object.
-                    If oRe IsNot Nothing Then
-                        oQuestion.Score(oRe)
+                    If oResponse IsNot Nothing Then
+                        oQuestion.Score(oResponse)
                     End If
                 Next
             Case Else
