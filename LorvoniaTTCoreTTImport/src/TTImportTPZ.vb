@@ -29,7 +29,7 @@ Public Class TTImportTPZ
         Dim oNode As XmlNode
         Dim oSessNode As XmlNode
         Dim sVer As String
-        Dim oPListNode As TTParticipantList
+        Dim oPList As TTParticipantList
         Dim oElement As XmlElement
         Dim QuestionNodes As XmlNode
         Dim sType As String
@@ -80,11 +80,11 @@ Public Class TTImportTPZ
             Select Case oNode.Name
                 Case "participantlist"
                     oSession.Anonymous = False
-                    oPListNode = New TTParticipantList
+                    oPList = New TTParticipantList
                     ' LoadParticipantList reads the first participantlist anywhere in the
                     ' document, not oNode, and returns Nothing when plistversion is missing.
-                    oPListNode = Me.LoadParticipantList(oDoc)
-                    oSession.ApplyParticipantList(oPListNode)
+                    oPList = Me.LoadParticipantList(oDoc)
+                    oSession.ApplyParticipantList(oPList)
 
                 Case "userfeedback"
                     For Each oElement In oNode.ChildNodes
