@@ -186,13 +186,13 @@ Public Class TTImportTPQ
                             ' A numeric value sets points and derives the mark from the sign.
                             ' "5" gives Correct with 5 points. "0" or "-2" gives Incorrect
                             ' with 0 or -2 points.
-                            Dim iValue As Double = CDbl(oAns.Attributes("value").Value)
-                            If iValue > 0 Then
+                            Dim dValue As Double = CDbl(oAns.Attributes("value").Value)
+                            If dValue > 0 Then
                                 oAnswer.ValueType = eValueType.Correct
                             Else
                                 oAnswer.ValueType = eValueType.Incorrect
                             End If
-                            oAnswer.SetPoints(iValue)
+                            oAnswer.SetPoints(dValue)
                         End If
                     Next
                 ElseIf oQuestion.BaseQuestionType = eQuestionType.ShortAnswer Then
@@ -209,9 +209,9 @@ Public Class TTImportTPQ
                         ElseIf oKeyword.Attributes("value").Value = "No Value" Or oKeyword.Attributes("value").Value = "" Then
                             oSA.ScoringInfo.KeywordValueType = eValueType.NoValue
                         Else
-                            Dim iValue As Double = CDbl(oKeyword.Attributes("value").Value)
+                            Dim dValue As Double = CDbl(oKeyword.Attributes("value").Value)
                             oSA.ScoringInfo.KeywordValueType = eValueType.Correct
-                            oSA.ScoringInfo.Correct = iValue
+                            oSA.ScoringInfo.Correct = dValue
                         End If
                     Next
                 ElseIf oQuestion.BaseQuestionType = eQuestionType.Numeric Then
@@ -384,13 +384,13 @@ Public Class TTImportTPQ
                             ElseIf oAns.Attributes("value").Value = "No Value" Or oAns.Attributes("value").Value = "" Then
                                 oAnswer.ValueType = eValueType.NoValue
                             Else
-                                Dim iValue As Double = CDbl(oAns.Attributes("value").Value)
-                                If iValue > 0 Then
+                                Dim dValue As Double = CDbl(oAns.Attributes("value").Value)
+                                If dValue > 0 Then
                                     oAnswer.ValueType = eValueType.Correct
                                 Else
                                     oAnswer.ValueType = eValueType.Incorrect
                                 End If
-                                oAnswer.SetPoints(iValue)
+                                oAnswer.SetPoints(dValue)
                             End If
                             ' GetElementsByTagName searches all descendants, and properties
                             ' are read only when exactly one such element exists under the
