@@ -8,8 +8,8 @@ Public Class TTQuestionList : Inherits UserControl
     ''' </summary>
     Private WithEvents oQuestionList As ITTQuestionList
     Private oDragItem As ListViewItem
-    Private oDragID As String
-    Private oDragOriginalIndex As Integer
+    Private sDragID As String
+    Private iDragOriginalIndex As Integer
     Private bMultipleSelections As Boolean = False
 
     ''' <summary>
@@ -218,7 +218,7 @@ Public Class TTQuestionList : Inherits UserControl
         ' Only text equal to the ID this control started with is accepted ("QEI " plus the start
         ' index, e.g. "QEI 3"). Text dragged in from elsewhere is refused and the drag state is
         ' cleared.
-        If e.Data.GetData(DataFormats.Text) = oDragID Then
+        If e.Data.GetData(DataFormats.Text) = sDragID Then
             e.Effect = DragDropEffects.Move
         Else
             e.Effect = DragDropEffects.None
@@ -331,10 +331,10 @@ Public Class TTQuestionList : Inherits UserControl
     Private Sub lstViewQuestions_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles lstViewQuestions.ItemDrag
         If CanDragDrop Then
             oDragItem = CType(e.Item, ListViewItem)
-            oDragID = "QEI " & oDragItem.Index
-            oDragOriginalIndex = oDragItem.Index
-            DoDragDrop(oDragID, DragDropEffects.Move)
-            If oDragItem IsNot Nothing AndAlso oDragItem.Index <> oDragOriginalIndex Then
+            sDragID = "QEI " & oDragItem.Index
+            iDragOriginalIndex = oDragItem.Index
+            DoDragDrop(sDragID, DragDropEffects.Move)
+            If oDragItem IsNot Nothing AndAlso oDragItem.Index <> iDragOriginalIndex Then
                 oQuestionList.MakeDirty()
             End If
             oDragItem = Nothing
@@ -479,16 +479,16 @@ Public Class TTQuestionList : Inherits UserControl
     End Sub
 
     Private Sub lstViewQuestions_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lstViewQuestions.MouseClick
-        Dim iHitTest As ListViewHitTestInfo = lstViewQuestions.HitTest(e.Location)
+        Dim oHitTest As ListViewHitTestInfo = lstViewQuestions.HitTest(e.Location)
 
-        If iHitTest.Item IsNot Nothing Then
-            If iHitTest.Location = ListViewHitTestLocations.Image Then
+        If oHitTest.Item IsNot Nothing Then
+            If oHitTest.Location = ListViewHitTestLocations.Image Then
                 ' Pixel ranges match the 35 px image at the left of column 0: 0-16 shows the chart
                 ' and 19-35 the screenshot. 17-18 does nothing.
                 If e.X <= 16 Then
-                    RaiseEvent ShowChart(CType(iHitTest.Item.Tag, ITTQuestion))
+                    RaiseEvent ShowChart(CType(oHitTest.Item.Tag, ITTQuestion))
                 ElseIf e.X > 18 AndAlso e.X <= 35 Then
-                    RaiseEvent ShowScreenshot(CType(iHitTest.Item.Tag, ITTQuestion))
+                    RaiseEvent ShowScreenshot(CType(oHitTest.Item.Tag, ITTQuestion))
                 End If
             End If
         End If
