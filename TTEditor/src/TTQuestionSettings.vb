@@ -232,9 +232,9 @@ Public Class TTQuestionSettings
         UpdateDisplay()
     End Sub
 
-    Private Sub SetCountdownTime(ByVal dValue As Integer)
+    Private Sub SetCountdownTime(ByVal iValue As Integer)
         For Each oQuestion As TTQuestion In oQuestions
-            oQuestion.CountdownTime = dValue
+            oQuestion.CountdownTime = iValue
             RaiseEvent DataChanged(oQuestion)
         Next
 
