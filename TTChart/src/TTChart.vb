@@ -139,9 +139,9 @@ Partial Public Class TTChart
     Public Sub DetermineDataLabels(ByRef oDataLabels As String(), ByVal oElements As Double(), ByRef dElementMaxValue As Double, ByVal oDivisor As Integer)
 
         Dim i As Integer
-        Dim oCountPlaces As Integer
-        Dim oPercentPlaces As Integer
-        Dim oDecimalPlaces As Integer
+        Dim iCountPlaces As Integer
+        Dim iPercentPlaces As Integer
+        Dim iDecimalPlaces As Integer
 
         ' In edit mode every label is the placeholder "0", so no counts or percentages appear.
         If _CanEdit Then
@@ -151,23 +151,23 @@ Partial Public Class TTChart
         Else
             Select Case Common.m_oSettings.AWChartValueFormat
                 Case ITTChartSettings.DataValueFormat.AbsCount
-                    oCountPlaces = CInt(dElementMaxValue).ToString.Length
+                    iCountPlaces = CInt(dElementMaxValue).ToString.Length
                     For i = 0 To oElements.Length - 1 '---note: we're iterating through answers here, not eResponses
                         oDataLabels(i) = CStr(CInt(oElements(i)))
-                        oDataLabels(i) = oDataLabels(i).PadLeft(oCountPlaces, Chr(32))
+                        oDataLabels(i) = oDataLabels(i).PadLeft(iCountPlaces, Chr(32))
                     Next
 
                 Case ITTChartSettings.DataValueFormat.Per0Dec
-                    oPercentPlaces = 3
-                    oDecimalPlaces = 2
+                    iPercentPlaces = 3
+                    iDecimalPlaces = 2
 
                 Case ITTChartSettings.DataValueFormat.Per1Dec
-                    oPercentPlaces = 5
-                    oDecimalPlaces = 3
+                    iPercentPlaces = 5
+                    iDecimalPlaces = 3
 
                 Case ITTChartSettings.DataValueFormat.Per2Dec
-                    oPercentPlaces = 6
-                    oDecimalPlaces = 4
+                    iPercentPlaces = 6
+                    iDecimalPlaces = 4
 
             End Select
 
@@ -178,11 +178,11 @@ Partial Public Class TTChart
                     Else
                         ' Rounded before scaling: 7 of 30 at two places gives 0.23, shown as "
                         ' 23%". Per1Dec keeps three places, so the same input shows as 23.3.
-                        oDataLabels(i) = CStr(System.Math.Round(Val(oElements(i) / oDivisor), oDecimalPlaces) * 100)
+                        oDataLabels(i) = CStr(System.Math.Round(Val(oElements(i) / oDivisor), iDecimalPlaces) * 100)
                     End If
                     ' PadLeft never truncates, so the widths 3, 5 and 6 only right-align the usual
                     ' values.
-                    oDataLabels(i) = oDataLabels(i).PadLeft(oPercentPlaces, Chr(32))
+                    oDataLabels(i) = oDataLabels(i).PadLeft(iPercentPlaces, Chr(32))
                     oDataLabels(i) += "%"
                 Next
             End If
@@ -914,17 +914,17 @@ Partial Public Class TTChart
         Else
             Select Case Common.m_oSettings.AWChartValueFormat
                 Case ITTChartSettings.DataValueFormat.AbsCount
-                    Dim oCountPlaces As Integer
+                    Dim iCountPlaces As Integer
 
                     ' Labels are padded to the digit count of the largest value so they line up:
                     ' with a maximum of 120, a count of 7 becomes "  7".
-                    oCountPlaces = CInt(dMaxDataValue).ToString.Length
+                    iCountPlaces = CInt(dMaxDataValue).ToString.Length
                     Dim iPadCount As Integer
 
                     For iLoop2 = 0 To m_oElements.Length - 1 '---note: we're iterating through answers here, not eResponses
                         m_oDataLabels(iLoop2) = CStr(CInt(m_oElements(iLoop2)))
 
-                        iPadCount = oCountPlaces - m_oDataLabels(iLoop2).Length
+                        iPadCount = iCountPlaces - m_oDataLabels(iLoop2).Length
                         If iPadCount > 0 Then
                             For i As Integer = 0 To iPadCount - 1
                                 m_oDataLabels(iLoop2) = " " & m_oDataLabels(iLoop2)
