@@ -622,30 +622,30 @@ Public Class TTImportTPZ
     End Function
 
     Private Sub LoadHeaders(ByVal oHeaderNodes As XmlElement)
-        Dim oStdField As String
+        Dim sStdField As String
         For Each oHeaderNode As XmlElement In oHeaderNodes.GetElementsByTagName("item")
             Select Case LCase(oHeaderNode.Attributes("type").Value)
                 Case "field"
-                    oStdField = ""
+                    sStdField = ""
                     ' Known display names map to standard field keys; any other name is used as
                     ' the header as it stands.
                     Select Case oHeaderNode.InnerText
                         Case "Device ID"
-                            oStdField = "deviceid"
+                            sStdField = "deviceid"
                         Case "Last Name"
-                            oStdField = "lastname"
+                            sStdField = "lastname"
                         Case "First Name"
-                            oStdField = "firstname"
+                            sStdField = "firstname"
                         Case "User ID"
-                            oStdField = "userid"
+                            sStdField = "userid"
                         Case "Initial Points"
-                            oStdField = "initialpoints"
+                            sStdField = "initialpoints"
                         Case "Voting Weight"
-                            oStdField = "votingweight"
+                            sStdField = "votingweight"
                         Case Else
-                            oStdField = oHeaderNode.InnerText
+                            sStdField = oHeaderNode.InnerText
                     End Select
-                    oPartList.AddHeader(oStdField)
+                    oPartList.AddHeader(sStdField)
                 Case "group"
                     Dim bChecked As Boolean = False
                     If Not IsNothing(oHeaderNode.Attributes("checked")) Then
