@@ -515,12 +515,12 @@ Friend Module Common
     ''' </summary>
     Public Sub AddLanguageEntry(ByVal key As String, ByVal text As String, ByVal comment As String, ByVal [override] As Boolean)
         Dim sKey As String = ""
-        Dim bContianed As Boolean = False
+        Dim bContained As Boolean = False
         Dim [error] As Exception
 
         For Each sKey In LanguageDictionary.Keys
             If LanguageDictionary(sKey).Text = text Then
-                bContianed = True
+                bContained = True
                 Exit For
             End If
         Next
