@@ -424,12 +424,12 @@ Public Class TTSimpleLineChart
         ElseIf e.Button = Windows.Forms.MouseButtons.Right Then
             For i As Int32 = 0 To oTags.Count - 1
                 If oTags.Item(i).Period = iPeriod Then
-                    Dim oTempTag As DataTag = oTags.Item(i)
+                    Dim oRemovedTag As DataTag = oTags.Item(i)
                     oTags.RemoveAt(i)
                     ' Redraws before raising the event so handlers see the chart without the tag.
                     ' Exit For is required because the loop bound is fixed.
                     DrawBackground()
-                    RaiseEvent TagRemoved(oTempTag.Name, oTempTag.Period)
+                    RaiseEvent TagRemoved(oRemovedTag.Name, oRemovedTag.Period)
                     Exit For
                 End If
             Next
