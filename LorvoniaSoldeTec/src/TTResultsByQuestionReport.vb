@@ -653,7 +653,7 @@ Public Class TTResultsByQuestionReport
             If question.TPQuestionType = eQuestionType.M2M Then
                 ' MTM questions doesn't graph
                 Exit Sub
-            ElseIf question.TPQuestionType = 1000 Then
+            ElseIf question.TPQuestionType = eQuestionType.M2MLegacy Then
                 ' MTM questions doesn't graph
                 Exit Sub
             End If
