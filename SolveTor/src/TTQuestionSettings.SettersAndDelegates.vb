@@ -382,10 +382,10 @@ Partial Public Class TTQuestionSettings
         oQuestion.Parent.MakeDirty()
 
         ' oQuestion must be an M2MQuestion here, or the implicit conversion fails.
-        Dim oM2 As M2MQuestion = oQuestion
+        Dim oM2M As M2MQuestion = oQuestion
         ' Seconds become milliseconds, so 5 becomes 5000. Above 2,147,483 seconds the Integer
         ' product overflows and raises OverflowException.
-        oM2.PeriodLength = numSeconds * 1000
+        oM2M.PeriodLength = numSeconds * 1000
     End Sub
 
 #End Region
