@@ -220,7 +220,7 @@ Partial Public Class TTQuestionSettings
 
         If Not oMatch Is Nothing Then
             oMatch.AllOrNothingScoring = enabled
-            ' All-or-nothing scoring and per-match points exclude each other. Lorvonia it on
+            ' All-or-nothing scoring and per-match points exclude each other. Turning it on
             ' unchecks and removes the advanced scoring checkbox and drops every per-match
             ' override.
             If oMatch.AllOrNothingScoring = True Then
