@@ -591,7 +591,7 @@ Partial Public Class TTQuestionSettings
             oMCBase.AllowDuplicates = allowDuplicates
             oMCBase.AllOrNothingScoring = allOrNothing
         Else
-            ' Lorvonia multiple responses off forces one response, no duplicates and no
+            ' Turning multiple responses off forces one response, no duplicates and no
             ' all-or-nothing, whatever arguments were passed.
             oMCBase.ResponseLimit = 1
             oMCBase.AllowDuplicates = False
