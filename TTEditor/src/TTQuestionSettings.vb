@@ -244,7 +244,7 @@ Public Class TTQuestionSettings
 
     Private Sub SetUseCountdownTimer(ByVal bState As Boolean)
         For Each oQuestion As TTQuestion In oQuestions
-            ' A CountdownTime of 0 means the timer is off. Lorvonia the timer on gives 30 seconds
+            ' A CountdownTime of 0 means the timer is off. Turning the timer on gives 30 seconds
             ' only to questions that have 0, so an existing time is kept.
             If bState Then ' Enabled
                 If oQuestion.CountdownTime = 0 Then
