@@ -116,12 +116,12 @@ Module Centering
         oForm.StartPosition = FormStartPosition.Manual
 
         Dim ppWindow As Screen = GetPowerPointScreen()
-        ' iXs holds the top coordinate and iYs the left one. For a 1920x1080 screen starting at
-        ' left 1920 and a 600x400 form, the form goes to (2580, 270).
-        Dim iXs As Integer = ((ppWindow.Bounds.Height - oForm.Height) / 2) + ppWindow.Bounds.Top
-        Dim iYs As Integer = ((ppWindow.Bounds.Width - oForm.Width) / 2) + ppWindow.Bounds.Left
+        ' For a 1920x1080 screen starting at left 1920 and a 600x400 form, the form goes to
+        ' (2580, 270).
+        Dim iTop As Integer = ((ppWindow.Bounds.Height - oForm.Height) / 2) + ppWindow.Bounds.Top
+        Dim iLeft As Integer = ((ppWindow.Bounds.Width - oForm.Width) / 2) + ppWindow.Bounds.Left
 
-        oForm.Location = New System.Drawing.Point(iYs, iXs)
+        oForm.Location = New System.Drawing.Point(iLeft, iTop)
 
     End Sub
 
