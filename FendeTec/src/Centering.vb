@@ -91,14 +91,14 @@ Module Centering
             Dim i_Y As Int64 'vertical position 
 
             Dim oFRect As RECT
-            Dim oPowerpoint As Screen = Screen.PrimaryScreen
+            Dim oScreen As Screen = Screen.PrimaryScreen
 
             Dim bRetVal As Integer = GetWindowRect(wParam, oFRect) 'get dialog rectangle
 
             ' Centers the dialog on the primary screen's bounds. For a 1920x1080 screen at 0,0 and
             ' a 400x300 dialog, the result is (760, 390).
-            i_X = oPowerpoint.Bounds.Left + (oPowerpoint.Bounds.Width / 2) - ((oFRect.Right - oFRect.Left) / 2)
-            i_Y = oPowerpoint.Bounds.Top + (oPowerpoint.Bounds.Height / 2) - ((oFRect.Bottom - oFRect.Top) / 2)
+            i_X = oScreen.Bounds.Left + (oScreen.Bounds.Width / 2) - ((oFRect.Right - oFRect.Left) / 2)
+            i_Y = oScreen.Bounds.Top + (oScreen.Bounds.Height / 2) - ((oFRect.Bottom - oFRect.Top) / 2)
 
             ' These flags keep the dialog's size, z-order and activation state, so the window is
             ' only moved.
