@@ -284,22 +284,22 @@ Public Class frmConnectionInfo
     ''' pulled fully off the left gives Left -280.
     ''' </summary>
     Private Sub ValidatePosition()
-        Dim audModule As Screen = GetScreen()
+        Dim myScreen As Screen = GetScreen()
 
-        If Me.Top > audModule.WorkingArea.Bottom - 20 Then
-            Me.Top = audModule.WorkingArea.Bottom - 20
+        If Me.Top > myScreen.WorkingArea.Bottom - 20 Then
+            Me.Top = myScreen.WorkingArea.Bottom - 20
         End If
 
-        If Me.Top < audModule.WorkingArea.Top Then
-            Me.Top = audModule.WorkingArea.Top
+        If Me.Top < myScreen.WorkingArea.Top Then
+            Me.Top = myScreen.WorkingArea.Top
         End If
 
-        If (Me.Left + Me.Width) < (audModule.WorkingArea.Left + 20) Then
-            Me.Left = audModule.WorkingArea.Left - Me.Width + 20
+        If (Me.Left + Me.Width) < (myScreen.WorkingArea.Left + 20) Then
+            Me.Left = myScreen.WorkingArea.Left - Me.Width + 20
         End If
 
-        If Me.Left > audModule.WorkingArea.Left + audModule.WorkingArea.Width - 20 Then
-            Me.Left = audModule.WorkingArea.Left + audModule.WorkingArea.Width - 20
+        If Me.Left > myScreen.WorkingArea.Left + myScreen.WorkingArea.Width - 20 Then
+            Me.Left = myScreen.WorkingArea.Left + myScreen.WorkingArea.Width - 20
         End If
     End Sub
 
