@@ -72,11 +72,11 @@ Public Class OverlayForm
     Private Sub OverlayForm_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
 
         If e.Button <> MouseButtons.Left Then Return
-        Dim tempCounter As Point = MousePosition
+        Dim oLocation As Point = MousePosition
         ' MousePosition is in screen coordinates. Subtracting the press point keeps the grab
         ' offset, e.g. pressed at (30,12) with the cursor at (500,400) gives Location (470,388).
-        tempCounter.Offset(MDX * -1, MDY * -1)
-        Me.Location = tempCounter
+        oLocation.Offset(MDX * -1, MDY * -1)
+        Me.Location = oLocation
         ' Dragging cancels docking, so later resizes no longer snap the form back to an edge.
         bLocked = False
 
