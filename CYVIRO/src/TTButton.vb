@@ -448,9 +448,8 @@ Partial Public Class TTButton
 
     Protected Overrides Sub OnKeyDown(ByVal kevent As System.Windows.Forms.KeyEventArgs)
         MyBase.OnKeyDown(kevent)
-        ' Key value 32 is the space bar. Other keys still call OnStateChange, which repaints only
-        ' if the state changed.
-        If kevent.KeyValue = 32 Then
+        ' Other keys still call OnStateChange, which repaints only if the state changed.
+        If kevent.KeyValue = Keys.Space Then
             Me.keyPressed = True
             Me.m_ButtonState = Common.CustomButtonState.Pressed
         End If
@@ -461,7 +460,7 @@ Partial Public Class TTButton
 
     Protected Overrides Sub OnKeyUp(ByVal kevent As System.Windows.Forms.KeyEventArgs)
         MyBase.OnKeyUp(kevent)
-        If kevent.KeyValue = 32 Then
+        If kevent.KeyValue = Keys.Space Then
             ' A click fires only if the state is still Pressed on release. Mouse enter and move
             ' leave Pressed alone while the key is held.
             If Me.ButtonState = Common.CustomButtonState.Pressed Then
