@@ -35,7 +35,7 @@ Public Class TPSingleFile
 
     Public Function Open(ByVal eType As TPFile.FileType, Optional ByVal sInitialDirectory As String = "", Optional ByRef sSavePath As String = "") As XmlDocument
         Dim oOpen As New OpenFileDialog
-        Dim result As DialogResult = 0
+        Dim result As DialogResult = DialogResult.None
         Dim xmlSessData As New XmlDocument
         oOpen.Filter = GetDialogFilter(eType)
         oOpen.InitialDirectory = GetInitialDirectory(sInitialDirectory)
@@ -94,7 +94,7 @@ Public Class TPSingleFile
     End Function
     Public Function Save(ByVal oDoc As XmlDocument, ByVal eType As TPFile.FileType, Optional ByVal sInitialDirectory As String = "", Optional ByRef sFileName As String = "", Optional ByRef sSavePath As String = "") As Boolean
         Dim oSave As New SaveFileDialog
-        Dim result As DialogResult = 0 ' otherwise dialog closes and it processes.
+        Dim result As DialogResult = DialogResult.None ' otherwise dialog closes and it processes.
         oSave.Filter = GetDialogFilter(eType)
         ' Each invalid file name character becomes an underscore before the name seeds the dialog,
         ' so "Q1: Intro?" becomes "Q1_ Intro_".
