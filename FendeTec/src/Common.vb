@@ -260,7 +260,7 @@ Module Common
 
     Public Function ValidateFilePathLength(ByVal SavePath As String) As Boolean
         ' A path of exactly 255 characters is accepted. SavePath must not be Nothing.
-        If SavePath.Length > 255 Then
+        If SavePath.Length > MAX_FILEPATH_LENGTH Then
             Return False
         End If
         Return True
