@@ -139,7 +139,7 @@ Public Class frmConnectionInfo
     ''' bottom edges. The middle zone is strictly within 5 px of Width / 2, e.g. Width 200 gives X
     ''' from 96 to 104.
     ''' </summary>
-    Private Sub frmLoginInfo_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseClick
+    Private Sub frmConnectionInfo_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseClick
         If e.Location.Y < 10 Then
             If e.Location.X < 10 Then
                 SetPosition(eTopOrBottom.Top, eLeftOrRight.Left)
@@ -164,17 +164,17 @@ Public Class frmConnectionInfo
 
     End Sub
 
-    Private Sub frmLoginInfo_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
+    Private Sub frmConnectionInfo_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
         ' Focus is requested on hover so wheel and key input can reach this form.
         Me.Focus()
         BackgroundMode = False
     End Sub
 
-    Private Sub frmLoginInfo_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
+    Private Sub frmConnectionInfo_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
         BackgroundMode = True
     End Sub
 
-    Private Sub frmLoginInfo_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
+    Private Sub frmConnectionInfo_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         If e.Button = Windows.Forms.MouseButtons.Left Then
             Dim Current As Point = MousePosition
             Current.Offset(MDX * -1, MDY * -1)
@@ -183,14 +183,14 @@ Public Class frmConnectionInfo
         End If
     End Sub
 
-    Private Sub frmLoginInfo_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+    Private Sub frmConnectionInfo_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Left Then
             MDX = e.X
             MDY = e.Y
         End If
     End Sub
 
-    Private Sub frmLoginInfo_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
+    Private Sub frmConnectionInfo_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         If e.Button = Windows.Forms.MouseButtons.Left Then
             If Me.FormBorderStyle = Windows.Forms.FormBorderStyle.None Then
                 ValidatePosition()
@@ -198,16 +198,16 @@ Public Class frmConnectionInfo
         End If
     End Sub
 
-    Private Sub frmLoginInfo_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDoubleClick
+    Private Sub frmConnectionInfo_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDoubleClick
     End Sub
 
-    Private Sub frmLoginInfo_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
+    Private Sub frmConnectionInfo_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
         ' One wheel notch (Delta 120) changes the size by 1; Delta -240 shrinks it by 2.
         iSize += e.Delta / 120
         ChangeSize()
     End Sub
 
-    Private Sub frmLoginInfo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
+    Private Sub frmConnectionInfo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         Select Case e.KeyChar
             Case "-" : iSize -= 1
             Case "+" : iSize += 1
@@ -350,7 +350,7 @@ Public Class frmConnectionInfo
         End If
     End Sub
 
-    Private Sub frmLoginInfo_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
+    Private Sub frmConnectionInfo_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         ' Pixel units make iSize the font height in pixels.
         Dim NewFont As Font = New Font("Tahoma", iSize, FontStyle.Regular, GraphicsUnit.Pixel)
         Dim mySF As StringFormat = New StringFormat
