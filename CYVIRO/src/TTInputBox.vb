@@ -142,7 +142,7 @@ Public Class TTInputBox
         ReturnCancel()
     End Sub
 
-    Private Sub TPInputBox_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub TTInputBox_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If Not _AllowBlank Then
             ' While the value is empty and blanks are not allowed, the close still goes ahead:
             ' under Mono a modal form that is only hidden leaves the other windows disabled.
@@ -152,7 +152,7 @@ Public Class TTInputBox
         End If
     End Sub
 
-    Private Sub TPInputBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub TTInputBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Keys.Escape Then
             Me.ReturnCancel()
         End If
@@ -201,7 +201,7 @@ Public Class TTInputBox
 
     End Function
 
-    Private Sub TPInputBox_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub TTInputBox_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub
 
