@@ -6,7 +6,7 @@ Public Class RENRENOErrorPrompt
     ''' The icon comes from the system Information icon at load time; the designer leaves pbIcon
     ''' empty.
     ''' </summary>
-    Private Sub frmPDFErrorPrompt_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub RENRENOErrorPrompt_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Me.Text = My.Application.Info.ProductName
         pbIcon.Image = SystemIcons.Information.ToBitmap()
