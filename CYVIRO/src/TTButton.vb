@@ -60,7 +60,7 @@ Partial Public Class TTButton
 
     End Sub
 
-    Private Sub CustomButton_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub TTButton_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.tpStyle.UpdateFont(Me)
     End Sub
 
@@ -1156,7 +1156,7 @@ Partial Public Class TTButton
     End Sub
 
 
-    Private Sub TPButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Click
+    Private Sub TTButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Click
 
         If Me.DropDownContextMenuStrip IsNot Nothing Then
             ' The menu opens directly below the button, left edges aligned. It opens on every
