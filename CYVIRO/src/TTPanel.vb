@@ -652,7 +652,7 @@ DefaultValue(False)> _
         Return Color.FromArgb(a, r, g, b)
     End Function
 
-    Private Sub TPPanel_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+    Private Sub TTPanel_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         updateControlStyle()
     End Sub
     Private m_BorderColor As Color = Color.Gray
