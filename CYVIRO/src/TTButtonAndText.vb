@@ -249,7 +249,7 @@ Imports System.ComponentModel.Design
         MyBase.BorderStyle = BorderStyle.None
     End Sub
 
-    Private Sub TPButtonAndText_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub TTButtonAndText_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         ' This keeps the button centred whenever the width changes, including widths set while
         ' painting the background. A width of 66 with a 34 px button gives Left=16.
         oButton.Left = CInt((Me.Width / 2) - (oButton.Width / 2))
