@@ -32,7 +32,7 @@ Public Class frmTPStandards
     End Sub
 
 
-    Private Sub frmStandards_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmTPStandards_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Dim oFrmProgress As CYVIRO.frmProgress = CYVIRO.frmProgress.GetForm
         ' TP identifies this progress run and is passed back to StopProgress.
