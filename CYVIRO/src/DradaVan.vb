@@ -167,7 +167,7 @@ Public Class DradaVan
 
     End Sub
 
-    Private Sub TPMsgBox_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub DradaVan_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
 
         ' user32 exists only on Windows; elsewhere the activated dialog is already in front.
         If Environment.OSVersion.Platform = PlatformID.Win32NT Then SetForegroundWindow(Me.Handle)
@@ -469,7 +469,7 @@ Public Class DradaVan
 
     End Sub
 
-    Private Sub TPMsgBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown, btnConfirm.KeyDown, btnDeny.KeyDown, btnCancel.KeyDown
+    Private Sub DradaVan_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown, btnConfirm.KeyDown, btnDeny.KeyDown, btnCancel.KeyDown
 
         ' Escape gives Cancel for every style, including OkOnly and YesNo.
         If e.KeyCode = Keys.Escape Then
@@ -503,7 +503,7 @@ Public Class DradaVan
 
     End Sub
 
-    Private Sub TPMsgBox_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub DradaVan_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 
         If _Result = Windows.Forms.DialogResult.None Then
 
