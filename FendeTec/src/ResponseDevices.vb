@@ -116,16 +116,11 @@ Friend Module ResponseDevices
 
         Default Public ReadOnly Property Value(ByVal Index As Integer) As RPInfo
             Get
-                Dim Output As RPInfo
-
                 If Sockets.Contains(Index) Then
                     Index = Sockets.IndexOf(Index)
-                    Output = New RPInfo(DeviceIDs(Index), Sockets(Index))
-
-                    Return Output
+                    Return New RPInfo(DeviceIDs(Index), Sockets(Index))
                 Else
-                    Dim NullValue As New RPInfo
-                    Return NullValue
+                    Return New RPInfo
                 End If
 
             End Get
@@ -133,17 +128,13 @@ Friend Module ResponseDevices
 
         Default Public ReadOnly Property Value(ByVal DeviceID As String) As RPInfo
             Get
-                Dim Output As RPInfo
                 Dim Index As Integer
 
                 If DeviceIDs.Contains(UCase(DeviceID)) Then
                     Index = DeviceIDs.IndexOf(UCase(DeviceID))
-                    Output = New RPInfo(DeviceIDs(Index), Sockets(Index))
-
-                    Return Output
+                    Return New RPInfo(DeviceIDs(Index), Sockets(Index))
                 Else
-                    Dim NullValue As New RPInfo
-                    Return NullValue
+                    Return New RPInfo
                 End If
 
             End Get
@@ -286,16 +277,11 @@ Friend Module ResponseDevices
 
         Default Public ReadOnly Property Value(ByVal Index As Integer) As RPMonitorInfo
             Get
-                Dim Output As RPMonitorInfo
-
                 If Sockets.Contains(Index) Then
                     Index = Sockets.IndexOf(Index)
-                    Output = New RPMonitorInfo(DeviceIDs(Index), Sockets(Index))
-
-                    Return Output
+                    Return New RPMonitorInfo(DeviceIDs(Index), Sockets(Index))
                 Else
-                    Dim NullValue As New RPMonitorInfo
-                    Return NullValue
+                    Return New RPMonitorInfo
                 End If
 
             End Get
@@ -303,17 +289,13 @@ Friend Module ResponseDevices
 
         Default Public ReadOnly Property Value(ByVal DeviceID As String) As RPMonitorInfo
             Get
-                Dim Output As RPMonitorInfo
                 Dim Index As Integer
 
                 If DeviceIDs.Contains(UCase(DeviceID)) Then
                     Index = DeviceIDs.IndexOf(UCase(DeviceID))
-                    Output = New RPMonitorInfo(DeviceIDs(Index), Sockets(Index))
-
-                    Return Output
+                    Return New RPMonitorInfo(DeviceIDs(Index), Sockets(Index))
                 Else
-                    Dim NullValue As New RPMonitorInfo
-                    Return NullValue
+                    Return New RPMonitorInfo
                 End If
 
             End Get
