@@ -1228,10 +1228,10 @@ Module ControlModule
     Private Function BuildComparativeLinkResults(ByVal oMSg As Lorvonia.TTNamedPipe.TTMessage) As Lorvonia.TTNamedPipe.TTMessage
 
 
-        Dim oPrimQueston As MultiChoiceQuestion = Nothing
+        Dim oPrimQuestion As MultiChoiceQuestion = Nothing
         Dim oSecondQuestion As MultiChoiceQuestion = Nothing
         Dim oQGUID As New Guid(oMSg.Value("PrimaryGUID"))
-        oPrimQueston = FindQuestionByLastRepoll(oQGUID)
+        oPrimQuestion = FindQuestionByLastRepoll(oQGUID)
 
         oQGUID = New Guid(oMSg.Value("SecondaryGUID"))
         oSecondQuestion = FindQuestionByLastRepoll(oQGUID)
@@ -1253,15 +1253,15 @@ Module ControlModule
 
 
         ' Make sure both questions are here
-        If oSecondQuestion Is Nothing OrElse oPrimQueston Is Nothing Then
+        If oSecondQuestion Is Nothing OrElse oPrimQuestion Is Nothing Then
             'Return an empty message
             Return oRMsg
         End If
 
         ' get the first question results
-        Dim sQuestions(oPrimQueston.AnswerCount - 1) As String
-        For i = 0 To oPrimQueston.AnswerCount - 1
-            sQuestions(i) = oPrimQueston.Answers(i).Text
+        Dim sQuestions(oPrimQuestion.AnswerCount - 1) As String
+        For i = 0 To oPrimQuestion.AnswerCount - 1
+            sQuestions(i) = oPrimQuestion.Answers(i).Text
         Next
 
         ' Sized to the longer of the two answer lists so that one header row serves both data
@@ -1281,7 +1281,7 @@ Module ControlModule
 
 
             If i = 0 Then
-                oPrimResults = oPrimQueston.GetResults()
+                oPrimResults = oPrimQuestion.GetResults()
             Else
                 oPrimResults = oSecondQuestion.GetResults()
             End If
