@@ -1686,10 +1686,10 @@ Module ControlModule
                     End If
                 Case Lorvonia.TTNamedPipe.Messages.ClientMessages.PollQuestion
 
-                    ' The question XML is parsed into a throwaway list session of type -1000, and
+                    ' The question XML is parsed into a throwaway list session of type QuestionList, and
                     ' only its first question is polled. The value PollQuestion returns, not the
                     ' parsed question, becomes CurrentQuestion.
-                    Dim oListSession As New TTSession(CType(-1000, TTSessionType))
+                    Dim oListSession As New TTSession(TTSessionType.QuestionList)
                     Dim oqstrm As New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(oMsg.Value("Question")))
                     oListSession.LoadQuestionList(oqstrm, Nothing, True)
 
@@ -1731,7 +1731,7 @@ Module ControlModule
 
                 Case Lorvonia.TTNamedPipe.Messages.ClientMessages.PollM2M
 
-                    Dim oListSession As New TTSession(CType(-1000, TTSessionType))
+                    Dim oListSession As New TTSession(TTSessionType.QuestionList)
                     Dim oqstrm As New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(oMsg.Value("Question")))
                     oListSession.LoadQuestionList(oqstrm, Nothing, True)
 
@@ -1746,7 +1746,7 @@ Module ControlModule
 
                 Case Lorvonia.TTNamedPipe.Messages.ClientMessages.PollWager
 
-                    Dim oListSession As New TTSession(CType(-1000, TTSessionType))
+                    Dim oListSession As New TTSession(TTSessionType.QuestionList)
                     Dim oqstrm As New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(oMsg.Value("Question")))
                     oListSession.LoadQuestionList(oqstrm, Nothing, True)
 
