@@ -2073,8 +2073,8 @@ Module ControlModule
 
                 Case Lorvonia.TTNamedPipe.Messages.ClientMessages.ShowStandards
                     ' The session from the message is loaded into a separate session object of
-                    ' type -500 and returned as UpdatedSession. m_oSession is not used.
-                    Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(CType(-500, TTSessionType))
+                    ' type Unknown and returned as UpdatedSession. m_oSession is not used.
+                    Dim oSession As New Lorvonia.TTSessionLibrary.TTSession(TTSessionType.Unknown)
                     Dim oSessionStream As New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(oMsg.Value("Session")))
                     If TPShowBar.m_frmStandards Is Nothing OrElse TPShowBar.m_frmStandards.IsDisposed Then
                         TPShowBar.m_frmStandards = New frmTPStandards()
