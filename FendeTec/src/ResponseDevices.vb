@@ -1498,7 +1498,7 @@ Friend Module ResponseDevices
         If Not m_oSession Is Nothing AndAlso Not m_oSession.CurrentQuestion Is Nothing Then
             sQuestion = m_oSession.CurrentQuestion.Text
             sAnswers = Replace(sQuestion, ControlChars.CrLf, " ")
-            If Not m_oSession.CurrentQuestion.TPQuestionType = 4 Then           ' no answers for text
+            If Not m_oSession.CurrentQuestion.TPQuestionType = eQuestionType.ShortAnswer Then           ' no answers for text
                 If m_oSession.CurrentQuestion.AnswerCount > 0 Then      'has answers and not text
                     For i = 0 To m_oSession.CurrentQuestion.AnswerCount - 1
                         sAnswers &= ControlChars.CrLf & m_oSession.CurrentQuestion.Answers(i).Text
