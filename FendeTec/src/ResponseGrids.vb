@@ -46,7 +46,7 @@ Module ResponseGrids
     End Function
 
     Public Sub ShowResponseGrid(ByVal newType As TTQuestion.eResponseGrid)
-        If newType = 0 Then
+        If newType = TTQuestion.eResponseGrid.None Then
             'Just making sure we don't accidently show a response grid of "none"
             HideResponseGrid()
         Else
