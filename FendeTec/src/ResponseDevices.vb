@@ -1507,19 +1507,19 @@ Friend Module ResponseDevices
             End If
 
             Select Case m_oSession.CurrentQuestion.TPQuestionType
-                Case 5
+                Case eQuestionType.Essay
                     sPollType = "E"
-                Case 4
+                Case eQuestionType.ShortAnswer
                     sPollType = "F"
-                Case 3
+                Case eQuestionType.M2M
                     sPollType = "M"
-                Case 2
+                Case eQuestionType.MultiResponse
                     sPollType = "Z"
-                Case 7
+                Case eQuestionType.Numeric
                     sPollType = "N"
-                Case 1
+                Case eQuestionType.SingleResponse
                     sPollType = "Q"
-                Case 0
+                Case eQuestionType.Unknown
                     sPollType = "Q"
             End Select
 
