@@ -1523,7 +1523,7 @@ Friend Module ResponseDevices
                     sPollType = "Q"
             End Select
 
-            If CType(m_oSession.CurrentQuestion, TTQuestion).BulletStyle = _
+            If m_oSession.CurrentQuestion.BulletStyle = _
                 TTSessionLibrary.eBulletStyle.Checkbox Then bBoxStyle = True
 
             If CID = -1 Then
