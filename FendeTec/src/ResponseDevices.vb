@@ -1577,7 +1577,7 @@ Friend Module ResponseDevices
 
         'check for valid currentq & get data if available.
         If Not m_oSession Is Nothing AndAlso Not m_oSession.CurrentQuestion Is Nothing Then
-            If CType(m_oSession.CurrentQuestion, TTQuestion).BulletStyle = TTSessionLibrary.eBulletStyle.Checkbox Then bBoxStyle = True
+            If m_oSession.CurrentQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.Checkbox Then bBoxStyle = True
             iMultiSelectMax = m_oSession.CurrentQuestion.ResponseLimit
         End If
 
