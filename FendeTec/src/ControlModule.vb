@@ -1776,7 +1776,7 @@ Module ControlModule
                     ' The reply is sent whether or not the question is found. Results is left
                     ' unset when the slide has no recorded poll.
                     If oQuestion IsNot Nothing Then
-                        oMSg2.Value("Results") = CType(oQuestion.GetResults(), TTResults).Save()
+                        oMSg2.Value("Results") = oQuestion.GetResults().Save()
                         g_oPipeServer.SendMessage(oMSg2)
                     Else
                         g_oPipeServer.SendMessage(oMSg2)
