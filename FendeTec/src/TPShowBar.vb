@@ -173,7 +173,7 @@ Public Module TPShowBar
             ControlModule.TermTimer()
 
             If Not ResponseGrids.m_oGrid Is Nothing Then
-                CType(ResponseGrids.m_oGrid, Form).Close()
+                ResponseGrids.m_oGrid.Close()
                 ResponseGrids.m_oGrid = Nothing
             End If
 
