@@ -210,23 +210,23 @@ Module Common
     Friend Function SplitToolTip(ByVal sOrig As String) As String
         Dim sSplit As String = " "
         Dim sFrom As String = vbNewLine
-        Dim sTemp As String = ""
+        Dim sLine As String = ""
         Dim sDone As String = ""
         Dim arrWords() As String = sOrig.Split(sSplit)
         Dim sWord As String
 
         For Each sWord In arrWords
-            sTemp = sTemp & sWord & sSplit
-            If Len(sTemp) > 70 Then
-                sDone = sDone & sTemp & sFrom
-                sTemp = ""
+            sLine = sLine & sWord & sSplit
+            If Len(sLine) > 70 Then
+                sDone = sDone & sLine & sFrom
+                sLine = ""
             End If
         Next sWord
-        If Len(sTemp) < 8 AndAlso sDone.Length >= 2 Then
+        If Len(sLine) < 8 AndAlso sDone.Length >= 2 Then
             'Get rid of extra newline if remainder is < 8 chars.  'Seems to be a hack but simpler than the alternative.
             sDone = sDone.Substring(0, sDone.Length - 2)
         End If
-        Return sDone & sTemp
+        Return sDone & sLine
     End Function
     Public Function TPMessageBox(ByVal text As String, Optional ByVal caption As String = "DraleZa",
                  Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK,
