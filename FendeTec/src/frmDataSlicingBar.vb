@@ -159,14 +159,14 @@ Public Class frmDataSlicingBar
     ''' <param name="oDemo">Demographic object containing the groups</param>
     ''' <remarks></remarks>
     Private Sub PopulateDemographics(ByVal oDemo As Lorvonia.TTSessionLibrary.TTDemographic)
-        Dim i As Integer, sTemp As String = ""
+        Dim i As Integer, sGroupName As String = ""
         cboDemographic.Items.Clear()
         cboDemographic.Items.Add("None")
         For i = 0 To oDemo.GroupCount - 1
-            sTemp = oDemo.GroupName(i)
+            sGroupName = oDemo.GroupName(i)
             ' A 40 character name becomes its first 28 characters plus "...", which is 31 in all.
-            If sTemp.Length > 28 Then sTemp = sTemp.Substring(0, 28) & "..." 'Truncate this item to 28 characters
-            cboDemographic.Items.Add(sTemp)
+            If sGroupName.Length > 28 Then sGroupName = sGroupName.Substring(0, 28) & "..." 'Truncate this item to 28 characters
+            cboDemographic.Items.Add(sGroupName)
         Next
     End Sub
 
