@@ -1692,8 +1692,8 @@ Friend Module ResponseDevices
         'process all sockets. 
         While m_oRPMonitorData.Count > 0
             'init loop variables
-            Dim oTempData As RPMonitorData = m_oRPMonitorData.Item(0)
-            Dim sData As String = oTempData.Data
+            Dim oRPMonitorData As RPMonitorData = m_oRPMonitorData.Item(0)
+            Dim sData As String = oRPMonitorData.Data
 
             'remove data object from the queque
             m_oRPMonitorData.RemoveAt(0)
