@@ -679,8 +679,8 @@ Partial Public Class TTButton
         ' Both gradient ends use the same colour here, so the hover fill with DrawBGColor is flat
         ' whatever blend is set.
         If Me.ButtonState = Common.CustomButtonState.Hot AndAlso Me.m_DrawBGColor Then
-            Dim tmpColor As Color = LightenColor(Me.BackColor, 30)
-            b = New Drawing2D.LinearGradientBrush(paintRect, tmpColor, tmpColor, Drawing2D.LinearGradientMode.Vertical)
+            Dim hoverColor As Color = LightenColor(Me.BackColor, 30)
+            b = New Drawing2D.LinearGradientBrush(paintRect, hoverColor, hoverColor, Drawing2D.LinearGradientMode.Vertical)
             If Me.m_bShowBorder Then
                 b.Blend = bl
             End If
