@@ -6,7 +6,7 @@ Public Class TTWavesForm
     ''' flags.
     ''' </summary>
     Private Const kMinimizedHeaderHeight As Integer = 10
-    Private Const kMaxmizedHeaderHeight As Integer = 68
+    Private Const kMaximizedHeaderHeight As Integer = 68
     Private Const kMinimizedFooterHeight As Integer = 10
     Private Const kMaximizedFooterHeight As Integer = 35
 
@@ -29,7 +29,7 @@ Public Class TTWavesForm
             If _DisplayToolbar = Value Then Return
             _DisplayToolbar = Value
             If _DisplayToolbar Then
-                Me.pnlTop.Height = kMaxmizedHeaderHeight
+                Me.pnlTop.Height = kMaximizedHeaderHeight
             Else
                 Me.pnlTop.Height = kMinimizedHeaderHeight
             End If
