@@ -2417,7 +2417,7 @@ Public Class TTChart
         End If
     End Sub
 
-    Private Sub btnToggle_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnToggle.Click
+    Private Sub btnToggle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnToggle.Click
         cmsToggle.Show(Me, New Point(btnToggle.Location.X, btnToggle.Location.Y + btnToggle.Height), ToolStripDropDownDirection.BelowRight)
     End Sub
 
