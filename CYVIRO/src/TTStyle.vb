@@ -204,33 +204,33 @@ Public Class TTStyle
 
     Public Sub StyleControl(ByRef targetControl As Object, Optional ByVal bgColor As Object = Nothing)
         ' targetControl must be a Control, or this conversion fails.
-        Dim TargetTTForm As System.Windows.Forms.Control = targetControl
+        Dim targetCtl As System.Windows.Forms.Control = targetControl
         Dim noBgColor As Boolean = (bgColor Is Nothing)
         If bgColor Is Nothing Then
             bgColor = FormBackColor
-            TargetTTForm.BackColor = ControlBackColor
-            TargetTTForm.ForeColor = ControlForeColor
+            targetCtl.BackColor = ControlBackColor
+            targetCtl.ForeColor = ControlForeColor
         Else
             ' Make the text in this control the appropriate color
-            TargetTTForm.ForeColor = TextColor(bgColor)
+            targetCtl.ForeColor = TextColor(bgColor)
             ' BackColor ends up opposite to the text colour. A light bgColor gives text
             ' (240,0,0,0), which counts as dark, so BackColor becomes White. A dark bgColor gives
             ' White text and a near-black back colour.
-            TargetTTForm.BackColor = TextColor(TargetTTForm.ForeColor)
+            targetCtl.BackColor = TextColor(targetCtl.ForeColor)
         End If
 
-        If TypeOf TargetTTForm Is TTTitleSeparator AndAlso noBgColor Then
-            TargetTTForm.Font = New System.Drawing.Font(TargetTTForm.Font.FontFamily, 9.75, System.Drawing.FontStyle.Bold, TargetTTForm.Font.Unit)
+        If TypeOf targetCtl Is TTTitleSeparator AndAlso noBgColor Then
+            targetCtl.Font = New System.Drawing.Font(targetCtl.Font.FontFamily, 9.75, System.Drawing.FontStyle.Bold, targetCtl.Font.Unit)
             If TextColor(Me.FormBackColor) = Color.White Then
-                TargetTTForm.ForeColor = LightenColor(Me.FormBackColor, 90)
+                targetCtl.ForeColor = LightenColor(Me.FormBackColor, 90)
             Else
-                TargetTTForm.ForeColor = DarkenColor(Me.FormBackColor, 90)
+                targetCtl.ForeColor = DarkenColor(Me.FormBackColor, 90)
             End If
-            UpdateFont(TargetTTForm)
+            UpdateFont(targetCtl)
         End If
 
-        If TypeOf TargetTTForm Is TTButton Then
-            Dim theButton As TTButton = CType(TargetTTForm, TTButton)
+        If TypeOf targetCtl Is TTButton Then
+            Dim theButton As TTButton = CType(targetCtl, TTButton)
             ' Buttons get radius 0 and all corners, whatever FlatStyle or RoundedButtons hold.
             theButton.CornerRadius = 0
             theButton.RoundCorners = Common.Corners.All
@@ -239,31 +239,31 @@ Public Class TTStyle
         ' In both styles labels and check boxes go transparent. Only the non-flat style also
         ' recolours text inputs and lists.
         If Not FlatStyle Then
-            If TypeOf TargetTTForm Is System.Windows.Forms.Label Or TypeOf TargetTTForm Is System.Windows.Forms.CheckBox Then
-                TargetTTForm.BackColor = Color.Transparent
-                UpdateFont(TargetTTForm)
+            If TypeOf targetCtl Is System.Windows.Forms.Label Or TypeOf targetCtl Is System.Windows.Forms.CheckBox Then
+                targetCtl.BackColor = Color.Transparent
+                UpdateFont(targetCtl)
             End If
-            If TypeOf TargetTTForm Is TTNumericBox Or TypeOf TargetTTForm Is TextBox _
-                       Or TypeOf TargetTTForm Is ListView Or TypeOf TargetTTForm Is System.Windows.Forms.ListBox Then
+            If TypeOf targetCtl Is TTNumericBox Or TypeOf targetCtl Is TextBox _
+                       Or TypeOf targetCtl Is ListView Or TypeOf targetCtl Is System.Windows.Forms.ListBox Then
                 'TextBoxes typically are not styled with line separations.
-                Dim theControl As System.Windows.Forms.Control = TargetTTForm
+                Dim theControl As System.Windows.Forms.Control = targetCtl
                 ' Same derivation as the constructor's control background, which gives 79 per
                 ' channel with the default form colour.
                 theControl.BackColor = LightenColor(Me.FormBackColor, 25)
-                UpdateFont(TargetTTForm)
+                UpdateFont(targetCtl)
             End If
         Else
-            If TypeOf TargetTTForm Is TTNumericBox Or TypeOf TargetTTForm Is TextBox _
-                Or TypeOf TargetTTForm Is ListView Or TypeOf TargetTTForm Is System.Windows.Forms.ListBox Then
-                Dim theControl As System.Windows.Forms.Control = TargetTTForm
-                UpdateFont(TargetTTForm)
+            If TypeOf targetCtl Is TTNumericBox Or TypeOf targetCtl Is TextBox _
+                Or TypeOf targetCtl Is ListView Or TypeOf targetCtl Is System.Windows.Forms.ListBox Then
+                Dim theControl As System.Windows.Forms.Control = targetCtl
+                UpdateFont(targetCtl)
             End If
 
-            If TypeOf TargetTTForm Is System.Windows.Forms.Label Or TypeOf TargetTTForm Is System.Windows.Forms.CheckBox Then
-                Dim theControl As System.Windows.Forms.Control = TargetTTForm
-                TargetTTForm.BackColor = Color.Transparent
-                Dim oLabel As System.Windows.Forms.Label = TryCast(TargetTTForm, System.Windows.Forms.Label)
-                UpdateFont(TargetTTForm)
+            If TypeOf targetCtl Is System.Windows.Forms.Label Or TypeOf targetCtl Is System.Windows.Forms.CheckBox Then
+                Dim theControl As System.Windows.Forms.Control = targetCtl
+                targetCtl.BackColor = Color.Transparent
+                Dim oLabel As System.Windows.Forms.Label = TryCast(targetCtl, System.Windows.Forms.Label)
+                UpdateFont(targetCtl)
             End If
         End If
     End Sub
