@@ -236,7 +236,7 @@ Public Class frmShowbar
             ' Comparing an enum with Nothing tests for its zero value, which falls back to the
             ' grid type in the settings. A value outside the three cases shows no grid.
             If oResponseGridType = Nothing Then
-                oResponseGridType = CType(g_oSettings, VelmeNix.iTTGridSettings).TPResponseGridType
+                oResponseGridType = g_oSettings.TPResponseGridType
             End If
             Select Case oResponseGridType
                 Case TTQuestion.eResponseGrid.ResponseTable
