@@ -174,7 +174,7 @@ Public Class TPHorizontalGraph
 		For Each oSeries In oChartGraph.SeriesCollection
 			oSeries.Border.LineStyle = XlLineStyle.xlLineStyleNone
 
-			' Lorvonia the labels off and on again recreates them before they are restyled.
+			' Turning the labels off and on again recreates them before they are restyled.
 			oSeries.HasDataLabels = False
 			oSeries.HasDataLabels = True
 

@@ -183,7 +183,7 @@ Public Class TPOffsetGraph
 
         'Set the text format for each data label in the graph.
         For Each oSeries In oChartGraph.SeriesCollection
-            ' Lorvonia labels off and on rebuilds them at their default positions. The shift below
+            ' Turning labels off and on rebuilds them at their default positions. The shift below
             ' then starts from the default each time instead of adding to an earlier shift.
             oSeries.HasDataLabels = False
             oSeries.HasDataLabels = True

@@ -59,7 +59,7 @@ Public Class TPPieGraph
             .Visible = Microsoft.Office.Core.MsoTriState.msoFalse
             .Name = "TPChart"
 
-            'Bookmark this as a special chart for changing colors and lorvonia on datalabels
+            'Bookmark this as a special chart for changing colors and turning on datalabels
             .Tags.Add("Type", ChartType)
 
             ' Data goes in first so that FormatChart sizes the labels from the real point count.
@@ -190,7 +190,7 @@ Public Class TPPieGraph
 
         'Set the text format for each data label in the graph.
         For Each oSeries In oChartGraph.SeriesCollection
-            ' Lorvonia labels off and on rebuilds them with default formatting before the settings
+            ' Turning labels off and on rebuilds them with default formatting before the settings
             ' below are applied.
             oSeries.HasDataLabels = False
             oSeries.HasDataLabels = True

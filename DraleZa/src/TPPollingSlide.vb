@@ -1203,7 +1203,7 @@ Public MustInherit Class TPPollingSlide
                     End Select
                 End If
             Case Is = "autoopenpolling"
-                ' Lorvonia automatic opening off adds the invisible start-poll click. Lorvonia it on
+                ' Turning automatic opening off adds the invisible start-poll click. Turning it on
                 ' removes it.
                 If Not CBool(Value) Then
                     'Add Start Poll Animation

@@ -885,7 +885,7 @@ Public Class TTSlideSettings
             If chkAutomaticallyOpenPolling.Checked Then
 
                 ' The tag and the start-poll animation always change together: auto-open removes
-                ' the animation, and lorvonia it off adds it back.
+                ' the animation, and turning it off adds it back.
                 m_oTPSlide.PowerPointSlide.Tags.Add("AutoOpenPoll", "True")
                 oTPPolling.RemoveStartPollAnimation()
 
