@@ -97,7 +97,7 @@ Public Class TPTeamRacingBoard
             oAniSpeed = TPLeaderBoardSlide.AnimationSpeed.Medium
         End If
 
-        Dim tmp As TTSessionLibrary.TTResult
+        Dim oResult As TTSessionLibrary.TTResult
 
         Dim ImagePath As String
 
@@ -145,13 +145,13 @@ Public Class TPTeamRacingBoard
 
         ' Sorting after taking the top results lays the columns out by name, not by rank.
         Results.SortByName()
-        tmp = Results.Highest
+        oResult = Results.Highest
 
         ' The highest count is the divisor for every team's rise, so the leader always travels the
         ' full distance.
-        If tmp IsNot Nothing Then dWeightedResultForScale = tmp.Count
-        tmp = Results.Lowest
-        If tmp IsNot Nothing Then sngWidth = tmp.Count
+        If oResult IsNot Nothing Then dWeightedResultForScale = oResult.Count
+        oResult = Results.Lowest
+        If oResult IsNot Nothing Then sngWidth = oResult.Count
         Select Case oAni
             Case TPLeaderBoardSlide.Animation.Horizontal
                 Select Case iMaxDisplay
