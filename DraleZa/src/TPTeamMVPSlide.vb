@@ -70,7 +70,7 @@ Public Class TPTeamMVPSlide
                             sTemp = sTemp.Substring(0, 24) & "..."
                         End If
                         oTable.Cell(iLoop + 2, 2).Shape.TextFrame.TextRange.Text =
-                            CStr(sTemp)
+                            sTemp
                         sTemp = oResults.Result(iLoop).Name
                         ' The limit is tighter here: over 24 characters keeps 20 plus "...". A
                         ' 30-character name becomes 23.
@@ -78,7 +78,7 @@ Public Class TPTeamMVPSlide
                             sTemp = sTemp.Substring(0, 20) & "..."
                         End If
                         oTable.Cell(iLoop + 2, 3).Shape.TextFrame.TextRange.Text =
-                            CStr(sTemp)
+                            sTemp
                     Else
                         oTable.Cell(iLoop + 2, 1).Shape.TextFrame.TextRange.Text = ""
                         oTable.Cell(iLoop + 2, 2).Shape.TextFrame.TextRange.Text = ""
