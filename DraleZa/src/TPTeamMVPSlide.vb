@@ -62,23 +62,23 @@ Public Class TPTeamMVPSlide
                     If oResults.Results.Count > iLoop Then
                         oTable.Cell(iLoop + 2, 1).Shape.TextFrame.TextRange.Text =
                             CStr(oResults.Result(iLoop).Count)
-                        Dim sTemp As String
-                        sTemp = oResults.Result(iLoop).SecondaryName
+                        Dim sName As String
+                        sName = oResults.Result(iLoop).SecondaryName
                         ' Over 26 characters keeps the first 24 plus "...". A 30-character name
                         ' becomes 27 characters.
-                        If sTemp.Length > 26 Then
-                            sTemp = sTemp.Substring(0, 24) & "..."
+                        If sName.Length > 26 Then
+                            sName = sName.Substring(0, 24) & "..."
                         End If
                         oTable.Cell(iLoop + 2, 2).Shape.TextFrame.TextRange.Text =
-                            sTemp
-                        sTemp = oResults.Result(iLoop).Name
+                            sName
+                        sName = oResults.Result(iLoop).Name
                         ' The limit is tighter here: over 24 characters keeps 20 plus "...". A
                         ' 30-character name becomes 23.
-                        If sTemp.Length > 24 Then
-                            sTemp = sTemp.Substring(0, 20) & "..."
+                        If sName.Length > 24 Then
+                            sName = sName.Substring(0, 20) & "..."
                         End If
                         oTable.Cell(iLoop + 2, 3).Shape.TextFrame.TextRange.Text =
-                            sTemp
+                            sName
                     Else
                         oTable.Cell(iLoop + 2, 1).Shape.TextFrame.TextRange.Text = ""
                         oTable.Cell(iLoop + 2, 2).Shape.TextFrame.TextRange.Text = ""
