@@ -614,9 +614,9 @@ Public Module ControlModule
                     'this is really only called when Options are changed
                     SettingApplyAll(oMsg.Value("Setting"), oMsg.Value("Value"))
                     ' The reply reuses the request's ID so the server can pair them.
-                    Dim oTempMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.Done)
-                    oTempMsg.ID = oMsg.ID
-                    g_oPipeClient.SendMessage(oTempMsg)
+                    Dim oReplyMsg As TTMessage = g_oPipeClient.CreateMessage(Messages.ClientMessages.Done)
+                    oReplyMsg.ID = oMsg.ID
+                    g_oPipeClient.SendMessage(oReplyMsg)
                 Case Messages.ServerMessages.Focus
                     Dim nHandle As Integer
                     nHandle = CInt(oMsg.Value("Handle"))
