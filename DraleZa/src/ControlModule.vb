@@ -946,7 +946,7 @@ Public Module ControlModule
     ''' Commands handled here send no reply, unlike ProcessPresenterWareRequest.
     ''' </summary>
     Friend Sub ProcessPresenterWareCommand(ByVal oMsg As TTMessage)
-        Dim oTPSlide As List(Of iTPSlideObject)
+        Dim oCountdownTimers As List(Of iTPSlideObject)
 
         Select Case UCase(oMsg.Value("Command"))
             Case "PAUSE"
@@ -954,12 +954,12 @@ Public Module ControlModule
                 If Not g_oCurrentShowTPSlide Is Nothing Then
                     If g_oCurrentShowTPSlide.IsPollingSlide Then
                         Dim oSlide As TPPollingSlide = DirectCast(g_oCurrentShowTPSlide, TPPollingSlide)
-                        oTPSlide = oSlide.GetSlideObject(iTPSlideObject.TPSlideObjectType.CountdownTimer)
+                        oCountdownTimers = oSlide.GetSlideObject(iTPSlideObject.TPSlideObjectType.CountdownTimer)
                         ' The pause is applied only when the slide has exactly one countdown
                         ' timer.
-                        If oTPSlide.Count = 1 Then
+                        If oCountdownTimers.Count = 1 Then
 
-                            Dim oCD As TPCountdownTimer = oTPSlide.Item(0)
+                            Dim oCD As TPCountdownTimer = oCountdownTimers.Item(0)
                             If Not oCD Is Nothing Then
                                 oCD.PauseCountdownTimer(oSlide.PowerPointSlide, oSlide.SlideType)
                             End If
