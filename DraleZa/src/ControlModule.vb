@@ -550,11 +550,11 @@ Public Module ControlModule
                 Case Messages.ServerMessages.StatusUpdate
                     ReadStatusMessage(oMsg)
                     If Not g_oCurrentShowTPSlide Is Nothing AndAlso g_oCurrentShowTPSlide.IsPollingSlide Then
-                        Dim oTemp As New List(Of iTPSlideObject)
+                        Dim oResponseCounters As New List(Of iTPSlideObject)
                         Dim oTPSlide As TPPollingSlide = DirectCast(g_oCurrentShowTPSlide, TPPollingSlide)
-                        oTemp = oTPSlide.GetSlideObject(iTPSlideObject.TPSlideObjectType.ResponseCounter)
-                        If oTemp.Count >= 1 Then
-                            Dim oResponseCounter As TPResponseCounter = oTemp.Item(0)
+                        oResponseCounters = oTPSlide.GetSlideObject(iTPSlideObject.TPSlideObjectType.ResponseCounter)
+                        If oResponseCounters.Count >= 1 Then
+                            Dim oResponseCounter As TPResponseCounter = oResponseCounters.Item(0)
                             If Not oResponseCounter Is Nothing Then
                                 oResponseCounter.UpdateText(oTPSlide.PowerPointSlide, ResponseCount, ParticipantCount, ExpectedParticipantCount)
                             End If
