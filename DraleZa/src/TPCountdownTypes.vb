@@ -80,7 +80,7 @@ Public Class TPCountdownClock
         oShapeGroup.Visible = 0
 
         'Add tags for Countdown Time and Countdown sound here
-        oShapeGroup.Tags.Add("Type", CStr(2L))
+        oShapeGroup.Tags.Add("Type", CStr(TPCountdownTimer.TPCountdownType.Clock))
         ' Tag values are strings, so the seconds are stored as text.
         oShapeGroup.Tags.Add("TPCountdownSeconds", CStr(g_oSettings.DefaultCountdownTime))
         oShapeGroup.Tags.Add("TPCountdownSound", g_oSettings.CountdownSound)
@@ -174,7 +174,7 @@ Public Class TPCountdownGemstone
         oShapeGroup.Visible = 0
 
         'Add tags for Countdown Time and Countdown sound here
-        oShapeGroup.Tags.Add("Type", CStr(3L))
+        oShapeGroup.Tags.Add("Type", CStr(TPCountdownTimer.TPCountdownType.Gemstone))
         oShapeGroup.Tags.Add("TPCountdownSeconds", CStr(g_oSettings.DefaultCountdownTime))
         oShapeGroup.Tags.Add("TPCountdownSound", g_oSettings.CountdownSound)
 
@@ -265,7 +265,7 @@ Public Class TPCountdownLetter
         oShapeGroup.Visible = 0
 
         'Add tags for Countdown Time and Countdown sound here
-        oShapeGroup.Tags.Add("Type", CStr(1L))
+        oShapeGroup.Tags.Add("Type", CStr(TPCountdownTimer.TPCountdownType.Letter))
         oShapeGroup.Tags.Add("TPCountdownSeconds", CStr(g_oSettings.DefaultCountdownTime))
         oShapeGroup.Tags.Add("TPCountdownSound", g_oSettings.CountdownSound)
 
@@ -340,7 +340,7 @@ Public Class TPCountdownSquare
         oShapeGroup.Visible = 0
 
         'Add tags for Countdown Time and Countdown sound here
-        oShapeGroup.Tags.Add("Type", CStr(0L))
+        oShapeGroup.Tags.Add("Type", CStr(TPCountdownTimer.TPCountdownType.Square))
         oShapeGroup.Tags.Add("TPCountdownSeconds", CStr(g_oSettings.DefaultCountdownTime))
         oShapeGroup.Tags.Add("TPCountdownSound", g_oSettings.CountdownSound)
 
