@@ -37,7 +37,7 @@ Public Class TPNumericSlide
 
         _Slide = oSlide
 
-        oSlide.Tags.Add("Type", CStr(103L))
+        oSlide.Tags.Add("Type", CStr(ITPSlide.TPSlideType.NumericSlide))
 
         _Question = oSession.AddQuestion(eQuestionType.Numeric)
         'set base class properties
