@@ -70,7 +70,7 @@ Friend Class TPRankingChartSlide
     Public Overrides Sub Convert2008Slide(ByRef oSlide As Slide)
         _Slide = oSlide
         'FTI before setting the slide type.. see if there is criteria to load.
-        oSlide.Tags.Add("Type", CStr(1004))
+        oSlide.Tags.Add("Type", CStr(ITPSlide.TPSlideType.RankingChartSlide))
         ' Only the part of RANKID before the first "|smicln|" is the lookup key. A matched entry
         ' is removed, so a second slide with the same key starts from empty ranking data.
         Dim sID As String = Split(oSlide.Tags("RANKID"), "|smicln|")(0)
