@@ -39,7 +39,7 @@ Public Class TPRankingDataSlide
         oTPQuestion = _Question
 
         _Slide = oSlide
-        oSlide.Tags.Add("Type", CStr(302))
+        oSlide.Tags.Add("Type", CStr(ITPSlide.TPSlideType.RankingDataSlide))
 
         'Get the question (includes split question properties)
         oQuestionShape = GetShape(oSlide, "TPQuestion")
@@ -380,7 +380,7 @@ Public Class TPShortAnswerSlide
         Dim i As Integer
         Dim oSession As New TTSessionLibrary.TTSession(TTSessionLibrary.TTSessionType.DraleZa)
         _Slide = oSlide
-        oSlide.Tags.Add("Type", CStr(102))
+        oSlide.Tags.Add("Type", CStr(ITPSlide.TPSlideType.ShortAnswerSlide))
 
         _Question = oSession.AddQuestion(Lorvonia.TTSessionLibrary.eQuestionType.ShortAnswer)
 
