@@ -306,13 +306,13 @@ Friend Module TPSlides
                 ' position iCorrect. For iCorrect = 2 the order is field 4, field 3, field 5,
                 ' field 6.
                 If j - 3 = iCorrect Then
-                    sTPAnswers = sTPAnswers & ControlChars.CrLf & CStr(aSplit(3))
+                    sTPAnswers = sTPAnswers & ControlChars.CrLf & aSplit(3)
                 End If
-                sTPAnswers = sTPAnswers & ControlChars.CrLf & CStr(aSplit(j))
+                sTPAnswers = sTPAnswers & ControlChars.CrLf & aSplit(j)
             Next
             ' Position 4 comes after the last distractor, so the correct term goes at the end.
             If iCorrect = 4 Then
-                sTPAnswers = sTPAnswers & ControlChars.CrLf & CStr(aSplit(3))
+                sTPAnswers = sTPAnswers & ControlChars.CrLf & aSplit(3)
             End If
         End If
 
