@@ -63,7 +63,7 @@ Public MustInherit Class TPChart
             If Not HasAnimation(oChartShape) Then
                 ' Slides whose LiveCharting tag is exactly "True" get no appear effect, so a
                 ' live chart stays visible.
-                If CStr(oSlide.Tags("LiveCharting")) <> "True" Then
+                If oSlide.Tags("LiveCharting") <> "True" Then
                     ' Passing -1 appends the effect at the end of the main sequence. The chart
                     ' then appears on a page click after any effects already on the slide.
                     oEffect = oSlide.TimeLine.MainSequence.AddEffect(oChartShape, PowerPoint.MsoAnimEffect.msoAnimEffectAppear, _
@@ -78,7 +78,7 @@ Public MustInherit Class TPChart
                     ' CAI1, CAI2, Chart] becomes [A, CAI1, Chart, CAI2] and then [A, Chart,
                     ' CAI1, CAI2].
                     For iItem = oSlide.TimeLine.MainSequence.Count To 1 Step -1
-                        If CStr((oSlide.TimeLine.MainSequence(iItem)).Shape.Tags.Item("IsCAI")) = "True" Then
+                        If (oSlide.TimeLine.MainSequence(iItem)).Shape.Tags.Item("IsCAI") = "True" Then
                             ' The first match goes to the last slot, the next to the slot
                             ' before it, and so on. iMoved starts at zero. Moving an item
                             ' forward shifts only the items above it, so the unvisited lower
