@@ -29,7 +29,7 @@ Public Class TPTeamRacingBoard
         Call oSlide.Tags.Add("NumberToDisplay", g_oSettings.TeamDisplayCount)
         Call SetScoringCalculation(g_oSettings.ScoreCalculation_TeamScores)
         Call oSlide.Tags.Add("Animation", CStr(CType(Animation.Vertical, Integer)))
-        Call oSlide.Tags.Add("AnimatedImage", CType(g_oSettings.AnimatedImage, String))
+        Call oSlide.Tags.Add("AnimatedImage", g_oSettings.AnimatedImage)
         Call oSlide.Tags.Add("AnimationSpeed", CStr(CType(AnimationSpeed.Medium, Integer)))
     End Sub
 
@@ -304,7 +304,7 @@ Public Class TPTeamRacingBoard
         Call oSlide.Tags.Add("NumberToDisplay", g_oSettings.TeamDisplayCount)
         Call SetScoringCalculation(g_oSettings.ScoreCalculation_TeamScores)
         Call oSlide.Tags.Add("Animation", CStr(CType(Animation.Vertical, Integer)))
-        Call oSlide.Tags.Add("AnimatedImage", CType(g_oSettings.AnimatedImage, String))
+        Call oSlide.Tags.Add("AnimatedImage", g_oSettings.AnimatedImage)
         Call oSlide.Tags.Add("AnimationSpeed", CStr(CType(AnimationSpeed.Medium, Integer)))
     End Sub
 
