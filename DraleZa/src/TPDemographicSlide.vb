@@ -442,7 +442,7 @@ Friend Class TPDemographicSlide
         Try
         ' Depends on the shape name "TPChart" that PopulateSlide assigns. ValidateSlide
         ' rebuilds the chart when no shape has that name.
-        shp = CType(_Slide, PowerPoint.Slide).Shapes.Item("TPChart")
+        shp = _Slide.Shapes.Item("TPChart")
         oGraph = CType(shp.OLEFormat.Object, Microsoft.Office.Interop.Graph.Chart)
 
         Clipboard.SetDataObject(GetLiveData)
