@@ -418,7 +418,7 @@ Friend Class TPComparativeLinkSlide
 
         ' Shapes("TPChart") raises an error if the chart has been removed. ValidateSlide rebuilds
         ' it.
-        oChartShape = CType(_Slide.Shapes("TPChart"), PowerPoint.Shape)
+        oChartShape = _Slide.Shapes("TPChart")
 
         'Set the object reference to the chart
         oChartGraph = CType(oChartShape.OLEFormat.Object, Microsoft.Office.Interop.Graph.Chart)
