@@ -445,7 +445,7 @@ Public Class frmSettingsPane
         'This control is to hide the task pane if PowerPoint is minimized. It's wasn't wanted to hide the task pane all the time it isn't behind PP so this is the next best thing
         'Since running custom slide shows messes up the this keep a short delay time to avoid that
         Try
-            If CType(Common.PPApp, PowerPoint.Application).WindowState = PowerPoint.PpWindowState.ppWindowMinimized Then
+            If Common.PPApp.WindowState = PowerPoint.PpWindowState.ppWindowMinimized Then
                 If (Common.g_frmQuestionSettingsPane.Visible = True) Then
                     Dim d As New HideTaskPane(AddressOf Me.Hide)
                     Common.g_frmQuestionSettingsPane.Invoke(d)
@@ -464,7 +464,7 @@ Public Class frmSettingsPane
                 If TPSlides.g_oCurrentEditTPSlide Is Nothing Then Exit Sub
                 Dim d As New ShowTaskPane(AddressOf Me.Show)
                 Common.g_frmQuestionSettingsPane.Invoke(d)
-                CType(Common.PPApp, PowerPoint.Application).Activate()
+                Common.PPApp.Activate()
             End If
         Catch ex As Exception
         End Try
@@ -514,7 +514,7 @@ Public Class frmSettingsPane
             picConditionalBranching.Visible = False
         End If
         ' Focus is handed back to PowerPoint after every change of slide.
-        CType(Common.PPApp, PowerPoint.Application).Activate()
+        Common.PPApp.Activate()
     End Sub
 
     ''' <summary>
