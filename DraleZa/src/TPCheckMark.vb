@@ -34,7 +34,7 @@ Public Class TPCheckmark
             Dim oTRAnswers As PowerPoint.TextRange = shpObject.TextFrame.TextRange
             Dim oMQ As MultiChoiceQuestion = CType(oQuestion, MultiChoiceQuestion)
             Dim shpAnswer As PowerPoint.Shape
-            Dim freeformChecmark As PowerPoint.FreeformBuilder
+            Dim freeformCheckmark As PowerPoint.FreeformBuilder
             For i = 0 To oMQ.AnswerCount - 1
                 If oMQ.Answers(i).IsCorrect Then
 
@@ -43,14 +43,14 @@ Public Class TPCheckmark
                     ' These coordinates only fix the outline's shape, because size and position
                     ' are set after conversion. The last node repeats the first to close the
                     ' outline.
-                    freeformChecmark = oSlide.Shapes.BuildFreeform(MsoEditingType.msoEditingCorner, -48.0!, -426.0!)
-                    freeformChecmark.AddNodes(MsoSegmentType.msoSegmentLine, MsoEditingType.msoEditingAuto, -30.0!, -468.0!, 0.0!, 0.0!, 0.0!, 0.0!)
-                    freeformChecmark.AddNodes(MsoSegmentType.msoSegmentLine, MsoEditingType.msoEditingAuto, -78.0!, -510.0!, 0.0!, 0.0!, 0.0!, 0.0!)
-                    freeformChecmark.AddNodes(MsoSegmentType.msoSegmentLine, MsoEditingType.msoEditingAuto, -150.0!, -396.0!, 0.0!, 0.0!, 0.0!, 0.0!)
-                    freeformChecmark.AddNodes(MsoSegmentType.msoSegmentLine, MsoEditingType.msoEditingAuto, -150.0!, -372.0!, 0.0!, 0.0!, 0.0!, 0.0!)
-                    freeformChecmark.AddNodes(MsoSegmentType.msoSegmentLine, MsoEditingType.msoEditingAuto, -72.0!, -468.0!, 0.0!, 0.0!, 0.0!, 0.0!)
-                    freeformChecmark.AddNodes(MsoSegmentType.msoSegmentLine, MsoEditingType.msoEditingAuto, -48.0!, -426.0!, 0.0!, 0.0!, 0.0!, 0.0!)
-                    shpAnswer = freeformChecmark.ConvertToShape()
+                    freeformCheckmark = oSlide.Shapes.BuildFreeform(MsoEditingType.msoEditingCorner, -48.0!, -426.0!)
+                    freeformCheckmark.AddNodes(MsoSegmentType.msoSegmentLine, MsoEditingType.msoEditingAuto, -30.0!, -468.0!, 0.0!, 0.0!, 0.0!, 0.0!)
+                    freeformCheckmark.AddNodes(MsoSegmentType.msoSegmentLine, MsoEditingType.msoEditingAuto, -78.0!, -510.0!, 0.0!, 0.0!, 0.0!, 0.0!)
+                    freeformCheckmark.AddNodes(MsoSegmentType.msoSegmentLine, MsoEditingType.msoEditingAuto, -150.0!, -396.0!, 0.0!, 0.0!, 0.0!, 0.0!)
+                    freeformCheckmark.AddNodes(MsoSegmentType.msoSegmentLine, MsoEditingType.msoEditingAuto, -150.0!, -372.0!, 0.0!, 0.0!, 0.0!, 0.0!)
+                    freeformCheckmark.AddNodes(MsoSegmentType.msoSegmentLine, MsoEditingType.msoEditingAuto, -72.0!, -468.0!, 0.0!, 0.0!, 0.0!, 0.0!)
+                    freeformCheckmark.AddNodes(MsoSegmentType.msoSegmentLine, MsoEditingType.msoEditingAuto, -48.0!, -426.0!, 0.0!, 0.0!, 0.0!, 0.0!)
+                    shpAnswer = freeformCheckmark.ConvertToShape()
 
                     nIndex += 1
                     shpAnswer.Name = "CAI" & CStr(nIndex)
