@@ -1543,9 +1543,9 @@ Public MustInherit Class TPPollingSlide
                 ' indicator. Otherwise the keyword table keeps its text.
                 If _Question.UseCorrectAnswerIndicator Then
                     Dim oTable As Table = oTPShape.Table
-                    Dim sAnserText As String = oResults.CorrectValues
-                    If sAnserText.Length > 14 Then sAnserText = sAnserText.Substring(0, 12) & "..."
-                    oTable.Cell(1, 1).Shape.TextFrame.TextRange.Text = "Values: " & sAnserText
+                    Dim sAnswerText As String = oResults.CorrectValues
+                    If sAnswerText.Length > 14 Then sAnswerText = sAnswerText.Substring(0, 12) & "..."
+                    oTable.Cell(1, 1).Shape.TextFrame.TextRange.Text = "Values: " & sAnswerText
                     oTable.Cell(2, 1).Shape.TextFrame.TextRange.Text = "Value Matches: " & oResults.TotalCorrect
                 End If
                 oTPShape = Nothing
