@@ -2501,7 +2501,7 @@ Public MustInherit Class TPPollingSlide
     Friend Sub DisplayCountdownProperties()
         Dim oTPCountdown As Shape = GetShape(_Slide, "TPCountdown")
         If Not oTPCountdown Is Nothing Then
-            Dim ObjecType As TPCountdownTimer.TPCountdownType = CType([Enum].Parse(GetType(TPCountdownTimer.TPCountdownType), oTPCountdown.Tags.Item("Type")), Long)
+            Dim eCountdownType As TPCountdownTimer.TPCountdownType = CType([Enum].Parse(GetType(TPCountdownTimer.TPCountdownType), oTPCountdown.Tags.Item("Type")), Long)
             Dim frmCountdownProperties As New frmCountdownProperties()
             'Set Properties Here
             If oTPCountdown.Tags.Item("TPCountdownSeconds") <> "" Then
@@ -2522,7 +2522,7 @@ Public MustInherit Class TPPollingSlide
                 For iCount = 1 To oTPCountdown.GroupItems.Count
                     If oTPCountdown.GroupItems.Item(iCount).Name = "CountdownText" Then
                         Dim oTPCountdownText As Shape = oTPCountdown.GroupItems.Item(iCount)
-                        If ObjecType = TPCountdownTimer.TPCountdownType.Clock Then
+                        If eCountdownType = TPCountdownTimer.TPCountdownType.Clock Then
                             ' Clock timers show a leading colon, so 30 becomes ":30".
                             oTPCountdownText.TextFrame.TextRange.Text = ":" & Convert.ToInt32(frmCountdownProperties.nudSeconds.Value)
                         Else
