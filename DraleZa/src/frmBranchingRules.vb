@@ -1671,7 +1671,7 @@ Public Class frmBranchingRules
         ' placeholders is shown as it is, and each placeholder becomes a link tagged "Condition"
         ' or "Slides". With no row selected the label is cleared.
         Dim linkcounter As Integer
-        Dim newjk As Integer
+        Dim linkStart As Integer
         If lvCBRules.SelectedItems.Count <= 0 Then
             m_llallone.Text = ""
             Return
@@ -1708,12 +1708,12 @@ Public Class frmBranchingRules
                     m_llallone.Text = m_llallone.Text & Chr(13) & Chr(10)
                 End If
                 Dim currentText As String = m_llallone.Text
-                ' newjk stays 0, so each test asks whether the piece begins with that label.
-                If newjk = sText(linkcounter).IndexOf(My.Resources.Branching.Branch_SlideSelection) Then
+                ' linkStart stays 0, so each test asks whether the piece begins with that label.
+                If linkStart = sText(linkcounter).IndexOf(My.Resources.Branching.Branch_SlideSelection) Then
                     ' For an Integer, Nothing is 0, so an unset destination keeps the placeholder
                     ' link.
                     If m_acrtCurrent(m_iLastRule).iDestSlideID1 = Nothing Or m_acrtCurrent(m_iLastRule).iDestSlideID1 = Nothing Then
-                        m_llallone.Links.Add(newjk + oldPartialLine, My.Resources.Branching.Branch_SlideSelection.ToString.Length)
+                        m_llallone.Links.Add(linkStart + oldPartialLine, My.Resources.Branching.Branch_SlideSelection.ToString.Length)
                         m_llallone.Links(m_llallone.Links.Count - 1).Tag = "Slides"
                     Else 'they are not nothing but the slide is not a legit question
                         ' getQuestion returns the flattened question for a polling slide, or a
@@ -1721,17 +1721,17 @@ Public Class frmBranchingRules
                         Dim tempString As String = getQuestion(m_acrtCurrent(m_iLastRule).iDestSlideID1)
                         If tempString <> Nothing Then
                             tempString = tempString.Insert(0, CStr(m_acrtCurrent(m_iLastRule).iDestSlideID1) & " ")
-                            m_llallone.Links.Add(newjk + oldPartialLine, tempString.Length)
+                            m_llallone.Links.Add(linkStart + oldPartialLine, tempString.Length)
                             m_llallone.Links(m_llallone.Links.Count - 1).Tag = "Slides"
                             m_llallone.Text = m_llallone.Text.Replace(My.Resources.Branching.Branch_SlideSelection, tempString)
                         Else
                             If m_acrtCurrent(m_iLastRule).iDestSlideID1 <= PPApp.ActivePresentation.Slides.Count Then
                                 tempString = CStr(m_acrtCurrent(m_iLastRule).iDestSlideID1) & My.Resources.Branching.Branch_Slide
-                                m_llallone.Links.Add(newjk + oldPartialLine, tempString.Length)
+                                m_llallone.Links.Add(linkStart + oldPartialLine, tempString.Length)
                                 m_llallone.Links(m_llallone.Links.Count - 1).Tag = "Slides"
                                 m_llallone.Text = m_llallone.Text.Replace(My.Resources.Branching.Branch_SlideSelection, tempString)
                             Else
-                                m_llallone.Links.Add(newjk + oldPartialLine, My.Resources.Branching.Branch_SlideSelection.ToString.Length)
+                                m_llallone.Links.Add(linkStart + oldPartialLine, My.Resources.Branching.Branch_SlideSelection.ToString.Length)
                                 m_llallone.Links(m_llallone.Links.Count - 1).Tag = "Slides"
                                 ' When the destination is above the slide count, it is reset
                                 ' to 0 and shown as the placeholder.
@@ -1739,7 +1739,7 @@ Public Class frmBranchingRules
                             End If
                         End If
                     End If
-                ElseIf newjk = sText(linkcounter).IndexOf(My.Resources.Branching.Branch_lblCond) Then
+                ElseIf linkStart = sText(linkcounter).IndexOf(My.Resources.Branching.Branch_lblCond) Then
                     'Keeps track of the link number of the current condition
                     If ((linkcounter - 1 < m_acrtCurrent(m_iLastRule).iCount) And (linkcounter - 1 >= 0)) Then
                         'checks for a null value of the template
@@ -1749,20 +1749,20 @@ Public Class frmBranchingRules
                             ' template's name; IDs 4 and 5, and conditions without a template,
                             ' keep the placeholder label.
                             If Not (m_acrtCurrent(m_iLastRule).oRule(linkcounter - 1).iTemplateID = 4 Or m_acrtCurrent(m_iLastRule).oRule(linkcounter - 1).iTemplateID = 5) Then
-                                m_llallone.Links.Add(newjk + oldPartialLine, Templates(m_acrtCurrent(m_iLastRule).oRule(linkcounter - 1).iTemplateID).sName.Length)
-                                m_llallone.Text = m_llallone.Text.Remove(newjk + oldPartialLine, My.Resources.Branching.Branch_lblCond.ToString.Length)
-                                m_llallone.Text = m_llallone.Text.Insert(newjk + oldPartialLine, Templates(m_acrtCurrent(m_iLastRule).oRule(linkcounter - 1).iTemplateID).sName)
+                                m_llallone.Links.Add(linkStart + oldPartialLine, Templates(m_acrtCurrent(m_iLastRule).oRule(linkcounter - 1).iTemplateID).sName.Length)
+                                m_llallone.Text = m_llallone.Text.Remove(linkStart + oldPartialLine, My.Resources.Branching.Branch_lblCond.ToString.Length)
+                                m_llallone.Text = m_llallone.Text.Insert(linkStart + oldPartialLine, Templates(m_acrtCurrent(m_iLastRule).oRule(linkcounter - 1).iTemplateID).sName)
                                 m_llallone.Links(m_llallone.Links.Count - 1).Tag = "Condition"
                             Else
-                                m_llallone.Links.Add(newjk + oldPartialLine, My.Resources.Branching.Branch_lblCond.ToString.Length)
+                                m_llallone.Links.Add(linkStart + oldPartialLine, My.Resources.Branching.Branch_lblCond.ToString.Length)
                                 m_llallone.Links(m_llallone.Links.Count - 1).Tag = "Condition"
                             End If
                         Else
-                            m_llallone.Links.Add(newjk + oldPartialLine, My.Resources.Branching.Branch_lblCond.ToString.Length)
+                            m_llallone.Links.Add(linkStart + oldPartialLine, My.Resources.Branching.Branch_lblCond.ToString.Length)
                             m_llallone.Links(m_llallone.Links.Count - 1).Tag = "Condition"
                         End If
                     Else
-                        m_llallone.Links.Add(newjk + oldPartialLine, My.Resources.Branching.Branch_lblCond.ToString.Length)
+                        m_llallone.Links.Add(linkStart + oldPartialLine, My.Resources.Branching.Branch_lblCond.ToString.Length)
                         m_llallone.Links(m_llallone.Links.Count - 1).Tag = "Condition"
                     End If
                 End If
