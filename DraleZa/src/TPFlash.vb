@@ -517,8 +517,7 @@ Public MustInherit Class TPFlash
         End Select
 
         ' Swap the R and B.
-        Dim strBuffer As String = sBrokenHex.Substring(4, 2) + sBrokenHex.Substring(2, 2) + sBrokenHex.Substring(0, 2)
-        Return strBuffer
+        Return sBrokenHex.Substring(4, 2) + sBrokenHex.Substring(2, 2) + sBrokenHex.Substring(0, 2)
     End Function
 
     ''' <summary>
