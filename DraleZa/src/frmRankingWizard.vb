@@ -396,8 +396,7 @@ Public Class frmRankingWizard
     End Function
 
     Private Function CreateRankingChartSlide(ByVal oData As Lorvonia.TTSessionLibrary.TTRankingData) As TPRankingChartSlide
-        Dim oChartSlide As TPRankingChartSlide = TPSlides.InsertRankingChartSlide(oData, False)
-        Return oChartSlide
+        Return TPSlides.InsertRankingChartSlide(oData, False)
     End Function
 
     Private Sub UpdateSlideCount()
