@@ -99,10 +99,10 @@ Public Class TPM2MSlide
         ReDim data(mem.Position - 1L)
         mem.Position = 0L
         mem.Read(data, 0, data.Length)
-        Dim sThis As String = System.Text.Encoding.UTF8.GetString(data)
+        Dim sQuestion As String = System.Text.Encoding.UTF8.GetString(data)
         Dim oTTMessage As Lorvonia.TTNamedPipe.TTMessage
         oTTMessage = g_oPipeClient.CreateMessage(Lorvonia.TTNamedPipe.Messages.ClientMessages.PollM2M)
-        oTTMessage.Value("Question") = sThis
+        oTTMessage.Value("Question") = sQuestion
         g_oPipeClient.SendMessage(oTTMessage)
         mem.Close()
         ' Set only after the message has been sent.
