@@ -252,19 +252,19 @@ Friend Class TPDemographicSlide
         ' as source.
         If oSlide.Tags.Item("DCDemoGUID") <> "" _
             AndAlso oSlide.Tags.Item("DCSlideGUID") <> "" Then
-            Dim oLib As PowerPoint.Presentation = oSlide.Parent
+            Dim oPresentation As PowerPoint.Presentation = oSlide.Parent
             Dim j As Integer
             Dim oMCSlide As TPMultichoiceSlide
             Dim oMCQuestion As MultiChoiceQuestion
 
-            For j = 1 To oLib.Slides.Count
-                If oLib.Slides(j).Tags("SlideGUID") = oSlide.Tags.Item("DCDemoGUID") Then
-                    oMCSlide = CType(TPSlides.LoadSlide(oLib.Slides(j), False), TPMultichoiceSlide)
+            For j = 1 To oPresentation.Slides.Count
+                If oPresentation.Slides(j).Tags("SlideGUID") = oSlide.Tags.Item("DCDemoGUID") Then
+                    oMCSlide = CType(TPSlides.LoadSlide(oPresentation.Slides(j), False), TPMultichoiceSlide)
                     oMCQuestion = CType(oMCSlide.Question, MultiChoiceQuestion)
                     _Demo.Name = oMCQuestion.GroupName
                     _Demo.SlideGUID = oMCSlide.SlideGUID
-                ElseIf oLib.Slides(j).Tags("SlideGUID") = oSlide.Tags.Item("DCSlideGUID") Then
-                    oMCSlide = CType(TPSlides.LoadSlide(oLib.Slides(j), False), TPMultichoiceSlide)
+                ElseIf oPresentation.Slides(j).Tags("SlideGUID") = oSlide.Tags.Item("DCSlideGUID") Then
+                    oMCSlide = CType(TPSlides.LoadSlide(oPresentation.Slides(j), False), TPMultichoiceSlide)
                     _Source = oMCSlide.SlideGUID
                 End If
             Next
