@@ -160,14 +160,14 @@ Public Class TTKeystrokes
             ' map correctly, hence the UCase above.
             If sKey.Length = 1 Then
                 If IsNumeric(sKey) Then
-                    Key = CType(48 + CInt(sKey), Keys)
+                    Key = CType(Keys.D0 + CInt(sKey), Keys)
                 Else
                     Key = Keys.A + (Asc(sKey) - 65)
                 End If
             ElseIf sKey.StartsWith("F") Then
                 ' "F5" gives 112+5-1 = 116 (Keys.F5). A non-numeric suffix makes CInt throw. Other
                 ' strings leave Key at its default, Keys.A.
-                Key = CType(112 + CInt(sKey.Substring(1)) - 1, [Keys])
+                Key = CType(Keys.F1 + CInt(sKey.Substring(1)) - 1, [Keys])
             End If
 
         End Sub
@@ -295,12 +295,12 @@ Public Class TTKeystrokes
         sKey = Trim(sKey)
         If sKey.Length = 1 Then
             If IsNumeric(sKey) Then
-                oKeyCode = CType(48 + CInt(sKey), Keys)
+                oKeyCode = CType(Keys.D0 + CInt(sKey), Keys)
             Else
                 oKeyCode = Keys.A + (Asc(sKey) - 65)
             End If
         ElseIf sKey.StartsWith("F") Then
-            oKeyCode = CType(112 + CInt(sKey.Substring(1)) - 1, [Keys])
+            oKeyCode = CType(Keys.F1 + CInt(sKey.Substring(1)) - 1, [Keys])
 
         Else
             ' Text that is neither a single character nor starts with F is ignored.
