@@ -32,7 +32,7 @@ Public Class TPPromptSpeech
         oPromptShape.TextFrame.TextRange.Font.Bold = False
         oPromptShape.TextFrame.TextRange.Font.Color.SchemeColor = 2
         oPromptShape.TextFrame.TextRange.ParagraphFormat.Bullet.Type = 0
-        oPromptShape.TextFrame.AutoSize = 0
+        oPromptShape.TextFrame.AutoSize = PowerPoint.PpAutoSize.ppAutoSizeNone
         oPromptShape.TextFrame.TextRange.Paragraphs(1, 1).ParagraphFormat.Alignment = 2
 
         oPromptShape.TextFrame.VerticalAnchor = Microsoft.Office.Core.MsoVerticalAnchor.msoAnchorMiddle
