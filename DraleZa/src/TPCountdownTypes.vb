@@ -46,7 +46,7 @@ Public Class TPCountdownClock
         oShapeText.name = "CountdownText"
         'Put the shape Text in the shape
         oShapeText.TextFrame.TextRange.ParagraphFormat.Bullet.Type = 0
-        oShapeText.TextFrame.AutoSize = 0
+        oShapeText.TextFrame.AutoSize = PowerPoint.PpAutoSize.ppAutoSizeNone
         oShapeText.TextFrame.TextRange.Paragraphs(1, 1).ParagraphFormat.Alignment = 2
         oShapeText.TextFrame.TextRange.Font.Name = "Tahoma"
         oShapeText.TextFrame.TextRange.Font.Bold = True
@@ -147,7 +147,7 @@ Public Class TPCountdownGemstone
 
         'Put the shape Text in the shape
         oShapeText.TextFrame.TextRange.ParagraphFormat.Bullet.Type = 0
-        oShapeText.TextFrame.AutoSize = 0
+        oShapeText.TextFrame.AutoSize = PowerPoint.PpAutoSize.ppAutoSizeNone
         oShapeText.TextFrame.TextRange.Paragraphs(1, 1).ParagraphFormat.Alignment = 2
         oShapeText.TextFrame.TextRange.Font.Name = "Tahoma"
         oShapeText.TextFrame.TextRange.Font.Bold = True
@@ -232,7 +232,7 @@ Public Class TPCountdownLetter
 
         'Put the shape Text in the shape
         oShapeText.TextFrame.TextRange.ParagraphFormat.Bullet.Type = 0
-        oShapeText.TextFrame.AutoSize = 0
+        oShapeText.TextFrame.AutoSize = PowerPoint.PpAutoSize.ppAutoSizeNone
         oShapeText.TextFrame.TextRange.Paragraphs(1, 1).ParagraphFormat.Alignment = 2
         oShapeText.TextFrame.TextRange.Font.Name = "Old English Text MT"
         ' Three-digit counts use 18 points so they fit in the 55-point-wide box.
@@ -314,7 +314,7 @@ Public Class TPCountdownSquare
         oShapeText = oSlide.Shapes.AddTextbox(Microsoft.Office.Core.MsoTextOrientation.msoTextOrientationHorizontal, -1000, -1000, 200, 50)
         oShapeText.name = "CountdownText"
         oShapeText.TextFrame.TextRange.ParagraphFormat.Bullet.Type = 0
-        oShapeText.TextFrame.AutoSize = 0
+        oShapeText.TextFrame.AutoSize = PowerPoint.PpAutoSize.ppAutoSizeNone
         oShapeText.TextFrame.TextRange.Paragraphs(1, 1).ParagraphFormat.Alignment = 2
         oShapeText.TextFrame.TextRange.Font.Name = "Tahoma"
         oShapeText.TextFrame.TextRange.Font.Bold = True
