@@ -77,7 +77,7 @@ Public Class TPCountdownClock
         Dim oShapeGroup As PowerPoint.Shape = oSlide.Shapes.Range(New String() {"CountdownText", "CountdownShape", "CountdownLine"}).Group()
         oShapeGroup.name = "TPCountdown"
         ' The group stays hidden while it is tagged and moved, then is shown again at the end.
-        oShapeGroup.Visible = 0
+        oShapeGroup.Visible = Microsoft.Office.Core.MsoTriState.msoFalse
 
         'Add tags for Countdown Time and Countdown sound here
         oShapeGroup.Tags.Add("Type", CStr(TPCountdownTimer.TPCountdownType.Clock))
@@ -171,7 +171,7 @@ Public Class TPCountdownGemstone
         oShapeGroup = oSlide.Shapes.Range(New String() {"CountdownText", "CountdownShape"}).Group()
         oShapeGroup.name = "TPCountdown"
         ' The group stays hidden until its tags and final position are set.
-        oShapeGroup.Visible = 0
+        oShapeGroup.Visible = Microsoft.Office.Core.MsoTriState.msoFalse
 
         'Add tags for Countdown Time and Countdown sound here
         oShapeGroup.Tags.Add("Type", CStr(TPCountdownTimer.TPCountdownType.Gemstone))
@@ -262,7 +262,7 @@ Public Class TPCountdownLetter
         oShapeGroup = oSlide.Shapes.Range(New String() {"CountdownText", "CountdownShape"}).Group()
         oShapeGroup.name = "TPCountdown"
         ' The group stays hidden while it is tagged and repositioned.
-        oShapeGroup.Visible = 0
+        oShapeGroup.Visible = Microsoft.Office.Core.MsoTriState.msoFalse
 
         'Add tags for Countdown Time and Countdown sound here
         oShapeGroup.Tags.Add("Type", CStr(TPCountdownTimer.TPCountdownType.Letter))
@@ -337,7 +337,7 @@ Public Class TPCountdownSquare
         oShapeGroup = oSlide.Shapes.Range(New String() {"CountdownText", "CountdownShape"}).Group()
         oShapeGroup.name = "TPCountdown"
         ' The group stays hidden until its tags and corner placement are done.
-        oShapeGroup.Visible = 0
+        oShapeGroup.Visible = Microsoft.Office.Core.MsoTriState.msoFalse
 
         'Add tags for Countdown Time and Countdown sound here
         oShapeGroup.Tags.Add("Type", CStr(TPCountdownTimer.TPCountdownType.Square))
