@@ -109,14 +109,14 @@ Public Class RegisterAddIn
 		End If
 
 		Dim retval As Integer
-		Dim lpdwDisposition As Integer
-		Dim hKey As Long
-		retval = RegCreateKeyEx(GetRegistryKeyHandle(ParentKey), SubKeyName, 0, "", 0, Rights Or Options, secAttrib, lpdwDisposition, hKey)
+		Dim hKey As Integer
+		Dim lpdwDisposition As Long
+		retval = RegCreateKeyEx(GetRegistryKeyHandle(ParentKey), SubKeyName, 0, "", 0, Rights Or Options, secAttrib, hKey, lpdwDisposition)
 		If retval <> 0 Then
 			Dim ex As New System.ComponentModel.Win32Exception
 			Throw New System.Exception("WriteSubKey: Exception encountered writing key", ex)
 		End If
-		Return PointerToRegistryKey(CType(lpdwDisposition, IntPtr), Writeable, True)
+		Return PointerToRegistryKey(CType(hKey, IntPtr), Writeable, True)
 	End Function
 
 	''' <summary>
