@@ -55,8 +55,7 @@ Public Class RegisterAddIn
 		Dim regEntity As Type = Type.GetType("Microsoft.Win32.RegistryKey")
 		Dim hkey As FieldInfo = regEntity.GetField("hkey", BindingFlags.NonPublic Or BindingFlags.Instance)
 		Dim routingHandle As Runtime.InteropServices.SafeHandle = DirectCast(hkey.GetValue(RegisteryKey), Runtime.InteropServices.SafeHandle)
-		Dim rawHandle As IntPtr = routingHandle.DangerousGetHandle
-		Return rawHandle
+		Return routingHandle.DangerousGetHandle
 
 	End Function
 
