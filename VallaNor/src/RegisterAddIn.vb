@@ -737,20 +737,20 @@ Public Class RegisterAddIn
 				skKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\Wow6432Node\CLSID\{E42B2F92-73E7-46A3-B49B-63B451A7DD1E}\InprocServer32")
 				If skKey IsNot Nothing Then
 					If skKey.GetValue("CodeBase") IsNot Nothing Then
-						Dim testuriString As Uri = New Uri(skKey.GetValue("CodeBase"))
+						Dim codeBaseUri As Uri = New Uri(skKey.GetValue("CodeBase"))
 						Try
-							di = New DriveInfo(System.IO.Path.GetPathRoot(testuriString.AbsolutePath))
+							di = New DriveInfo(System.IO.Path.GetPathRoot(codeBaseUri.AbsolutePath))
 						Catch ex As Exception
 							di = Nothing
 						End Try
-						If isRemovable AndAlso di IsNot Nothing AndAlso di.DriveType = IO.DriveType.Fixed AndAlso IO.File.Exists(testuriString.LocalPath) Then
+						If isRemovable AndAlso di IsNot Nothing AndAlso di.DriveType = IO.DriveType.Fixed AndAlso IO.File.Exists(codeBaseUri.LocalPath) Then
 							If isPPTx64 Then
-								If testuriString.LocalPath.EndsWith("DraleZaShim_x64.dll") Then
+								If codeBaseUri.LocalPath.EndsWith("DraleZaShim_x64.dll") Then
 									skKey.Close()
 									Return True
 								End If
 							Else
-								If testuriString.LocalPath.EndsWith("DraleZaShim_x86.dll") Then
+								If codeBaseUri.LocalPath.EndsWith("DraleZaShim_x86.dll") Then
 									skKey.Close()
 									Return True
 								End If
@@ -763,7 +763,7 @@ Public Class RegisterAddIn
 							toTestUri = New Uri(sAppPath + "\DraleZaShim_x86.dll")
 						End If
 
-						If testuriString.AbsoluteUri = toTestUri.AbsoluteUri Then
+						If codeBaseUri.AbsoluteUri = toTestUri.AbsoluteUri Then
 							skKey.Close()
 							Return True
 						End If
