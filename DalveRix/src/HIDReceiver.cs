@@ -183,12 +183,12 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
     unsafe void BuildSerialNumber(byte* Buffer)
     {
         byte[] serialBuffer = new byte[6];
-        serialBuffer[0] = Buffer[(int)HIDConstants.serialNumberStart];
-        serialBuffer[1] = Buffer[(int)HIDConstants.serialNumberStart + 1];
-        serialBuffer[2] = Buffer[(int)HIDConstants.serialNumberStart + 2];
-        serialBuffer[3] = Buffer[(int)HIDConstants.serialNumberStart + 3];
-        serialBuffer[4] = Buffer[(int)HIDConstants.serialNumberStart + 4];
-        serialBuffer[5] = Buffer[(int)HIDConstants.serialNumberStart + 5];
+        serialBuffer[0] = Buffer[HIDConstants.serialNumberStart];
+        serialBuffer[1] = Buffer[HIDConstants.serialNumberStart + 1];
+        serialBuffer[2] = Buffer[HIDConstants.serialNumberStart + 2];
+        serialBuffer[3] = Buffer[HIDConstants.serialNumberStart + 3];
+        serialBuffer[4] = Buffer[HIDConstants.serialNumberStart + 4];
+        serialBuffer[5] = Buffer[HIDConstants.serialNumberStart + 5];
         string sNum = System.Text.ASCIIEncoding.ASCII.GetString(serialBuffer, 0, 6);
         serialNumber = System.Text.ASCIIEncoding.ASCII.GetString(serialBuffer, 0, 6);
         int SNum = Convert.ToInt32(serialNumber, 16);
@@ -271,7 +271,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         btSerBuffer = new byte[6];
         I = 0;
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 3)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 3];
             do
             {
                 btSerBuffer[I] = pTemp[I];
@@ -280,7 +280,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
             while (I < 6);
         }
         string sSer = encoding.GetString(btSerBuffer, 0, 6);
-        btSerBuffer[0] = Buffer[(int)(HIDConstants.Start + 9)];
+        btSerBuffer[0] = Buffer[HIDConstants.Start + 9];
         string ss = encoding.GetString(btSerBuffer, 0, 1);
         HIDResponseEventArgs eventArgs = new HIDResponseEventArgs(serialNumber, sSer, ss);
         ReceiverResponse(eventArgs);
@@ -296,7 +296,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         btBuffer = new byte[16];
         J = 0;
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 3)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 3];
             do
             {
                 btSerBuffer[J] = pTemp[J];
@@ -307,7 +307,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         string idData = System.Text.ASCIIEncoding.ASCII.GetString(btSerBuffer, 0, 6);
         I = 0;
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 11)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 11];
             do
             {
                 btBuffer[I] = pTemp[I];
@@ -341,7 +341,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         byte[] btBuffer = new byte[32];
         I = 0;
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 3)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 3];
             do
             {
                 btBuffer[I] = pTemp[I];
@@ -355,19 +355,19 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
     unsafe void BuildVersionMessage(byte* Buffer)
     {
         byte[] btBuffer = new byte[3];
-        btBuffer[0] = Buffer[(int)(HIDConstants.Start + 3)];
+        btBuffer[0] = Buffer[HIDConstants.Start + 3];
         btBuffer[1] = (byte)'.';
-        btBuffer[2] = Buffer[(int)(HIDConstants.Start + 4)];
+        btBuffer[2] = Buffer[HIDConstants.Start + 4];
         Version = System.Text.ASCIIEncoding.ASCII.GetString(btBuffer, 0, 3);
     }
 
     unsafe void BuildHIDVersionMessage(byte* Buffer)
     {
         byte[] btBuffer = new byte[4];
-        btBuffer[0] = Buffer[(int)(HIDConstants.Start + 3)];
-        btBuffer[1] = Buffer[(int)(HIDConstants.Start + 4)];
-        btBuffer[2] = Buffer[(int)(HIDConstants.Start + 5)];
-        btBuffer[3] = Buffer[(int)(HIDConstants.Start + 6)];
+        btBuffer[0] = Buffer[HIDConstants.Start + 3];
+        btBuffer[1] = Buffer[HIDConstants.Start + 4];
+        btBuffer[2] = Buffer[HIDConstants.Start + 5];
+        btBuffer[3] = Buffer[HIDConstants.Start + 6];
         HIDVersion = System.Text.ASCIIEncoding.ASCII.GetString(btBuffer, 0, btBuffer.Length);
     }
 
@@ -377,7 +377,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         byte[] btBuffer = new byte[16];
         I = 0;
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 3)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 3];
             do
             {
                 btBuffer[I] = pTemp[I];
@@ -388,7 +388,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         string strSer = System.Text.ASCIIEncoding.ASCII.GetString(btBuffer, 0, 6);
         I = 0;
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 11)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 11];
             do
             {
                 btBuffer[I] = pTemp[I];
@@ -412,7 +412,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         {
             I = 0;
         }
-        NXTTestResponseEventArgs eventArgs = new NXTTestResponseEventArgs(serialNumber, strSer, btBuffer, Buffer[(int)(HIDConstants.Start + 9)], I);
+        NXTTestResponseEventArgs eventArgs = new NXTTestResponseEventArgs(serialNumber, strSer, btBuffer, Buffer[HIDConstants.Start + 9], I);
         NXTTestMessage(eventArgs);
     }
 
@@ -451,11 +451,11 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         string strSer;
         PacketData Data = null;
         byte[] btBuffer, iBuffer;
-        int iCounter = (Buffer[(int)(HIDConstants.Start + 9)] * 256 + Buffer[(int)(HIDConstants.Start + 10)]);
+        int iCounter = (Buffer[HIDConstants.Start + 9] * 256 + Buffer[HIDConstants.Start + 10]);
         btBuffer = new byte[16];
         I = 0;
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 3)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 3];
             do
             {
                 btBuffer[I] = pTemp[I];
@@ -511,7 +511,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
             Data.Length = 0;
             I = 0;
             {
-                byte* pTemp = &Buffer[(int)(HIDConstants.Start + 11)];
+                byte* pTemp = &Buffer[HIDConstants.Start + 11];
                 do
                 {
                     btBuffer[I] = pTemp[I];
@@ -549,7 +549,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
             }
             I = 0;
             {
-                byte* pTemp = &Buffer[(int)(HIDConstants.Start + 11)];
+                byte* pTemp = &Buffer[HIDConstants.Start + 11];
                 do
                 {
                     btBuffer[I] = pTemp[I];
@@ -649,7 +649,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
                         Data.PacketCount = iCounter;
                         I = 0;
                         {
-                            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 11)];
+                            byte* pTemp = &Buffer[HIDConstants.Start + 11];
                             do
                             {
                                 btBuffer[I] = pTemp[I];
@@ -682,22 +682,22 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         PacketData Data = null;
         byte[] btBuffer;
         string strSer;
-        int iCounter = Buffer[(int)(HIDConstants.Start + 9)] * 100 + Buffer[(int)(HIDConstants.Start + 10)];
+        int iCounter = Buffer[HIDConstants.Start + 9] * 100 + Buffer[HIDConstants.Start + 10];
         btBuffer = new byte[16];
         I = 0;
         do
         {
-            btBuffer[I] = Buffer[(int)(HIDConstants.Start + 3 + I)];
+            btBuffer[I] = Buffer[HIDConstants.Start + 3 + I];
             ++I;
         }
         while (I < 6);
         strSer = System.Text.ASCIIEncoding.ASCII.GetString(btBuffer, 0, 6);
-        if ((Buffer[(int)(HIDConstants.Start + 9)] != 0) && (Buffer[(int)(HIDConstants.Start + 10)] != 255))
+        if ((Buffer[HIDConstants.Start + 9] != 0) && (Buffer[HIDConstants.Start + 10] != 255))
         {
             NXTTestResponseEventArgs eventArgs;
             I = 0;
             {
-                byte* pTemp = &Buffer[(int)(HIDConstants.Start + 11)];
+                byte* pTemp = &Buffer[HIDConstants.Start + 11];
                 do
                 {
                     btBuffer[I] = pTemp[I];
@@ -705,7 +705,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
                 }
                 while (I < 16);
             }
-            eventArgs = new NXTTestResponseEventArgs(serialNumber, strSer, btBuffer, Buffer[(int)(HIDConstants.Start + 9)], (int)Buffer[(int)(HIDConstants.Start + 10)]);
+            eventArgs = new NXTTestResponseEventArgs(serialNumber, strSer, btBuffer, Buffer[HIDConstants.Start + 9], (int)Buffer[HIDConstants.Start + 10]);
             NXTTestResponse(eventArgs);
         }
         else
@@ -729,7 +729,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
                 Data.Length = 0;
                 I = 6;
                 {
-                    byte* pTemp = &Buffer[(int)(HIDConstants.Start + 3)];
+                    byte* pTemp = &Buffer[HIDConstants.Start + 3];
                     do
                     {
                         btBuffer[I] = pTemp[I];
@@ -782,7 +782,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
                             {
                                 do
                                 {
-                                    pTemp[I] = Buffer[(int)(HIDConstants.Start + 11 + I)];
+                                    pTemp[I] = Buffer[HIDConstants.Start + 11 + I];
                                     ++I;
                                 }
                                 while (I < 16);
@@ -811,9 +811,9 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
     unsafe void BuildChannelMessage(byte* Buffer)
     {
         byte[] btBuffer = new byte[3];
-        btBuffer[0] = Buffer[(int)(HIDConstants.Start + 3)];
-        btBuffer[1] = Buffer[(int)(HIDConstants.Start + 4)];
-        btBuffer[2] = Buffer[(int)(HIDConstants.Start + 5)];
+        btBuffer[0] = Buffer[HIDConstants.Start + 3];
+        btBuffer[1] = Buffer[HIDConstants.Start + 4];
+        btBuffer[2] = Buffer[HIDConstants.Start + 5];
         Channel = System.Text.ASCIIEncoding.ASCII.GetString(btBuffer, 0, 3);
     }
 
@@ -823,7 +823,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         byte[] btBuffer = new byte[16];
         I = 0;
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 3)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 3];
             do
             {
                 btBuffer[I] = pTemp[I];
@@ -834,7 +834,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         string sSer = System.Text.ASCIIEncoding.ASCII.GetString(btBuffer, 0, 6);
         I = 0;
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 11)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 11];
             do
             {
                 btBuffer[I] = pTemp[I];
@@ -853,7 +853,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         byte[] btBuffer = new byte[16];
         I = 0;
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 3)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 3];
             do
             {
                 btBuffer[I] = pTemp[I];
@@ -864,7 +864,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         string sSer = System.Text.ASCIIEncoding.ASCII.GetString(btBuffer, 0, 6);
         I = 0;
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 11)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 11];
             do
             {
                 btBuffer[I] = pTemp[I];
@@ -886,7 +886,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         btBuffer = new byte[16];
         I = 0;
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 3)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 3];
             do
             {
                 btBuffer[I] = pTemp[I];
@@ -895,7 +895,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
             while (I < 6);
         }
         string sSer = System.Text.ASCIIEncoding.ASCII.GetString(btBuffer, 0, 6);
-        PresBtn = Buffer[(int)(HIDConstants.Start + 26)];
+        PresBtn = Buffer[HIDConstants.Start + 26];
         if (PresBtn < 32)
         {
             btBuffer[0] = (byte)(PresBtn + (int)'0');
@@ -916,7 +916,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         btBuffer = new byte[16];
         I = 0;
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 3)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 3];
             do
             {
                 btBuffer[I] = pTemp[I];
@@ -927,7 +927,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         string sSer = System.Text.ASCIIEncoding.ASCII.GetString(btBuffer, 0, 6);
         I = 0;
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 11)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 11];
             do
             {
                 btBuffer[I] = pTemp[I];
@@ -947,7 +947,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         btBuffer = new byte[16];
         I = 0;
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 3)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 3];
             do
             {
                 btBuffer[I] = pTemp[I];
@@ -958,7 +958,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         string sSer = System.Text.ASCIIEncoding.ASCII.GetString(btBuffer, 0, 6);
         I = 0;
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 11)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 11];
             do
             {
                 btBuffer[I] = pTemp[I];
@@ -977,12 +977,12 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         PacketData Data = null;
         byte[] btBuffer;
         string strSer, sData;
-        int iCounter = Buffer[(int)(HIDConstants.Start + 9)] * 100 + Buffer[(int)(HIDConstants.Start + 10)];
+        int iCounter = Buffer[HIDConstants.Start + 9] * 100 + Buffer[HIDConstants.Start + 10];
         btBuffer = new byte[16];
         I = 0;
         do
         {
-            btBuffer[I] = Buffer[(int)(HIDConstants.Start + 3 + I)];
+            btBuffer[I] = Buffer[HIDConstants.Start + 3 + I];
             ++I;
         }
         while (I < 6);
@@ -1004,7 +1004,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
             Data.Length = 0;
             I = 6;
             {
-                byte* pTemp = &Buffer[(int)(HIDConstants.Start + 3)];
+                byte* pTemp = &Buffer[HIDConstants.Start + 3];
                 do
                 {
                     btBuffer[I] = pTemp[I];
@@ -1039,7 +1039,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
                 }
                 iCheck %= 256;
             }
-            if (((iCheck == Buffer[(int)(HIDConstants.Start + 12 + 2)]) && (Data.PacketCount != -1)) && !_FailCRC)
+            if (((iCheck == Buffer[HIDConstants.Start + 12 + 2]) && (Data.PacketCount != -1)) && !_FailCRC)
             {
                 int I2, iField;
                 I2 = 0;
@@ -1084,7 +1084,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         {
             I = 0;
             {
-                byte* pTemp = &Buffer[(int)(HIDConstants.Start + 11)];
+                byte* pTemp = &Buffer[HIDConstants.Start + 11];
                 do
                 {
                     Data.Buffer[Data.Length + I] = pTemp[I];
@@ -1095,7 +1095,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
             int iLocalPacket = Data.PacketCount;
             if (iLocalPacket > -1)
             {
-                int iNum = Buffer[(int)(HIDConstants.Start + 9)] * 100 + Buffer[(int)(HIDConstants.Start + 10)];
+                int iNum = Buffer[HIDConstants.Start + 9] * 100 + Buffer[HIDConstants.Start + 10];
                 if (iLocalPacket == (iNum - 1))
                 {
                     Data.PacketCount = iNum;
@@ -1119,12 +1119,12 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         int I;
         string strSer;
         byte[] btBuffer;
-        int iCounter = (Buffer[(int)(HIDConstants.Start + 9)] * 100 + Buffer[(int)(HIDConstants.Start + 10)]);
+        int iCounter = (Buffer[HIDConstants.Start + 9] * 100 + Buffer[HIDConstants.Start + 10]);
         btBuffer = new byte[24];
         I = 0;
         do
         {
-            btBuffer[I] = Buffer[(int)(HIDConstants.Start + 3 + I)];
+            btBuffer[I] = Buffer[HIDConstants.Start + 3 + I];
             ++I;
         }
         while (I < 6);
@@ -1146,7 +1146,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
             Data.Length = 0;
             I = 6;
             {
-                byte* pTemp = &Buffer[(int)(HIDConstants.Start + 3)];
+                byte* pTemp = &Buffer[HIDConstants.Start + 3];
                 do
                 {
                     btBuffer[I] = pTemp[I];
@@ -1180,7 +1180,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
                 }
                 iCheck %= 256;
             }
-            if (((iCheck == Buffer[(int)(HIDConstants.Start + 14)])
+            if (((iCheck == Buffer[HIDConstants.Start + 14])
             && (Loop != -1)) && !_FailCRC)
             {
                 string sData = System.Text.ASCIIEncoding.ASCII.GetString(Data.Buffer, 0, Data.FinalLength);
@@ -1194,7 +1194,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         {
             I = 0;
             {
-                byte* pTemp = &Buffer[(int)(HIDConstants.Start + 11)];
+                byte* pTemp = &Buffer[HIDConstants.Start + 11];
                 do
                 {
                     Data.Buffer[Data.Length + I] = pTemp[I];
@@ -1205,7 +1205,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
             int iLocalPacket = Data.PacketCount;
             if (iLocalPacket > -1)
             {
-                int iNum = Buffer[(int)(HIDConstants.Start + 9)] * 100 + Buffer[(int)(HIDConstants.Start + 10)];
+                int iNum = Buffer[HIDConstants.Start + 9] * 100 + Buffer[HIDConstants.Start + 10];
                 if (iLocalPacket == (iNum - 1))
                 {
                     Data.PacketCount = iNum;
@@ -1228,12 +1228,12 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         PacketData Data = null;
         int I;
         byte[] btBuffer;
-        int iCounter = (Buffer[(int)(HIDConstants.Start + 9)] * 100 + Buffer[(int)(HIDConstants.Start + 10)]);
+        int iCounter = (Buffer[HIDConstants.Start + 9] * 100 + Buffer[HIDConstants.Start + 10]);
         btBuffer = new byte[24];
         I = 0;
         do
         {
-            btBuffer[I] = Buffer[(int)(HIDConstants.Start + 3 + I)];
+            btBuffer[I] = Buffer[HIDConstants.Start + 3 + I];
             ++I;
         }
         while (I < 6);
@@ -1256,7 +1256,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
             Data.Length = 0;
             I = 6;
             {
-                byte* pTemp = &Buffer[(int)(HIDConstants.Start + 3)];
+                byte* pTemp = &Buffer[HIDConstants.Start + 3];
                 do
                 {
                     btBuffer[I] = pTemp[I];
@@ -1294,7 +1294,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
             }
             I = 0;
             {
-                byte* pTemp = &Buffer[(int)HIDConstants.Start];
+                byte* pTemp = &Buffer[HIDConstants.Start];
                 do
                 {
                     btBuffer[I] = pTemp[I];
@@ -1303,7 +1303,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
                 while (I < 24);
             }
             string sData = MakeString(Data.Buffer, 0, Data.FinalLength, caNXTMap);
-            if (((iCheck == Buffer[(int)(HIDConstants.Start + 14)]) && (Data.PacketCount != -1)) && !_FailCRC)
+            if (((iCheck == Buffer[HIDConstants.Start + 14]) && (Data.PacketCount != -1)) && !_FailCRC)
             {
                 recv = 0;
             }
@@ -1315,13 +1315,13 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
             eventArgs = new HIDResponseEventArgs(serialNumber, strSer, sData, Data.Code, recv);
             switch (Mode)
             {
-                case (int)HIDConstants.MultiDigit + HIDConstants.Test:
+                case HIDConstants.MultiDigit + HIDConstants.Test:
                     MultiDigitTestData(eventArgs);
                     break;
-                case (int)HIDConstants.Question + HIDConstants.Data:
+                case HIDConstants.Question + HIDConstants.Data:
                     QuestionDataData(eventArgs);
                     break;
-                case (int)HIDConstants.Alpha + HIDConstants.Data:
+                case HIDConstants.Alpha + HIDConstants.Data:
                     AlphaDataData(eventArgs);
                     break;
             }
@@ -1337,7 +1337,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
                     Data.PacketCount = iCounter;
                     I = 0;
                     {
-                        byte* pTemp = &Buffer[(int)(HIDConstants.Start + 11)];
+                        byte* pTemp = &Buffer[HIDConstants.Start + 11];
                         do
                         {
                             Data.Buffer[iCounter * 16 - 16 + I] = pTemp[I];
@@ -1366,7 +1366,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         I = 0;
         if (0 < Length)
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 2)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 2];
             do
             {
                 bTemp[I] = pTemp[I];
@@ -1385,7 +1385,7 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
         I = 0;
         if (0 < Length)
         {
-            byte* pTemp = &Buffer[(int)(HIDConstants.Start + 2)];
+            byte* pTemp = &Buffer[HIDConstants.Start + 2];
             do
             {
                 bTemp[I] = pTemp[I];
