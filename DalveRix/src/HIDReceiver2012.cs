@@ -642,9 +642,9 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
                     oData.PacketCount = iCount;
                     for (i = 0; i<16; i++)
                         uid[i] = Buffer[11 + i];
-                    int Temp = iCount * 16 - 16;
+                    int iOffset = iCount * 16 - 16;
                     for (j = 0; j<16; j++)
-                        oData.Buffer[Temp + j] = uid[j];
+                        oData.Buffer[iOffset + j] = uid[j];
                     oData.Length = oData.Length + 16;
                 }
                 else if (PacketCount < iCount)
@@ -1080,9 +1080,9 @@ public partial class HIDReceiver2012 : IHIDReceiver, IDisposable
                     oData.PacketCount = iCount;
                     for (i = 0; i<16; i++)
                         uid[i] = Buffer[11 + i];
-                    int Temp = iCount * 16 - 16;
+                    int iOffset = iCount * 16 - 16;
                     for (j = 0; j<16; j++)
-                        oData.Buffer[Temp + j] = uid[j];
+                        oData.Buffer[iOffset + j] = uid[j];
                     oData.Length = oData.Length + 16;
                 }
                 else if (PacketCount < iCount)
