@@ -376,8 +376,8 @@ Friend Class RIDevices
         Dim bGood As Boolean = False
         Dim oDo As FTDIReceiver
         For Each oDo In _Receivers
-            If Val(CType(oDo, FTDIReceiver).Version) >= 4.7 Then
-                CType(oDo, FTDIReceiver).AddMessage(Msg)
+            If Val(oDo.Version) >= 4.7 Then
+                oDo.AddMessage(Msg)
                 bGood = True
             End If
         Next
