@@ -142,7 +142,7 @@ Class TTSimulated
             ' A single digit from 0 to 9.
             Return CStr(oRandom.Next() Mod 10)
         ElseIf ReceiverMode(RIDevices.ReceiverModes.AlphaData) Then
-            Return saShortAnswers(CInt(oRandom.Next() Mod saShortAnswers.Length))
+            Return saShortAnswers(oRandom.Next() Mod saShortAnswers.Length)
         Else
             Return CStr(1)
         End If
