@@ -656,7 +656,7 @@ Class FTDIReceiver
             Buffer(2) = ModeStartCorrectPoll
             Buffer(3) = CByte(48 + sAnswers.Length)
             For i As Integer = 4 To sAnswers.Length + 3
-                Buffer(i) = CInt(Asc(sAnswers(i - 4)))
+                Buffer(i) = Asc(sAnswers(i - 4))
             Next
             Buffer(sAnswers.Length + 4) = CharETX
             Write(Buffer)
@@ -668,7 +668,7 @@ Class FTDIReceiver
             Buffer(3) = ModeAllow
             Buffer(4) = CByte(48 + sAnswers.Length)
             For i As Integer = 5 To sAnswers.Length + 4
-                Buffer(i) = CInt(Asc(sAnswers(i - 5)))
+                Buffer(i) = Asc(sAnswers(i - 5))
             Next
             Buffer(sAnswers.Length + 5) = CharETX
             ReDim Preserve Buffer(sAnswers.Length + 5)
@@ -979,7 +979,7 @@ Class FTDIReceiver
                                         Dim iLocation As Integer = 0
                                         For i = 0 To 5
                                             iLocation *= 10
-                                            iLocation += bReadBuffer(iStartPos + 13 + i) - CType(AscW("0"c), Integer)
+                                            iLocation += bReadBuffer(iStartPos + 13 + i) - AscW("0"c)
                                         Next
                                         If iLocation < 0 OrElse iLocation > 999999 Then
                                             iLocation = 0
