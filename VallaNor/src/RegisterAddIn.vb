@@ -158,9 +158,7 @@ Public Class RegisterAddIn
 			End Try
 		End If
 
-		Dim result As RegistryKey = DirectCast(registryKeyConstructor.Invoke(New Object() {safeHandle, writable}), RegistryKey)
-
-		Return result
+		Return DirectCast(registryKeyConstructor.Invoke(New Object() {safeHandle, writable}), RegistryKey)
 
 	End Function
 
