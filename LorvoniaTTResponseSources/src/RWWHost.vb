@@ -814,23 +814,23 @@ Friend Class RWWHost
         '  time, and the rate of errors observed in the current session.
         '------------------------------------------------------------------
         Get
-            Dim i As Double
+            Dim dCondition As Double
             'Start based on response time.  Assume worst and adjust.
             If Me.dAvgRespTime < 200 Then
                 'excellent response time
-                i = 1
+                dCondition = 1
             ElseIf Me.dAvgRespTime < 400 Then
                 'good response time
-                i = 0.8
+                dCondition = 0.8
             ElseIf Me.dAvgRespTime < 800 Then
                 'ok response time
-                i = 0.6
+                dCondition = 0.6
             ElseIf Me.dAvgRespTime < 1600 Then
                 'poor response time
-                i = 0.4
+                dCondition = 0.4
             ElseIf Me.dAvgRespTime < 2400 Then
                 'horrible response time
-                i = 0.2
+                dCondition = 0.2
             Else
                 'completely unresponsive; no connectivity possible
                 Return 0.0
@@ -839,35 +839,35 @@ Friend Class RWWHost
             Dim e As Double = Me.ErrorCount / Me.lDataReads
             If e < 0.001 Then
                 'Excellent error rate
-                If i > 1 Then
-                    i = 1
+                If dCondition > 1 Then
+                    dCondition = 1
                 End If
             ElseIf e < 0.005 Then
                 'Good error rate
-                If i > 0.8 Then
-                    i = 0.8
+                If dCondition > 0.8 Then
+                    dCondition = 0.8
                 End If
             ElseIf e < 0.01 Then
                 'Okay error rate
-                If i > 0.6 Then
-                    i = 0.6
+                If dCondition > 0.6 Then
+                    dCondition = 0.6
                 End If
             ElseIf e < 0.02 Then
                 'Poor error rate
-                If i > 0.4 Then
-                    i = 0.4
+                If dCondition > 0.4 Then
+                    dCondition = 0.4
                 End If
             ElseIf e < 0.04 Then
                 'Horrible error rate
-                If i > 0.2 Then
-                    i = 0.2
+                If dCondition > 0.2 Then
+                    dCondition = 0.2
                 End If
             Else
                 'Completely unresponsive; no connectivity possible
                 Return 0.0
             End If
             'Done!
-            Return i
+            Return dCondition
         End Get
     End Property
     Public ReadOnly Property AverageResponseTime() As Double
