@@ -1196,18 +1196,18 @@ RcvOut:
         Return True
     End Function
 
-    Dim d As Double
+    Dim dVersion As Double
     Private Function StartReceiving(ByVal reset As Boolean)
         SetCommandMode()
         If reset Then
             Write(Me.RcvrCommandAllOff)
         End If
         If Parent Is Nothing Then Return False
-        If d = 0 Then
+        If dVersion = 0 Then
             Try
-                d = Version
+                dVersion = Version
             Catch ex As Exception
-                d = 1
+                dVersion = 1
             End Try
         End If
         If Parent._AdvReceiveMode > RIDevices.AdvancedReceiverModes.None And CDbl(Version) > 2.8 Then
