@@ -406,22 +406,22 @@ End Function
 
 Public Function BuildStringDown(ByVal sData As String, ByVal oLookup As SortedList(Of Char, Byte)) As Byte()
     Dim iCnt As Integer
-    Dim iFoundChr As Char
+    Dim cFoundChr As Char
     ' The array holds sData.Length + 1 bytes, so the last byte is always 0.
     Dim bTemp(sData.Length) As Byte
 
     For iCnt = 0 To sData.Length - 1
-        iFoundChr = sData.Chars(iCnt)
-        If oLookup.ContainsKey(iFoundChr) Then
-            bTemp(iCnt) = oLookup.Item(iFoundChr)
+        cFoundChr = sData.Chars(iCnt)
+        If oLookup.ContainsKey(cFoundChr) Then
+            bTemp(iCnt) = oLookup.Item(cFoundChr)
         Else
             ' Chars with no lookup entry: below 32 become a space, 32-125 pass through
             ' unchanged, and 126 or above stay 0. Example: "~" becomes 0 unless it is mapped.
-            Select Case AscW(iFoundChr)
+            Select Case AscW(cFoundChr)
                 Case Is < 32
                     bTemp(iCnt) = 32
                 Case Is < 126
-                    bTemp(iCnt) = AscW(iFoundChr)
+                    bTemp(iCnt) = AscW(cFoundChr)
             End Select
         End If
     Next iCnt
