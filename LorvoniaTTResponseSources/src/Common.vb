@@ -408,25 +408,25 @@ Public Function BuildStringDown(ByVal sData As String, ByVal oLookup As SortedLi
     Dim iCnt As Integer
     Dim cFoundChr As Char
     ' The array holds sData.Length + 1 bytes, so the last byte is always 0.
-    Dim bTemp(sData.Length) As Byte
+    Dim bResult(sData.Length) As Byte
 
     For iCnt = 0 To sData.Length - 1
         cFoundChr = sData.Chars(iCnt)
         If oLookup.ContainsKey(cFoundChr) Then
-            bTemp(iCnt) = oLookup.Item(cFoundChr)
+            bResult(iCnt) = oLookup.Item(cFoundChr)
         Else
             ' Chars with no lookup entry: below 32 become a space, 32-125 pass through
             ' unchanged, and 126 or above stay 0. Example: "~" becomes 0 unless it is mapped.
             Select Case AscW(cFoundChr)
                 Case Is < 32
-                    bTemp(iCnt) = 32
+                    bResult(iCnt) = 32
                 Case Is < 126
-                    bTemp(iCnt) = AscW(cFoundChr)
+                    bResult(iCnt) = AscW(cFoundChr)
             End Select
         End If
     Next iCnt
 
-    Return bTemp
+    Return bResult
 End Function
 
 
