@@ -394,14 +394,14 @@ End Sub
 ''' iLength must not exceed bData.Length.
 ''' </summary>
 Public Function BuildString(ByVal bData() As Byte, ByVal oMap() As Char, ByVal iStart As Integer, ByVal iLength As Integer) As String
-    Dim cTemp(iLength - 1) As Char
+    Dim cResult(iLength - 1) As Char
     Dim iCnt As Integer
 
     For iCnt = 0 To iLength - 1
-        cTemp(iCnt) = oMap(bData(iStart + iCnt))
+        cResult(iCnt) = oMap(bData(iStart + iCnt))
     Next iCnt
 
-    Return New String(cTemp)
+    Return New String(cResult)
 End Function
 
 Public Function BuildStringDown(ByVal sData As String, ByVal oLookup As SortedList(Of Char, Byte)) As Byte()
