@@ -610,11 +610,11 @@ Namespace Global.Lorvonia.TTResponseSources
                         oTempData = m_oiPadData.Item(0)
                         m_oiPadData.RemoveAt(0)
                     End SyncLock
-                    Dim sReceivedID As String = oTempData.Data
+                    Dim sReceivedXML As String = oTempData.Data
 
                     Try
                         oXMLDoc = New System.Xml.XmlDocument
-                        oXMLDoc.LoadXml(sReceivedID)
+                        oXMLDoc.LoadXml(sReceivedXML)
                     Catch ex As Exception
                         oXMLDoc = New System.Xml.XmlDocument
                         oXMLDoc.LoadXml("<invalidrequest />")
@@ -625,7 +625,7 @@ Namespace Global.Lorvonia.TTResponseSources
                     'Execute our code as needed: This may be a system wide function:
                     If oCommand IsNot Nothing Then ExecuteFunctions(oCommand)
 
-                    sReceivedID = ""
+                    sReceivedXML = ""
                     oCommand = Nothing
                     oXMLDoc = Nothing
                 End While
