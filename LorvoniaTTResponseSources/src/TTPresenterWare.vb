@@ -596,7 +596,7 @@ Namespace Global.Lorvonia.TTResponseSources
 
             tmrProcessiPadData.Enabled = False
 
-            Dim oTempData As iPhoneData
+            Dim oReceivedData As iPhoneData
             Dim oCommand As System.Xml.XmlNode
             Dim oXMLDoc As System.Xml.XmlDocument
 
@@ -607,10 +607,10 @@ Namespace Global.Lorvonia.TTResponseSources
                 While m_oiPadData.Count > 0
 
                     SyncLock m_oiPadData
-                        oTempData = m_oiPadData.Item(0)
+                        oReceivedData = m_oiPadData.Item(0)
                         m_oiPadData.RemoveAt(0)
                     End SyncLock
-                    Dim sReceivedXML As String = oTempData.Data
+                    Dim sReceivedXML As String = oReceivedData.Data
 
                     Try
                         oXMLDoc = New System.Xml.XmlDocument
@@ -634,7 +634,7 @@ Namespace Global.Lorvonia.TTResponseSources
 
             tmrProcessiPadData.Enabled = True
 
-            oTempData = Nothing
+            oReceivedData = Nothing
             oXMLDoc = Nothing
             oCommand = Nothing
 
