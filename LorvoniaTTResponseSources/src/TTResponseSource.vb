@@ -2133,7 +2133,7 @@ Public Class TTResponseSource
 
         oTest.MakeDirty()
 
-        Dim oTmpPart As Lorvonia.TTSessionLibrary.TTParticipant
+        Dim oParticipant As Lorvonia.TTSessionLibrary.TTParticipant
         Dim oResponder As TTResponder
         Dim DeviceId As String = TTSessionLibrary.PublicMethods.LTrimZeros(e.DeviceId)
         Dim DeviceIdNoZeros As String = DeviceId
@@ -2241,9 +2241,9 @@ Public Class TTResponseSource
                 If m_oUserIDBuffer.Contains(DeviceId) Then
                     m_oUserIDBuffer.Remove(DeviceId)
 
-                    oTmpPart = oTest.ParticipantList.CheckAddParticipant(e.DeviceId)
-                    If oTmpPart IsNot Nothing Then
-                        m_qParticipants.Enqueue(oTmpPart)
+                    oParticipant = oTest.ParticipantList.CheckAddParticipant(e.DeviceId)
+                    If oParticipant IsNot Nothing Then
+                        m_qParticipants.Enqueue(oParticipant)
                     End If
                 End If
 
@@ -2613,7 +2613,7 @@ Public Class TTResponseSource
             Dim oResponse As TTResponse
 
             Dim deviceId As String = TTSessionLibrary.PublicMethods.LTrimZeros(e.DeviceId)
-            Dim oTmpPart As TTParticipant
+            Dim oParticipant As TTParticipant
 
             Dim DeviceIdNoZeros As String = deviceId
             ' The first answer after login records "started test" once, under the anonymous ID
@@ -2636,12 +2636,12 @@ Public Class TTResponseSource
             sResponse = Trim(Common.BuildString(e.Data, Common.GetNXTMap(e.DeviceId), 0, e.Data.Length))
 
             ' make sure it exists and is part of this session, otherwise ignore, makes sure that participant doesn't disappear
-            oTmpPart = (oTest.ParticipantList.Participants(e.DeviceId))
+            oParticipant = (oTest.ParticipantList.Participants(e.DeviceId))
 
-            If oTmpPart Is Nothing Then
+            If oParticipant Is Nothing Then
                 Exit Sub
             End If
-            oTmpPart.TestSubmitStatus = TTSubmitStatus.InProgress
+            oParticipant.TestSubmitStatus = TTSubmitStatus.InProgress
 
             ' if this is a versioned test then we will add the response to the respective version of the question.
             If oTest.HasVersions = True Then
@@ -2654,7 +2654,7 @@ Public Class TTResponseSource
                 Dim oVersionedQuestion As TTVersionedQuestion = oVersion.Questions(e.Status - 1)
                 ' The participant keeps the version so percentages can later be taken over
                 ' that version's points.
-                oTmpPart.ValidVersionRef = oVersion ' adds a known reference after the test hsa been completed.
+                oParticipant.ValidVersionRef = oVersion ' adds a known reference after the test hsa been completed.
 
                 oResponse = oVersionedQuestion.AddResponse(e.DeviceId, sResponse, Now)
                 If oResponse IsNot Nothing Then
@@ -2686,7 +2686,7 @@ Public Class TTResponseSource
             End If
 
             ' This queues it up to be recorded in the system if it is available in the system
-            m_qParticipants.Enqueue(oTmpPart)
+            m_qParticipants.Enqueue(oParticipant)
         Else
             Dim sDeviceId As String = TTSessionLibrary.PublicMethods.LTrimZeros(e.DeviceId)
             If oTest IsNot Nothing Then
