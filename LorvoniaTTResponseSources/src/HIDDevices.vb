@@ -296,8 +296,8 @@ Friend Class HIDDevices
         ' The response must hold first name, last name and user info separated by tabs.
         ' "first<TAB>last<TAB>info" gives those three values. Fewer than three fields throws
         ' IndexOutOfRangeException, and any fields after the third are dropped.
-        Dim oTmp() As String = Split(e.Response, vbTab)
-        RaiseEvent UserData(e.SerialNumber, e.DeviceId, oTmp(0), oTmp(1), oTmp(2))
+        Dim sFields() As String = Split(e.Response, vbTab)
+        RaiseEvent UserData(e.SerialNumber, e.DeviceId, sFields(0), sFields(1), sFields(2))
     End Sub
 
     Private Sub oHID_PresentationData(ByVal sender As Object, ByVal e As HIDResponseEventArgs) Handles oHID.PresentationData
