@@ -945,19 +945,19 @@ Friend Class RWWHost
         'This sub retrieves the session data from the master host and
         'updates the remote poll status.
         '------------------------------------------------------------------
-        Dim A As Integer
+        Dim iSampleCount As Integer
         Dim oRP() As RPMonitor.RemotePollStatus = Nothing
         Dim oTimeResponse As Date = Now
         Dim oData As WebPadData = oMasterHost.GetData(sSessionID, sTicket)   'The return don't give polling mode status per device.
         Me.lDataReads += 1
 
         If Me.lDataReads > 40 Then
-            A = 40
+            iSampleCount = 40
         Else
-            A = Me.lDataReads
+            iSampleCount = Me.lDataReads
         End If
 
-        dAvgRespTime += ((Now - oTimeResponse).TotalMilliseconds - (dAvgRespTime)) / A
+        dAvgRespTime += ((Now - oTimeResponse).TotalMilliseconds - (dAvgRespTime)) / iSampleCount
 #Region "Returned Data type Validation"
         If oData.Result = "" Then
             'no error
