@@ -528,9 +528,9 @@ Friend Class RWWHost
         'Prepare our title to be sent
 
         Dim oAns() As String = Nothing
-        Dim p As String
+        Dim sTitle As String
         Try
-            p = Title.Replace(vbVerticalTab, vbCrLf)
+            sTitle = Title.Replace(vbVerticalTab, vbCrLf)
             'Prepare the answers to be sent
             If Me.sAnswers IsNot Nothing Then
                 ReDim oAns(Me.sAnswers.Length - 1)
@@ -539,7 +539,7 @@ Friend Class RWWHost
                 Next
             End If
             'Send the data down
-            Me.oSessionHost.ShowResults(Me.sSessionID, Me.sTicket, p, oAns, Results, MaxResult)
+            Me.oSessionHost.ShowResults(Me.sSessionID, Me.sTicket, sTitle, oAns, Results, MaxResult)
             Me.iPollingMode = RWWHostService.PollingMode.ResultsMode
         Catch ex As Exception
         End Try
