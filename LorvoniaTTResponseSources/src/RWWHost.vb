@@ -717,9 +717,9 @@ Friend Class RWWHost
         'Send all of the data down
         Dim iAns As Integer
         Dim oAns() As String = Nothing
-        Dim q As String
+        Dim sQuestionText As String
         Try
-            q = Me.sQuestion.Replace(vbVerticalTab, vbCrLf)
+            sQuestionText = Me.sQuestion.Replace(vbVerticalTab, vbCrLf)
             'Prepare the answers to be sent
             If Me.sAnswers IsNot Nothing Then
                 ReDim oAns(Me.sAnswers.Length - 1)
@@ -728,7 +728,7 @@ Friend Class RWWHost
                 Next
             End If
             'Send the data down
-            Me.oSessionHost.SetQuestionData(Me.sSessionID, Me.sTicket, Me.oQuestionFlags, q, Me.iResponseLength, Me.sValidResponses, oAns)
+            Me.oSessionHost.SetQuestionData(Me.sSessionID, Me.sTicket, Me.oQuestionFlags, sQuestionText, Me.iResponseLength, Me.sValidResponses, oAns)
             'Start Polling
             Me.oSessionHost.StartPolling(Me.sSessionID, Me.sTicket, Mode)
             Me.iPollingMode = Mode
