@@ -1317,14 +1317,14 @@ Public Class TTResponseSource
                 iReceiverMode += 1
 
                 Select Case Me.BulletStyle
-                    Case 2, 3 : iAdvancedReceiverMode = &H8F
-                    Case Else : iAdvancedReceiverMode = &H8E
+                    Case 2, 3 : iAdvancedReceiverMode = RIDevices.AdvancedReceiverModes.SingleAlpha
+                    Case Else : iAdvancedReceiverMode = RIDevices.AdvancedReceiverModes.SingleNumeric
                 End Select
             Case TPPollingMode.MultiResponse
                 iReceiverMode += 8
                 Select Case Me.BulletStyle
-                    Case 2, 3 : iAdvancedReceiverMode = &H89
-                    Case Else : iAdvancedReceiverMode = &H8A
+                    Case 2, 3 : iAdvancedReceiverMode = RIDevices.AdvancedReceiverModes.MultRespAlpha
+                    Case Else : iAdvancedReceiverMode = RIDevices.AdvancedReceiverModes.MultRespNumeric
                 End Select
 
             ' Typed modes accept the full digit set and ignore the per-answer keys worked out
@@ -1332,17 +1332,17 @@ Public Class TTResponseSource
             Case TPPollingMode.Essay, TPPollingMode.ShortAnswer
                 sValid = kVALID
                 iReceiverMode += 4
-                iAdvancedReceiverMode = 134
+                iAdvancedReceiverMode = RIDevices.AdvancedReceiverModes.Essay
 
             Case TPPollingMode.FIB
                 sValid = kVALID
                 iReceiverMode += 4
-                iAdvancedReceiverMode = &H61
+                iAdvancedReceiverMode = RIDevices.AdvancedReceiverModes.Alpha
 
             Case TPPollingMode.Numeric
                 sValid = kVALID
                 iReceiverMode += 4
-                iAdvancedReceiverMode = &H78
+                iAdvancedReceiverMode = RIDevices.AdvancedReceiverModes.Numeric
 
             ' Moment-to-moment keeps the same low bit as single response but limits keys to 1
             ' to 5.
