@@ -1317,13 +1317,13 @@ Public Class TTResponseSource
                 iReceiverMode += 1
 
                 Select Case Me.BulletStyle
-                    Case 2, 3 : iAdvancedReceiverMode = RIDevices.AdvancedReceiverModes.SingleAlpha
+                    Case eBulletStyle.UpperAlpha, eBulletStyle.LowerAlpha : iAdvancedReceiverMode = RIDevices.AdvancedReceiverModes.SingleAlpha
                     Case Else : iAdvancedReceiverMode = RIDevices.AdvancedReceiverModes.SingleNumeric
                 End Select
             Case TPPollingMode.MultiResponse
                 iReceiverMode += 8
                 Select Case Me.BulletStyle
-                    Case 2, 3 : iAdvancedReceiverMode = RIDevices.AdvancedReceiverModes.MultRespAlpha
+                    Case eBulletStyle.UpperAlpha, eBulletStyle.LowerAlpha : iAdvancedReceiverMode = RIDevices.AdvancedReceiverModes.MultRespAlpha
                     Case Else : iAdvancedReceiverMode = RIDevices.AdvancedReceiverModes.MultRespNumeric
                 End Select
 
