@@ -138,7 +138,7 @@ Class TTSimulated
             Return sValid.Chars(oRandom.Next() Mod sValid.Length)
         ElseIf ReceiverMode(RIDevices.ReceiverModes.MultiDigitData) Then
             Return sValid.Chars(oRandom.Next() Mod sValid.Length)
-        ElseIf (AdvancedReceiveMode Or 120) = 120 Then
+        ElseIf (AdvancedReceiveMode Or RIDevices.AdvancedReceiverModes.Numeric) = RIDevices.AdvancedReceiverModes.Numeric Then
             ' A single digit from 0 to 9.
             Return CStr(oRandom.Next() Mod 10)
         ElseIf ReceiverMode(RIDevices.ReceiverModes.AlphaData) Then
