@@ -166,14 +166,14 @@ Public Class frmProxySettings
             End If
 
             If Not oProxy.Address Is Nothing Then
-                Dim s1 As String = oProxy.Address.ToString
+                Dim sProxyAddress As String = oProxy.Address.ToString
                 Dim s2(2) As String
-                If s1.LastIndexOf(":") > -1 Then
-                    If s1.Substring(s1.LastIndexOf(":"), 2) = ":/" Then
-                        txtAddress.Text = s1
+                If sProxyAddress.LastIndexOf(":") > -1 Then
+                    If sProxyAddress.Substring(sProxyAddress.LastIndexOf(":"), 2) = ":/" Then
+                        txtAddress.Text = sProxyAddress
                     Else
-                        s2(0) = s1.Substring(0, s1.LastIndexOf(":"))
-                        s2(1) = s1.Substring(s1.LastIndexOf(":") + 1, s1.Length - 1 - s1.LastIndexOf(":")).Replace("/", "")
+                        s2(0) = sProxyAddress.Substring(0, sProxyAddress.LastIndexOf(":"))
+                        s2(1) = sProxyAddress.Substring(sProxyAddress.LastIndexOf(":") + 1, sProxyAddress.Length - 1 - sProxyAddress.LastIndexOf(":")).Replace("/", "")
                         txtAddress.Text = s2(0)
                         txtPort.Text = s2(1)
                     End If
