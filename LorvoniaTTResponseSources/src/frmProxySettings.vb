@@ -167,15 +167,15 @@ Public Class frmProxySettings
 
             If Not oProxy.Address Is Nothing Then
                 Dim sProxyAddress As String = oProxy.Address.ToString
-                Dim s2(2) As String
+                Dim sHostAndPort(2) As String
                 If sProxyAddress.LastIndexOf(":") > -1 Then
                     If sProxyAddress.Substring(sProxyAddress.LastIndexOf(":"), 2) = ":/" Then
                         txtAddress.Text = sProxyAddress
                     Else
-                        s2(0) = sProxyAddress.Substring(0, sProxyAddress.LastIndexOf(":"))
-                        s2(1) = sProxyAddress.Substring(sProxyAddress.LastIndexOf(":") + 1, sProxyAddress.Length - 1 - sProxyAddress.LastIndexOf(":")).Replace("/", "")
-                        txtAddress.Text = s2(0)
-                        txtPort.Text = s2(1)
+                        sHostAndPort(0) = sProxyAddress.Substring(0, sProxyAddress.LastIndexOf(":"))
+                        sHostAndPort(1) = sProxyAddress.Substring(sProxyAddress.LastIndexOf(":") + 1, sProxyAddress.Length - 1 - sProxyAddress.LastIndexOf(":")).Replace("/", "")
+                        txtAddress.Text = sHostAndPort(0)
+                        txtPort.Text = sHostAndPort(1)
                     End If
                 End If
             End If
