@@ -448,7 +448,7 @@ Public Class RemotePollMonitor
                    ' This is a provisional id from the counter, replaced below if a freed id is
                    ' waiting.
                    iConnId = iCounter
-                   Dim sOld As Boolean = False
+                   Dim bNewId As Boolean = False
                    ' Get the socket that handles the client request
                    Dim listener As Socket = CType(ar.AsyncState, Socket)
                    ' EndAccept throws ObjectDisposedException once StopListening has closed the
@@ -462,11 +462,11 @@ Public Class RemotePollMonitor
                    ' after gets 4 and iCounter becomes 5.
                    SyncLock oFreedConnIds.SyncRoot
                    If (oFreedConnIds.Count > 0) Then
-                       sOld = False
+                       bNewId = False
                        iConnId = Cint(oFreedConnIds(0))
                        oFreedConnIds.RemoveAt(0)
                    Else
-                       sOld = True
+                       bNewId = True
                    End If
                    End SyncLock
 
@@ -481,7 +481,7 @@ Public Class RemotePollMonitor
                    cea.connectionId = iConnId
                    cea.description = "0K"
                    cea.statusCode = 0
-                   if sOld Then
+                   if bNewId Then
                        iCounter = iCounter + 1
                    End If
                    RaiseEvent OnConnected(cea)
