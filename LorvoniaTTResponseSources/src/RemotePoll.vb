@@ -471,14 +471,14 @@ Public Class RemotePoll
                 ClientSockets.Add(objClientHandler)
 
                 '/// Fire OnConnect Event
-                Dim objHandler As ConnectedEventArgs = New ConnectedEventArgs
-                objHandler.connectionId = connectionId
-                objHandler.description = "0K"
-                objHandler.statusCode = 0
+                Dim objConnEventArgs As ConnectedEventArgs = New ConnectedEventArgs
+                objConnEventArgs.connectionId = connectionId
+                objConnEventArgs.description = "0K"
+                objConnEventArgs.statusCode = 0
                 If bManaged Then
                     iCounter += 1
                 End If
-                RaiseEvent OnConnected(objHandler)
+                RaiseEvent OnConnected(objConnEventArgs)
 
             End If
         Catch objObjEx As ObjectDisposedException
