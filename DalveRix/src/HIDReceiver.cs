@@ -658,10 +658,10 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
                             while (I < 16);
                         }
                         I = 0;
-                        int II = iCounter * 16 - 16;
+                        int iOffset = iCounter * 16 - 16;
                         do
                         {
-                            Data.Buffer[II + I] = btBuffer[I];
+                            Data.Buffer[iOffset + I] = btBuffer[I];
                             ++I;
                         }
                         while (I < 16);
@@ -788,10 +788,10 @@ public partial class HIDReceiver : IHIDReceiver, IDisposable
                                 while (I < 16);
                             }
                             I = 0;
-                            int II = iCounter * 16 - 16;
+                            int iOffset = iCounter * 16 - 16;
                             do
                             {
-                                Data.Buffer[II + I] = btBuffer[I];
+                                Data.Buffer[iOffset + I] = btBuffer[I];
                                 ++I;
                             }
                             while (I < 16);
