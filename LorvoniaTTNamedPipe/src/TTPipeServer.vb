@@ -2,7 +2,7 @@ Public Class TTPipeServer
     ''' <summary>
     ''' Next ID for WaitForResponse. IDs cycle from 30001 to 60000, so the ID after 60000 is 30001.
     ''' </summary>
-    Private MsgID As Integer = 30001
+    Private _NextMsgID As Integer = 30001
     ''' <summary>
     ''' Allows one WaitForResponse at a time, so the ID counter and the wait for its reply do not
     ''' interleave.
@@ -67,11 +67,11 @@ Public Class TTPipeServer
         oLock.WaitOne()
         Try
             Dim oStartTime As Date = Now
-            Dim lMsgId As Integer = MsgID
+            Dim lMsgId As Integer = _NextMsgID
 
-            MsgID += 1
+            _NextMsgID += 1
 
-            If MsgID > 60000 Then MsgID = 30001
+            If _NextMsgID > 60000 Then _NextMsgID = 30001
             ' Replaces any ID the caller set on oMsg.
             oMsg.ID = lMsgId
 
