@@ -673,7 +673,7 @@ namespace DalveRix
 
             iBlock = iBlock % 128;
             
-            myMessage[9] = (byte)((int)(iBlock) + 128);
+            myMessage[9] = (byte)(iBlock + 128);
 
             int BlockPos = iBlock * BLOCK_SIZE;
 
@@ -690,7 +690,7 @@ namespace DalveRix
             {
                 do
                 {
-                    myMessage[10 + x] = (byte)oData[BlockPos + x];
+                    myMessage[10 + x] = oData[BlockPos + x];
 
                     // Bytes whose low nibble is 15 and value is below 96 are shifted up by 80.
                     // Example: 47 becomes 127, 15 becomes 95.
