@@ -393,41 +393,41 @@ Public Class D2LServiceAdapter
                 Dim orxmlDoc As XmlDocument
                 orxmlDoc = New XmlDocument
                 orxmlDoc.LoadXml(result)
-                Dim node As XmlElement = CType(orxmlDoc.SelectSingleNode("/authenticationinfo/type"), XmlElement)
-                Dim node2 As XmlElement = CType(orxmlDoc.SelectSingleNode("/authenticationinfo/portaladdress"), XmlElement)
-                Dim node3 As XmlElement = CType(orxmlDoc.SelectSingleNode("/authenticationinfo/port"), XmlElement)
-                Dim node4 As XmlElement = CType(orxmlDoc.SelectSingleNode("/authenticationinfo/appid"), XmlElement)
-                Dim node5 As XmlElement = CType(orxmlDoc.SelectSingleNode("/authenticationinfo/appkey"), XmlElement)
-                Dim node6 As XmlElement = CType(orxmlDoc.SelectSingleNode("/authenticationinfo/homePageKey"), XmlElement)
+                Dim typeNode As XmlElement = CType(orxmlDoc.SelectSingleNode("/authenticationinfo/type"), XmlElement)
+                Dim portalAddressNode As XmlElement = CType(orxmlDoc.SelectSingleNode("/authenticationinfo/portaladdress"), XmlElement)
+                Dim portNode As XmlElement = CType(orxmlDoc.SelectSingleNode("/authenticationinfo/port"), XmlElement)
+                Dim appIdNode As XmlElement = CType(orxmlDoc.SelectSingleNode("/authenticationinfo/appid"), XmlElement)
+                Dim appKeyNode As XmlElement = CType(orxmlDoc.SelectSingleNode("/authenticationinfo/appkey"), XmlElement)
+                Dim homePageKeyNode As XmlElement = CType(orxmlDoc.SelectSingleNode("/authenticationinfo/homePageKey"), XmlElement)
                 ' Every node must be checked before any InnerText below is read, since a missing
                 ' node is Nothing.
-                If IsNothing(node) Then
+                If IsNothing(typeNode) Then
                     isAvailable = False
                 End If
-                If IsNothing(node2) Then
+                If IsNothing(portalAddressNode) Then
                     isAvailable = False
                 End If
-                If IsNothing(node3) Then
+                If IsNothing(portNode) Then
                     isAvailable = False
                 End If
-                If IsNothing(node4) Then
+                If IsNothing(appIdNode) Then
                     isAvailable = False
                 End If
-                If IsNothing(node5) Then
+                If IsNothing(appKeyNode) Then
                     isAvailable = False
                 End If
-                If IsNothing(node6) Then
+                If IsNothing(homePageKeyNode) Then
                     isAvailable = False
                 End If
                 If isAvailable Then
                     ldappro.Add("values", "Y")
-                    ldappro.Add("type", node.InnerText)
-                    ldappro.Add("portaladdress", node2.InnerText)
-                    ldappro.Add("port", node3.InnerText)
-                    ldappro.Add("appid", node4.InnerText)
-                    ldappro.Add("appkey", node5.InnerText)
+                    ldappro.Add("type", typeNode.InnerText)
+                    ldappro.Add("portaladdress", portalAddressNode.InnerText)
+                    ldappro.Add("port", portNode.InnerText)
+                    ldappro.Add("appid", appIdNode.InnerText)
+                    ldappro.Add("appkey", appKeyNode.InnerText)
                     ' The homePageKey setting is stored under the key "matchingurl".
-                    ldappro.Add("matchingurl", node6.InnerText)
+                    ldappro.Add("matchingurl", homePageKeyNode.InnerText)
                 Else
                     ldappro.Add("values", "C")
                 End If
