@@ -230,21 +230,21 @@ Public Class D2LServiceAdapter
         ' status returns the list with its headers but no participants.
         Dim root As XmlNode = doc.SelectSingleNode("/d2l/response/status")
         If (root Is Nothing) Then
-            Dim tblTariningResource As XmlNodeList = doc.SelectNodes("/d2l/responsedata/participants/participant")
-            If (Not tblTariningResource Is Nothing) Then
-                Dim oneTrainingResource As XmlElement
-                For Each oneTrainingResource In tblTariningResource
+            Dim participantNodes As XmlNodeList = doc.SelectNodes("/d2l/responsedata/participants/participant")
+            If (Not participantNodes Is Nothing) Then
+                Dim oneparticipant As XmlElement
+                For Each oneparticipant In participantNodes
                     ' Names, device and role come from attributes on the participant's first
                     ' child, while userid sits on the participant element itself.
-                    roles = oneTrainingResource.FirstChild.Attributes("roletype").Value
+                    roles = oneparticipant.FirstChild.Attributes("roletype").Value
                     ' The match is case-insensitive and by substring, so any role type containing
                     ' "student" is imported.
                     If UCase(roles).Contains("STUDENT") Then
-                        firstName = oneTrainingResource.FirstChild.Attributes("firstname").InnerText
-                        lastName = oneTrainingResource.FirstChild.Attributes("lastname").InnerText
-                        connectedDevices = oneTrainingResource.FirstChild.Attributes("deviceId").InnerText
-                        EMail = oneTrainingResource.FirstChild.Attributes("email").Value
-                        userId = oneTrainingResource.Attributes("userid").Value
+                        firstName = oneparticipant.FirstChild.Attributes("firstname").InnerText
+                        lastName = oneparticipant.FirstChild.Attributes("lastname").InnerText
+                        connectedDevices = oneparticipant.FirstChild.Attributes("deviceId").InnerText
+                        EMail = oneparticipant.FirstChild.Attributes("email").Value
+                        userId = oneparticipant.Attributes("userid").Value
                         Dim ttp As TTParticipant = saveparticipantList.AddParticipant()
                         ttp.FirstName = firstName
                         ttp.LastName = lastName
