@@ -268,7 +268,7 @@ Partial Public Class frmLMS
                     If (form._CurrentLMS = "Desire2Learn") Then
                         ' "appid" and "appkey" must be present in strparameters, or the lookup
                         ' fails before any navigation.
-                        form.appContext = form.factory.Create(CType(form.strparameters("appid").ToString(), String), CType(form.strparameters("appkey").ToString(), String))
+                        form.appContext = form.factory.Create(form.strparameters("appid").ToString(), form.strparameters("appkey").ToString())
 
                         form.resultUri = New UriBuilder(Language._D2L_Request_URL).Uri
 
@@ -276,7 +276,7 @@ Partial Public Class frmLMS
                         ' _D2L_Request_URL. "port" must convert to an Integer; CInt throws
                         ' otherwise, and that exception is not an LMSException.
                         form.uri = form.appContext.CreateUrlForAuthentication(
-                            New HostSpec("https", CType(form.strparameters("portaladdress").ToString(), String), CInt(CType(form.strparameters("port").ToString(), String))),
+                            New HostSpec("https", form.strparameters("portaladdress").ToString(), CInt(form.strparameters("port").ToString())),
                             form.resultUri)
 
                         form.Invoke(New Action(Sub() form.browserAltLogin.Navigate(form.uri.ToString())))
