@@ -37,12 +37,12 @@ Partial Public Class frmLMS
             End If
             Try
                 errorMessage = Nothing
-                Dim tmpCourseID() As String = Split(_CourseID, "(")
-                Dim tmpCourseName() As String = Split(_CourseName, "(")
+                Dim courseIDParts() As String = Split(_CourseID, "(")
+                Dim courseNameParts() As String = Split(_CourseName, "(")
                 ' Both values empty returns without calling the service, which leaves the
                 ' result and error fields as they were.
-                If Not String.IsNullOrEmpty(tmpCourseID(0).ToString()) OrElse Not String.IsNullOrEmpty(inst) Then
-                    form.objPartList = form.objILMSService.getParticipantList(lms, inst.ToString(), tmpCourseID(0).ToString(), Trim(tmpCourseName(0).ToString()))
+                If Not String.IsNullOrEmpty(courseIDParts(0).ToString()) OrElse Not String.IsNullOrEmpty(inst) Then
+                    form.objPartList = form.objILMSService.getParticipantList(lms, inst.ToString(), courseIDParts(0).ToString(), Trim(courseNameParts(0).ToString()))
                     ' An empty participant list counts as failure and the course roster is
                     ' left untouched. Otherwise the result comes from UpdateParticipantList
                     ' called with False.
