@@ -576,12 +576,12 @@ Partial Public Class frmLMS
             ' for Performance Matters. They carry the "NonSession" tag instead of "Session".
             If (iteration > 0) Then
                 If Not oDescriptor.LMSDescription = kFenraRiaDescription Then
-                    Dim obj2 = New CCBoxItem(Language.DISPLAYTEXT("TotalPerformance"), "NonSession")
-                    Dim obj3 = New CCBoxItem(Language.DISPLAYTEXT("TotalAttendance"), "NonSession")
-                    Dim obj4 = New CCBoxItem(Language.DISPLAYTEXT("TotalPoints"), "NonSession")
-                    chklstboxexportsession.Items.Add(obj2)
-                    chklstboxexportsession.Items.Add(obj3)
-                    chklstboxexportsession.Items.Add(obj4)
+                    Dim totalPerformanceItem = New CCBoxItem(Language.DISPLAYTEXT("TotalPerformance"), "NonSession")
+                    Dim totalAttendanceItem = New CCBoxItem(Language.DISPLAYTEXT("TotalAttendance"), "NonSession")
+                    Dim totalPointsItem = New CCBoxItem(Language.DISPLAYTEXT("TotalPoints"), "NonSession")
+                    chklstboxexportsession.Items.Add(totalPerformanceItem)
+                    chklstboxexportsession.Items.Add(totalAttendanceItem)
+                    chklstboxexportsession.Items.Add(totalPointsItem)
                 End If
 
                 ' Saved selections are re-checked only after all rows, totals included, are in
