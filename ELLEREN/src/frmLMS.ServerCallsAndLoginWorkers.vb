@@ -48,7 +48,7 @@ Partial Public Class frmLMS
                 Dim IsClassSession As Boolean = False
                 ' LMSSource holds the course id and, for Angel, a lesson id, separated by "¶".
                 ' Index 1 is only read when Angel is selected.
-                Dim coureslist() As String = Split(oCourse.LMSSource, "¶")
+                Dim SplitLMSSource() As String = Split(oCourse.LMSSource, "¶")
 
                 Dim SessionMD As TTSessionMetaData = Nothing
 
@@ -69,9 +69,9 @@ Partial Public Class frmLMS
 
                     _ExportSessionXmlData = "<ExportData>"
 
-                    _ExportSessionXmlData &= "<courseId>" & Trim(coureslist(0)) & "</courseId>"
+                    _ExportSessionXmlData &= "<courseId>" & Trim(SplitLMSSource(0)) & "</courseId>"
                     If cboLMS.SelectedItem.ToString() = "Angel" Then
-                        _ExportSessionXmlData &= "<lessonId>" & Trim(coureslist(1)) & "</lessonId>"
+                        _ExportSessionXmlData &= "<lessonId>" & Trim(SplitLMSSource(1)) & "</lessonId>"
                     End If
                     _ExportSessionXmlData &= "<exportobject name=""" & System.Security.SecurityElement.Escape(SessionItem.Name) & """ maxscore=""" & SessionMD.TotalPoints & """></exportobject>"
                     _ExportSessionXmlData &= "<participants>"
@@ -107,9 +107,9 @@ Partial Public Class frmLMS
 
                 _ExportSessionXmlData = "<ExportData>"
 
-                _ExportSessionXmlData &= "<courseId>" & Trim(coureslist(0)) & "</courseId>"
+                _ExportSessionXmlData &= "<courseId>" & Trim(SplitLMSSource(0)) & "</courseId>"
                 If cboLMS.SelectedItem.ToString() = "Angel" Then
-                    _ExportSessionXmlData &= "<lessonId>" & Trim(coureslist(1)) & "</lessonId>"
+                    _ExportSessionXmlData &= "<lessonId>" & Trim(SplitLMSSource(1)) & "</lessonId>"
                 End If
                 _ExportSessionXmlData &= "<exportobject name=""" & System.Security.SecurityElement.Escape(SessionItem.Name) & """ maxscore=""" & _maxpoints & """></exportobject>"
                 _ExportSessionXmlData &= "<participants>"
