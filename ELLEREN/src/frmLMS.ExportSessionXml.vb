@@ -29,12 +29,12 @@ Partial Public Class frmLMS
         Try
             ' Stays True only while every export so far has returned "0". A single failure
             ' switches the end message to the partial or failed form.
-            Dim error_message As Boolean = True
+            Dim all_exported As Boolean = True
             Dim export_success As String
             Dim exportResult As String = ""
-            Dim str_success_sessions As String = ""
-            Dim strSuccessArr As String()
-            Dim intProcessSessionCount As Integer
+            Dim str_failed_sessions As String = ""
+            Dim strFailedArr As String()
+            Dim intFailedSessionCount As Integer
             Dim selectedItem As CCBoxItem
 
             If chklstboxexportsession.Items.Count >= 1 Then
@@ -67,7 +67,7 @@ Partial Public Class frmLMS
                         End If
 
                         ' "0" is the only result counted as success. Any other code adds the
-                        ' session name to str_success_sessions.
+                        ' session name to str_failed_sessions.
                         export_success = ExportSessionToLMS(oDescriptor, exportResult)
                         If export_success <> "0" Then
                             ' These two codes are reported as a permission problem. The form then
@@ -78,35 +78,35 @@ Partial Public Class frmLMS
                                 Me.Close()
                                 Return
                             End If
-                            error_message = False
-                            If str_success_sessions = "" Then
-                                str_success_sessions = selectedItem.Name
+                            all_exported = False
+                            If str_failed_sessions = "" Then
+                                str_failed_sessions = selectedItem.Name
                             Else
-                                str_success_sessions = str_success_sessions & "," & selectedItem.Name
+                                str_failed_sessions = str_failed_sessions & "," & selectedItem.Name
                             End If
                         End If
                     End If
                 Next
                 loadImage.Visible = False
-                intProcessSessionCount = 0
-                If error_message Then
+                intFailedSessionCount = 0
+                If all_exported Then
                     ' <NOOFCOLUMNS> is filled with chkExportSessioncount, the number of checked
                     ' sessions.
                     MsgBox(Strings.Replace(Strings.Replace(Language.DISPLAYTEXT("EXPORT-SESSION-SUCCESSFUL"), "<NOOFCOLUMNS>", chkExportSessioncount), "<LMSNAME>", cboLMS.SelectedItem.ToString), MsgBoxStyle.Information, "DraleZa")
                     ExportControlsEnableDisable(True)
                 Else
-                    If str_success_sessions <> "" Then
-                        strSuccessArr = str_success_sessions.Split(",")
-                        intProcessSessionCount = strSuccessArr.Count
+                    If str_failed_sessions <> "" Then
+                        strFailedArr = str_failed_sessions.Split(",")
+                        intFailedSessionCount = strFailedArr.Count
                     End If
 
                     ' If every checked session failed, a plain failure message is shown. Otherwise
                     ' the count shown is checked minus failed, e.g. 4 checked and 1 failed gives
                     ' 3, and the failed names fill <EXCEPTSESSIONS>.
-                    If intProcessSessionCount = chkExportSessioncount Then
+                    If intFailedSessionCount = chkExportSessioncount Then
                         MsgBox(Language.DISPLAYTEXT("LMSServices-UnableToExport"), MsgBoxStyle.Information, "DraleZa")
                     Else
-                        MsgBox(Strings.Replace(Strings.Replace(Strings.Replace(Language.DISPLAYTEXT("EXPORT-SESSION-SUCCESSFUL-EXCEPT"), "<NOOFCOLUMNS>", chkExportSessioncount - intProcessSessionCount), "<LMSNAME>", cboLMS.SelectedItem.ToString), "<EXCEPTSESSIONS>", str_success_sessions), MsgBoxStyle.Information, "DraleZa")
+                        MsgBox(Strings.Replace(Strings.Replace(Strings.Replace(Language.DISPLAYTEXT("EXPORT-SESSION-SUCCESSFUL-EXCEPT"), "<NOOFCOLUMNS>", chkExportSessioncount - intFailedSessionCount), "<LMSNAME>", cboLMS.SelectedItem.ToString), "<EXCEPTSESSIONS>", str_failed_sessions), MsgBoxStyle.Information, "DraleZa")
                     End If
                 End If
                 ExportControlsEnableDisable(True)
