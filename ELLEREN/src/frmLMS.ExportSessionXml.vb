@@ -128,7 +128,7 @@ Partial Public Class frmLMS
     ''' </summary>
     Private Function Create_ExportSessionXmlData_Sakai(SessionItem As CCBoxItem) As String
         Try
-            Dim CourseId As String = ""
+            Dim _ExportSessionXmlData As String = ""
             Dim exportResult As String = ""
             Dim SplitLMSSource() As String
             ' The course id is the text before the first "(" of LMSSource, trimmed.
@@ -161,10 +161,10 @@ Partial Public Class frmLMS
                         End If
                     End If
                 Next
-                CourseId = "<ExportData>"
-                CourseId &= "<courseId>" & Trim(SplitLMSSource(0)) & "</courseId>"
-                CourseId &= "<exportobject name=""" & System.Security.SecurityElement.Escape(SessionItem.Name) & """ maxscore=""" & newGradeSum & """></exportobject>"
-                CourseId &= "<participants>"
+                _ExportSessionXmlData = "<ExportData>"
+                _ExportSessionXmlData &= "<courseId>" & Trim(SplitLMSSource(0)) & "</courseId>"
+                _ExportSessionXmlData &= "<exportobject name=""" & System.Security.SecurityElement.Escape(SessionItem.Name) & """ maxscore=""" & newGradeSum & """></exportobject>"
+                _ExportSessionXmlData &= "<participants>"
                 Dim participant As TTParticipant
                 For cnt As Integer = 0 To oCourse.MasterList.Count - 1
                     participant = oCourse.MasterList.Participants(cnt)
@@ -185,16 +185,16 @@ Partial Public Class frmLMS
                     ' Only the first device is sent. The deviceid attribute is left out when the
                     ' participant has none.
                     If participant.DeviceCount > 0 Then
-                        CourseId &= "<participant userid=""" & System.Security.SecurityElement.Escape(participant.Userinfo) & """ deviceid=""" & participant.Device(0) & """ score=""" & TotalScore & """></participant>"
+                        _ExportSessionXmlData &= "<participant userid=""" & System.Security.SecurityElement.Escape(participant.Userinfo) & """ deviceid=""" & participant.Device(0) & """ score=""" & TotalScore & """></participant>"
                     Else
-                        CourseId &= "<participant userid=""" & System.Security.SecurityElement.Escape(participant.Userinfo) & """ score=""" & TotalScore & """></participant>"
+                        _ExportSessionXmlData &= "<participant userid=""" & System.Security.SecurityElement.Escape(participant.Userinfo) & """ score=""" & TotalScore & """></participant>"
                     End If
                 Next
             Else
-                CourseId = "<ExportData>"
-                CourseId &= "<courseId>" & Trim(SplitLMSSource(0)) & "</courseId>"
-                CourseId &= "<exportobject name=""" & System.Security.SecurityElement.Escape(SessionItem.Name) & """ maxscore=""" & selectedSession.TotalPoints & """></exportobject>"
-                CourseId &= "<participants>"
+                _ExportSessionXmlData = "<ExportData>"
+                _ExportSessionXmlData &= "<courseId>" & Trim(SplitLMSSource(0)) & "</courseId>"
+                _ExportSessionXmlData &= "<exportobject name=""" & System.Security.SecurityElement.Escape(SessionItem.Name) & """ maxscore=""" & selectedSession.TotalPoints & """></exportobject>"
+                _ExportSessionXmlData &= "<participants>"
                 For no As Integer = 0 To selectedSession.GradeEntryCount - 1
                     objScoringOption = selectedSession.GradeEntry(no)
                     ' Grade entries with no participant ID, or whose ID is not in the master list,
@@ -203,17 +203,17 @@ Partial Public Class frmLMS
                         Dim tpParticipant As TTParticipant = oCourse.MasterList.FindParticipantByID(objScoringOption.ParticipantID)
                         If tpParticipant IsNot Nothing Then
                             If tpParticipant.DeviceCount > 0 Then
-                                CourseId &= "<participant userid=""" & System.Security.SecurityElement.Escape(tpParticipant.Userinfo) & """ deviceid=""" & tpParticipant.Device(0) & """ score=""" & objScoringOption.Total & """></participant>"
+                                _ExportSessionXmlData &= "<participant userid=""" & System.Security.SecurityElement.Escape(tpParticipant.Userinfo) & """ deviceid=""" & tpParticipant.Device(0) & """ score=""" & objScoringOption.Total & """></participant>"
                             Else
-                                CourseId &= "<participant userid=""" & System.Security.SecurityElement.Escape(tpParticipant.Userinfo) & """ score=""" & objScoringOption.Total & """></participant>"
+                                _ExportSessionXmlData &= "<participant userid=""" & System.Security.SecurityElement.Escape(tpParticipant.Userinfo) & """ score=""" & objScoringOption.Total & """></participant>"
                             End If
                         End If
                     End If
                 Next
             End If
-            CourseId &= "</participants>"
-            CourseId &= "</ExportData>"
-            exportResult = CourseId
+            _ExportSessionXmlData &= "</participants>"
+            _ExportSessionXmlData &= "</ExportData>"
+            exportResult = _ExportSessionXmlData
 
             Return exportResult
         Catch ex As Exception
