@@ -129,7 +129,6 @@ Partial Public Class frmLMS
     Private Function Create_ExportSessionXmlData_Sakai(SessionItem As CCBoxItem) As String
         Try
             Dim _ExportSessionXmlData As String = ""
-            Dim exportResult As String = ""
             Dim SplitLMSSource() As String
             ' The course id is the text before the first "(" of LMSSource, trimmed.
             SplitLMSSource = Split(oCourse.LMSSource, "(")
@@ -213,9 +212,7 @@ Partial Public Class frmLMS
             End If
             _ExportSessionXmlData &= "</participants>"
             _ExportSessionXmlData &= "</ExportData>"
-            exportResult = _ExportSessionXmlData
-
-            Return exportResult
+            Return _ExportSessionXmlData
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "DraleZa")
             Return ""
