@@ -173,7 +173,6 @@ ByVal e As System.EventArgs) Handles btnConnect.Click
             btnCancel.Enabled = True
         Catch ex
 
-            'STR-4309
             If Not (cboLMS.SelectedItem.ToString = "Web Registration Tool") Then
                 ' Re-enables the control set that matches the path that failed.
                 EnableDisableControlsWhilelogin(True)
