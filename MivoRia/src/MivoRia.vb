@@ -1855,20 +1855,20 @@ Public Class MivoRia
     Private Function SplitToolTip(ByVal sOrig As String) As String
         Dim delim As String = " "
         Dim newLine As String = vbCrLf
-        Dim tmpStr As String = ""
+        Dim sLine As String = ""
         Dim sReturn As String = ""
-        Dim tmpChr1 As String = ""
-        For Each tmpChr1 In sOrig.Split(delim)
-            tmpStr += tmpChr1 + delim
-            If Len(tmpStr) > 70 Then
-                sReturn += tmpStr + newLine
-                tmpStr = ""
+        Dim sWord As String = ""
+        For Each sWord In sOrig.Split(delim)
+            sLine += sWord + delim
+            If Len(sLine) > 70 Then
+                sReturn += sLine + newLine
+                sLine = ""
             End If
         Next
-        If Len(tmpStr) < 8 Then
+        If Len(sLine) < 8 Then
             sReturn = sReturn.Substring(0, sReturn.Length - 2)
         End If
-        Return sReturn + tmpStr
+        Return sReturn + sLine
 
     End Function
 
