@@ -1217,17 +1217,17 @@ Public Class MivoRia
         Dim sFiles() As String = Directory.GetFiles(Common.g_StandardsPath)
         Dim m_Indx As Integer = 0
         Dim cFiles As New ArrayList
-        Dim sTmp As String
+        Dim sStateCode As String
 
         For m_Indx = 0 To sFiles.Length - 1
 
             'Grab the extension and compare with XML
             If sFiles(m_Indx).Substring(sFiles(m_Indx).Length - 3).ToLower = "xml" Then
 
-                sTmp = Path.GetFileName(sFiles(m_Indx)).Substring(0, 2)
+                sStateCode = Path.GetFileName(sFiles(m_Indx)).Substring(0, 2)
 
-                If Not cFiles.Contains(sTmp) Then
-                    cFiles.Add(sTmp)
+                If Not cFiles.Contains(sStateCode) Then
+                    cFiles.Add(sStateCode)
                 End If
 
             End If
