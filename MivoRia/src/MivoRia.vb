@@ -642,17 +642,17 @@ Public Class MivoRia
                 End If
 
                 Dim sFiles() As String = Directory.GetFiles(Common.g_CustomStandardsPath)
-                Dim xmlNode As TreeNode
+                Dim oTreeNode As TreeNode
                 Dim b As Integer
 
                 treStandards.BeginUpdate()
 
                 treStandards.Nodes.Clear()
-                xmlNode = treStandards.Nodes.Add(fName)
+                oTreeNode = treStandards.Nodes.Add(fName)
 
-                xmlNode.Tag = "Category"
-                xmlNode.ImageIndex = 0
-                xmlNode.SelectedImageIndex = 0
+                oTreeNode.Tag = "Category"
+                oTreeNode.ImageIndex = 0
+                oTreeNode.SelectedImageIndex = 0
 
                 treStandards.EndUpdate()
 
@@ -685,17 +685,17 @@ Public Class MivoRia
             cboFiles.BeginUpdate()
             cboFiles.Items.Clear()
             Dim sFiles() As String = Directory.GetFiles(Common.g_CustomStandardsPath)
-            Dim xmlNode As TreeNode
+            Dim oTreeNode As TreeNode
             Dim b As Integer
 
             treStandards.BeginUpdate()
 
             treStandards.Nodes.Clear()
-            xmlNode = treStandards.Nodes.Add(fName)
+            oTreeNode = treStandards.Nodes.Add(fName)
 
-            xmlNode.Tag = "Category"
-            xmlNode.ImageIndex = 0
-            xmlNode.SelectedImageIndex = 0
+            oTreeNode.Tag = "Category"
+            oTreeNode.ImageIndex = 0
+            oTreeNode.SelectedImageIndex = 0
 
             treStandards.EndUpdate()
 
@@ -881,18 +881,18 @@ Public Class MivoRia
 
                     treStandards.BeginUpdate()
 
-                    Dim xmlNode As TreeNode = treStandards.SelectedNode.Nodes.Add(cat)
+                    Dim oTreeNode As TreeNode = treStandards.SelectedNode.Nodes.Add(cat)
 
                     If sender.name = "btnAddCategory" Or sender.Name = "menuCategory" Then
-                        xmlNode.Tag = "Category"
-                        xmlNode.ImageIndex = 0
-                        xmlNode.SelectedImageIndex = 0
+                        oTreeNode.Tag = "Category"
+                        oTreeNode.ImageIndex = 0
+                        oTreeNode.SelectedImageIndex = 0
                     Else
-                        xmlNode.Tag = "Standard"
-                        xmlNode.ImageIndex = 1
-                        xmlNode.SelectedImageIndex = 1
+                        oTreeNode.Tag = "Standard"
+                        oTreeNode.ImageIndex = 1
+                        oTreeNode.SelectedImageIndex = 1
                     End If
-                    xmlNode.EnsureVisible()
+                    oTreeNode.EnsureVisible()
 
                     bModified = True
 
