@@ -233,17 +233,17 @@ Namespace LMS.Services.Canvas
         ''' "canvasSyncHttpSoap11Endpoint/" is used as it is.
         ''' </summary>
         Private Function getCanvasService() As Canvas
-            Dim xmlstring As String
-            xmlstring = "/CanvasRegistrationSystem/services/canvasSync.canvasSyncHttpSoap11Endpoint/"
+            Dim PostfixUrl As String
+            PostfixUrl = "/CanvasRegistrationSystem/services/canvasSync.canvasSyncHttpSoap11Endpoint/"
             If host IsNot Nothing Then
                 If host.EndsWith("canvasSyncHttpSoap11Endpoint/") Then
-                    xmlstring = ""
+                    PostfixUrl = ""
                 End If
             End If
             If (_Service Is Nothing) Then
-                _Service = New Canvas(host + xmlstring)
+                _Service = New Canvas(host + PostfixUrl)
             Else
-                _Service.Url = host + xmlstring
+                _Service.Url = host + PostfixUrl
             End If
             Return _Service
 
