@@ -443,10 +443,8 @@ Namespace LMS.Services.Angel
 
         Private Function getAngelServiceurl() As String
             Dim txtpath As String = "/api/V8.0/Phoenix.asmx?wsdl"
-            Dim servicepath As String = ""
             If Not host Is Nothing AndAlso host.EndsWith("Phoenix.asmx?wsdl") Then txtpath = ""
-            servicepath = host & txtpath
-            Return servicepath
+            Return host & txtpath
         End Function
 
         Public Function getresponsefromservice(ByVal url As String, ByVal param As String, ByVal methodname As String) As String
