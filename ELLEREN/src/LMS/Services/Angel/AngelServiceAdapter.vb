@@ -488,14 +488,12 @@ Namespace LMS.Services.Angel
         Private Function ParseResponsefromService(ByVal response As String, ByVal tagname As String) As String
             Dim xmlresponsedoc As New XmlDocument
             xmlresponsedoc.XmlResolver = Nothing
-            Dim strresponsedoc As String
 
             xmlresponsedoc.LoadXml(response)
 
             ' The service returns a whole XML document as text inside the <method>Result element.
             ' That text is what the callers load a second time to read /response/status.
-            strresponsedoc = xmlresponsedoc.GetElementsByTagName(tagname).Item(0).FirstChild.Value
-            Return strresponsedoc
+            Return xmlresponsedoc.GetElementsByTagName(tagname).Item(0).FirstChild.Value
         End Function
 
         Public Function GetLDAPData(ByVal lmsType As LMSDescriptor.LMSDescriptor) As Hashtable Implements ELLEREN.LMSServiceAdapter.ILMSServiceAdapter.GetLDAPData
