@@ -227,12 +227,12 @@ Namespace LMS.Services.Angel
             Dim responsedeviceids As String
             Dim divalue() As String
             Dim devicecount As Integer = 0
-            Dim deviceids() As String
+            Dim courseidparts() As String
             Try
                 ' Only the COURSE_ID part before "¶" is sent as CourseId. For "123¶45" the request
                 ' asks for course "123".
-                deviceids = courseid.Split("¶"c)
-                responsedeviceids = getresponsefromservice(angelserviceUrl, GetParticipantString(help.Adjusturl(host), lmsType.UserName, lmsType.Password, deviceids(0).ToString()), "GetParticipantList")
+                courseidparts = courseid.Split("¶"c)
+                responsedeviceids = getresponsefromservice(angelserviceUrl, GetParticipantString(help.Adjusturl(host), lmsType.UserName, lmsType.Password, courseidparts(0).ToString()), "GetParticipantList")
             Catch exWeb As System.Net.WebException
                 Throw New LMSException(Common.Messages.getMessage("NO-CONNECTION-FOR-IMPORT"), exWeb, LMSException.Type.LMSGeneral)
             Catch ex As Exception
