@@ -11,7 +11,7 @@ Namespace LMS.Services.Sakai
     Implements ELLEREN.LMSServiceAdapter.ILMSServiceAdapter
     Dim help As New ELLEREN.Helper.LMSHelper
     Private host As String = ""
-    Dim bbService As SakaiWebService
+    Dim sakaiService As SakaiWebService
     Private _ParticipantListName As String = ""
     Private _ParticipantListPath As String = ""
     Private _ParticipantListCreationDate As Date
@@ -71,12 +71,12 @@ Namespace LMS.Services.Sakai
     Private Function getSakaiService() As SakaiWebService
       Dim suffix As String = "/pridaria-tool/ws/phoenix"
       If (Not host Is Nothing AndAlso host.EndsWith("pridaria-tool/ws/phoenix")) Then suffix = ""
-      If (bbService Is Nothing) Then
-        bbService = New SakaiWebService(host & suffix)
+      If (sakaiService Is Nothing) Then
+        sakaiService = New SakaiWebService(host & suffix)
       Else
-        bbService.Url = host & suffix
+        sakaiService.Url = host & suffix
       End If
-      Return bbService
+      Return sakaiService
     End Function
 
     Function getInstitutions(ByVal lmsType As LMSDescriptor.LMSDescriptor) As System.Collections.Generic.List(Of LMS.API.ILMSInstitution) Implements ELLEREN.LMSServiceAdapter.ILMSServiceAdapter.getInstitutions
