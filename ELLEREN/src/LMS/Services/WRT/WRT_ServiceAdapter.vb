@@ -100,8 +100,8 @@ Public Class WRT_ServiceAdapter
 
         ' Only the last Error node's ErrorCode is kept. Any non-empty code skips applying
         ' assignments.
-        For Each courseXmlNode As XmlNode In nodelist
-            sErrorcode = courseXmlNode.SelectSingleNode("ErrorCode").InnerText
+        For Each errorNode As XmlNode In nodelist
+            sErrorcode = errorNode.SelectSingleNode("ErrorCode").InnerText
         Next
 
 
@@ -152,8 +152,8 @@ Public Class WRT_ServiceAdapter
         xmlnsMgr.AddNamespace("ns", "http://webreg")
         nodelist = xmldoc.SelectNodes("soap:Envelope/soap:Body/ns:getDeviceListResponse/ns:return/Error", xmlnsMgr)
 
-        For Each courseXmlNode As XmlNode In nodelist
-            sErrorcode = courseXmlNode.SelectSingleNode("ErrorCode").InnerText
+        For Each errorNode As XmlNode In nodelist
+            sErrorcode = errorNode.SelectSingleNode("ErrorCode").InnerText
         Next
 
 
