@@ -164,23 +164,23 @@ Public Class WRT_ServiceAdapter
             ' participant whose userid differs. It is then registered to the participant whose
             ' userid, first name and last name all match exactly. If no participant matches on all
             ' three, the device ends up registered to nobody.
-            For Each courseXmlNode_Parser As XmlNode In parsernodelist
+            For Each assignmentNode As XmlNode In parsernodelist
                 For Each p As TTParticipant In Course.MasterList.Participants
                     For sc = p.DeviceCount - 1 To 0 Step -1
-                        If courseXmlNode_Parser.SelectSingleNode("deviceid").InnerText = p.Devices.Item(sc) Then
+                        If assignmentNode.SelectSingleNode("deviceid").InnerText = p.Devices.Item(sc) Then
                             'device is assigned to another student and userid also do not match
 
-                            If courseXmlNode_Parser.SelectSingleNode("userid").InnerText <> p.Userinfo Then
+                            If assignmentNode.SelectSingleNode("userid").InnerText <> p.Userinfo Then
                                 ' Unregister the device
-                                p.Unregister(courseXmlNode_Parser.SelectSingleNode("deviceid").InnerText)
+                                p.Unregister(assignmentNode.SelectSingleNode("deviceid").InnerText)
 
                             End If
                         End If
                     Next
-                    If p.Userinfo = courseXmlNode_Parser.SelectSingleNode("userid").InnerText Then
-                        If p.FirstName = courseXmlNode_Parser.SelectSingleNode("firstname").InnerText Then
-                            If p.LastName = courseXmlNode_Parser.SelectSingleNode("lastname").InnerText Then
-                                p.Register(courseXmlNode_Parser.SelectSingleNode("deviceid").InnerText)
+                    If p.Userinfo = assignmentNode.SelectSingleNode("userid").InnerText Then
+                        If p.FirstName = assignmentNode.SelectSingleNode("firstname").InnerText Then
+                            If p.LastName = assignmentNode.SelectSingleNode("lastname").InnerText Then
+                                p.Register(assignmentNode.SelectSingleNode("deviceid").InnerText)
                             End If
 
                         End If
