@@ -238,8 +238,7 @@ Public Class WRT_ServiceAdapter
         Dim StartTagindex As Integer = Inputstr.IndexOf(StartTag)
         Dim EndTagindex As Integer = Inputstr.IndexOf(EndTag) + EndTag.Length
         Dim length As Integer = EndTagindex - StartTagindex
-        Dim outputstr As String = Inputstr.Substring(StartTagindex, length)
-        Return outputstr
+        Return Inputstr.Substring(StartTagindex, length)
 
     End Function
 #End Region
