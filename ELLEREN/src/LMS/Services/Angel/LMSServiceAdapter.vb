@@ -251,7 +251,7 @@ Public Class BlackboardServiceAdapter
     Public Function getParticipantList(ByVal lmsType As ELLEREN.LMSDescriptor.LMSDescriptor, ByVal institutionid As String, ByVal courseid As String, ByVal coursename As String) As Lorvonia.TTSessionLibrary.TTParticipantList Implements ELLEREN.LMSServiceAdapter.ILMSServiceAdapter.getParticipantList
         host = lmsType.LMSUrl
         Dim ch() As String = {courseid}
-        Dim ex As Integer = 0
+        Dim deviceCount As Integer = 0
         Dim xStr As String
         Try
             xStr = getBlackboardService().importParticipantListExt(host, institutionid, lmsType.UserName, ch)
@@ -303,15 +303,15 @@ Public Class BlackboardServiceAdapter
                 ' Split always returns at least one element, so Register runs at least once per
                 ' student, even when Device_Id is empty.
                 parts = Split(deviceidsonline, ",")
-                ex = parts.Count
+                deviceCount = parts.Count
 
                 ' At most the first ten device IDs are registered. With eleven listed, the
                 ' eleventh is dropped.
-                If ex > 10 Then
-                    ex = 10
+                If deviceCount > 10 Then
+                    deviceCount = 10
                 End If
 
-                For i As Integer = 0 To ex - 1
+                For i As Integer = 0 To deviceCount - 1
                     part.Register(parts(i))
                 Next
             End If
