@@ -360,9 +360,9 @@ Namespace LMS.Services.FenraRia
         ''' no items, so list calls return empty results, while SelectSingleNode(...).InnerText
         ''' throws.
         ''' </summary>
-        Private Function getPMDoc(ByVal stuctMap As StructMap) As XmlDocument
+        Private Function getPMDoc(ByVal structMap As StructMap) As XmlDocument
             Dim xmlDoc As New XmlDocument
-            Dim pmResponse As String = getValue(stuctMap, "pmdoc")
+            Dim pmResponse As String = getValue(structMap, "pmdoc")
             If pmResponse IsNot Nothing Then
                 xmlDoc.LoadXml(pmResponse)
             End If
@@ -374,8 +374,8 @@ Namespace LMS.Services.FenraRia
         ''' here, so callers passing an unchecked response get a NullReferenceException that their
         ''' catch blocks translate.
         ''' </summary>
-        Private Function getValue(ByVal stuctMap As StructMap, ByVal dataType As String) As String
-            For Each item As Object In stuctMap.item
+        Private Function getValue(ByVal structMap As StructMap, ByVal dataType As String) As String
+            For Each item As Object In structMap.item
                 If item.key = dataType Then
                     Return item.val
                 End If
