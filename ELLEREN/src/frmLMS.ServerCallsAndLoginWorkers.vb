@@ -357,7 +357,7 @@ Partial Public Class frmLMS
     ' Importing Particpant list
     Public Sub ImportParticipantList()
         Try
-            Dim Participantcount As Integer = 0
+            Dim ImportedCourseCount As Integer = 0
             loadImage.BringToFront()
             loadImage.Visible = True
             btnImportback.Enabled = False
@@ -391,11 +391,11 @@ Partial Public Class frmLMS
                     help.CreateAssemblyObject("TTCoreTestApp.frmCourseListView", "Sync")
                     ' This counts imported courses, not participants, and the total replaces
                     ' <COUNT> in the success message.
-                    Participantcount = Participantcount + 1
+                    ImportedCourseCount = ImportedCourseCount + 1
                 End If
             Next
             loadImage.Visible = False
-            MsgBox(Replace(Language.DISPLAYTEXT("IMPORT-PARTICIPANT-SUCCESSFUL"), "<COUNT>", Participantcount), MsgBoxStyle.Information, "DraleZa")
+            MsgBox(Replace(Language.DISPLAYTEXT("IMPORT-PARTICIPANT-SUCCESSFUL"), "<COUNT>", ImportedCourseCount), MsgBoxStyle.Information, "DraleZa")
             Me.Close()
         Catch ex As LMSException
             MsgBox(ex.Message, MsgBoxStyle.Critical, "DraleZa")
