@@ -130,7 +130,7 @@ Public Class MivoRia
 
             Dim sFiles() As String = Directory.GetFiles(Common.g_StandardsPath)
 
-            Dim iType As TypeLevel
+            Dim oStateType As TypeLevel
             Dim bFound As Boolean = False
             Dim xmlStandards As New XmlDocument
             xmlStandards.XmlResolver = Nothing
@@ -154,11 +154,11 @@ Public Class MivoRia
                         If sType <> "" Then
 
                             For iFound = 0 To oStateTypes.Count - 1
-                                iType = CType(oStateTypes(iFound), TypeLevel)
+                                oStateType = CType(oStateTypes(iFound), TypeLevel)
 
-                                If sType = iType.sName Then
-                                    iType.oFiles.Add(sFiles(m_Indx))
-                                    oStateTypes(iFound) = iType
+                                If sType = oStateType.sName Then
+                                    oStateType.oFiles.Add(sFiles(m_Indx))
+                                    oStateTypes(iFound) = oStateType
 
                                     bFound = True
                                     Exit For
@@ -226,7 +226,7 @@ Public Class MivoRia
         Dim xmlGrade As New XmlDocument
         xmlGrade.XmlResolver = Nothing
         Dim sSub As String
-        Dim iType As TypeLevel
+        Dim oStateType As TypeLevel
 
         cboSubject.BeginUpdate()
         cboSubject.Items.Clear()
@@ -234,17 +234,17 @@ Public Class MivoRia
 
         If oStateTypes.Count > cboTopic.SelectedIndex Then
 
-            iType = CType(oStateTypes(cboTopic.SelectedIndex), TypeLevel)
+            oStateType = CType(oStateTypes(cboTopic.SelectedIndex), TypeLevel)
 
-            For b = 0 To iType.oFiles.Count - 1
-                If IO.File.Exists(iType.oFiles(b)) Then
+            For b = 0 To oStateType.oFiles.Count - 1
+                If IO.File.Exists(oStateType.oFiles(b)) Then
 
-                    xmlGrade.Load(iType.oFiles(b))
+                    xmlGrade.Load(oStateType.oFiles(b))
 
                     sSub = ExtractSubject(xmlGrade.DocumentElement) + " " + ExtractYear(xmlGrade.DocumentElement)
 
                     If Not sSub = "" Then
-                        sStateFiles.Add(iType.oFiles(b))
+                        sStateFiles.Add(oStateType.oFiles(b))
                         cboSubject.Items.Add(sSub)
                     End If
 
