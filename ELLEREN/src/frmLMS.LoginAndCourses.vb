@@ -229,10 +229,10 @@ ByVal e As System.EventArgs) Handles btnConnect.Click
                     ' Second code block is to retrieve UserID & UserKey from querystring and pass them to LoginToServer(oDescriptor)
                     Dim d2ldescriptor As HostSpec = New HostSpec("https", strparameters("portaladdress").ToString, CType(strparameters("port").ToString, Integer))
 
-                    Dim capturedContext1 As ID2LUserContext = appContext.CreateUserContext(thisURI, d2ldescriptor)
+                    Dim capturedContext As ID2LUserContext = appContext.CreateUserContext(thisURI, d2ldescriptor)
 
-                    If capturedContext1 IsNot Nothing Then
-                        Dim properties As UserContextProperties = capturedContext1.SaveUserContextProperties
+                    If capturedContext IsNot Nothing Then
+                        Dim properties As UserContextProperties = capturedContext.SaveUserContextProperties
                         d2l_userid = properties.UserId
                         d2l_userkey = properties.UserKey
 
