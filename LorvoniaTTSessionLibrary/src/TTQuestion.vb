@@ -424,7 +424,7 @@ Public MustInherit Class TTQuestion
         End Get
         Set(ByVal value As Boolean)
             bTeam = value
-            ' Lorvonia Team on forces group assignment on. Lorvonia it off leaves group assignment
+            ' Turning Team on forces group assignment on. Turning it off leaves group assignment
             ' as it was.
             If bTeam Then
                 bDemographicAssignment = True
