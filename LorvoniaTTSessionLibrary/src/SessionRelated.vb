@@ -378,7 +378,7 @@ Partial Public Class TTVersionedMultiChoiceQuestion
     Public Function GetBullet(oAnswer As TTAnswer) As String Implements ITTMultiChoiceQuestion.GetBullet
         For i As Integer = 0 To oAnswers.Count - 1
             If oAnswer Is oAnswers(i) Then
-                Return oMCBase.GetBullet(CType(i, Integer))
+                Return oMCBase.GetBullet(i)
             End If
         Next
 
