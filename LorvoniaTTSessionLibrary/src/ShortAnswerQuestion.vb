@@ -35,10 +35,10 @@ Public Class ShortAnswerQuestion
             If FirstResponseOnly Then Return Nothing
             AddResponseEntry(DeviceID, Response, TimeStamp)
             If Response <> "" Then
-                Dim Temp As TTResponse = oResponses.Item(DeviceID)
-                Temp.Response = Response
-                Temp.Time = TimeStamp
-                Return Temp
+                Dim oResponse As TTResponse = oResponses.Item(DeviceID)
+                oResponse.Response = Response
+                oResponse.Time = TimeStamp
+                Return oResponse
             End If
             Return oResponses.Item(DeviceID)
         Else
@@ -46,18 +46,18 @@ Public Class ShortAnswerQuestion
             If Parent._Responders.ContainsKey(DeviceID) = False Then
                 AddResponder(DeviceID)
             End If
-            Dim Temp As New TTResponse
-            Temp.Responder = AddResponder(DeviceID)
-            Temp.Question = Me
-            Temp.Response = Trim(Response)
-            If Temp.Responder.oResponses.ContainsKey(Key) Then
-                Temp.Responder.oResponses.Item(Key) = Temp
+            Dim oResponse As New TTResponse
+            oResponse.Responder = AddResponder(DeviceID)
+            oResponse.Question = Me
+            oResponse.Response = Trim(Response)
+            If oResponse.Responder.oResponses.ContainsKey(Key) Then
+                oResponse.Responder.oResponses.Item(Key) = oResponse
             Else
-                Temp.Responder.oResponses.Add(Key, Temp)
+                oResponse.Responder.oResponses.Add(Key, oResponse)
             End If
-            Temp.Time = TimeStamp
-            Me.oResponses.Add(DeviceID, Temp)
-            Return Temp
+            oResponse.Time = TimeStamp
+            Me.oResponses.Add(DeviceID, oResponse)
+            Return oResponse
         End If
     End Function
 
