@@ -183,7 +183,7 @@ Public Class ShortAnswerQuestion
     End Function
 
     Public Overrides Function GetResults() As TTResults
-        Dim oTemp As New SortedList(Of String, TTResult)
+        Dim slResults As New SortedList(Of String, TTResult)
         Dim iIndex As Integer = 1
         Dim dResponses As Double = 0
         Dim oResponse As TTResponse
@@ -197,18 +197,18 @@ Public Class ShortAnswerQuestion
             Else
                 sResponse = UCase(oResponse.Response)
             End If
-            If oTemp.ContainsKey(sResponse) = False Then
+            If slResults.ContainsKey(sResponse) = False Then
                 oResult = New TTResult(sResponse)
                 oResult.Key = sResponse
-                oTemp.Add(sResponse, oResult)
+                slResults.Add(sResponse, oResult)
 
                 oResult.ValueType = oResponse.State
             End If
-            oTemp.Item(sResponse).Count += oResponse.VotingWeight
+            slResults.Item(sResponse).Count += oResponse.VotingWeight
             dResponses += oResponse.VotingWeight
             If oResponse.State = eValueType.Correct Then oResults.TotalCorrect += 1
         Next
-        For Each oResult In oTemp.Values
+        For Each oResult In slResults.Values
             oResults.AddResult(oResult.Key, oResult)
         Next
         oResults.CorrectValues = Join(oKeywords.ToArray, ";")
@@ -221,7 +221,7 @@ Public Class ShortAnswerQuestion
 
     Public Overrides Function GetResults(ByVal oList As System.Collections.Generic.ICollection(Of TTParticipant)) As TTResults
         If oList Is Nothing Then Return GetResults()
-        Dim oTemp As New SortedList(Of String, TTResult)
+        Dim slResults As New SortedList(Of String, TTResult)
         Dim iIndex As Integer = 1
         Dim dResponses As Double = 0
         Dim oParticipant As TTParticipant
@@ -238,19 +238,19 @@ Public Class ShortAnswerQuestion
                 Else
                     sResponse = UCase(oResponse.Response)
                 End If
-                If oTemp.ContainsKey(sResponse) = False Then
+                If slResults.ContainsKey(sResponse) = False Then
                     oResult = New TTResult(sResponse)
                     oResult.Key = sResponse
-                    oTemp.Add(sResponse, oResult)
+                    slResults.Add(sResponse, oResult)
                     oResult.ValueType = oResponse.State
                 End If
-                oTemp.Item(sResponse).Count += oResponse.VotingWeight
+                slResults.Item(sResponse).Count += oResponse.VotingWeight
                 dResponses += oResponse.VotingWeight
                 If oResponse.State = eValueType.Correct Then oResults.TotalCorrect += 1
             End If
         Next
 
-        For Each oResult In oTemp.Values
+        For Each oResult In slResults.Values
             oResults.AddResult(oResult.Key, oResult)
         Next
 
