@@ -1059,31 +1059,31 @@ Public MustInherit Class TTQuestion
     ''' <returns>TTResults object populated with details</returns>
     ''' <remarks></remarks>
     Public Function GetFastestResponders2(ByVal Top As Integer, ByVal bCorrectOnly As Boolean, ByVal iParticipantDisplay As Integer) As TTResults
-        Dim Temp As New List(Of TTResult)
+        Dim lResults As New List(Of TTResult)
         Dim Counter As Integer = 1
         Dim tResults As New TTResults
         tResults.Title = "Participant Leaderboard"
         tResults.IsCaseSensitive = False
 
-        Temp.Clear()
+        lResults.Clear()
         For Each Response As TTResponse In oResponses.Values
             ' This makes the participant of the response one who got the answer correct.
             If Response.Responder IsNot Nothing AndAlso ((Not bCorrectOnly) OrElse (Not IsGraded) OrElse (Response.State = eValueType.Correct)) Then
                 Dim result = New TTResult(Response.Responder.Participant.GrabDisplayString(iParticipantDisplay))
                 result.Count = (Response.Time - StartTime).TotalMilliseconds / 1000
-                Temp.Add(result)
+                lResults.Add(result)
             End If
         Next
         ' sort the results based on participant
-        Temp.Sort(New TTResult.TTResultComparer)
+        lResults.Sort(New TTResult.TTResultComparer)
         ' reverse the array to put them in TopScorer order
-        Temp.Reverse()
+        lResults.Reverse()
         ' make sure that our list is no bigger than Top TopScorers
-        Do While Temp.Count > Top
-            Temp.RemoveAt(Top)
+        Do While lResults.Count > Top
+            lResults.RemoveAt(Top)
         Loop
         Counter = 10000
-        For Each oneResult As TTResult In Temp
+        For Each oneResult As TTResult In lResults
             Counter = Counter + 1
             tResults.AddResult(Counter, oneResult)
         Next
@@ -1166,29 +1166,29 @@ Public MustInherit Class TTQuestion
     ''' <returns>TTResults object populated with details</returns>
     ''' <remarks></remarks>
     Public Function GetParticipantLeaderboard(ByVal Top As Integer, ByVal iParticipantDisplay As Integer) As TTResults
-        Dim Temp As New List(Of TTResult)
+        Dim lResults As New List(Of TTResult)
         Dim Counter As Integer = 1
         Dim tResults As New TTResults
         tResults.Title = "Participant Leaderboard"
         tResults.IsCaseSensitive = False
 
-        Temp.Clear()
+        lResults.Clear()
         For Each Response As TTResponse In oResponses.Values
             ' This makes the participant of the response one who got the answer correct.
             If Response.Responder IsNot Nothing Then
                 Dim result = New TTResult(Response.Responder.Participant.GrabDisplayString(iParticipantDisplay))
                 result.Count = Response.Points
-                Temp.Add(result)
+                lResults.Add(result)
             End If
         Next
         ' sort the results based on participant
-        Temp.Sort(New TTResult.TTResultComparer)
+        lResults.Sort(New TTResult.TTResultComparer)
         ' make sure that our list is no bigger than Top TopScorers
-        Do While Temp.Count > Top
-            Temp.RemoveAt(Top)
+        Do While lResults.Count > Top
+            lResults.RemoveAt(Top)
         Loop
         Counter = 10000
-        For Each oneResult As TTResult In Temp
+        For Each oneResult As TTResult In lResults
             Counter = Counter + 1
             tResults.AddResult(Counter, oneResult)
         Next
@@ -1206,13 +1206,13 @@ Public MustInherit Class TTQuestion
     ''' <returns>TTResults object populated with details</returns>
     ''' <remarks></remarks>
     Public Function GetTeamLeaderboard(ByVal Top As Integer, Optional ByVal includePointsLessThanOne As Boolean = True) As TTResults
-        Dim Temp As New List(Of TTResult)
+        Dim lResults As New List(Of TTResult)
         Dim Counter As Integer = 1
         Dim tResults As New TTResults
         tResults.Title = "Team Leaderboard"
         tResults.IsCaseSensitive = False
         Dim NewResult As TTResult
-        Temp.Clear()
+        lResults.Clear()
         ' Teams are rebuilt from the session on every call. The participant, responder and
         ' response totals all report the team count.
         Dim lTeams = Parent.BuildTeams
@@ -1221,17 +1221,17 @@ Public MustInherit Class TTQuestion
             NewResult.Count = oneTeam.TeamScoreForQuestion(Me, False)
             ' Does this meet the Leaderboard criteria to show up?
             If includePointsLessThanOne = True OrElse NewResult.Count >= 1 Then
-                Temp.Add(NewResult)
+                lResults.Add(NewResult)
             End If
         Next
         ' sort the results based on participant
-        Temp.Sort(New TTResult.TTResultComparer)
+        lResults.Sort(New TTResult.TTResultComparer)
         ' make sure that our list is no bigger than Top TopScorers
-        Do While Temp.Count > Top
-            Temp.RemoveAt(Top)
+        Do While lResults.Count > Top
+            lResults.RemoveAt(Top)
         Loop
         Counter = 10000
-        For Each oneResult As TTResult In Temp
+        For Each oneResult As TTResult In lResults
             Counter = Counter + 1
             tResults.AddResult(Counter, oneResult)
         Next
@@ -1249,13 +1249,13 @@ Public MustInherit Class TTQuestion
     ''' <returns>TTResults object populated with details</returns>
     ''' <remarks></remarks>
     Public Function GetTeamMVP(ByVal Top As Integer, ByVal iParticipantDisplay As Integer, Optional ByVal includePointsLessThanOne As Boolean = True) As TTResults
-        Dim Temp As New List(Of TTResult)
+        Dim lResults As New List(Of TTResult)
         Dim Counter As Integer = 1
         Dim tResults As New TTResults
         tResults.Title = "Team MVP"
         tResults.IsCaseSensitive = False
 
-        Temp.Clear()
+        lResults.Clear()
         Dim lTeams = Parent.BuildTeams
         Dim MVP As TTParticipant
         Dim newResult As TTResult
@@ -1270,18 +1270,18 @@ Public MustInherit Class TTQuestion
                     ' Key is converted with CInt. Keys made in the constructor come from the
                     ' session's numeric counter, so the conversion holds for them.
                     newResult.Count = MVP.Responses(CInt(Key)).Points
-                    Temp.Add(newResult)
+                    lResults.Add(newResult)
                 End If
             End If
         Next
         ' sort the results based on participant
-        Temp.Sort(New TTResult.TTResultComparer)
+        lResults.Sort(New TTResult.TTResultComparer)
         ' make sure that our list is no bigger than Top TopScorers
-        Do While Temp.Count > Top
-            Temp.RemoveAt(Top)
+        Do While lResults.Count > Top
+            lResults.RemoveAt(Top)
         Loop
         Counter = 10000
-        For Each oneResult As TTResult In Temp
+        For Each oneResult As TTResult In lResults
             Counter = Counter + 1
             tResults.AddResult(Counter, oneResult)
         Next
