@@ -153,7 +153,7 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
         Dim bManual As Boolean = False
         Dim dManualValue As Double
         Dim valType As eValueType
-        Dim oTempAnwser As TTAnswer
+        Dim oAnswer As TTAnswer
         Dim oFiles As Collections.Generic.List(Of String) = Nothing
         Dim oGuid As Guid
 
@@ -169,15 +169,15 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
                 Select Case srData.Name
                     Case "answer"
                         If srData.NodeType = XmlNodeType.EndElement Then
-                            oTempAnwser = AddAnswer(sName, valType)
-                            oTempAnwser.ID = oGuid
-                            oTempAnwser.HTML = sTempHTML
+                            oAnswer = AddAnswer(sName, valType)
+                            oAnswer.ID = oGuid
+                            oAnswer.HTML = sTempHTML
                             If bManual Then
-                                oTempAnwser.SetPoints(dManualValue)
+                                oAnswer.SetPoints(dManualValue)
                             End If
                             If Not oFiles Is Nothing Then
                                 For Each TempFile As String In oFiles
-                                    oTempAnwser.AddFile(TempFile)
+                                    oAnswer.AddFile(TempFile)
                                 Next
                             End If
                             sTempHTML = ""
