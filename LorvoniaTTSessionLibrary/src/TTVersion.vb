@@ -526,22 +526,22 @@ Public Class TTVersion
         If NewIndex < 0 Then Exit Sub
         If NewIndex = OriginalIndex Then Exit Sub
 
-        Dim oTemp As TTVersionedQuestion
+        Dim oQuestion As TTVersionedQuestion
         ' NewIndex means "place before the item now at NewIndex", and any NewIndex at or past the
         ' last index appends. Moving forward inserts at NewIndex - 1 because RemoveAt has already
         ' shifted later items left. For example, moving 1 to 3 in A,B,C,D,E gives A,C,B,D,E, and
         ' moving 3 to 1 gives A,D,B,C,E.
         If NewIndex >= oQuestions.Count - 1 Then
-            oTemp = oQuestions(OriginalIndex)
+            oQuestion = oQuestions(OriginalIndex)
             oQuestions.RemoveAt(OriginalIndex)
-            oQuestions.Add(oTemp)
+            oQuestions.Add(oQuestion)
         Else
-            oTemp = oQuestions(OriginalIndex)
+            oQuestion = oQuestions(OriginalIndex)
             oQuestions.RemoveAt(OriginalIndex)
             If NewIndex >= OriginalIndex Then
-                oQuestions.Insert(NewIndex - 1, oTemp)
+                oQuestions.Insert(NewIndex - 1, oQuestion)
             Else
-                oQuestions.Insert(NewIndex, oTemp)
+                oQuestions.Insert(NewIndex, oQuestion)
             End If
         End If
     End Sub
