@@ -553,18 +553,18 @@ Public Class TTVersion
         ' Otherwise it returns True.
         If HasResponses Then Return False
 
-        Dim oTemp As New List(Of TTVersionedQuestion)
+        Dim oShuffled As New List(Of TTVersionedQuestion)
         Dim iPreview As Integer
         If bQuestions Then
             Do While oQuestions.Count > 0
                 iPreview = Rnd.Next(oQuestions.Count)
-                oTemp.Add(oQuestions(iPreview))
+                oShuffled.Add(oQuestions(iPreview))
                 oQuestions.RemoveAt(iPreview)
             Loop
             ' The shuffle builds a new list and empties the old one. Any enumerable taken from
             ' Questions before this call now sees no questions. Drawing uniformly from the
             ' remaining items makes every order equally likely.
-            oQuestions = oTemp
+            oQuestions = oShuffled
         End If
 
         If bAnswers Then
