@@ -554,12 +554,12 @@ Public Class TTVersion
         If HasResponses Then Return False
 
         Dim oShuffled As New List(Of TTVersionedQuestion)
-        Dim iPreview As Integer
+        Dim iQuestion As Integer
         If bQuestions Then
             Do While oQuestions.Count > 0
-                iPreview = Rnd.Next(oQuestions.Count)
-                oShuffled.Add(oQuestions(iPreview))
-                oQuestions.RemoveAt(iPreview)
+                iQuestion = Rnd.Next(oQuestions.Count)
+                oShuffled.Add(oQuestions(iQuestion))
+                oQuestions.RemoveAt(iQuestion)
             Loop
             ' The shuffle builds a new list and empties the old one. Any enumerable taken from
             ' Questions before this call now sees no questions. Drawing uniformly from the
