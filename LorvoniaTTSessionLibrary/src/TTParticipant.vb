@@ -536,9 +536,9 @@ Public Class TTParticipant
                         ' lookup. An empty list is dropped, so no device ID sits in both
                         ' lookups.
                         If aList.Count = 1 Then
-                            Dim oTemp As TTParticipant = aList(0)
+                            Dim oRemaining As TTParticipant = aList(0)
                             Parent.oMultiParticipantLookup.Remove(sDeviceID)
-                            Parent.oParticipantDeviceLookup.Add(sDeviceID, oTemp)
+                            Parent.oParticipantDeviceLookup.Add(sDeviceID, oRemaining)
                         ElseIf aList.Count = 0 Then
                             Parent.oMultiParticipantLookup.Remove(sDeviceID)
                         End If
@@ -610,9 +610,9 @@ Public Class TTParticipant
                 If aList.Contains(Me) Then
                     aList.Remove(Me)
                     If aList.Count = 1 Then
-                        Dim oTemp As TTParticipant = aList(0)
+                        Dim oRemaining As TTParticipant = aList(0)
                         Parent.oMultiParticipantLookup.Remove(sDeviceID)
-                        Parent.oParticipantDeviceLookup.Add(sDeviceID, oTemp)
+                        Parent.oParticipantDeviceLookup.Add(sDeviceID, oRemaining)
                     ElseIf aList.Count = 0 Then
                         Parent.oMultiParticipantLookup.Remove(sDeviceID)
                     End If
