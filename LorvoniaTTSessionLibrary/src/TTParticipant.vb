@@ -1030,12 +1030,12 @@ Public Class TTParticipant
             Return Header(Parent(Index).Name)
         End Get
         Set(ByVal Value As String)
-            Dim oTemp As TTParticipantHeader = Parent(Index)
+            Dim oHeader As TTParticipantHeader = Parent(Index)
             ' An index that resolves to no header makes the set a no-op.
-            If oTemp Is Nothing Then
+            If oHeader Is Nothing Then
                 Exit Property
             End If
-            Header(oTemp.Name) = Value
+            Header(oHeader.Name) = Value
         End Set
     End Property
 
