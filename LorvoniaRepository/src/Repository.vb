@@ -1159,7 +1159,6 @@ Public Module Repository
         Dim oStream As FileStream = Nothing
         Dim oZip As Zip = Nothing
         Dim oSession As TTSession
-        Dim sTmp As String = ""
 
         Try
             ' Question lists can be read from .tpzx, .tpqx and .tpq files. Any other extension
@@ -1222,7 +1221,6 @@ Public Module Repository
 
     Public Function SaveSessionObject(ByVal oSession As TTSession) As Boolean
         Dim oZip As Zip = Nothing
-        Dim sTmp As String = ""
         Try
             If Not oSession.FileName.EndsWith(kSessionExt, StringComparison.CurrentCultureIgnoreCase) Then Return False
             oZip = New Zip
@@ -1259,7 +1257,6 @@ Public Module Repository
 
     Public Function LoadSessionObject(ByVal sFile As String, ByVal oMetaData As TTSessionMetaData) As TTSession
         Dim oZip As Zip
-        Dim sTmp As String = ""
         Dim oSession As TTSession = Nothing
         Try
             If Not sFile.EndsWith(kSessionExt, StringComparison.CurrentCultureIgnoreCase) Then Return Nothing
@@ -1290,10 +1287,8 @@ Public Module Repository
         Dim oStream As FileStream = Nothing
         Dim oZip As Zip = Nothing
         Dim oSession As TTSession = Nothing
-        Dim sTmp As String
 
         Try
-            sTmp = ""
             If Not sFile.EndsWith(kSessionExt, StringComparison.CurrentCultureIgnoreCase) Then Return Nothing
             ' The working folder is wiped and recreated so files from an earlier extraction can't
             ' mix with this archive. WorkingPath must end with a separator, because file names are
