@@ -475,11 +475,11 @@ Public Module Repository
                     Case "file"
                         If oReader.NodeType = XmlNodeType.Element Then
                             DateModified = CDate(oReader.GetAttribute("datemodified"))
-                            Dim tmpIDStr As String = oReader.GetAttribute("guid")
-                            If tmpIDStr Is Nothing OrElse tmpIDStr = "" Then
+                            Dim sGuid As String = oReader.GetAttribute("guid")
+                            If sGuid Is Nothing OrElse sGuid = "" Then
                                 ID = Guid.Empty
                             Else
-                                ID = New Guid(tmpIDStr)
+                                ID = New Guid(sGuid)
                             End If
                             Path = ReadXMLString(oReader)
                             'expand paths to the default repository
