@@ -1561,7 +1561,7 @@ Public Module Repository
 
     Private SettingsBasedSessionsPath As String = ""
     Public Function IsSettingsPathValid(ByVal Path As String) As Boolean
-        Dim sMimick As String = ShowGUID(Guid.NewGuid) + ".tst"
+        Dim sTestFile As String = ShowGUID(Guid.NewGuid) + ".tst"
         Dim sTempDirectory As String = Path
         If Not sTempDirectory.EndsWith("\") Then sTempDirectory = sTempDirectory + "\"
 
@@ -1572,9 +1572,9 @@ Public Module Repository
             Try
                 ' Writing and deleting a GUID-named file tests write access, not just that the
                 ' folder exists.
-                If File.Exists(sTempDirectory + sMimick) Then File.Delete(sTempDirectory + sMimick)
-                File.WriteAllText(sTempDirectory + sMimick, "test")
-                File.Delete(sTempDirectory + sMimick)
+                If File.Exists(sTempDirectory + sTestFile) Then File.Delete(sTempDirectory + sTestFile)
+                File.WriteAllText(sTempDirectory + sTestFile, "test")
+                File.Delete(sTempDirectory + sTestFile)
             Catch ex As Exception
                 Return False
             End Try
