@@ -1562,19 +1562,19 @@ Public Module Repository
     Private SettingsBasedSessionsPath As String = ""
     Public Function IsSettingsPathValid(ByVal Path As String) As Boolean
         Dim sTestFile As String = ShowGUID(Guid.NewGuid) + ".tst"
-        Dim sTempDirectory As String = Path
-        If Not sTempDirectory.EndsWith("\") Then sTempDirectory = sTempDirectory + "\"
+        Dim sDirectory As String = Path
+        If Not sDirectory.EndsWith("\") Then sDirectory = sDirectory + "\"
 
         ' SettingsBasedSessionsPath changes even when the check below returns False.
-        SettingsBasedSessionsPath = sTempDirectory + "Sessions\"
+        SettingsBasedSessionsPath = sDirectory + "Sessions\"
 
-        If Directory.Exists(sTempDirectory) Then
+        If Directory.Exists(sDirectory) Then
             Try
                 ' Writing and deleting a GUID-named file tests write access, not just that the
                 ' folder exists.
-                If File.Exists(sTempDirectory + sTestFile) Then File.Delete(sTempDirectory + sTestFile)
-                File.WriteAllText(sTempDirectory + sTestFile, "test")
-                File.Delete(sTempDirectory + sTestFile)
+                If File.Exists(sDirectory + sTestFile) Then File.Delete(sDirectory + sTestFile)
+                File.WriteAllText(sDirectory + sTestFile, "test")
+                File.Delete(sDirectory + sTestFile)
             Catch ex As Exception
                 Return False
             End Try
