@@ -84,7 +84,7 @@ Public Module TTDirectory
     Public Sub CopyFolder(ByVal oSource As String, ByVal oDestination As String)
         Dim ssource As String
         Dim sDestfile As String
-        Dim sDestDir As String
+        Dim sSourceDir As String
         If Not System.IO.Directory.Exists(oDestination) Then System.IO.Directory.CreateDirectory(oDestination)
         If System.IO.Directory.Exists(oSource) Then
             For Each ssource In System.IO.Directory.GetFiles(oSource)
@@ -92,9 +92,9 @@ Public Module TTDirectory
                 If Not System.IO.File.Exists(sDestfile) Then System.IO.File.Copy(ssource, sDestfile)
             Next
             'Recursive to copy sub-folders
-            For Each sDestDir In System.IO.Directory.GetDirectories(oSource)
-                sDestfile = System.IO.Path.Combine(oDestination, System.IO.Path.GetFileName(sDestDir))
-                CopyFolder(sDestDir, sDestfile)
+            For Each sSourceDir In System.IO.Directory.GetDirectories(oSource)
+                sDestfile = System.IO.Path.Combine(oDestination, System.IO.Path.GetFileName(sSourceDir))
+                CopyFolder(sSourceDir, sDestfile)
             Next
         End If
     End Sub
