@@ -21,7 +21,7 @@ Public Module Recovery
     End Sub
 
     Private Function LoadRecoverySession(ByVal fileName As String) As TTSessionLibrary.TTSession
-        Dim oResults As New TTSessionLibrary.TTSession(CType(-500, TTSessionLibrary.TTSessionType))
+        Dim oResults As New TTSessionLibrary.TTSession(TTSessionLibrary.TTSessionType.Unknown)
         ' Returns Nothing when no recovery file exists.
         If File.Exists(fileName) Then
             Using inStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
