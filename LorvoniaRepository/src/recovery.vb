@@ -21,15 +21,15 @@ Public Module Recovery
     End Sub
 
     Private Function LoadRecoverySession(ByVal fileName As String) As TTSessionLibrary.TTSession
-        Dim oResults As New TTSessionLibrary.TTSession(TTSessionLibrary.TTSessionType.Unknown)
+        Dim oSession As New TTSessionLibrary.TTSession(TTSessionLibrary.TTSessionType.Unknown)
         ' Returns Nothing when no recovery file exists.
         If File.Exists(fileName) Then
             Using inStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
-                oResults.Load(inStream, Nothing)
-                oResults.WorkingDirectory = Repository.ActiveSessionPath
+                oSession.Load(inStream, Nothing)
+                oSession.WorkingDirectory = Repository.ActiveSessionPath
                 inStream.Close()
             End Using
-            Return oResults
+            Return oSession
         End If
         Return Nothing
     End Function
