@@ -261,8 +261,7 @@ Public Class TTRankingData
         Me.Save(oWriter)
         oWriter.WriteEndDocument()
         oWriter.Flush()
-        Dim sRet As String = System.Text.Encoding.UTF8.GetString(oStream.ToArray())
-        Return sRet
+        Return System.Text.Encoding.UTF8.GetString(oStream.ToArray())
     End Function
 
     ''' <summary>
@@ -373,8 +372,7 @@ Partial Public Class TTRankingItem
         oWriter.WriteEndDocument()
         oWriter.Flush()
 
-        Dim sRet As String = System.Text.Encoding.UTF8.GetString(oStream.ToArray())
-        Return sRet
+        Return System.Text.Encoding.UTF8.GetString(oStream.ToArray())
     End Function
 
     Friend Shared Function Load(ByVal srData As Xml.XmlReader) As List(Of TTRankingItem)
