@@ -134,8 +134,7 @@ Public Class M2MQuestion : Inherits TTQuestion
     Public ReadOnly Property HighestPeriod As Integer
         Get
             ' Counts whole periods elapsed: 12500 ms at 1000 ms per period gives 12.
-            Dim result As Integer = ((Now - Me.StartTime).TotalMilliseconds \ Me.PeriodLength)
-            Return result
+            Return ((Now - Me.StartTime).TotalMilliseconds \ Me.PeriodLength)
         End Get
     End Property
 
