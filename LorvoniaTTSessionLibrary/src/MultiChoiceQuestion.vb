@@ -309,11 +309,11 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
         oAnswer.ValueType = valueType
         oAnswers.Add(oAnswer)
         If Parent.HasVersions Then
-            Dim tempVersionedMCQuestion As TTVersionedMultiChoiceQuestion
+            Dim oVersionedMCQuestion As TTVersionedMultiChoiceQuestion
             For Each oVersion In Parent.Versions
                 If oVersion.ContainsQuestion(Me) Then
-                    tempVersionedMCQuestion = oVersion(oVersion.IndexOf(Me))
-                    tempVersionedMCQuestion.AddAnswer(oAnswer)
+                    oVersionedMCQuestion = oVersion(oVersion.IndexOf(Me))
+                    oVersionedMCQuestion.AddAnswer(oAnswer)
                 End If
 
             Next
@@ -330,11 +330,11 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
     Public Sub RemoveAnswer(ByVal oAnswer As TTAnswer)
         oAnswers.Remove(oAnswer)
         If Parent.HasVersions Then
-            Dim tempVersionedMCQuestion As TTVersionedMultiChoiceQuestion
+            Dim oVersionedMCQuestion As TTVersionedMultiChoiceQuestion
             For Each oVersion In Parent.Versions
                 If oVersion.ContainsQuestion(Me) Then
-                    tempVersionedMCQuestion = oVersion(oVersion.IndexOf(Me))
-                    tempVersionedMCQuestion.RemoveAnswer(oAnswer)
+                    oVersionedMCQuestion = oVersion(oVersion.IndexOf(Me))
+                    oVersionedMCQuestion.RemoveAnswer(oAnswer)
                 End If
             Next
         End If
