@@ -1460,7 +1460,7 @@ Public MustInherit Class TTQuestion
     End Sub
 
     Protected Sub LoadFiles(ByVal srData As System.Xml.XmlReader)
-        Dim sTemp As String = ""
+        Dim sPath As String = ""
         ' An empty files element has no end tag, so it is consumed here before the loop that waits
         ' for one.
         If (srData.IsEmptyElement) Then
@@ -1477,11 +1477,11 @@ Public MustInherit Class TTQuestion
                     If (srData.NodeType = System.Xml.XmlNodeType.EndElement) Then
                         ' The path carries over from the previous file when a file element lacks
                         ' one.
-                        AddFile(sTemp)
+                        AddFile(sPath)
                     End If
                     srData.Read()
                 Case "path"
-                    sTemp = XMLUnEscape(ReadXMLString(srData))
+                    sPath = XMLUnEscape(ReadXMLString(srData))
                 Case Else
                     DestroyUnknownNode(srData)
             End Select
