@@ -972,10 +972,10 @@ Public MustInherit Class TTQuestion
 
 
     Public Overridable Sub ClearResponses()
-        Dim gTemp As New List(Of TTResponse)
+        Dim lResponses As New List(Of TTResponse)
         ' Iterates over a copy, so the loop is unaffected if Response.Remove changes oResponses.
-        gTemp.AddRange(oResponses.Values)
-        For Each Response As TTResponse In gTemp
+        lResponses.AddRange(oResponses.Values)
+        For Each Response As TTResponse In lResponses
             Response.Remove()
         Next
         oResponseHistory.Clear()
