@@ -1094,26 +1094,26 @@ Public Class TTParticipant
                     ' oDeviceIDs.
                     Dim currentList As List(Of String) = oDeviceIDs
                     oDeviceIDs = New List(Of String)
-                    Dim sTemp As String
-                    Dim sTemp2() As String = Split(Value, ";")
-                    For Each sTemp In sTemp2
-                        sTemp = PublicMethods.LTrimZeros(sTemp)
-                        If Not oDeviceIDs.Contains(sTemp) Then
-                            If currentList.Contains(sTemp) Then
-                                oDeviceIDs.Add(sTemp)
-                                currentList.Remove(sTemp)
+                    Dim sDevice As String
+                    Dim saDevices() As String = Split(Value, ";")
+                    For Each sDevice In saDevices
+                        sDevice = PublicMethods.LTrimZeros(sDevice)
+                        If Not oDeviceIDs.Contains(sDevice) Then
+                            If currentList.Contains(sDevice) Then
+                                oDeviceIDs.Add(sDevice)
+                                currentList.Remove(sDevice)
                             Else
-                                Register(sTemp)
+                                Register(sDevice)
                             End If
                         End If
                     Next
                     ' Devices left over from the old list are put back into oDeviceIDs just
                     ' before Unregister. Unregister only acts on IDs this participant holds,
                     ' and it takes each one out again while cleaning the lookups.
-                    For Each sTemp In currentList
-                        sTemp = PublicMethods.LTrimZeros(sTemp)
-                        oDeviceIDs.Add(sTemp)
-                        Unregister(sTemp)
+                    For Each sDevice In currentList
+                        sDevice = PublicMethods.LTrimZeros(sDevice)
+                        oDeviceIDs.Add(sDevice)
+                        Unregister(sDevice)
                     Next
                 Case "firstname"
                     sFirstName = Value
