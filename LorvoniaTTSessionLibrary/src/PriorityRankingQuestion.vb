@@ -61,7 +61,7 @@ Public Class PriorityRankingQuestion
     End Function
 
     Private Sub LoadWeights(ByVal srData As System.Xml.XmlReader)
-        Dim sTemp As String = 0
+        Dim sWeight As String = 0
         Dim iIndex As Integer = 0
         If srData.IsEmptyElement Then srData.Read() : Return
         srData.Read()
@@ -69,8 +69,8 @@ Public Class PriorityRankingQuestion
         Do Until srData.NodeType = System.Xml.XmlNodeType.EndElement AndAlso srData.Name = "responseweights"
             Select Case srData.Name
                 Case "weight"
-                    sTemp = XMLMethods.XMLUnEscape(XMLMethods.ReadXMLString(srData))
-                    iaWeights(iIndex) = CInt(sTemp)
+                    sWeight = XMLMethods.XMLUnEscape(XMLMethods.ReadXMLString(srData))
+                    iaWeights(iIndex) = CInt(sWeight)
                     iIndex += 1
                 Case Else
                     XMLMethods.DestroyUnknownNode(srData)
