@@ -113,7 +113,6 @@ Public Class ShortAnswerQuestion
 
 #Region "Loading"
     Protected Sub LoadKeywords(ByVal srData As System.Xml.XmlReader)
-        Dim sTemp As String = ""
         srData.Read()
         XMLMethods.EatWhiteSpace(srData)
         Do Until srData.NodeType = System.Xml.XmlNodeType.EndElement AndAlso srData.Name = "keywords"
