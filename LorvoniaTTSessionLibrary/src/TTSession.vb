@@ -2966,17 +2966,17 @@ Partial Public Class TTSession
                     End If
                     For Each tChoice In tsmc.Answers
                         'Create a new team with the name of the answer
-                        Dim sTemp As String = tChoice.Text
+                        Dim sTeamName As String = tChoice.Text
                         Dim hCounter As Integer = 1
                         ' Answers with the same text become separate teams. The name is suffixed
                         ' until it is unique in the lookup, for example "Red", then "Red(1)", then
                         ' "Red(2)".
-                        While oList.ContainsKey(sTemp)
-                            sTemp = tChoice.Text + "(" & hCounter & ")"
+                        While oList.ContainsKey(sTeamName)
+                            sTeamName = tChoice.Text + "(" & hCounter & ")"
                             hCounter = hCounter + 1
                         End While
 
-                        Dim oTeam As New TTTeam(sTemp, Me)
+                        Dim oTeam As New TTTeam(sTeamName, Me)
                         ' iStart is the digit that stands for the current answer. It goes up by
                         ' one per answer. When bullet style is not Zero, it wraps from 10 back to
                         ' 0, so the tenth answer matches the character "0".
