@@ -446,7 +446,6 @@ Public Class TTParticipantList
 
     Private Sub LoadParticipants(ByVal srData As XmlReader)
         Dim oPart As TTParticipant
-        Dim ssp As String = ""
         If srData.IsEmptyElement Then
             srData.Read()
             Return
