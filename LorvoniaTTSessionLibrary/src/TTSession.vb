@@ -2424,7 +2424,7 @@ Partial Public Class TTSession
         oNewR.DeviceID = sDeviceID
         oNewR.AddUserData(sFirstName, sLastName, sUserId)
         ''add to the participant list too!
-        Dim oPartly As TTParticipant = ParticipantList.AddParticipant(oNewR, False)
+        ParticipantList.AddParticipant(oNewR, False)
 
         Return oNewR
 
