@@ -238,7 +238,6 @@ Public Class TTCourse
     End Sub
 
     Public Function UpdateParticipantList(ByVal oNewList As TTParticipantList, Optional ByVal bFromEditor As Boolean = False) As Boolean
-        Dim bRet As Boolean = False
         Dim bMatch As Boolean
         Dim i As Integer
         Dim iDevice As Integer
@@ -1608,7 +1607,6 @@ Public Class TTCourse
         If oPart.Parent IsNot oMasterList AndAlso oPart.Parent IsNot oRemovedList Then Return False
         If oPart.Devices.Contains(LTrimZeros(sDevice)) = False Then Return False
         sDevice = LTrimZeros(sDevice)
-        Dim bDelete As Boolean = True ' Unassign
 
         oPart.Unregister(sDevice)
         Return True
