@@ -435,7 +435,7 @@ Public Class TTKeystrokes
         Try
             bControl = GetAsyncKeyState(VK_CONTROL) <> 0
             bAlt = GetAsyncKeyState(VK_MENU) <> 0
-            bShift = GetAsyncKeyState(&H10) <> 0
+            bShift = GetAsyncKeyState(VK_SHIFT) <> 0
         Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
         End Try
 
@@ -506,10 +506,10 @@ Public Class TTKeystrokes
 
         End If
 
-        ' VK_CONTROL, VK_MENU and &H10 (shift) report either the left or the right key.
+        ' VK_CONTROL, VK_MENU and VK_SHIFT report either the left or the right key.
         bControl = (GetAsyncKeyState(VK_CONTROL) And &H8000) <> 0
         bAlt = (GetAsyncKeyState(VK_MENU) And &H8000) <> 0
-        bShift = (GetAsyncKeyState(&H10) And &H8000) <> 0
+        bShift = (GetAsyncKeyState(VK_SHIFT) And &H8000) <> 0
 
         For Each kKeyShortcut As TPKeyShortCuts In oKeyList
 
