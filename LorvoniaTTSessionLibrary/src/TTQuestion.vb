@@ -1515,7 +1515,7 @@ Public MustInherit Class TTQuestion
     ''' </summary>
     Protected Sub LoadResponses(ByVal srData As System.Xml.XmlReader)
         Dim dTime As DateTime
-        Dim tempresponse As TTResponse
+        Dim oResponse As TTResponse
         Dim sDeviceID As String = ""
         Dim sResponse As String = ""
         Dim sRawResponse As String = Nothing
@@ -1528,11 +1528,11 @@ Public MustInherit Class TTQuestion
                 Case "response"
                     If (srData.NodeType = System.Xml.XmlNodeType.EndElement) Then
                         If (Anonymous) Then
-                            tempresponse = AddAnonymousResponse(sDeviceID, sResponse, dTime)
+                            oResponse = AddAnonymousResponse(sDeviceID, sResponse, dTime)
                         Else
-                            tempresponse = AddResponse(sDeviceID, sResponse, dTime)
+                            oResponse = AddResponse(sDeviceID, sResponse, dTime)
                         End If
-                        tempresponse._RawResponse = sRawResponse
+                        oResponse._RawResponse = sRawResponse
                         sRawResponse = Nothing
                     End If
                     srData.Read()
@@ -1559,7 +1559,7 @@ Public MustInherit Class TTQuestion
         If ResponseCount > 0 Then
             xWriter.WriteStartElement("responses")
             Dim iCount As Integer = 0
-            For Each tempresponse As TTResponse In oResponses.Values
+            For Each oResponse As TTResponse In oResponses.Values
                 iCount = iCount + 1
                 xWriter.WriteStartElement("response")
                 ' Anonymous questions write a running counter as device ID. Anonymous sessions
@@ -1568,15 +1568,15 @@ Public MustInherit Class TTQuestion
                     SimpleNode(xWriter, "deviceid", CStr(iCount))
                 Else
                     If Parent.IsAnonymous = True Then
-                        SimpleNode(xWriter, "deviceid", tempresponse.Responder.AnonymousID)
+                        SimpleNode(xWriter, "deviceid", oResponse.Responder.AnonymousID)
                     Else
-                        SimpleNode(xWriter, "deviceid", tempresponse.Responder.DeviceID)
+                        SimpleNode(xWriter, "deviceid", oResponse.Responder.DeviceID)
                     End If
                 End If
                 ' Elapsed time is floored to whole milliseconds: 1234.7 ms is saved as 1234.
-                SimpleNode(xWriter, "elapsed", CStr(CLng(Math.Floor((tempresponse.Time - _StartTime).TotalMilliseconds))))
-                SimpleNode(xWriter, "responsestring", tempresponse.Response)
-                ConditionalNode(xWriter, "rawresponse", tempresponse._RawResponse)
+                SimpleNode(xWriter, "elapsed", CStr(CLng(Math.Floor((oResponse.Time - _StartTime).TotalMilliseconds))))
+                SimpleNode(xWriter, "responsestring", oResponse.Response)
+                ConditionalNode(xWriter, "rawresponse", oResponse._RawResponse)
                 xWriter.WriteEndElement()
             Next
             xWriter.WriteEndElement()
