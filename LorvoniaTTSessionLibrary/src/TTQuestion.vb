@@ -840,15 +840,15 @@ Public MustInherit Class TTQuestion
 
             ' Deal with excepting existing responses
             If oResponses.ContainsKey(DeviceID) Then
-                Dim tempresponse As TTResponse = oResponses.Item(DeviceID)
-                If tempresponse.Response = Response Then
+                Dim existingresponse As TTResponse = oResponses.Item(DeviceID)
+                If existingresponse.Response = Response Then
                     Return Nothing
                 End If
 
-                tempresponse.Response = Response
-                tempresponse.Time = TimeStamp
-                tempresponse.Invalid = True
-                Return tempresponse
+                existingresponse.Response = Response
+                existingresponse.Time = TimeStamp
+                existingresponse.Invalid = True
+                Return existingresponse
             End If
             Dim newresponse As New TTResponse
             newresponse.Responder = AddResponder(DeviceID)
@@ -886,10 +886,10 @@ Public MustInherit Class TTQuestion
             End If
             AddResponseEntry(DeviceID, Response, TimeStamp)
             If Not (Response = "") Then
-                Dim tempresponse = oResponses(DeviceID)
-                tempresponse.Response = Response
-                tempresponse.Time = TimeStamp
-                Return tempresponse
+                Dim existingresponse = oResponses(DeviceID)
+                existingresponse.Response = Response
+                existingresponse.Time = TimeStamp
+                Return existingresponse
             End If
             Return (oResponses.Item(DeviceID))
         End If
