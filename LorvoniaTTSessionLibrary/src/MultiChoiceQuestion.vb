@@ -432,7 +432,7 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
     Public Overrides Sub AddToParticipantList()
         Dim oHeader As TTParticipantHeader
         Dim oPart As TTParticipant
-        Dim sTempName As String
+        Dim sHeaderName As String
         Dim answer As Integer
         Dim oResp As TTResponse
 
@@ -440,13 +440,13 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
         ' participant's cell gets the text of the first key of their response.
         If IncludeinParticipantList Then
 
-            sTempName = GroupName
-            If sTempName Is Nothing OrElse sTempName.Length = 0 Then sTempName = Text
+            sHeaderName = GroupName
+            If sHeaderName Is Nothing OrElse sHeaderName.Length = 0 Then sHeaderName = Text
 
-            If Not Parent.ParticipantList.HeaderExists(sTempName) Then
-                oHeader = Parent.ParticipantList.AddGroupHeader(sTempName, False)
+            If Not Parent.ParticipantList.HeaderExists(sHeaderName) Then
+                oHeader = Parent.ParticipantList.AddGroupHeader(sHeaderName, False)
             Else
-                oHeader = Parent.ParticipantList.Header(sTempName)
+                oHeader = Parent.ParticipantList.Header(sHeaderName)
 
             End If
             For answer = 0 To AnswerCount - 1
@@ -458,7 +458,7 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
                 Dim oLookup As TTAnswer = AnswerLookup(CInt(oResp.Response.Substring(0, 1)))
                 If oLookup Is Nothing Then Continue For
                 oPart = oResp.Responder.Participant
-                oPart.Header(sTempName) = oLookup.Text
+                oPart.Header(sHeaderName) = oLookup.Text
 
             Next
 
