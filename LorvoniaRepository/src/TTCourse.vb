@@ -1259,26 +1259,26 @@ Public Class TTCourse
             End If
         End While
 
-        Dim oEntry As TTGradeEntry, oTemp As TTParticipant
+        Dim oEntry As TTGradeEntry, oMatch As TTParticipant
         For i = 0 To oMetadata.GradeEntryCount - 1
             oEntry = oMetadata.GradeEntry(i)
             If oEntry.ParticipantID <> "" Then
-                oTemp = oMasterList.FindParticipantByID(oEntry.ParticipantID)
-                If oTemp Is Nothing Then
+                oMatch = oMasterList.FindParticipantByID(oEntry.ParticipantID)
+                If oMatch Is Nothing Then
                     ' A removed participant is written back only when their entry has an
                     ' attendance or point override.
                     If oEntry.IsAttendanceOverriden OrElse oEntry.IsOverriden Then
-                        oTemp = oRemovedList.FindParticipantByID(oEntry.ParticipantID)
+                        oMatch = oRemovedList.FindParticipantByID(oEntry.ParticipantID)
                     End If
                 End If
 
-                If oTemp IsNot Nothing Then
+                If oMatch IsNot Nothing Then
                     oPart = oSession.ParticipantList.FindParticipantByID(oEntry.ParticipantID)
                     If oPart Is Nothing Then
                         oPart = oSession.ParticipantList.AddParticipant()
                         oPart.ID = oEntry.ParticipantID
                     End If
-                    oTemp.CopyInfoTo(oPart, False)
+                    oMatch.CopyInfoTo(oPart, False)
                     ' Muliple grade entries for the same person may require this line to be called more than once
                     oPart.AssignDeviceID(oEntry.AssignedDevice)
                     oEntry.Load(oPart)
