@@ -36,8 +36,8 @@ Public Class TTResponse
                     oMC = Question
                     Dim Bullet As Integer
                     Dim iBullet As Integer
-                    Dim sA As String
-                    Dim sB As String
+                    Dim sAnswer As String
+                    Dim sSeparator As String
                     Dim oVersion As TTVersionedMultiChoiceQuestion
                     Dim aAnswers(Response.Length - 1) As String
                     For i As Integer = 0 To Response.Length - 1
@@ -55,11 +55,11 @@ Public Class TTResponse
                                 iBullet = oVersion.ConvertResponseForVersion(Response).Substring(i, 1)
                             End If
                             If Not BulletsOnly Then
-                                sA = oMC.AnswerLookup(Bullet).Text
-                                sB = ". "
+                                sAnswer = oMC.AnswerLookup(Bullet).Text
+                                sSeparator = ". "
                             Else
-                                sA = ""
-                                sB = ""
+                                sAnswer = ""
+                                sSeparator = ""
                             End If
                             If oMC.BulletStyle <> eBulletStyle.Zero Then
                                 ' Unless the style is Zero, digits are shifted down by one, with 0
@@ -70,13 +70,13 @@ Public Class TTResponse
                                 Bullet = iBullet
                             End If
                             If Not HtmlFormatted Then
-                                sA = oMC.GetBullet(Bullet) & sB & sA
+                                sAnswer = oMC.GetBullet(Bullet) & sSeparator & sAnswer
                             Else
                                 ' Only the answer text is HTML-encoded. The bullet and separator
                                 ' go into the bold tags as they are.
-                                sA = "<b>" & oMC.GetBullet(Bullet) & sB & "</b>" & HttpUtility.HtmlEncode(sA)
+                                sAnswer = "<b>" & oMC.GetBullet(Bullet) & sSeparator & "</b>" & HttpUtility.HtmlEncode(sAnswer)
                             End If
-                            aAnswers(i) = sA
+                            aAnswers(i) = sAnswer
                         Catch
                             aAnswers(i) = Response.Substring(i, 1)
                         End Try
