@@ -1584,17 +1584,17 @@ Public Module Repository
     End Function
 
     Public Sub ChangeSavePath(ByVal Path As String)
-        Dim sTempDirectory As String = Path
-        If Not sTempDirectory.EndsWith("\") Then sTempDirectory = sTempDirectory + "\"
+        Dim sDirectory As String = Path
+        If Not sDirectory.EndsWith("\") Then sDirectory = sDirectory + "\"
         ' An unchanged path, compared exactly, returns before any folder is created or the event
         ' is raised.
-        If sTempDirectory = m_oRepositoryDirectory Then
-            m_oRepositoryDirectory = sTempDirectory
+        If sDirectory = m_oRepositoryDirectory Then
+            m_oRepositoryDirectory = sDirectory
             Exit Sub
         End If
 
-        m_oRepositoryDirectory = sTempDirectory
-        SettingsBasedSessionsPath = sTempDirectory + "Sessions\"
+        m_oRepositoryDirectory = sDirectory
+        SettingsBasedSessionsPath = sDirectory + "Sessions\"
         m_oQuestionListDirectory = m_oRepositoryDirectory + "Content\"
         m_oRepositoryBackupDirectory = m_oRepositoryDirectory + "Backup Sessions\"
         m_oSchemesDirectory = m_oRepositoryDirectory + "Schemes\"
