@@ -1672,7 +1672,6 @@ Public Module Repository
         SaveUpdates()
     End Sub
     Public Function UpdateNow(ByVal sFilename As String) As TTSessionInfo
-        Dim ret As TTSessionInfo = Nothing
         Dim oSession As TTSession = LoadSessionFile(sFilename, WorkingSessionPath)
         If Not oSession Is Nothing Then Return UpdateSession(oSession)
         Return Nothing
