@@ -569,14 +569,14 @@ Public Class TTVersionedQuestion
     Private Function ConvertImagePathsToFull(sHTML As String, WorkingPath As String) As String
         If Not String.IsNullOrEmpty(WorkingPath) Then
             Try
-                Dim sRelPath As String
-                Dim sBasePath As Uri = New Uri(WorkingPath & "images" & "/")
+                Dim sRepl As String
+                Dim oBasePath As Uri = New Uri(WorkingPath & "images" & "/")
 
-                sRelPath = "src=" & Chr(34) & sBasePath.AbsoluteUri
+                sRepl = "src=" & Chr(34) & oBasePath.AbsoluteUri
 
                 Dim r As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("src=""images(\\|/)")
 
-                sHTML = r.Replace(sHTML, sRelPath)
+                sHTML = r.Replace(sHTML, sRepl)
             Catch
             End Try
         End If
