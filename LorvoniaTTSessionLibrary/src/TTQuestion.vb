@@ -815,9 +815,7 @@ Public MustInherit Class TTQuestion
 
     ' Methods
     Public Function AddResponder(ByVal sDeviceID As String) As TTResponder
-        Dim Responder As TTResponder
-        Responder = Parent.AddResponder(sDeviceID, "", "", "")
-        Return Responder
+        Return Parent.AddResponder(sDeviceID, "", "", "")
     End Function
     ''' <summary>
     ''' Handles the logic for dealing with adding invalid responses
