@@ -1313,9 +1313,9 @@ Partial Public Class TTSession
     Public ReadOnly Property AverageCalculatedScore() As Double
         Get
             Dim oParticipant As TTParticipant
-            Dim iTotalScore As Double = 0
+            Dim dTotalScore As Double = 0
             For Each oParticipant In ParticipantList.Participants
-                iTotalScore = iTotalScore + oParticipant.TotalPoints
+                dTotalScore = dTotalScore + oParticipant.TotalPoints
             Next
             ' Returns 0 when there is no maximum or no participant, so there is no division by
             ' zero.
@@ -1324,7 +1324,7 @@ Partial Public Class TTSession
             Else
                 ' The result is a fraction of the maximum. For example, totals of 150 over 3
                 ' participants with 100 calculated points gives (150 / 100) / 3 = 0.5.
-                Return (iTotalScore / CalculatedPoints) / ParticipantList.Count
+                Return (dTotalScore / CalculatedPoints) / ParticipantList.Count
             End If
         End Get
     End Property
@@ -1335,16 +1335,16 @@ Partial Public Class TTSession
             ' Only participants with a device or an override count here. See ActiveParticipants.
             Dim answerList = ActiveParticipants
 
-            Dim iTotalScore As Double = 0
+            Dim dTotalScore As Double = 0
             For Each oParticipant In answerList
-                iTotalScore += oParticipant.TotalPoints
+                dTotalScore += oParticipant.TotalPoints
             Next
             If TotalPoints = 0 Or answerList.Count = 0 Then
                 Return 0
             Else
                 ' For example, 120 points over 2 active participants with TotalPoints of 100 gives
                 ' (120 / 2) / 100 = 0.6.
-                Return (iTotalScore / answerList.Count) / TotalPoints
+                Return (dTotalScore / answerList.Count) / TotalPoints
             End If
         End Get
     End Property
