@@ -1353,8 +1353,8 @@ Partial Public Class TTSession
     Public ReadOnly Property CalculatedPoints() As Double
         Get
             Dim oQuestion As TTQuestion
-            Dim iPoints As Double = 0
-            Dim iHighestScore As Double
+            Dim dPoints As Double = 0
+            Dim dHighestScore As Double
             Dim oVersion As TTVersion
             Dim oNewQuestion As TTVersionedQuestion
             'Session points are the maximum possible score any
@@ -1368,23 +1368,23 @@ Partial Public Class TTSession
             If HasVersions = False Then
                 ' Anonymous questions never add to the maximum.
                 For Each oQuestion In _Questions
-                    If oQuestion.Anonymous = False Then iPoints = iPoints + oQuestion.MaxPoints
+                    If oQuestion.Anonymous = False Then dPoints = dPoints + oQuestion.MaxPoints
                 Next
-                Return iPoints
+                Return dPoints
             End If
             ''has versions yes'
-            iHighestScore = 0
+            dHighestScore = 0
 
             ' With versions, the maximum is that of the highest-scoring version. For example,
             ' versions worth 10 and 12 give 12; the master list is not counted.
             For Each oVersion In _VersionList
-                iPoints = 0
+                dPoints = 0
                 For Each oNewQuestion In oVersion.oQuestions
-                    If oNewQuestion.Base.Anonymous = False Then iPoints += oNewQuestion.Base.MaxPoints
+                    If oNewQuestion.Base.Anonymous = False Then dPoints += oNewQuestion.Base.MaxPoints
                 Next
-                If iHighestScore < iPoints Then iHighestScore = iPoints
+                If dHighestScore < dPoints Then dHighestScore = dPoints
             Next
-            Return iHighestScore
+            Return dHighestScore
         End Get
     End Property
 
