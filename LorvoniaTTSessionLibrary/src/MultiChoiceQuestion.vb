@@ -115,7 +115,7 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
     Protected Function LoadFiles(ByVal srdata As XmlReader) As Collections.Generic.List(Of String)
 
         Dim res As New Collections.Generic.List(Of String)
-        Dim tempFile As String = ""
+        Dim sPath As String = ""
 
         If srdata.IsEmptyElement Then
             srdata.Read()
@@ -130,11 +130,11 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
             Do Until srdata.NodeType = XmlNodeType.EndElement AndAlso srdata.Name = "files"
                 Select Case srdata.Name
                     Case "file"
-                        If srdata.NodeType = XmlNodeType.EndElement Then res.Add(tempFile)
+                        If srdata.NodeType = XmlNodeType.EndElement Then res.Add(sPath)
 
                         srdata.Read()
                     Case "path"
-                        tempFile = XMLMethods.XMLUnEscape(XMLMethods.ReadXMLString(srdata))
+                        sPath = XMLMethods.XMLUnEscape(XMLMethods.ReadXMLString(srdata))
                     Case Else
                         XMLMethods.DestroyUnknownNode(srdata)
                 End Select
