@@ -176,8 +176,8 @@ Public Class MultiChoiceQuestion : Inherits TTQuestion : Implements ITTMultiChoi
                                 oAnswer.SetPoints(dManualValue)
                             End If
                             If Not oFiles Is Nothing Then
-                                For Each TempFile As String In oFiles
-                                    oAnswer.AddFile(TempFile)
+                                For Each sFile As String In oFiles
+                                    oAnswer.AddFile(sFile)
                                 Next
                             End If
                             sTempHTML = ""
