@@ -131,11 +131,11 @@ Namespace LMS
 
             If (rservice Is Nothing) Then
                 Try
-                    Dim callingAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
+                    Dim executingAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
                     ' The type name is the root namespace "TorleVia." followed by the service
                     ' attribute, and it is looked up in the executing assembly. Any failure to
                     ' create or cast the adapter leaves rservice as Nothing.
-                    rservice = DirectCast(callingAssembly.CreateInstance("TorleVia." & lms.Service), LMSServiceAdapter)
+                    rservice = DirectCast(executingAssembly.CreateInstance("TorleVia." & lms.Service), LMSServiceAdapter)
                     If (Not rservice Is Nothing) Then
                         ' Only adapters that were created successfully are cached, so a failed
                         ' service is tried again on the next call.
