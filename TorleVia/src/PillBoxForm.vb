@@ -380,12 +380,12 @@ Public Class PillBoxForm
 
         ' Every shade comes from BackColor. For (200, 100, 50), a 10% darken gives (180, 90, 45).
         Dim darkGradient As Color = DarkenColor(BackColor, 10)
-        Dim onePercent As Color = DarkenColor(BackColor, 25)
+        Dim twentyFivePercent As Color = DarkenColor(BackColor, 25)
         Dim twentyPercent As Color = LightenColor(BackColor, 20)
         Dim fiftyPercent As Color = LightenColor(BackColor, 30)
 
         Dim topStart As Color = twentyPercent
-        Dim bottomEnd As Color = onePercent
+        Dim bottomEnd As Color = twentyFivePercent
 
         Dim gradientRect As Rectangle = ClientRectangle
 
@@ -462,7 +462,7 @@ Public Class PillBoxForm
 
         formGradientBrush.Dispose()
 
-        Dim borderGradientBrush As New LinearGradientBrush(ClientRectangle, onePercent, darkGradient, LinearGradientMode.Vertical)
+        Dim borderGradientBrush As New LinearGradientBrush(ClientRectangle, twentyFivePercent, darkGradient, LinearGradientMode.Vertical)
         ' This reuses whichever Blend was assigned last. With DrawGlossGradient on, that is the
         ' gloss blend; otherwise it is the top-band blend.
         borderGradientBrush.Blend = blend
@@ -471,7 +471,7 @@ Public Class PillBoxForm
         borderGradientBrush.Dispose()
 
         If DrawPill Then
-            Dim innerPen As New LinearGradientBrush(pillRectangle, onePercent, fiftyPercent, LinearGradientMode.Vertical)
+            Dim innerPen As New LinearGradientBrush(pillRectangle, twentyFivePercent, fiftyPercent, LinearGradientMode.Vertical)
             topStart = Color.FromArgb(255, fiftyPercent.R, fiftyPercent.G, fiftyPercent.B)
 
             borderPen.Width = BorderWidth
