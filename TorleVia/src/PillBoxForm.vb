@@ -382,7 +382,7 @@ Public Class PillBoxForm
         Dim darkGradient As Color = DarkenColor(BackColor, 10)
         Dim twentyFivePercent As Color = DarkenColor(BackColor, 25)
         Dim twentyPercent As Color = LightenColor(BackColor, 20)
-        Dim fiftyPercent As Color = LightenColor(BackColor, 30)
+        Dim thirtyPercent As Color = LightenColor(BackColor, 30)
 
         Dim topStart As Color = twentyPercent
         Dim bottomEnd As Color = twentyFivePercent
@@ -414,8 +414,8 @@ Public Class PillBoxForm
         Dim pillRectangle As New Rectangle(gradientRect.X + PillInset, gradientRect.Y + PillInset, Math.Max(1, gradientRect.Width - (PillInset * 2)), m_PillHeight)
         Dim pillPath As GraphicsPath = RoundRectangle(pillRectangle, m_CornerRadius, PillBoxFormCorners.All)
 
-        Dim formGradientBrush As New LinearGradientBrush(ClientRectangle, BackColor, fiftyPercent, LinearGradientMode.Vertical)
-        Dim fullGradientWhiteToFade As New LinearGradientBrush(gradientRect, fiftyPercent, twentyPercent, LinearGradientMode.Vertical)
+        Dim formGradientBrush As New LinearGradientBrush(ClientRectangle, BackColor, thirtyPercent, LinearGradientMode.Vertical)
+        Dim fullGradientWhiteToFade As New LinearGradientBrush(gradientRect, thirtyPercent, twentyPercent, LinearGradientMode.Vertical)
         Dim topGradientBrush As New LinearGradientBrush(gradientOverlay, BackColor, darkGradient, LinearGradientMode.Vertical)
 
         Dim blend As New Blend
@@ -471,8 +471,8 @@ Public Class PillBoxForm
         borderGradientBrush.Dispose()
 
         If DrawPill Then
-            Dim innerPen As New LinearGradientBrush(pillRectangle, twentyFivePercent, fiftyPercent, LinearGradientMode.Vertical)
-            topStart = Color.FromArgb(255, fiftyPercent.R, fiftyPercent.G, fiftyPercent.B)
+            Dim innerPen As New LinearGradientBrush(pillRectangle, twentyFivePercent, thirtyPercent, LinearGradientMode.Vertical)
+            topStart = Color.FromArgb(255, thirtyPercent.R, thirtyPercent.G, thirtyPercent.B)
 
             borderPen.Width = BorderWidth
             ' The outer border is drawn only when the pill is drawn.
