@@ -471,7 +471,7 @@ Public Class PillBoxForm
         borderGradientBrush.Dispose()
 
         If DrawPill Then
-            Dim innerPen As New LinearGradientBrush(pillRectangle, twentyFivePercent, thirtyPercent, LinearGradientMode.Vertical)
+            Dim pillBorderBrush As New LinearGradientBrush(pillRectangle, twentyFivePercent, thirtyPercent, LinearGradientMode.Vertical)
             topStart = Color.FromArgb(255, thirtyPercent.R, thirtyPercent.G, thirtyPercent.B)
 
             borderPen.Width = BorderWidth
@@ -479,12 +479,12 @@ Public Class PillBoxForm
             pevent.Graphics.DrawPath(borderPen, clientPath)
 
             borderPen.Dispose()
-            borderPen = New Pen(innerPen)
+            borderPen = New Pen(pillBorderBrush)
             borderPen.Alignment = PenAlignment.Outset
 
             pevent.Graphics.DrawPath(borderPen, pillPath)
             borderPen.Dispose()
-            innerPen.Dispose()
+            pillBorderBrush.Dispose()
         Else
             borderPen.Dispose()
         End If
