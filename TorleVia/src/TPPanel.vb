@@ -481,20 +481,20 @@ Partial Public Class TPPanel
         Dim b2 As New LinearGradientBrush(r1, lighterColor, lightColor, LinearGradientMode.Vertical)
         Dim b3 As New LinearGradientBrush(r2, Me.BackColor, darkColor, LinearGradientMode.Vertical)
 
-        Dim pillColor As Brush
+        Dim pillBrush As Brush
         If Not m_drawSolidPill Then
             If Not Me.m_invertPillGradient Then
                 Dim b4 As New LinearGradientBrush(r3, darkColor, lighterColor, LinearGradientMode.Vertical)
-                pillColor = b4
+                pillBrush = b4
             Else
                 Dim b4 As New LinearGradientBrush(r3, lighterColor, darkColor, LinearGradientMode.Vertical)
-                pillColor = b4
+                pillBrush = b4
             End If
         Else
             ' Both ends use the same color, so this paints flat. Example: red 200 becomes 150 as
             ' darkerColor, then 75.
             Dim b4 As New LinearGradientBrush(r3, DarkenColor(darkerColor, 50), DarkenColor(darkerColor, 50), LinearGradientMode.Vertical)
-            pillColor = b4
+            pillBrush = b4
         End If
 
         Dim blend As Blend = New Blend()
@@ -527,8 +527,8 @@ Partial Public Class TPPanel
                     ' This branch replaces the pill brush chosen above, so DrawSolidPill and
                     ' InvertPillGradient have no effect on the outline while
                     ' InvertDrawGradientFill is set without the gloss or dark gradient.
-                    pillColor.Dispose()
-                    pillColor = New LinearGradientBrush(r3, lighterColor, darkerColor, LinearGradientMode.Vertical)
+                    pillBrush.Dispose()
+                    pillBrush = New LinearGradientBrush(r3, lighterColor, darkerColor, LinearGradientMode.Vertical)
 
                 Else
                     ' The manual colors are used only when gloss, dark and inverted gradients are
@@ -547,7 +547,7 @@ Partial Public Class TPPanel
         End If
         Dim pillPen
         If Me.DrawPill Then
-            pillPen = New Pen(pillColor)
+            pillPen = New Pen(pillBrush)
             ' Inset keeps the outline inside the pill path.
             pillPen.Alignment = PenAlignment.Inset
             pevent.Graphics.DrawPath(pillPen, p)
@@ -595,7 +595,7 @@ Partial Public Class TPPanel
         b1.Dispose()
         b2.Dispose()
         b3.Dispose()
-        pillColor.Dispose()
+        pillBrush.Dispose()
         p1G.Dispose()
         p1.Dispose()
         p.Dispose()
