@@ -611,8 +611,8 @@ Partial Public Class TPPanel
     ''' </summary>
     Public Sub FillRoundedRectangle(ByVal g As Graphics, ByVal r As Rectangle, ByVal d As Integer, ByVal b As Brush)
         ' Smooth graphics is nice.
-        Dim SmoothingMode As SmoothingMode
-        SmoothingMode = g.SmoothingMode
+        Dim oldSmoothingMode As SmoothingMode
+        oldSmoothingMode = g.SmoothingMode
         ' No antialiasing, so the shared edges of the pies and strips are not blended into faint
         ' seams where they meet.
         g.SmoothingMode = SmoothingMode.HighSpeed
@@ -635,7 +635,7 @@ Partial Public Class TPPanel
                         d, CInt(d / 2))
 
         ' Restore old graphics state.
-        g.SmoothingMode = SmoothingMode
+        g.SmoothingMode = oldSmoothingMode
     End Sub
 
     ''' <summary>
