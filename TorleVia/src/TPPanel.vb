@@ -644,8 +644,7 @@ Partial Public Class TPPanel
     ''' </summary>
     Private Function GetPillColors() As Color()
 
-        Dim c() As Color = {LightenColor(Me.BackColor, 90), LightenColor(Me.BackColor, 85), LightenColor(Me.BackColor, 80), LightenColor(Me.BackColor, 85), LightenColor(Me.BackColor, 90), LightenColor(Me.BackColor, 95), LightenColor(Me.BackColor, 100)}
-        Return c
+        Return New Color() {LightenColor(Me.BackColor, 90), LightenColor(Me.BackColor, 85), LightenColor(Me.BackColor, 80), LightenColor(Me.BackColor, 85), LightenColor(Me.BackColor, 90), LightenColor(Me.BackColor, 95), LightenColor(Me.BackColor, 100)}
     End Function
 
 
