@@ -110,9 +110,9 @@ Module ControlModule
     ''' "0".
     ''' </summary>
     Function TrimAnswerValZeros(ByVal AnswerVal As String) As String
-        Dim oDouble As Double = Double.Parse(AnswerVal)
-        If oDouble <> 0 Then
-            Return oDouble.ToString()
+        Dim dValue As Double = Double.Parse(AnswerVal)
+        If dValue <> 0 Then
+            Return dValue.ToString()
         End If
         Return "0"
     End Function
