@@ -407,8 +407,6 @@ Public Class TPStyle
         For X As Integer = 0 To oBitmap.Width - 1
             For Y As Integer = 0 To oBitmap.Height - 1
                 Dim oPixelColor As Color = oBitmap.GetPixel(X, Y)
-                Dim iSum As Double = (CInt(oPixelColor.R) + oPixelColor.R + oPixelColor.G) / 3
-                Dim oFactor As Double = iSum / 255
                 Dim r As Byte = oHue.R
                 Dim g As Byte = oHue.G
                 Dim b As Byte = oHue.B
