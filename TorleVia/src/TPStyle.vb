@@ -388,8 +388,8 @@ Public Class TPStyle
                 Dim oPixelColor As Color = oBitmap.GetPixel(X, Y)
                 ' CInt widens before adding, because Byte plus Byte stays Byte and would overflow
                 ' above 255. The factor is at most 1, so the CByte calls below stay in range.
-                Dim iSum As Double = (CInt(oPixelColor.R) + oPixelColor.R + oPixelColor.G) / 3
-                Dim oFactor As Double = iSum / 255
+                Dim dSum As Double = (CInt(oPixelColor.R) + oPixelColor.R + oPixelColor.G) / 3
+                Dim oFactor As Double = dSum / 255
                 Dim r As Byte = CByte(oHue.R * oFactor)
                 Dim g As Byte = CByte(oHue.G * oFactor)
                 Dim b As Byte = CByte(oHue.B * oFactor)
