@@ -389,10 +389,10 @@ Public Class TPStyle
                 ' CInt widens before adding, because Byte plus Byte stays Byte and would overflow
                 ' above 255. The factor is at most 1, so the CByte calls below stay in range.
                 Dim dSum As Double = (CInt(oPixelColor.R) + oPixelColor.R + oPixelColor.G) / 3
-                Dim oFactor As Double = dSum / 255
-                Dim r As Byte = CByte(oHue.R * oFactor)
-                Dim g As Byte = CByte(oHue.G * oFactor)
-                Dim b As Byte = CByte(oHue.B * oFactor)
+                Dim dFactor As Double = dSum / 255
+                Dim r As Byte = CByte(oHue.R * dFactor)
+                Dim g As Byte = CByte(oHue.G * dFactor)
+                Dim b As Byte = CByte(oHue.B * dFactor)
                 oBitmap.SetPixel(X, Y, System.Drawing.Color.FromArgb(CInt(oPixelColor.A), CInt(r), CInt(g), CInt(b)))
             Next
         Next
