@@ -20,35 +20,35 @@ Public Class RoundCornersEditor
         If (Not editorService Is Nothing) Then
             ' Boxes are pre-checked from the form's RoundCorners, not from value, so
             ' context.Instance must be a PillBoxForm.
-            Dim flags As System.Windows.Forms.CheckedListBox = New System.Windows.Forms.CheckedListBox()
+            Dim editorControl As System.Windows.Forms.CheckedListBox = New System.Windows.Forms.CheckedListBox()
 
             ' remove the border to blend in with the drop-down editor
-            flags.BorderStyle = System.Windows.Forms.BorderStyle.None
+            editorControl.BorderStyle = System.Windows.Forms.BorderStyle.None
 
             ' single click is great for a drop-down
-            flags.CheckOnClick = True
+            editorControl.CheckOnClick = True
 
             ' Fill in the checkboxes in the control and set the flags
-            flags.Items.Add("TopLeft", ((CType(context.Instance, PillBoxForm).RoundCorners And PillBoxForm.PillBoxFormCorners.TopLeft) = PillBoxForm.PillBoxFormCorners.TopLeft))
-            flags.Items.Add("TopRight", ((CType(context.Instance, PillBoxForm).RoundCorners And PillBoxForm.PillBoxFormCorners.TopRight) = PillBoxForm.PillBoxFormCorners.TopRight))
-            flags.Items.Add("BottomLeft", ((CType(context.Instance, PillBoxForm).RoundCorners And PillBoxForm.PillBoxFormCorners.BottomLeft) = PillBoxForm.PillBoxFormCorners.BottomLeft))
-            flags.Items.Add("BottomRight", ((CType(context.Instance, PillBoxForm).RoundCorners And PillBoxForm.PillBoxFormCorners.BottomRight) = PillBoxForm.PillBoxFormCorners.BottomRight))
+            editorControl.Items.Add("TopLeft", ((CType(context.Instance, PillBoxForm).RoundCorners And PillBoxForm.PillBoxFormCorners.TopLeft) = PillBoxForm.PillBoxFormCorners.TopLeft))
+            editorControl.Items.Add("TopRight", ((CType(context.Instance, PillBoxForm).RoundCorners And PillBoxForm.PillBoxFormCorners.TopRight) = PillBoxForm.PillBoxFormCorners.TopRight))
+            editorControl.Items.Add("BottomLeft", ((CType(context.Instance, PillBoxForm).RoundCorners And PillBoxForm.PillBoxFormCorners.BottomLeft) = PillBoxForm.PillBoxFormCorners.BottomLeft))
+            editorControl.Items.Add("BottomRight", ((CType(context.Instance, PillBoxForm).RoundCorners And PillBoxForm.PillBoxFormCorners.BottomRight) = PillBoxForm.PillBoxFormCorners.BottomRight))
 
             ' Show the dropdown
-            editorService.DropDownControl(flags)
+            editorService.DropDownControl(editorControl)
 
             ' Now we've return, figure out what the new value is
             Dim flag As PillBoxForm.PillBoxFormCorners
 
             ' DropDownControl returns only once the drop-down closes. flag starts at zero, so
             ' nothing checked means no rounded corners.
-            For Each obj As Object In flags.CheckedItems
+            For Each obj As Object In editorControl.CheckedItems
                 ' Item labels must match enum member names for Enum.Parse. For example, checking
                 ' TopLeft and BottomRight gives TopLeft Or BottomRight.
                 flag = (flag Or DirectCast([Enum].Parse(GetType(PillBoxForm.PillBoxFormCorners), obj.ToString()), PillBoxForm.PillBoxFormCorners))
             Next
 
-            flags.Dispose()
+            editorControl.Dispose()
             editorService.CloseDropDown()
 
             Return flag
