@@ -268,9 +268,9 @@ Friend Module ResponseDevices
         Dim oPart = m_oSession.ParticipantList.Participants(DeviceID)
 
         '  Get the Data Responses.
-        Dim sResponses As New List(Of String)
+        Dim oResponses As New List(Of String)
         For i As Integer = 0 To Data.Length - 1
-            sResponses.Add(Data(i))
+            oResponses.Add(Data(i))
         Next
 
         '   If the responder is null then we need to update the control number to its actual value so 
@@ -336,8 +336,8 @@ Friend Module ResponseDevices
                 For j As Integer = 0 To oVer.QuestionCount - 1
                     Dim sResponse As String
 
-                    If j < sResponses.Count Then
-                        sResponse = sResponses.Item(j)
+                    If j < oResponses.Count Then
+                        sResponse = oResponses.Item(j)
                     Else
                         '  Just use a blank
                         sResponse = ""
@@ -387,8 +387,8 @@ Friend Module ResponseDevices
                 ' the order sent, on the session's own questions and the test is marked invalid:
                 ' frmValidateVersion scores them under the version the presenter picks. This exit
                 ' skips the "test received" event.
-                For j As Integer = 0 To Math.Min(sResponses.Count, m_oSession.QuestionCount) - 1
-                    If sResponses(j) <> "" Then m_oSession.Question(j).AddResponse(DeviceID, sResponses(j), Now)
+                For j As Integer = 0 To Math.Min(oResponses.Count, m_oSession.QuestionCount) - 1
+                    If oResponses(j) <> "" Then m_oSession.Question(j).AddResponse(DeviceID, oResponses(j), Now)
                 Next
                 InvalidVersionCodes(DeviceID) = ControlNumber
                 oPart.TestSubmitStatus = TTSubmitStatus.SubmitInvalid
@@ -402,8 +402,8 @@ Friend Module ResponseDevices
 
             For j As Integer = 0 To m_oSession.QuestionCount - 1
                 Dim sResponse As String
-                If j < sResponses.Count Then
-                    sResponse = sResponses.Item(j)
+                If j < oResponses.Count Then
+                    sResponse = oResponses.Item(j)
                 Else
                     '  Just use a blank
                     sResponse = ""
