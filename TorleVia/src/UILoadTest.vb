@@ -124,8 +124,6 @@ Public Class UILoadTest
             Case 242	' Test Receipt
 
             Case 243	' UserID Submit
-                Dim bEventRaised As Boolean = True
-                Dim sID As String = e_UserID
 
                 m_ofrmMain.qParticipants.Enqueue(m_oSession.ParticipantList.Participants(sDeviceID))
             Case 244	' CNR
