@@ -207,8 +207,8 @@ Public Class UILoadTest
             ' A progress entry is queued only when the progress form exists and a response was
             ' added.
             If Not oResponse Is Nothing Then
-                Dim col As AKProgress = New AKProgress(oResponse, e_Status - 1)
-                m_ofrmProgress.QueueEvent(col)
+                Dim oProgress As AKProgress = New AKProgress(oResponse, e_Status - 1)
+                m_ofrmProgress.QueueEvent(oProgress)
             End If
         End If
     End Sub
