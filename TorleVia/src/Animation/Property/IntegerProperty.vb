@@ -16,12 +16,7 @@ Public Class IntegerProperty
         Me.setMethod.Invoke(Me.targetObject, args)
     End Sub
     Public Overrides Function getValue() As Object
-        Dim result As Object
-
-        result = Me.getMethod.Invoke(Me.targetObject, Nothing)
-
-
-        Return result
+        Return Me.getMethod.Invoke(Me.targetObject, Nothing)
 
     End Function
 End Class
