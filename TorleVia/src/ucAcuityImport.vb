@@ -1163,18 +1163,18 @@ Public Class ucAcuityImport
     End Function
 
     Private Function CreateParticipantList(ByVal oTestSession As AcuityService.testSessionInfoVO) As TTParticipantList
-        Dim oResponseList As New TTParticipantList
+        Dim oParticipantList As New TTParticipantList
         Dim oStudent As AcuityService.studentInfoVO
         Dim oStudentInfo As TTParticipant
         ' The roster takes its name from the assessment combo's display text.
-        oResponseList.Name = cboAssessment.Text
-        oResponseList.AddHeader("firstname")
-        oResponseList.AddHeader("firstname")
-        oResponseList.AddHeader("lastname")
-        oResponseList.AddHeader("userid")
-        oResponseList.AddHeader("Acuity ID")
+        oParticipantList.Name = cboAssessment.Text
+        oParticipantList.AddHeader("firstname")
+        oParticipantList.AddHeader("firstname")
+        oParticipantList.AddHeader("lastname")
+        oParticipantList.AddHeader("userid")
+        oParticipantList.AddHeader("Acuity ID")
         For Each oStudent In oTestSession.studentList
-            oStudentInfo = oResponseList.AddParticipant
+            oStudentInfo = oParticipantList.AddParticipant
             oStudentInfo.FirstName = oStudent.firstName
             oStudentInfo.LastName = oStudent.lastName
             oStudentInfo.Userinfo = oStudent.studentId
@@ -1184,7 +1184,7 @@ Public Class ucAcuityImport
             oStudentInfo.ID = ShowGUID(Guid.NewGuid)
             oStudentInfo.Header("Acuity ID") = oStudent.queueKey
         Next
-        Return oResponseList
+        Return oParticipantList
     End Function
 
     Private Sub dgvAssignments_CellMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvAssignments.CellMouseUp
