@@ -139,7 +139,6 @@ Public Class TPResizableLabel
 
     'Draws the text of the label, scaling the font to fit the control
     Private Sub TPResizableLabel_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
-        Dim flag As Boolean = False
         Dim iCount As Integer
         Dim oFormat As StringFormat = New StringFormat
         Dim totalLabelSize As SizeF
@@ -164,9 +163,6 @@ Public Class TPResizableLabel
             oFormat.LineAlignment = StringAlignment.Center
         End If
 
-
-        Dim locX As Object = CInt(Me.Width / 2 - 5)
-        Dim locY As Object = 5 + (CInt(ClientRectangle.Height / 2) - iSize)
 
         'Pick a string to use for testing and the initial font size
         Dim testString As String
