@@ -80,11 +80,8 @@ Public Class TPMenuStrip
         ' Sets shape of four point border.
 
         ' good for gradients
-        Dim borderColor2 As Color = DarkenColor(Me.BackColor, 10)
-        Dim pillBorderColor As Color = DarkenColor(Me.BackColor, 25)
 
         Dim bottomGradientStartColor As Color = LightenColor(Me.BackColor, 25)
-        Dim PillGradientEndColor As Color = LightenColor(Me.BackColor, 50)
 
         Dim pillGradientColorStart As Color = bottomGradientStartColor
         Dim glossGradientEndColor As Color = bottomGradientStartColor
