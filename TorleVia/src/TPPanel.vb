@@ -441,8 +441,6 @@ Partial Public Class TPPanel
         Dim lighterColor As Color = Me.LightenColor(Me.BackColor, 50)
         Dim reflectionColor As Color = lightColor
 
-        Dim vlightColor As Color = darkerColor
-
         ' r1 reaches one pixel past every client edge. After RoundRectangle trims one pixel, its
         ' path covers the whole client area from -1 to the far edge.
         Dim r1 As Rectangle = Me.ClientRectangle
