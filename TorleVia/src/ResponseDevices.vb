@@ -343,14 +343,14 @@ Friend Module ResponseDevices
                         sResponse = ""
                     End If
 
-                    Dim bValue As Boolean
+                    Dim bNotBlank As Boolean
                     Dim oResp As TTResponse = oVer.Questions(j).Responses(DeviceID)
 
                     '   Update the data if:
                     '       1. Responses are not blank
                     '   AND
                     '       2. Responses do not match.
-                    bValue = sResponse <> ""
+                    bNotBlank = sResponse <> ""
 
                     Dim bOtherVal As Boolean
                     ' bOtherVal is False only when a stored response exists and equals the new
@@ -364,7 +364,7 @@ Friend Module ResponseDevices
                     ' A non-blank changed answer is stored. A blank answer is written only over an
                     ' existing response, to clear it. A blank with nothing stored adds nothing,
                     ' and an identical answer keeps the existing response.
-                    If bValue And bOtherVal Then
+                    If bNotBlank And bOtherVal Then
                         oResp = oVer.Questions(j).AddResponse(DeviceID, sResponse, Now)
                     ElseIf sResponse = "" And Not oResp Is Nothing Then
                         oResp = oVer.Questions(j).AddResponse(DeviceID, "", Now)
@@ -409,7 +409,7 @@ Friend Module ResponseDevices
                     sResponse = ""
                 End If
 
-                Dim bValue As Boolean
+                Dim bNotBlank As Boolean
                 Dim oResp As TTResponse
 
                 '   Update the data if:
@@ -417,7 +417,7 @@ Friend Module ResponseDevices
                 '   AND
                 '       2. Responses do not match.
                 oResp = m_oSession.Question(j).Responses(DeviceID)
-                bValue = sResponse <> ""
+                bNotBlank = sResponse <> ""
 
                 Dim bOtherVal As Boolean
                 If Not oResp Is Nothing AndAlso (oResp Is Nothing OrElse oResp.Response = sResponse) Then
@@ -426,7 +426,7 @@ Friend Module ResponseDevices
                     bOtherVal = True
                 End If
 
-                If bValue And bOtherVal Then
+                If bNotBlank And bOtherVal Then
                     oResp = m_oSession.Question(j).AddResponse(DeviceID, sResponse, Now)
                 ElseIf sResponse = "" And Not oResp Is Nothing Then
                     oResp = m_oSession.Question(j).AddResponse(DeviceID, "", Now)
