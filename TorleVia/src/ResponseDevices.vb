@@ -352,19 +352,19 @@ Friend Module ResponseDevices
                     '       2. Responses do not match.
                     bNotBlank = sResponse <> ""
 
-                    Dim bOtherVal As Boolean
-                    ' bOtherVal is False only when a stored response exists and equals the new
+                    Dim bDifferent As Boolean
+                    ' bDifferent is False only when a stored response exists and equals the new
                     ' one. A missing response or a changed answer counts as different.
                     If Not oResp Is Nothing AndAlso (oResp Is Nothing OrElse oResp.Response = sResponse) Then
-                        bOtherVal = False
+                        bDifferent = False
                     Else
-                        bOtherVal = True
+                        bDifferent = True
                     End If
 
                     ' A non-blank changed answer is stored. A blank answer is written only over an
                     ' existing response, to clear it. A blank with nothing stored adds nothing,
                     ' and an identical answer keeps the existing response.
-                    If bNotBlank And bOtherVal Then
+                    If bNotBlank And bDifferent Then
                         oResp = oVer.Questions(j).AddResponse(DeviceID, sResponse, Now)
                     ElseIf sResponse = "" And Not oResp Is Nothing Then
                         oResp = oVer.Questions(j).AddResponse(DeviceID, "", Now)
@@ -419,14 +419,14 @@ Friend Module ResponseDevices
                 oResp = m_oSession.Question(j).Responses(DeviceID)
                 bNotBlank = sResponse <> ""
 
-                Dim bOtherVal As Boolean
+                Dim bDifferent As Boolean
                 If Not oResp Is Nothing AndAlso (oResp Is Nothing OrElse oResp.Response = sResponse) Then
-                    bOtherVal = False
+                    bDifferent = False
                 Else
-                    bOtherVal = True
+                    bDifferent = True
                 End If
 
-                If bNotBlank And bOtherVal Then
+                If bNotBlank And bDifferent Then
                     oResp = m_oSession.Question(j).AddResponse(DeviceID, sResponse, Now)
                 ElseIf sResponse = "" And Not oResp Is Nothing Then
                     oResp = m_oSession.Question(j).AddResponse(DeviceID, "", Now)
