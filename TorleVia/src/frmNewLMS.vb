@@ -70,7 +70,7 @@ Public Class frmNewLMS
 
 #Region " Form Event Handlers "
 
-    Private Sub frmLMS_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmNewLMS_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Clears the shared reference so LMSCommon no longer points at a closed form.
         LMSCommon.m_ofrmLMS = Nothing
     End Sub
