@@ -75,7 +75,7 @@ Public Class frmNewLMS
         LMSCommon.m_ofrmLMS = Nothing
     End Sub
 
-    Private Sub frmLMS_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmNewLMS_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.cboLMS.Items.Clear()
         Me.cboLMS.Items.Add("Acuity")
 
