@@ -517,7 +517,7 @@ Partial Public Class frmMain
 #End Region
 
 #Region "Timer Menu"
-    Private Sub mnuTimerOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSetTimer.Click
+    Private Sub mnuSetTimer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSetTimer.Click
         SetTimer()
     End Sub
 
