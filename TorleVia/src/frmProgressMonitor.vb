@@ -412,7 +412,7 @@ Public Class frmProgressMonitor
         DisplayPanel(ActivePanel.OverallProgress)
     End Sub
 
-    Private Sub btnFeedback_ButtonClicked() Handles btnMessages.ButtonClicked
+    Private Sub btnMessages_ButtonClicked() Handles btnMessages.ButtonClicked
         DisplayPanel(ActivePanel.Feedback)
     End Sub
 
