@@ -653,16 +653,16 @@ Public Class frmProgressMonitor
             ' the first VersionCount of them, so the trailing rows stay blank. The 20 fixed rows
             ' mean at most 20 versions can be listed.
             For i = 0 To dgvOverall.Rows.Count - 1
-                Dim oTag As String = dgvOverall.Rows(i).Tag
-                If oTag Is Nothing OrElse oTag = "" Then
+                Dim sTag As String = dgvOverall.Rows(i).Tag
+                If sTag Is Nothing OrElse sTag = "" Then
                     Exit For
                 End If
-                iPCount += ControlModule.m_oSession.Version(oTag).AverageResponseCountPerResponder
-                oAvgQScoreList.Add(ControlModule.m_oSession.Version(oTag).AverageCalculatedScore)
-                oAvgQPartiCountForScoreList.Add(ControlModule.m_oSession.Version(oTag).HighestResponseCount)
+                iPCount += ControlModule.m_oSession.Version(sTag).AverageResponseCountPerResponder
+                oAvgQScoreList.Add(ControlModule.m_oSession.Version(sTag).AverageCalculatedScore)
+                oAvgQPartiCountForScoreList.Add(ControlModule.m_oSession.Version(sTag).HighestResponseCount)
 
-                dgvOverall.Rows(i).Cells(1).Value = ControlModule.m_oSession.Version(oTag).AverageResponseCountPerResponder & " / " & ControlModule.m_oSession.Version(oTag).QuestionCount
-                dgvOverall.Rows(i).Cells(2).Value = Math.Round(ControlModule.m_oSession.Version(oTag).AverageCalculatedScore * 100, 2) & "%"
+                dgvOverall.Rows(i).Cells(1).Value = ControlModule.m_oSession.Version(sTag).AverageResponseCountPerResponder & " / " & ControlModule.m_oSession.Version(sTag).QuestionCount
+                dgvOverall.Rows(i).Cells(2).Value = Math.Round(ControlModule.m_oSession.Version(sTag).AverageCalculatedScore * 100, 2) & "%"
             Next
         Else
             iPCount += ControlModule.m_oSession.AverageResponseCountPerResponder
