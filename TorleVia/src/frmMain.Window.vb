@@ -50,8 +50,8 @@ Partial Public Class frmMain
 
         ' The same SessionType, ProductName and ProductVersion are set again after a question list
         ' file loads, because loading replaces this session object.
-        m_oSession = New TTSession(-500)
-        m_oSession.SessionType = 1000
+        m_oSession = New TTSession(TTSessionType.Unknown)
+        m_oSession.SessionType = TTSessionType.TorleVia
         m_oSession.ProductName = "DraleZa"
         m_oSession.ProductVersion = FileVersionInfo.GetVersionInfo(Application.ExecutablePath).ProductVersion
 
@@ -129,7 +129,7 @@ Partial Public Class frmMain
             m_oSession.FileName = ""
             m_oSession.WorkingDirectory = m_WorkingSessionPath
 
-            m_oSession.SessionType = 1000
+            m_oSession.SessionType = TTSessionType.TorleVia
             m_oSession.ProductName = "DraleZa"
             m_oSession.ProductVersion = FileVersionInfo.GetVersionInfo(Application.ExecutablePath).ProductVersion
 
