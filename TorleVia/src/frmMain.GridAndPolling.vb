@@ -323,9 +323,9 @@ Partial Public Class frmMain
             ' The ID is trimmed of leading zeros and upper-cased before lookup. The validation
             ' dialog opens only when polling is off and the participant has responses with an
             ' Invalid test. The grid is rebuilt afterwards to show the new status.
-            Dim partID As String = Lorvonia.TTSessionLibrary.PublicMethods.LTrimZeros(dgvParticipants.Rows(e.RowIndex).Cells(1).Value.ToString()).ToUpper()
-            If partID <> "" Then
-                Dim oPart As TTParticipant = m_oSession.ParticipantList.CheckAddParticipant(partID)
+            Dim sDeviceID As String = Lorvonia.TTSessionLibrary.PublicMethods.LTrimZeros(dgvParticipants.Rows(e.RowIndex).Cells(1).Value.ToString()).ToUpper()
+            If sDeviceID <> "" Then
+                Dim oPart As TTParticipant = m_oSession.ParticipantList.CheckAddParticipant(sDeviceID)
 
                 If oPart.ResponseCount > 0 Then
                     If oPart.TestSubmitStatus = TTSubmitStatus.SubmitInvalid Then
