@@ -259,11 +259,11 @@ Partial Public Class frmMain
         bInitializingParticipantGrid = False
     End Sub
 
-    Private Sub ProcessLoginCount(ByVal pID As String)
+    Private Sub ProcessLoginCount(ByVal sDeviceID As String)
         Dim bFound As Boolean = False
         If aLogins IsNot Nothing Then
             For i As Integer = 0 To UBound(aLogins)
-                If aLogins(i) = pID Then
+                If aLogins(i) = sDeviceID Then
                     bFound = True
                     Exit For
                 Else
@@ -279,21 +279,21 @@ Partial Public Class frmMain
 
         If Not bFound Then
             ' aLogins holds distinct device IDs, and iLoggedIn rises only the first time an ID is
-            ' seen. For example, with aLogins = {"1A"} and pID "2B", the array grows to two
+            ' seen. For example, with aLogins = {"1A"} and sDeviceID "2B", the array grows to two
             ' entries and iLoggedIn goes from 1 to 2. Seeing "1A" again changes nothing.
             ReDim Preserve aLogins(UBound(aLogins) + 1)
-            aLogins(UBound(aLogins)) = pID
+            aLogins(UBound(aLogins)) = sDeviceID
             iLoggedIn += 1
         End If
 
         lblLoginsData.Text = CStr(iLoggedIn)
     End Sub
 
-    Private Sub ProcessLogoutCount(ByVal pID As String)
+    Private Sub ProcessLogoutCount(ByVal sDeviceID As String)
         Dim bFound As Boolean = False
         If aLogins IsNot Nothing Then
             For i As Integer = 0 To UBound(aLogins)
-                If aLogins(i) = pID Then
+                If aLogins(i) = sDeviceID Then
                     bFound = True
                     Exit For
                 Else
@@ -307,7 +307,7 @@ Partial Public Class frmMain
             ' twice, so one removal clears the device. iLoggedIn is lowered only when the device
             ' was found.
             Dim oTempList As New ArrayList(aLogins)
-            oTempList.Remove(pID)
+            oTempList.Remove(sDeviceID)
             aLogins = DirectCast(oTempList.ToArray(GetType(String)), String())
             iLoggedIn -= 1
         End If
