@@ -106,7 +106,7 @@ Public Class frmPollMenu
         cboTestMessage.SelectedIndex = ControlModule.g_oSettings.TestComplete
         ' The custom message accepts only printable ASCII, from space through tilde.
         txtCustom.ValidCharacters = "!""#$%&'()*+,-./0123456789:;<=>?@ABCDEFGHIJKLMNOPQRSTUVWXYZ[\]^_`abcdefghijklmnopqrstuvwxyz{|}~ "
-        If ControlModule.g_oSettings.TestComplete = 4 Then
+        If ControlModule.g_oSettings.TestComplete = ITTTKSettings.NXTTestComplete.Custom Then
             txtCustom.Text = ControlModule.g_oSettings.CustomTestCompleteMessage
         End If
         chkPrompt.Checked = ControlModule.g_oSettings.PromptDisplayMessage
@@ -135,7 +135,7 @@ Public Class frmPollMenu
     Private Sub txtCustom_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCustom.TextChanged
         ' Only the Custom choice (index 4) needs text. OK stays disabled while the custom message
         ' is empty.
-        If cboTestMessage.SelectedIndex <> 4 Then Exit Sub
+        If cboTestMessage.SelectedIndex <> ITTTKSettings.NXTTestComplete.Custom Then Exit Sub
         btnOK.Enabled = Not txtCustom.Text = ""
     End Sub
 
@@ -235,14 +235,14 @@ Public Class frmPollMenu
 
     Private Sub CheckEnableControls(ByVal index As Int32)
         Select Case index
-            Case 0
+            Case ITTTKSettings.NXTTestComplete.None
                 txtCustom.Enabled = False
                 txtCustom.Text = ""
                 txtCustom.Visible = False
                 chkPrompt.Enabled = False
                 chkPrompt.Visible = False
                 btnOK.Enabled = True
-            Case 4
+            Case ITTTKSettings.NXTTestComplete.Custom
                 txtCustom.Enabled = True
                 txtCustom.Text = ControlModule.g_oSettings.CustomTestCompleteMessage
                 txtCustom.Visible = True
@@ -276,12 +276,12 @@ Public Class frmPollMenu
             cboTestMessage.Location = New Point(cboTestMessage.Location.X, 164)
         End If
 
-        If cboTestMessage.SelectedIndex = 4 Then
+        If cboTestMessage.SelectedIndex = ITTTKSettings.NXTTestComplete.Custom Then
             txtCustom.Location = New Point(txtCustom.Location.X, cboTestMessage.Location.Y + 27)
             chkPrompt.Location = New Point(chkPrompt.Location.X, cboTestMessage.Location.Y + 53)
             chkAllowMessaging.Location = New Point(chkAllowMessaging.Location.X, cboTestMessage.Location.Y + 81)
 
-        ElseIf cboTestMessage.SelectedIndex = 0 Then
+        ElseIf cboTestMessage.SelectedIndex = ITTTKSettings.NXTTestComplete.None Then
             ' With None, the prompt and custom text are hidden, so messaging moves up directly
             ' under the combo.
             chkAllowMessaging.Location = New Point(chkAllowMessaging.Location.X, cboTestMessage.Location.Y + 30)
