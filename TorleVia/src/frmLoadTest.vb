@@ -65,7 +65,6 @@ Public Class frmLoadTest
         Dim oPartic As TTParticipant
 
         For Each oPartic In m_oSession.Participants
-            Dim rndr As Random
             Dim rnd As Integer
             Dim sResp As String
             Dim iMaxChoice As Integer
@@ -93,9 +92,8 @@ Public Class frmLoadTest
 
             End With
 
-            rndr = oResponseRnd
             ' The upper bound is exclusive, so with 4 choices the response is "1" to "4".
-            rnd = rndr.Next(1, iMaxChoice + 1)
+            rnd = oResponseRnd.Next(1, iMaxChoice + 1)
             sResp = rnd.ToString
 
             ' A participant with no assigned device responds through its first device instead.
