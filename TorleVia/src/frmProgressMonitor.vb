@@ -825,16 +825,16 @@ Public Class frmProgressMonitor
 
         IndividualData.Rows(iRowIndex).Item(6) = GetVersionNumber(oParticipant) 'Grabs the participant version number
 
-        Dim oMCP As ITTMultiChoiceQuestion = Nothing
+        Dim oMCQ As ITTMultiChoiceQuestion = Nothing
         If (oResponse.Question Is Nothing = False) AndAlso (oResponse.Question.BaseQuestionType = eQuestionType.SingleResponse Or oResponse.Question.BaseQuestionType = eQuestionType.MultiResponse) Then
-            oMCP = oResponse.Question
+            oMCQ = oResponse.Question
         End If
 
         ' With an anonymous session, no question, or a multiple choice question with zero answers,
         ' there is no correct answer to judge. The cell then only shows whether something was
         ' sent: "-" when empty, "⊘" when not.
         If ControlModule.m_oSession.IsAnonymous = True _
-                OrElse (oResponse.Question Is Nothing OrElse (Not oMCP Is Nothing AndAlso oMCP.AnswerCount = 0)) Then
+                OrElse (oResponse.Question Is Nothing OrElse (Not oMCQ Is Nothing AndAlso oMCQ.AnswerCount = 0)) Then
             If oResponse.Response = "" Then
                 ' These four strings ("-", "⊘", "✓", "✗") are compared literally in
                 ' dgvIndividual_CellFormatting to pick the cell colour. Any change here must be
