@@ -350,24 +350,24 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Messages are always passed on to MyBase.WndProc after handling, including the feedback
-    ''' cases.
+    ''' Messages are always passed on to MyBase.WndProc after handling, including the power
+    ''' broadcasts.
     ''' </summary>
     Protected Overrides Sub WndProc(ByRef m As Message)
-        'catch any responseDevice messages that were triggered here, not in the control module
+        'WParam 4 (PBT_APMSUSPEND) and 5 (PBT_APMSTANDBY) mean the machine is about to sleep
 
-        Const WM_LIVE_FEEDBACK As Integer = 536
+        Const WM_POWERBROADCAST As Integer = 536
 
         Select Case m.Msg
-            Case WM_LIVE_FEEDBACK 'live feedback = 536
+            Case WM_POWERBROADCAST 'power broadcast = 536
                 ' WParam 4 and 5 close polling only if it is still open, so repeated messages do
                 ' not call EndPolling twice.
                 Select Case m.WParam
-                    Case 4 'we got a response! must be in single poll mode
+                    Case 4 'suspend
                         If ResponseDevices.PollingState = TTPollingState.PollingOpen Then
                             EndPolling()
                         End If
-                    Case 5 'response we just received was timed out 
+                    Case 5 'standby
                         If ResponseDevices.PollingState = TTPollingState.PollingOpen Then
 
                             EndPolling()
