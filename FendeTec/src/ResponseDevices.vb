@@ -411,7 +411,6 @@ Friend Module ResponseDevices
     End Sub
 
     Public Sub ShowResults(ByVal oResults As TTResults)
-        Dim iDivisor As Integer
         Select Case g_oSettings.TPResponseDivisor
             Case TTChart.ITTChartSettings.TTResponseDivisor.Participants
                 g_oResponseSource.ShowResults(oResults, oResults.Participants)
@@ -1096,16 +1095,12 @@ Friend Module ResponseDevices
     Private Sub tmrProcessRPData_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrProcessRPData.Tick
         Dim sSend As String
         Dim iLoop As Integer
-        Dim iSocket As Integer
-        Dim sBuffer As String
         Dim oRPInfo As RemotePollInfo
 
 
         Dim ePollMode As PollingMode = PollingMode.pmSilent
         Dim saCheckResponse() As String
         Dim saData() As String
-        Dim sResponse, xmlLocationName, xmlLocationID, xmlChannel As String
-        Dim iResponseCount As Integer
         Dim iMode As Integer
         Dim saUserInfo() As String
         Dim oRP As RPData
@@ -1484,7 +1479,7 @@ Friend Module ResponseDevices
     Private Sub SendRPQnA(Optional ByVal CID As Integer = -1)
         'sends the current questions and answers to the Locations.
 
-        Dim sQuestion, sAnswers, sPollType, qId As String
+        Dim sQuestion, sAnswers, sPollType As String
         Dim i As Integer
         Dim bBoxStyle As Boolean
 
@@ -1683,8 +1678,6 @@ Friend Module ResponseDevices
     End Sub
 
     Private Sub tmrProcessRPMonitorData_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrProcessRPMonitorData.Tick
-        Dim iLoop As Integer
-        Dim sBuffer As String
 
         'disable timer
         tmrProcessRPMonitorData.Enabled = False
@@ -1716,7 +1709,6 @@ Friend Module ResponseDevices
         'marks devices that have not reported in time as disconnected
 
         Dim iLoop As Integer
-        Dim sBuffer As String
 
 
         'exit if no devices in the list
