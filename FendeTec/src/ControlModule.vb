@@ -1249,7 +1249,6 @@ Module ControlModule
 
         Dim j, i As Integer
         Dim oPrimResults As TTResults       ' Results from the Primary Question
-        Dim oSecondResults As TTResults     ' Results from the Secondary Question
 
 
         ' Make sure both questions are here
