@@ -22,7 +22,7 @@ Public Class frmJavaDownload
         End Set
     End Property
 
-    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
+    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         ' Setting DialogResult already ends the modal loop.
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
