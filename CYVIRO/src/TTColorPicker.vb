@@ -35,7 +35,7 @@ Public Class TTColorPicker
             m_ColorIndex = value
             ' Goes through the Color property, so setting an index also repaints and raises
             ' ColorChanged.
-            Color = m_TempColorPicker.GetColorFromIndex(m_ColorIndex)
+            Color = m_PaletteForm.GetColorFromIndex(m_ColorIndex)
         End Set
     End Property
 
@@ -45,7 +45,7 @@ Public Class TTColorPicker
     ''' <summary>
     ''' Used here only to turn a palette index into a colour for the ColorIndex setter.
     ''' </summary>
-    Private m_TempColorPicker As frmColors = New frmColors
+    Private m_PaletteForm As frmColors = New frmColors
     Private Sub TTColorPicker_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Click, gbColor.Click
         ' Taking focus first gives the control its dark focus background while the dialog is open.
         Me.Focus()
