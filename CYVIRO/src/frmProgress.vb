@@ -192,7 +192,7 @@ Partial Public Class frmProgress
 
 #Region "Private Event Handlers"
 
-    Private Sub m_oDelayTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles _DelayTimer.Tick
+    Private Sub _DelayTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles _DelayTimer.Tick
         _DelayTimer.Stop()
         Me.Show()
         frmProgress._DisplayTime = Now
