@@ -327,7 +327,7 @@ Public Class TTNumericBox
                 ' While typing, a positive entry below a positive minimum is left alone. With a
                 ' minimum of 10, typing "1" on the way to "15" is not forced to 10. Leaving the
                 ' field clamps it.
-                If bAcceptTemporaryValues AndAlso dMin > 0 AndAlso CDbl(Val(MyBase.Text)) > 0 Then
+                If bAcceptTemporaryValues AndAlso dMin > 0 AndAlso Val(MyBase.Text) > 0 Then
 
                 Else
                     MyBase.Text = dMin
