@@ -95,17 +95,17 @@ Public Class frmParticipantMonitor
                 .Rows.Clear()
                 For Each itmQuestion In m_oSession.Questions
                     Dim intResponseBin As Integer
-                    Dim strRow() As Object = New Object(2) {}
-                    strRow(0) = itmQuestion.Text
+                    Dim rowdata() As Object = New Object(2) {}
+                    rowdata(0) = itmQuestion.Text
                     ' Anonymous questions show "?" with blank points even for a named participant.
                     If itmQuestion.Anonymous Then
-                        strRow(1) = "?"
-                        strRow(2) = ""
+                        rowdata(1) = "?"
+                        rowdata(2) = ""
                     Else
                         If itmQuestion.TPQuestionType = eQuestionType.QP Or _
                             itmQuestion.TPQuestionType = eQuestionType.e_SemanticDifferential Then
-                            strRow(1) = ""
-                            strRow(2) = ""
+                            rowdata(1) = ""
+                            rowdata(2) = ""
                         Else
                             If Not itmParticipant Is Nothing Then
                                 If Not itmParticipant.Responses Is Nothing Then
@@ -114,14 +114,14 @@ Public Class frmParticipantMonitor
                                     itmResponse = itmParticipant.Responses(intResponseBin)
                                     ' With no response for this question, both cells stay empty.
                                     If Not itmResponse Is Nothing Then
-                                        strRow(1) = itmResponse.Response
-                                        strRow(2) = itmResponse.Points
+                                        rowdata(1) = itmResponse.Response
+                                        rowdata(2) = itmResponse.Points
                                     End If
                                 End If
                             End If
                         End If
                     End If
-                    .Rows.Add(strRow)
+                    .Rows.Add(rowdata)
                 Next
             End With
         End If
