@@ -578,7 +578,7 @@ Public Class TTChart
         Dim dAxisLabelWidth As Double
 
         Dim dAnswerStringLength As Integer
-        Dim dDataStringLen As String
+        Dim sDataLabel As String
 
         Dim dTextBarOffset As Double
         Dim dDepthOffset As Double
@@ -930,17 +930,17 @@ Public Class TTChart
         ' the value text is assumed to be.
         For x = 0 To iCount - 1
             If oDataLabels(x).Contains(".") Then
-                dDataStringLen = oDataLabels(x).Substring(0, oDataLabels(x).IndexOf("."))
+                sDataLabel = oDataLabels(x).Substring(0, oDataLabels(x).IndexOf("."))
             ElseIf oDataLabels(x).Contains(",") Then
                 ' a Double assigned to a String is converted with the current culture. This branch
                 ' covers cultures whose decimal separator is a comma.
-                dDataStringLen = oDataLabels(x).Substring(0, oDataLabels(x).IndexOf(","))
+                sDataLabel = oDataLabels(x).Substring(0, oDataLabels(x).IndexOf(","))
             Else
-                dDataStringLen = oDataLabels(x)
-                dDataStringLen = Replace(dDataStringLen, "%", "")
+                sDataLabel = oDataLabels(x)
+                sDataLabel = Replace(sDataLabel, "%", "")
             End If
-            If dDataStringLen.Length > dAnswerStringLength Then
-                dAnswerStringLength = dDataStringLen.Length
+            If sDataLabel.Length > dAnswerStringLength Then
+                dAnswerStringLength = sDataLabel.Length
             End If
 
         Next
@@ -949,29 +949,29 @@ Public Class TTChart
         ' the measured width.
         Select Case dAnswerStringLength
             Case 1
-                dDataStringLen = "0"
+                sDataLabel = "0"
             Case 2
-                dDataStringLen = "00"
+                sDataLabel = "00"
             Case 3
-                dDataStringLen = "000"
+                sDataLabel = "000"
             Case 4
-                dDataStringLen = "0000"
+                sDataLabel = "0000"
             Case 5
-                dDataStringLen = "00000"
+                sDataLabel = "00000"
             Case Else
-                dDataStringLen = "000000"
+                sDataLabel = "000000"
         End Select
 
         ' the format's suffix is added before measuring. Example: " 12.5%" gives "000" + ".0%".
         Select Case m_sChartInfo.eDataLabelFormat
             Case DataLabelFormat.AbsCount
-                oSize = oGraphics.MeasureString(dDataStringLen, oFont)
+                oSize = oGraphics.MeasureString(sDataLabel, oFont)
             Case DataLabelFormat.Per0Dec
-                oSize = oGraphics.MeasureString(dDataStringLen & "%", oFont)
+                oSize = oGraphics.MeasureString(sDataLabel & "%", oFont)
             Case DataLabelFormat.Per1Dec
-                oSize = oGraphics.MeasureString(dDataStringLen & ".0%", oFont)
+                oSize = oGraphics.MeasureString(sDataLabel & ".0%", oFont)
             Case DataLabelFormat.Per2Dec
-                oSize = oGraphics.MeasureString(dDataStringLen & ".00%", oFont)
+                oSize = oGraphics.MeasureString(sDataLabel & ".00%", oFont)
         End Select
 
 
