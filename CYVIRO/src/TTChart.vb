@@ -577,7 +577,7 @@ Public Class TTChart
         Dim dAxislabelHeight As Double
         Dim dAxisLabelWidth As Double
 
-        Dim dAnswerStringLength As Integer
+        Dim iAnswerStringLength As Integer
         Dim sDataLabel As String
 
         Dim dTextBarOffset As Double
@@ -920,12 +920,12 @@ Public Class TTChart
             End If
         End If
 
-        ' Moved the loop to calculate dAnswerStringLength to here since it is required 
+        ' Moved the loop to calculate iAnswerStringLength to here since it is required 
         ' so the gap between the end of the chart and the result numbers can be no larger 
         ' than it needs to be in order to fit the numbers
         ' If more than one digit append the correct number of zeroes for this estimate
 
-        dAnswerStringLength = 0
+        iAnswerStringLength = 0
         ' the longest label part before the separator, padding spaces included, decides how wide
         ' the value text is assumed to be.
         For x = 0 To iCount - 1
@@ -939,15 +939,15 @@ Public Class TTChart
                 sDataLabel = oDataLabels(x)
                 sDataLabel = Replace(sDataLabel, "%", "")
             End If
-            If sDataLabel.Length > dAnswerStringLength Then
-                dAnswerStringLength = sDataLabel.Length
+            If sDataLabel.Length > iAnswerStringLength Then
+                iAnswerStringLength = sDataLabel.Length
             End If
 
         Next
 
         ' a run of zeros of that length stands in for the widest value. Six is the upper bound on
         ' the measured width.
-        Select Case dAnswerStringLength
+        Select Case iAnswerStringLength
             Case 1
                 sDataLabel = "0"
             Case 2
@@ -1235,7 +1235,7 @@ Public Class TTChart
         Dim dChartRight As Double
         Dim oAxisNames() As String
         Dim oDataLabels() As String
-        Dim dAnswerStringLength As Integer
+        Dim iAnswerStringLength As Integer
         Dim dMeasuredWidth As Double
         Dim dMeasuredHeight As Double
         Dim dTextBarOffset As Double
@@ -1457,19 +1457,19 @@ Public Class TTChart
         End If
 
         Dim sDataLabel As String
-        ' Moved the loop to calculate dAnswerStringLength to here since it is required 
+        ' Moved the loop to calculate iAnswerStringLength to here since it is required 
         ' so the gap between the end of the chart and the result numbers can be no larger 
         ' than it needs to be in order to fit the numbers
         ' If more than one digit append the correct number of zeroes for this estimate
-        dAnswerStringLength = 0
+        iAnswerStringLength = 0
         For x = 0 To oDataLabels.Length - 1
             sDataLabel = oDataLabels(x)
-            If sDataLabel.Length > dAnswerStringLength Then
-                dAnswerStringLength = sDataLabel.Length
+            If sDataLabel.Length > iAnswerStringLength Then
+                iAnswerStringLength = sDataLabel.Length
             End If
         Next
 
-        Select Case dAnswerStringLength
+        Select Case iAnswerStringLength
             Case 1
                 sDataLabel = "0"
             Case 2
