@@ -864,7 +864,7 @@ Public Class TTChart
             dTextOverhang = (dScale + (xTranslationForAngle(dRenderAngle, dDepthOffset) / 2.0)) - oPoint.X
             If oOriginPoint.X + dTextOverhang + dTotalSpaceWidth < 0 And dTotalSpaceWidth > 0 Then
                 'do something to resize the space between datapoints
-                Dim iOrig As Double = dTotalSpaceWidth
+                Dim dOrig As Double = dTotalSpaceWidth
                 ' the gaps are recomputed so the overhang is absorbed. The origin then moves right
                 ' by the total width removed from the gaps, and the right edge moves in by the
                 ' same amount, so the layout width is unchanged.
@@ -873,8 +873,8 @@ Public Class TTChart
                     dTotalSpaceWidth = 0
                 End If
 
-                dChartRight = dChartRight - (iCount * 2.0 * (iOrig - dTotalSpaceWidth))
-                oOriginPoint.X = oOriginPoint.X + (iCount * 2.0 * (iOrig - dTotalSpaceWidth))
+                dChartRight = dChartRight - (iCount * 2.0 * (dOrig - dTotalSpaceWidth))
+                oOriginPoint.X = oOriginPoint.X + (iCount * 2.0 * (dOrig - dTotalSpaceWidth))
             End If
 
             ' if shrinking the gaps was not enough, the labels themselves are narrowed until the
@@ -1408,14 +1408,14 @@ Public Class TTChart
             dTextOverhang = (dScale + (xTranslationForAngle(dRenderAngle, dDepthOffset) / 2.0)) - oPoint.X
             If oStartPoint.X + dTextOverhang + dTotalSpaceWidth < 0 And dTotalSpaceWidth > 0 Then
                 'do something to resize the space between datapoints
-                Dim iOrig As Double = dTotalSpaceWidth
+                Dim dOrig As Double = dTotalSpaceWidth
                 dTotalSpaceWidth = (dChartRight - ((iCount * 2) * dScale) + dTextOverhang + dTotalSpaceWidth) / ((iCount * 2.0))
                 If dTotalSpaceWidth < 0 Then
                     dTotalSpaceWidth = 0
                 End If
 
-                dChartRight = dChartRight - ((iCount * 2.0) * (iOrig - dTotalSpaceWidth))
-                oStartPoint.X = oStartPoint.X + ((iCount * 2.0) * (iOrig - dTotalSpaceWidth))
+                dChartRight = dChartRight - ((iCount * 2.0) * (dOrig - dTotalSpaceWidth))
+                oStartPoint.X = oStartPoint.X + ((iCount * 2.0) * (dOrig - dTotalSpaceWidth))
             End If
 
             While oStartPoint.X + dTextOverhang + dTotalSpaceWidth < 0 AndAlso dAxisLabelWidth > 0
