@@ -1009,15 +1009,15 @@ Public Class TTChart
 
         ' the total width below is n × (dScale + 2 × gap), which spans every slot. Example: 5 ×
         ' (133.12 + 33.28) = 832.
-        Dim dOffsetRatio As Integer
+        Dim iOffsetRatio As Integer
         If iCount > 1 Then
-            dOffsetRatio = iCount - 1
+            iOffsetRatio = iCount - 1
         Else
-            dOffsetRatio = 0
+            iOffsetRatio = 0
         End If
 
         ' Calculate the total width of the graph
-        dTotalGraphWidth = (dScale * iCount) + (dTotalSpaceWidth * 2.0) + (dOffsetRatio * 2) * dTotalSpaceWidth
+        dTotalGraphWidth = (dScale * iCount) + (dTotalSpaceWidth * 2.0) + (iOffsetRatio * 2) * dTotalSpaceWidth
 
         If bIs3D Then
             ' in 3D the top of the depth rises above the bar, so that rise is also taken off the
@@ -1244,7 +1244,7 @@ Public Class TTChart
         Dim dScaleFactor As Double
         Dim dYScaleFactor As Double
 
-        Dim dOffsetRatio As Integer
+        Dim iOffsetRatio As Integer
 
         Dim oPoint As Point
 
@@ -1532,13 +1532,13 @@ Public Class TTChart
 
         ' the total width is n × (2 × dScale + 2 × gap): two bars and two half-gaps per slot.
         If iCount > 1 Then
-            dOffsetRatio = iCount - 1
+            iOffsetRatio = iCount - 1
         Else
-            dOffsetRatio = 0
+            iOffsetRatio = 0
         End If
 
         ' Calculate the total width of the graph
-        dTotalGraphWidth = ((dScale * 2.0) * iCount) + (dTotalSpaceWidth * 2.0) + (dOffsetRatio * 2) * dTotalSpaceWidth
+        dTotalGraphWidth = ((dScale * 2.0) * iCount) + (dTotalSpaceWidth * 2.0) + (iOffsetRatio * 2) * dTotalSpaceWidth
 
         If bIs3D Then
             dChartBottom = dChartBottom - Math.Abs(yTranslationForAngle(dRenderAngle, dDepthOffset) + 2)
