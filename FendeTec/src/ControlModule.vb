@@ -1272,7 +1272,7 @@ Module ControlModule
             sQuestions(i) = oSecondQuestion.Answers(i).Text
         Next
 
-        sHeader = Chr(9) & Join(sQuestions, Chr(9))
+        sHeader = vbTab & Join(sQuestions, vbTab)
         Dim sRowheader As String = ""
         For i = 0 To 1
 
