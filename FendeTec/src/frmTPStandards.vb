@@ -51,8 +51,8 @@ Public Class frmTPStandards
                 Dim oQuestion As TTQuestion = mQuestionList.Question(hlpi)
                 Dim hlpAnswerText As String
                 ' Drops CR and turns LF into a space so each question fits on one row.
-                hlpAnswerText = oQuestion.Text.Replace(Chr(13), "")
-                hlpAnswerText = hlpAnswerText.Replace(Chr(10), " ")
+                hlpAnswerText = oQuestion.Text.Replace(vbCr, "")
+                hlpAnswerText = hlpAnswerText.Replace(vbLf, " ")
                 ' Whitespace-only text is not caught here, only a truly empty string.
                 If hlpAnswerText = "" Then
                     hlpAnswerText = oQuestion.EmptyQuestionText
