@@ -49,15 +49,15 @@ Public Class frmTPStandards
             lstvQuestions.Items.Add(oLviQuestion)
             For hlpi As Integer = 0 To mQuestionList.QuestionCount - 1
                 Dim oQuestion As TTQuestion = mQuestionList.Question(hlpi)
-                Dim hlpAnswerText As String
+                Dim hlpQuestionText As String
                 ' Drops CR and turns LF into a space so each question fits on one row.
-                hlpAnswerText = oQuestion.Text.Replace(vbCr, "")
-                hlpAnswerText = hlpAnswerText.Replace(vbLf, " ")
+                hlpQuestionText = oQuestion.Text.Replace(vbCr, "")
+                hlpQuestionText = hlpQuestionText.Replace(vbLf, " ")
                 ' Whitespace-only text is not caught here, only a truly empty string.
-                If hlpAnswerText = "" Then
-                    hlpAnswerText = oQuestion.EmptyQuestionText
+                If hlpQuestionText = "" Then
+                    hlpQuestionText = oQuestion.EmptyQuestionText
                 End If
-                oLviQuestion = New ListViewItem(New String() {"", hlpi + 1 & ". " & hlpAnswerText})
+                oLviQuestion = New ListViewItem(New String() {"", hlpi + 1 & ". " & hlpQuestionText})
                 ' Image 0 is the "standards" icon added in the constructor.
                 If oQuestion.Standards.Count > 0 Then oLviQuestion.ImageIndex = 0
                 lstvQuestions.Items.Add(oLviQuestion)
