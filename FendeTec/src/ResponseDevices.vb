@@ -2136,7 +2136,7 @@ Friend Module ResponseDevices
 
         Dim oDoc As New XmlDocument
         Dim saData() As Byte
-        Dim soResults As TTResults
+        Dim oResults As TTResults
         Dim saResults() As Double
 
         'Build the response top-down...
@@ -2149,15 +2149,15 @@ Friend Module ResponseDevices
                     If (m_oSession.CurrentQuestion.TPQuestionType = TTSessionLibrary.eQuestionType.SingleResponse) _
                     OrElse (m_oSession.CurrentQuestion.TPQuestionType = TTSessionLibrary.eQuestionType.MultiResponse) Then
                         'Add result information (the polling results) 
-                        soResults = m_oSession.CurrentQuestion.GetResults()
-                        saResults = soResults.GetCounts()
+                        oResults = m_oSession.CurrentQuestion.GetResults()
+                        saResults = oResults.GetCounts()
                         Select Case g_oSettings.AWResponseDivisor
                             Case TTChart.ITTChartSettings.TTResponseDivisor.Participants
-                                oListNode.SetAttribute("divisor", CStr(soResults.Participants))
+                                oListNode.SetAttribute("divisor", CStr(oResults.Participants))
                             Case TTChart.ITTChartSettings.TTResponseDivisor.Responders
-                                oListNode.SetAttribute("divisor", CStr(soResults.Responders))
+                                oListNode.SetAttribute("divisor", CStr(oResults.Responders))
                             Case TTChart.ITTChartSettings.TTResponseDivisor.Responses
-                                oListNode.SetAttribute("divisor", CStr(soResults.Responses))
+                                oListNode.SetAttribute("divisor", CStr(oResults.Responses))
 
                         End Select
 
