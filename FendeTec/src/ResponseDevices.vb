@@ -2137,7 +2137,7 @@ Friend Module ResponseDevices
         Dim oDoc As New XmlDocument
         Dim saData() As Byte
         Dim oResults As TTResults
-        Dim saResults() As Double
+        Dim daResults() As Double
 
         'Build the response top-down...
         oListNode = oDoc.CreateElement("results")
@@ -2150,7 +2150,7 @@ Friend Module ResponseDevices
                     OrElse (m_oSession.CurrentQuestion.TPQuestionType = TTSessionLibrary.eQuestionType.MultiResponse) Then
                         'Add result information (the polling results) 
                         oResults = m_oSession.CurrentQuestion.GetResults()
-                        saResults = oResults.GetCounts()
+                        daResults = oResults.GetCounts()
                         Select Case g_oSettings.AWResponseDivisor
                             Case TTChart.ITTChartSettings.TTResponseDivisor.Participants
                                 oListNode.SetAttribute("divisor", CStr(oResults.Participants))
@@ -2164,9 +2164,9 @@ Friend Module ResponseDevices
                         oDoc.AppendChild(oListNode)
 
                         'Add a result element for each Results item
-                        For i = 0 To saResults.Length - 1
+                        For i = 0 To daResults.Length - 1
                             oItemNode = oDoc.CreateElement("result")
-                            oItemNode.InnerText = CStr(saResults(i))
+                            oItemNode.InnerText = CStr(daResults(i))
                             oListNode.AppendChild(oItemNode)
                         Next
 
