@@ -1780,7 +1780,7 @@ Friend Module ResponseDevices
     Private Sub m_oPresenterware_AvailableSlidesRequest() Handles m_oPresenterware.AvailableSlidesRequest
         Dim oSlideNode As XmlElement
         Dim oTitleNode As XmlElement
-        Dim saData() As Byte
+        Dim bData() As Byte
 
         'Build the response top-down...  
         Dim oDoc As New XmlDocument
@@ -1977,22 +1977,22 @@ Friend Module ResponseDevices
         End If
 
         'Send it in XML format
-        saData = System.Text.Encoding.ASCII.GetBytes(oDoc.InnerXml)
+        bData = System.Text.Encoding.ASCII.GetBytes(oDoc.InnerXml)
 
-        m_oPresenterware.Send(saData)
+        m_oPresenterware.Send(bData)
 
         oSlideNode = Nothing
         oXSlides = Nothing
         oTitleNode = Nothing
         oDoc = Nothing
-        saData = Nothing
+        bData = Nothing
 
     End Sub
 
     Private Sub m_oPresenterware_Connect(ByRef oCommandNode As System.Xml.XmlNode) Handles m_oPresenterware.Connect
         Dim sPresenterID As String
         Dim oDoc As New XmlDocument
-        Dim saData() As Byte
+        Dim bData() As Byte
         Dim oAttrNode As XmlElement
         Dim oReceiver As ManagementObject
         Dim oReceivers As ManagementObjectCollection
@@ -2036,13 +2036,13 @@ Friend Module ResponseDevices
         End If
 
         'Send it in XML format
-        saData = System.Text.Encoding.ASCII.GetBytes(oDoc.InnerXml)
+        bData = System.Text.Encoding.ASCII.GetBytes(oDoc.InnerXml)
 
-        m_oResponseSource.PresenterWare.Send(saData)
+        m_oResponseSource.PresenterWare.Send(bData)
 
         oDoc = Nothing
         oAttrNode = Nothing
-        saData = Nothing
+        bData = Nothing
 
     End Sub
 
@@ -2052,7 +2052,7 @@ Friend Module ResponseDevices
         Dim oListNode As XmlElement
         Dim oItemNode As XmlElement
         Dim oDoc As New XmlDocument
-        Dim saData() As Byte
+        Dim bData() As Byte
 
         'Build the response top-down...
         oRootNode = oDoc.CreateElement("connection")
@@ -2083,15 +2083,15 @@ Friend Module ResponseDevices
         End Try
 
         'Send it in XML format
-        saData = System.Text.Encoding.ASCII.GetBytes(oDoc.InnerXml)
+        bData = System.Text.Encoding.ASCII.GetBytes(oDoc.InnerXml)
 
-        m_oPresenterware.Send(saData)
+        m_oPresenterware.Send(bData)
 
         oDoc = Nothing
         oRootNode = Nothing
         oListNode = Nothing
         oItemNode = Nothing
-        saData = Nothing
+        bData = Nothing
 
     End Sub
 
@@ -2135,7 +2135,7 @@ Friend Module ResponseDevices
         Dim oListNode As XmlElement
 
         Dim oDoc As New XmlDocument
-        Dim saData() As Byte
+        Dim bData() As Byte
         Dim oResults As TTResults
         Dim daResults() As Double
 
@@ -2187,12 +2187,12 @@ Friend Module ResponseDevices
         End Try
 
         'Send it in XML format
-        saData = System.Text.Encoding.ASCII.GetBytes(oDoc.InnerXml)
+        bData = System.Text.Encoding.ASCII.GetBytes(oDoc.InnerXml)
 
-        m_oPresenterware.Send(saData)
+        m_oPresenterware.Send(bData)
 
         oDoc = Nothing
-        saData = Nothing
+        bData = Nothing
         oListNode = Nothing
         oItemNode = Nothing
 
@@ -2214,7 +2214,7 @@ Friend Module ResponseDevices
     End Sub
 
     Private Sub m_oPresenterware_SlideListRequest() Handles m_oPresenterware.SlideListRequest
-        Dim saData() As Byte
+        Dim bData() As Byte
         Dim oResponse As TTNamedPipe.TTMessage
         Dim oDoc As New XmlDocument
 
@@ -2228,18 +2228,18 @@ Friend Module ResponseDevices
         oDoc.LoadXml(oResponse.Value("XML"))
 
         'Send it in XML format
-        saData = System.Text.Encoding.ASCII.GetBytes(oDoc.InnerXml)
+        bData = System.Text.Encoding.ASCII.GetBytes(oDoc.InnerXml)
 
-        m_oPresenterware.Send(saData)
+        m_oPresenterware.Send(bData)
 
-        saData = Nothing
+        bData = Nothing
         oDoc = Nothing
 
     End Sub
 
     Private Sub m_oPresenterware_SlideRequest(ByRef oCommandNode As System.Xml.XmlNode) Handles m_oPresenterware.SlideRequest
         Dim iSlideIndex As Integer
-        Dim saData() As Byte
+        Dim bData() As Byte
         Dim oResponse As TTNamedPipe.TTMessage
         Dim oDoc As New XmlDocument
 
@@ -2263,12 +2263,12 @@ Friend Module ResponseDevices
         End If
 
         'Send it in XML format
-        saData = System.Text.Encoding.ASCII.GetBytes(oDoc.InnerXml)
+        bData = System.Text.Encoding.ASCII.GetBytes(oDoc.InnerXml)
 
-        m_oPresenterware.Send(saData)
+        m_oPresenterware.Send(bData)
 
         oDoc = Nothing
-        saData = Nothing
+        bData = Nothing
         oCommandNode = Nothing
 
     End Sub
@@ -2276,7 +2276,7 @@ Friend Module ResponseDevices
     Private Sub m_oPresenterware_StateRequest() Handles m_oPresenterware.StateRequest
         Dim iIndex As Integer
         Dim iCount As Integer
-        Dim saData() As Byte
+        Dim bData() As Byte
         Dim oResponse As TTNamedPipe.TTMessage
         Dim oDoc As New XmlDocument
         Dim oStateNode As XmlElement
@@ -2341,14 +2341,14 @@ Friend Module ResponseDevices
 
         oDoc.AppendChild(oStateNode)
         'Send it in XML format
-        saData = System.Text.Encoding.ASCII.GetBytes(oDoc.InnerXml)
+        bData = System.Text.Encoding.ASCII.GetBytes(oDoc.InnerXml)
 
-        m_oPresenterware.Send(saData)
+        m_oPresenterware.Send(bData)
 
         oDoc = Nothing
         oStateNode = Nothing
 
-        saData = Nothing
+        bData = Nothing
 
     End Sub
 
