@@ -1763,14 +1763,14 @@ Module ControlModule
                 Case Lorvonia.TTNamedPipe.Messages.ClientMessages.GetResults
 
                     Dim oMSg2 As Lorvonia.TTNamedPipe.TTMessage
-                    Dim lGUID As Guid
+                    Dim oGUID As Guid
 
                     oMSg2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.FetchedResults, 0)
                     oMSg2.ID = oMsg.ID
 
-                    lGUID = New Guid(oMsg.Value("QuestionID"))
+                    oGUID = New Guid(oMsg.Value("QuestionID"))
 
-                    Dim oQuestion As TTQuestion = FindQuestionByLastRepoll(lGUID)
+                    Dim oQuestion As TTQuestion = FindQuestionByLastRepoll(oGUID)
 
                     ' The reply is sent whether or not the question is found. Results is left
                     ' unset when the slide has no recorded poll.
