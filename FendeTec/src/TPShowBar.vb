@@ -7,7 +7,7 @@ Imports Lorvonia.Repository
 
 Public Module TPShowBar
 
-    Friend m_frmCustom As New frmCustomQuestion  '' MM-1292
+    Friend m_frmCustom As New frmCustomQuestion
 
     Friend m_oPListType As String = "auto"
     Friend m_oParticipantList As TTParticipantList
