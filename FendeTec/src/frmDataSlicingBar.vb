@@ -11,7 +11,7 @@ Public Class frmDataSlicingBar
     ''' </summary>
     Private Shared oForm As frmDataSlicingBar 'Reference to the current form
     Private _Demo As Lorvonia.TTSessionLibrary.TTDemographic = Nothing 'Lorvonia.ttSessionLibrary.ttDemographic
-    Private bSupressDemographicChange As Boolean = False
+    Private bSuppressDemographicChange As Boolean = False
 #End Region
 
 #Region "Events"
@@ -58,15 +58,15 @@ Public Class frmDataSlicingBar
 
         End If
         ' Clears and refills the list, so it must run before the index is set.
-        oForm.bSupressDemographicChange = True
+        oForm.bSuppressDemographicChange = True
         oForm.PopulateDemographics(oForm._Demo)
-        oForm.bSupressDemographicChange = False
+        oForm.bSuppressDemographicChange = False
 
         ' Item 0 is "None", so Index -1 selects None. An index past the last group throws.
         oForm.cboDemographic.SelectedIndex = Index + 1
         Application.DoEvents()
 
-        oForm.bSupressDemographicChange = False
+        oForm.bSuppressDemographicChange = False
         oForm.Show()
 
     End Sub
@@ -213,7 +213,7 @@ Public Class frmDataSlicingBar
     End Sub
 
     Private Sub cboDemographic_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboDemographic.SelectedIndexChanged
-        If bSupressDemographicChange Then Exit Sub
+        If bSuppressDemographicChange Then Exit Sub
         If cboDemographic.SelectedIndex < 1 Then
             DisplaySlice(Nothing)
         Else
