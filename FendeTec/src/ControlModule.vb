@@ -289,7 +289,7 @@ Module ControlModule
 
 
     ''' <summary>
-    ''' Builds a new normal session and applies the list type last chosen in m_oPListType: auto,
+    ''' Builds a new normal session and applies the list type last chosen in m_sPListType: auto,
     ''' anonymous, or the stored list. Any other value applies no list here. The working folder is
     ''' emptied after the participant grid is loaded, and Messaging receives the new session last.
     ''' </summary>
@@ -299,7 +299,7 @@ Module ControlModule
         m_oSession = New TTSession(TTSessionType.DraleZa)
         m_oSession.WorkingDirectory = m_WorkingSessionPath
 
-        Select Case TPShowBar.m_oPListType
+        Select Case TPShowBar.m_sPListType
 
             Case "auto"
                 m_oSession.MakeAutoList()
@@ -428,7 +428,7 @@ Module ControlModule
     End Function
 
     ''' <summary>
-    ''' Devices get no list for auto and anonymous sessions. Any other session sets m_oPListType to
+    ''' Devices get no list for auto and anonymous sessions. Any other session sets m_sPListType to
     ''' "plist", so a later CreateSession reapplies the stored list.
     ''' </summary>
     Public Sub UpdateParticipantList()
@@ -436,7 +436,7 @@ Module ControlModule
         If (m_oSession.IsAnonymous OrElse m_oSession.IsAutoList) Then
             ResponseDevices.SetParticipantList(Nothing)
         Else
-            TPShowBar.m_oPListType = "plist"
+            TPShowBar.m_sPListType = "plist"
             ResponseDevices.SetParticipantList(m_oSession.ParticipantList)
         End If
 
@@ -462,10 +462,10 @@ Module ControlModule
             Select Case oMsg.Value("id")
                 Case "auto"
                     m_oSession.MakeAutoList()
-                    TPShowBar.m_oPListType = "auto"
+                    TPShowBar.m_sPListType = "auto"
                 Case "anonymous"
                     m_oSession.MakeAnonymous()
-                    TPShowBar.m_oPListType = "anonymous"
+                    TPShowBar.m_sPListType = "anonymous"
                 Case "browse"
                     If BrowseParticipantList() Then
                         m_oSession.ApplyParticipantList(TPShowBar.m_oParticipantList, Nothing, False)

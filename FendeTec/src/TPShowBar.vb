@@ -9,7 +9,7 @@ Public Module TPShowBar
 
     Friend m_frmCustom As New frmCustomQuestion
 
-    Friend m_oPListType As String = "auto"
+    Friend m_sPListType As String = "auto"
     Friend m_oParticipantList As TTParticipantList
     Friend sQuestionListFile As String
 
@@ -20,7 +20,7 @@ Public Module TPShowBar
 
 
     ''' <summary>
-    ''' Must run before Show, which reads m_oPListType and m_oParticipantList. When oCourseInfo is
+    ''' Must run before Show, which reads m_sPListType and m_oParticipantList. When oCourseInfo is
     ''' Nothing, both keep their earlier values.
     ''' </summary>
     Public Sub SetInformation(ByVal sQuestionList As String, ByVal oCourseInfo As Lorvonia.Repository.TTCourseInfo)
@@ -36,12 +36,12 @@ Public Module TPShowBar
                 ' This compares object identity with Repository.Anonymous; any other special
                 ' course falls back to an automatic list.
                 If oCourseInfo Is Repository.Anonymous Then
-                    m_oPListType = "anonymous"
+                    m_sPListType = "anonymous"
                 Else
-                    m_oPListType = "auto"
+                    m_sPListType = "auto"
                 End If
             Else
-                m_oPListType = "plist"
+                m_sPListType = "plist"
 
                 m_oParticipantList = oCourseInfo.OpenCourse.MasterList
 
@@ -80,7 +80,7 @@ Public Module TPShowBar
 
             ' Setup session as Anonymous, Auto or participant list
 
-            Select Case m_oPListType
+            Select Case m_sPListType
                 Case "auto"
                     ControlModule.m_oSession.MakeAutoList()
                 Case "anonymous"
@@ -166,7 +166,7 @@ Public Module TPShowBar
 
             ' Reset so that a later Show without a new SetInformation call starts as an automatic
             ' list instead of reusing this session's type.
-            m_oPListType = "auto"
+            m_sPListType = "auto"
 
             ' The timer was set up against the main form, so it is stopped here, before that form
             ' is closed further down.
