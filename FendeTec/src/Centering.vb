@@ -115,11 +115,11 @@ Module Centering
         ' Location is only honoured when StartPosition is Manual.
         oForm.StartPosition = FormStartPosition.Manual
 
-        Dim ppWindow As Screen = GetPowerPointScreen()
+        Dim oScreen As Screen = GetPowerPointScreen()
         ' For a 1920x1080 screen starting at left 1920 and a 600x400 form, the form goes to
         ' (2580, 270).
-        Dim iTop As Integer = ((ppWindow.Bounds.Height - oForm.Height) / 2) + ppWindow.Bounds.Top
-        Dim iLeft As Integer = ((ppWindow.Bounds.Width - oForm.Width) / 2) + ppWindow.Bounds.Left
+        Dim iTop As Integer = ((oScreen.Bounds.Height - oForm.Height) / 2) + oScreen.Bounds.Top
+        Dim iLeft As Integer = ((oScreen.Bounds.Width - oForm.Width) / 2) + oScreen.Bounds.Left
 
         oForm.Location = New System.Drawing.Point(iLeft, iTop)
 
