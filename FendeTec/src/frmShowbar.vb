@@ -620,7 +620,7 @@ Public Class frmShowbar
     End Sub
 
     Private Sub InsertCustomQuestion()
-        Dim oResponse2 As Lorvonia.TTNamedPipe.TTMessage
+        Dim oMsgOut As Lorvonia.TTNamedPipe.TTMessage
         Dim oMsg As Lorvonia.TTNamedPipe.TTMessage
         Dim sXML As String = ""
         Dim iAnswerCount As Integer
@@ -638,8 +638,8 @@ Public Class frmShowbar
         If m_frmCustom.DialogResult = System.Windows.Forms.DialogResult.OK AndAlso _
           Not m_frmCustom.Title = "" AndAlso Not m_frmCustom.Body = "" Then
             If Not g_oPipeServer Is Nothing Then
-                oResponse2 = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.PresenterWareRequest, 0)
-                oResponse2.Value("Command") = "InsertSlide"
+                oMsgOut = g_oPipeServer.CreateMessage(Lorvonia.TTNamedPipe.Messages.ServerMessages.PresenterWareRequest, 0)
+                oMsgOut.Value("Command") = "InsertSlide"
                 sXML = "<insertslide><slide type=" & """" & "1" & """" & ">"
                 ' Title and answers are XML-escaped, so characters such as < and & cannot break
                 ' the slide markup.
@@ -657,9 +657,9 @@ Public Class frmShowbar
                 End If
                 sXML = sXML & "</slide>"
                 sXML = sXML & "</insertslide>"
-                oResponse2.Value("Data") = sXML
+                oMsgOut.Value("Data") = sXML
                 ' Blocks the UI thread for up to 30000 ms (30 s) waiting for the reply.
-                oMsg = g_oPipeServer.WaitForResponse(oResponse2, 30000)
+                oMsg = g_oPipeServer.WaitForResponse(oMsgOut, 30000)
             End If
         End If
         ' PowerPoint is focused even when the dialog was cancelled.
