@@ -623,7 +623,7 @@ Public Class frmShowbar
         Dim oMsgOut As Lorvonia.TTNamedPipe.TTMessage
         Dim oMsg As Lorvonia.TTNamedPipe.TTMessage
         Dim sXML As String = ""
-        Dim iAnswerCount As Integer
+        Dim iAnswer As Integer
         Dim MsgArray() As String
 
         ' An open custom question form is closed, so each insert starts from a new dialog.
@@ -650,9 +650,9 @@ Public Class frmShowbar
                 MsgArray = Split(m_frmCustom.Body, vbCrLf)
                 If MsgArray.Length > 0 Then
                     sXML = sXML & "<answers>"
-                    For iAnswerCount = 0 To MsgArray.Length - 1
-                        sXML = sXML & "<answer>" & System.Security.SecurityElement.Escape(MsgArray(iAnswerCount)) & "</answer>"
-                    Next iAnswerCount
+                    For iAnswer = 0 To MsgArray.Length - 1
+                        sXML = sXML & "<answer>" & System.Security.SecurityElement.Escape(MsgArray(iAnswer)) & "</answer>"
+                    Next iAnswer
                     sXML = sXML & "</answers>"                    
                 End If
                 sXML = sXML & "</slide>"
