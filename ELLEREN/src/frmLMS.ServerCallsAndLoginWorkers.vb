@@ -690,7 +690,7 @@ Partial Public Class frmLMS
             End If
         End Sub
 
-        Private Sub WorkDone(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles MyBase.WorkCompelted
+        Private Sub WorkDone(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles MyBase.WorkCompleted
             form.loadImage.Visible = False
             ' Only btnConnect is re-enabled here. The other login controls stay disabled until the
             ' caller re-enables them.
@@ -744,7 +744,7 @@ Partial Public Class frmLMS
             End Try
         End Sub
 
-        Private Sub WorkDone(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles MyBase.WorkCompelted
+        Private Sub WorkDone(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles MyBase.WorkCompleted
             ' An institution error is shown here, and BindInstitute rethrows the same exception.
             If Not (errorMessage Is Nothing) Then
                 MsgBox(ex.Message(), MsgBoxStyle.Critical, "DraleZa")
@@ -818,7 +818,7 @@ Partial Public Class frmLMS
 
         End Sub
 
-        Private Sub WorkDone(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles MyBase.WorkCompelted
+        Private Sub WorkDone(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles MyBase.WorkCompleted
 
         End Sub
     End Class

@@ -64,7 +64,7 @@ Partial Public Class frmLMS
         ''' Hides the spinner and re-enables the update, cancel and back buttons whatever the
         ''' outcome. Callers read the error property for the result.
         ''' </summary>
-        Private Sub WorkDone(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles Me.WorkCompelted
+        Private Sub WorkDone(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles Me.WorkCompleted
             form.loadImage.Visible = False
             form.BtnUpdateCancel.Enabled = True
             form.BtnBack.Enabled = True
@@ -123,7 +123,7 @@ Partial Public Class frmLMS
         ''' <summary>
         ''' Only the spinner is hidden here. The roster buttons are not touched by this worker.
         ''' </summary>
-        Private Sub WorkDone(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles Me.WorkCompelted
+        Private Sub WorkDone(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles Me.WorkCompleted
             form.loadImage.Visible = False
         End Sub
     End Class
@@ -168,7 +168,7 @@ Partial Public Class frmLMS
 
         End Sub
 
-        Private Sub WorkDone(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles Me.WorkCompelted
+        Private Sub WorkDone(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles Me.WorkCompleted
             form.loadImage.Visible = False
             ' Connect is re-enabled so the user can retry after either outcome.
             form.btnConnect.Enabled = True
@@ -224,7 +224,7 @@ Partial Public Class frmLMS
             End Try
         End Sub
 
-        Private Sub WorkDone(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles Me.WorkCompelted
+        Private Sub WorkDone(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles Me.WorkCompleted
             form.loadImage.Visible = False
             form.BtnUpdateCancel.Enabled = True
             form.BtnBack.Enabled = True
@@ -295,7 +295,7 @@ Partial Public Class frmLMS
             End If
         End Sub
 
-        Private Sub WorkDone(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles Me.WorkCompelted
+        Private Sub WorkDone(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles Me.WorkCompleted
         End Sub
 
         Sub AddressChangedCallback(ByVal sender As Object, ByVal e As EventArgs)

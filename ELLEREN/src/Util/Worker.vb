@@ -50,7 +50,7 @@ Namespace Util
 
 
         ''' <summary>
-        ''' Reports this class's own flag, which stays True until after WorkCompelted handlers have
+        ''' Reports this class's own flag, which stays True until after WorkCompleted handlers have
         ''' run.
         ''' </summary>
         Public ReadOnly Property IsBusy() As Boolean
@@ -67,7 +67,7 @@ Namespace Util
         End Sub
 
         ' Define a completed event to end the operation
-        Public Event WorkCompelted As System.ComponentModel.RunWorkerCompletedEventHandler
+        Public Event WorkCompleted As System.ComponentModel.RunWorkerCompletedEventHandler
         Private Sub OnRunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs) Handles worker.RunWorkerCompleted
             ' The event is raised before busy is cleared, so handlers still see IsBusy as True.
             OnRunWorkerCompleted(e)
@@ -75,7 +75,7 @@ Namespace Util
             busy = False
         End Sub
         Protected Overridable Sub OnRunWorkerCompleted(ByVal e As RunWorkerCompletedEventArgs)
-            RaiseEvent WorkCompelted(Me, e)
+            RaiseEvent WorkCompleted(Me, e)
         End Sub
 
         ' Define an updated event to update progress
