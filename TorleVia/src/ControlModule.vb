@@ -150,20 +150,20 @@ Module ControlModule
     ''' so that short tail joins the previous line.
     ''' </summary>
     Friend Function SplitToolTip(ByVal sOrig As String) As String
-        Dim sDest As String, sNew As String, sStrToSearch As String, sLine As String
+        Dim sLineBreak As String, sNew As String, sSeparator As String, sLine As String
         Const Inc As Integer = 70
-        sStrToSearch = " "
-        sDest = vbCrLf
+        sSeparator = " "
+        sLineBreak = vbCrLf
         sLine = ""
         Dim sResult As String = Nothing
         sNew = sOrig
-        For Each sCur As String In sNew.Split(CChar(sStrToSearch))
-            sLine = sLine & sCur & sStrToSearch
+        For Each sWord As String In sNew.Split(CChar(sSeparator))
+            sLine = sLine & sWord & sSeparator
             If Len(sLine) > Inc Then
-                sResult = sResult & sLine & sDest
+                sResult = sResult & sLine & sLineBreak
                 sLine = ""
             End If
-        Next sCur
+        Next sWord
         If Len(sLine) < Inc \ 8 AndAlso sResult IsNot Nothing Then
             sResult = sResult.Substring(0, sResult.Length - 2)
         End If
