@@ -208,25 +208,25 @@ Module Common
     ''' Each word keeps a trailing space.
     ''' </summary>
     Friend Function SplitToolTip(ByVal sOrig As String) As String
-        Dim sSplit As String = " "
-        Dim sFrom As String = vbNewLine
+        Dim sSeparator As String = " "
+        Dim sLineBreak As String = vbNewLine
         Dim sLine As String = ""
-        Dim sDone As String = ""
-        Dim arrWords() As String = sOrig.Split(sSplit)
+        Dim sResult As String = ""
+        Dim arrWords() As String = sOrig.Split(sSeparator)
         Dim sWord As String
 
         For Each sWord In arrWords
-            sLine = sLine & sWord & sSplit
+            sLine = sLine & sWord & sSeparator
             If Len(sLine) > 70 Then
-                sDone = sDone & sLine & sFrom
+                sResult = sResult & sLine & sLineBreak
                 sLine = ""
             End If
         Next sWord
-        If Len(sLine) < 8 AndAlso sDone.Length >= 2 Then
+        If Len(sLine) < 8 AndAlso sResult.Length >= 2 Then
             'Get rid of extra newline if remainder is < 8 chars.  'Seems to be a hack but simpler than the alternative.
-            sDone = sDone.Substring(0, sDone.Length - 2)
+            sResult = sResult.Substring(0, sResult.Length - 2)
         End If
-        Return sDone & sLine
+        Return sResult & sLine
     End Function
     Public Function TPMessageBox(ByVal text As String, Optional ByVal caption As String = "DraleZa",
                  Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK,
