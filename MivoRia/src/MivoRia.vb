@@ -1853,22 +1853,22 @@ Public Class MivoRia
     End Function
 
     Private Function SplitToolTip(ByVal sOrig As String) As String
-        Dim delim As String = " "
-        Dim newLine As String = vbCrLf
+        Dim sSeparator As String = " "
+        Dim sLineBreak As String = vbCrLf
         Dim sLine As String = ""
-        Dim sReturn As String = ""
+        Dim sResult As String = ""
         Dim sWord As String = ""
-        For Each sWord In sOrig.Split(delim)
-            sLine += sWord + delim
+        For Each sWord In sOrig.Split(sSeparator)
+            sLine += sWord + sSeparator
             If Len(sLine) > 70 Then
-                sReturn += sLine + newLine
+                sResult += sLine + sLineBreak
                 sLine = ""
             End If
         Next
         If Len(sLine) < 8 Then
-            sReturn = sReturn.Substring(0, sReturn.Length - 2)
+            sResult = sResult.Substring(0, sResult.Length - 2)
         End If
-        Return sReturn + sLine
+        Return sResult + sLine
 
     End Function
 
