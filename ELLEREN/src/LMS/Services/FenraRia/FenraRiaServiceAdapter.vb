@@ -193,7 +193,6 @@ Namespace LMS.Services.FenraRia
             Dim xmlDoc As XmlDocument
             Try
                 Dim buildingId, classId, className, studentCount As String
-                Dim classNode As XmlNode
                 Dim classList As XmlNodeList
                 Dim lmsCourse As ELLEREN.LMS.API.LMSCourse = Nothing
                 Dim inst As ILMSInstitution = Nothing
@@ -256,7 +255,7 @@ Namespace LMS.Services.FenraRia
                 Dim xmlDoc As XmlDocument = getPMDoc(structMap)
 
                 Dim studentList As XmlNodeList = xmlDoc.SelectNodes("/pmDoc/students/student")
-                Dim id, userinfo, studentid, lastname, firstname, deviceid As String
+                Dim userinfo, studentid, lastname, firstname, deviceid As String
                 ' Reset for every student so a device id from the previous student is never
                 ' carried over.
                 deviceid = ""
