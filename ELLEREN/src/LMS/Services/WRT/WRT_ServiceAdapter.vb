@@ -58,7 +58,6 @@ Public Class WRT_ServiceAdapter
     End Function
     Public Function UpdateParticipantListWRT(ByVal _partlist As String, ByVal Course As TTCourse, ByVal url As String) As Boolean
 
-        Dim result As String
         Dim count As Integer = 0
         Dim xmlnsMgr As XmlNamespaceManager
         Dim nodelist As XmlNodeList
@@ -115,7 +114,6 @@ Public Class WRT_ServiceAdapter
     End Function
     Public Function getparticipantlistWRT(ByVal _partlist As String, ByVal Course As TTCourse, ByVal url As String) As TTParticipantList
 
-        Dim result As String
         Dim count As Integer = 0
         Dim xmlnsMgr As XmlNamespaceManager
         Dim nodelist As XmlNodeList
