@@ -604,7 +604,6 @@ Public Class frmStandardsSelection
                   FileMode.Create, FileAccess.Write)
 
             Dim myBuffer(10000000) As Byte
-            Dim bytesRead As Integer
             Dim totalBytesToRead As Integer = myBuffer.Length
             Dim totalBytesRead As Integer = 0
 
