@@ -239,16 +239,16 @@ Public MustInherit Class TTBaseScheme
     '/ <returns>list of TTSchemeColumn objects</returns>
     '/ <remarks>Returns list of TTSchemeColumn objects.</remarks>
     Protected Function ParseColumns(ByVal node As XmlNode) As List(Of TTSchemeColumn)
-        Dim tempCol As TTSchemeColumn
+        Dim column As TTSchemeColumn
         Dim cols As New List(Of TTSchemeColumn)
         Dim colNode As System.Xml.XmlNode
         Dim colAttr As System.Xml.XmlAttribute
-        tempCol = Nothing
+        column = Nothing
         ' Only children named "column", in any case, become columns; other children are skipped
         ' and document order is kept.
         For Each colNode In node.ChildNodes
             If colNode.Name.ToLower = kColumn Then
-                tempCol = New TTSchemeColumn
+                column = New TTSchemeColumn
                 For Each colAttr In colNode.Attributes
                     ' Compared in lowercase, so the k constants must stay lowercase. Unknown
                     ' attributes are ignored and missing ones leave the column defaults.
@@ -256,16 +256,16 @@ Public MustInherit Class TTBaseScheme
                         Case kType
                             ' The text must be numeric; other text throws, and the loaders catch
                             ' it and return False.
-                            tempCol.Type = CType(colAttr.Value, TTSchemeColumn.eColumnType)
+                            column.Type = CType(colAttr.Value, TTSchemeColumn.eColumnType)
                         Case kValue
-                            tempCol.Value = colAttr.Value
+                            column.Value = colAttr.Value
                         Case ktrimString
-                            tempCol.TrimString = colAttr.Value
+                            column.TrimString = colAttr.Value
                         Case kTrimLocation
-                            tempCol.TrimLocation = CType(colAttr.Value, TTSchemeColumn.eTrimType)
+                            column.TrimLocation = CType(colAttr.Value, TTSchemeColumn.eTrimType)
                     End Select
                 Next
-                cols.Add(tempCol)
+                cols.Add(column)
             End If
         Next
         Return cols
@@ -277,11 +277,11 @@ Public MustInherit Class TTBaseScheme
     ''' </summary>
     Public Function AddColumn(ByVal type As TTSchemeColumn.eColumnType, ByVal value As String) As TTSchemeColumn
 
-        Dim tempCol As New TTSchemeColumn
-        tempCol.Type = type
-        tempCol.Value = value
-        Me.m_Columns.Add(tempCol)
-        Return tempCol
+        Dim column As New TTSchemeColumn
+        column.Type = type
+        column.Value = value
+        Me.m_Columns.Add(column)
+        Return column
     End Function
 
     Protected MustOverride Function LoadFromXml(ByVal firstChild As XmlNode) As Boolean
@@ -363,11 +363,11 @@ Public Class TTExportScheme
 
     Public Function AddHeaderColumn(ByVal type As TTSchemeColumn.eColumnType, ByVal value As String) As TTSchemeColumn
 
-        Dim tempCol As New TTSchemeColumn
-        tempCol.Type = type
-        tempCol.Value = value
-        Me.m_HeaderColumns.Add(tempCol)
-        Return tempCol
+        Dim column As New TTSchemeColumn
+        column.Type = type
+        column.Value = value
+        Me.m_HeaderColumns.Add(column)
+        Return column
     End Function
     ''/ <summary>
     ''/ Populates the scheme with the export information.
