@@ -168,13 +168,13 @@ Public Class TTAnswerKeyQuestionListReport : Inherits TTBaseSessionReport
     End Sub
 
     Private Sub AddCorrectAnswer(ByVal question As ITTMultiChoiceQuestion)
-        Dim MCQ As MultiChoiceQuestion = CType(DirectCast(question, ITTQuestion).Base, MultiChoiceQuestion)
+        Dim MCQ As MultiChoiceQuestion = CType(question.Base, MultiChoiceQuestion)
         m_HTMLString.Append("<td style='padding-bottom: 10px;'>")
 
         ' Matching is tested before IsGraded, so a matching question lists its pairings
         ' whether or not it is graded.
-        If DirectCast(question, ITTQuestion).TPQuestionType = eQuestionType.Matching Then
-            Dim MATCHQ As MatchingQuestion = DirectCast(question, ITTQuestion).Base
+        If question.TPQuestionType = eQuestionType.Matching Then
+            Dim MATCHQ As MatchingQuestion = question.Base
             ' One slot per match, in match order. A slot whose answer is never found stays
             ' Nothing and shows as an empty item in the joined list.
             Dim Matches(MATCHQ.MatchCount - 1) As String
