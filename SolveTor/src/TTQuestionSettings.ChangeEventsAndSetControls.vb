@@ -669,7 +669,7 @@ Partial Public Class TTQuestionSettings
 
         If PRQ IsNot Nothing Then
 
-            Select Case CType(PRQ, MultiChoiceQuestion).BulletStyle
+            Select Case PRQ.BulletStyle
                 Case eBulletStyle.LowerAlpha
                     cboBulletStyle.SelectedItem = "a, b, c, d"
                 Case eBulletStyle.UpperAlpha
@@ -684,7 +684,7 @@ Partial Public Class TTQuestionSettings
 
             cboPRResponses.SelectedItem = CStr(PRQ.ResponseLimit)
 
-            chkPRAllowDuplicates.Checked = CType(PRQ, Lorvonia.TTSessionLibrary.MultiChoiceQuestion).AllowDuplicates
+            chkPRAllowDuplicates.Checked = PRQ.AllowDuplicates
 
             ' Covers up to 10 rows; Controls.Item returns Nothing for a name that is not present,
             ' so missing rows are skipped.
