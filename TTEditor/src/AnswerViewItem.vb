@@ -95,10 +95,10 @@ Public Class AnswerViewItem
                 _Answer.ValueType = eValueType.Correct
                 ' The placeholder shows the question's default points for the new state when no
                 ' override is typed.
-                txtPoints.PlaceHolderText = CType(_Answer.Question, TTQuestion).ScoringInfo.Correct
+                txtPoints.PlaceHolderText = _Answer.Question.ScoringInfo.Correct
             Case 1 'Incorrect
                 _Answer.ValueType = eValueType.Incorrect
-                txtPoints.PlaceHolderText = CType(_Answer.Question, TTQuestion).ScoringInfo.Incorrect
+                txtPoints.PlaceHolderText = _Answer.Question.ScoringInfo.Incorrect
             Case 2 'NoValue
                 ' First, check to see if we already HAVE a correct answer selected.
                 bExists = False
@@ -114,7 +114,7 @@ Public Class AnswerViewItem
                 ' the guard flag, so this handler does not run again.
                 If bExists Then
                     _Answer.ValueType = eValueType.Incorrect
-                    txtPoints.PlaceHolderText = CType(_Answer.Question, TTQuestion).ScoringInfo.Incorrect
+                    txtPoints.PlaceHolderText = _Answer.Question.ScoringInfo.Incorrect
                     ShowAnswer(_Index, _Answer)
                 Else
                     _Answer.ValueType = eValueType.NoValue
@@ -434,8 +434,8 @@ Public Class AnswerViewItem
         If txtPoints.Text = "" Then
             _Answer.UnsetPoints()
             txtPoints.PlaceHolderText = _Answer.Points
-        ElseIf ((_Answer.ValueType = eValueType.Correct And CDbl(txtPoints.Text) = CType(_Answer.Question, TTQuestion).ScoringInfo.Correct) Or _
-                (_Answer.ValueType = eValueType.Incorrect Or _Answer.ValueType = eValueType.NoValue) And CDbl(txtPoints.Text) = CType(_Answer.Question, TTQuestion).ScoringInfo.Incorrect) Then
+        ElseIf ((_Answer.ValueType = eValueType.Correct And CDbl(txtPoints.Text) = _Answer.Question.ScoringInfo.Correct) Or _
+                (_Answer.ValueType = eValueType.Incorrect Or _Answer.ValueType = eValueType.NoValue) And CDbl(txtPoints.Text) = _Answer.Question.ScoringInfo.Incorrect) Then
             ' The typed value equals the question's default for this state, so no override is
             ' stored and the box is cleared. Because And binds tighter than Or, both Incorrect and
             ' No value are compared with the Incorrect default.
