@@ -140,7 +140,7 @@ Public Module MessagingForm
         Create()
 
         Dim sUserFormat As String
-        Dim plwizSender As Lorvonia.TTSessionLibrary.TTParticipant
+        Dim oParticipant As Lorvonia.TTSessionLibrary.TTParticipant
 
         Dim sTime As String
         Dim strInfoType As String
@@ -153,10 +153,10 @@ Public Module MessagingForm
             'from participant
             'msg convert, person; name, id
 
-            plwizSender = oForm._Session.ParticipantList.Participants(Sender)
+            oParticipant = oForm._Session.ParticipantList.Participants(Sender)
 
             'add to recipients list if not already there
-            oForm.AddRecipient(Sender, plwizSender)
+            oForm.AddRecipient(Sender, oParticipant)
 
             'Get name/userID for the device - blank if not in session
             If Message = "" OrElse Message = "?" Then
@@ -167,18 +167,18 @@ Public Module MessagingForm
                 sUserFormat = My.Resources.DevHasQues
 
                 'Check if there is a display name or UserInfo for the device
-                If Not plwizSender Is Nothing Then
+                If Not oParticipant Is Nothing Then
                     Select Case strInfoType
                         Case My.Resources.FieldUserName
                             ' A name counts if either the first or the last name is set.
-                            If plwizSender.FirstName <> "" Or plwizSender.LastName <> "" Then
+                            If oParticipant.FirstName <> "" Or oParticipant.LastName <> "" Then
                                 sUserFormat = My.Resources.UserNameHasQues
-                                Sender = plwizSender.DisplayName
+                                Sender = oParticipant.DisplayName
                             End If
                         Case My.Resources.FieldUserData
-                            If plwizSender.Userinfo <> "" Then
+                            If oParticipant.Userinfo <> "" Then
                                 sUserFormat = My.Resources.UserIDHasQues
-                                Sender = plwizSender.Userinfo
+                                Sender = oParticipant.Userinfo
                             End If
                     End Select
                 End If
@@ -197,17 +197,17 @@ Public Module MessagingForm
             sUserFormat = My.Resources.DevIDSays
 
             'Check if there is a display name or UserInfo for the device
-            If Not plwizSender Is Nothing Then
+            If Not oParticipant Is Nothing Then
                 Select Case strInfoType
                     Case My.Resources.FieldUserName
-                        If plwizSender.FirstName <> "" Or plwizSender.LastName <> "" Then
+                        If oParticipant.FirstName <> "" Or oParticipant.LastName <> "" Then
                             sUserFormat = My.Resources.UserNameSays
-                            Sender = plwizSender.DisplayName
+                            Sender = oParticipant.DisplayName
                         End If
                     Case My.Resources.FieldUserData
-                        If plwizSender.Userinfo <> "" Then
+                        If oParticipant.Userinfo <> "" Then
                             sUserFormat = My.Resources.UserIDSays
-                            Sender = plwizSender.Userinfo
+                            Sender = oParticipant.Userinfo
                         End If
                 End Select
             End If
@@ -229,25 +229,25 @@ Public Module MessagingForm
             If Destination = "" Then
                 oForm.txtMsgHistory.AppendText(My.Resources.YouSaidAllDevs & " (" & sTime & "):")
             Else
-                ' An unknown device leaves plwizSender Nothing, so the device ID format is used.
-                plwizSender = oForm._Session.ParticipantList.Participants(Destination)
+                ' An unknown device leaves oParticipant Nothing, so the device ID format is used.
+                oParticipant = oForm._Session.ParticipantList.Participants(Destination)
 
                 'msg convert to specific device
                 'msg convert to specific person, name, id
                 sUserFormat = My.Resources.YouSaidSpecDev
 
                 'Check if there is a display name or UserInfo for the device
-                If Not plwizSender Is Nothing Then
+                If Not oParticipant Is Nothing Then
                     Select Case strInfoType
                         Case My.Resources.FieldUserName
-                            If plwizSender.FirstName <> "" Or plwizSender.LastName <> "" Then
+                            If oParticipant.FirstName <> "" Or oParticipant.LastName <> "" Then
                                 sUserFormat = My.Resources.YouSaidSpecUserName
-                                Destination = plwizSender.DisplayName
+                                Destination = oParticipant.DisplayName
                             End If
                         Case My.Resources.FieldUserData
-                            If plwizSender.Userinfo <> "" Then
+                            If oParticipant.Userinfo <> "" Then
                                 sUserFormat = My.Resources.YouSaidSpecUserID
-                                Destination = plwizSender.Userinfo
+                                Destination = oParticipant.Userinfo
                             End If
                     End Select
                 End If
