@@ -120,8 +120,8 @@ Partial Class TTQuestionSettings
     Private Sub AddMatchingControls(ByRef QuestionOptionsHeight As Integer, ByRef ScoringOptionsHeight As Integer, ByRef AnswersHeight As Integer, ByRef PollingOptionsHeight As Integer)
 
         ' Nothing is laid out unless the base question is a MatchingQuestion.
-        Dim oQuestionMC As MatchingQuestion = TryCast(oQuestion.Base, MatchingQuestion)
-        If oQuestionMC Is Nothing Then Exit Sub
+        Dim oMatchingQuestion As MatchingQuestion = TryCast(oQuestion.Base, MatchingQuestion)
+        If oMatchingQuestion Is Nothing Then Exit Sub
 
         Dim y As Integer
 
@@ -157,7 +157,7 @@ Partial Class TTQuestionSettings
         ShowControl(chkSpeedScoring, ScoringOptionsHeight)
         ' Advanced scoring is offered only when all-or-nothing scoring is off.
         ' bShowingAdvancedScoringCheckbox records whether the checkbox takes space in the layout.
-        If Not oQuestionMC.AllOrNothingScoring Then
+        If Not oMatchingQuestion.AllOrNothingScoring Then
             bShowingAdvancedScoringCheckbox = True
             ShowControl(chkShowAdvancedScoring, ScoringOptionsHeight)
         Else
@@ -180,9 +180,9 @@ Partial Class TTQuestionSettings
 
         ShowControl(chkShowResults, PollingOptionsHeight)
         ShowControl(chkCountdownTimer, PollingOptionsHeight)
-        If oQuestionMC.CountdownTimer Then ShowControl(pnlCountdownTimerSeconds, PollingOptionsHeight)
+        If oMatchingQuestion.CountdownTimer Then ShowControl(pnlCountdownTimerSeconds, PollingOptionsHeight)
         ShowControl(chkResponseGrid, PollingOptionsHeight)
-        If oQuestionMC.ResponseGrid <> Lorvonia.TTSessionLibrary.TTQuestion.eResponseGrid.None Then ShowControl(cboResponseGrid, PollingOptionsHeight)
+        If oMatchingQuestion.ResponseGrid <> Lorvonia.TTSessionLibrary.TTQuestion.eResponseGrid.None Then ShowControl(cboResponseGrid, PollingOptionsHeight)
 
         SetMatchingControls()
 
