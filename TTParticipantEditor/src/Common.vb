@@ -130,20 +130,20 @@ Module Common
     ''' </summary>
     Public Function ColumnExists(ByVal sColName As String) As Boolean
 
-        Dim lColIndex As Integer
+        Dim iColIndex As Integer
         Dim oCurColState As TTParticipantEditor.GroupColumnState
 
         If g_oParticipantEditor IsNot Nothing Then
-            For lColIndex = 0 To g_oParticipantEditor.TtDataGridView1.ColumnCount - 1
-                If g_oParticipantEditor.TtDataGridView1.Columns(lColIndex).GetType Is GetType(System.Windows.Forms.DataGridViewComboBoxColumn) Then
-                    oCurColState = CType(g_oParticipantEditor.TtDataGridView1.Columns(lColIndex).Tag, TTParticipantEditor.GroupColumnState)
+            For iColIndex = 0 To g_oParticipantEditor.TtDataGridView1.ColumnCount - 1
+                If g_oParticipantEditor.TtDataGridView1.Columns(iColIndex).GetType Is GetType(System.Windows.Forms.DataGridViewComboBoxColumn) Then
+                    oCurColState = CType(g_oParticipantEditor.TtDataGridView1.Columns(iColIndex).Tag, TTParticipantEditor.GroupColumnState)
                     If oCurColState IsNot Nothing Then
                         If Trim(sColName.ToUpper) = oCurColState.HeaderName.ToUpper Then
                             Return True
                         End If
                     End If
                 Else
-                    If Trim(sColName.ToUpper) = g_oParticipantEditor.TtDataGridView1.Columns(lColIndex).HeaderText.ToUpper Then
+                    If Trim(sColName.ToUpper) = g_oParticipantEditor.TtDataGridView1.Columns(iColIndex).HeaderText.ToUpper Then
                         Return True
                     End If
                 End If
