@@ -162,7 +162,7 @@ Namespace LMS.Services.Moodle
 
             Dim fname, lname, strdevice, userid As String
             Dim deviceArr As String()
-            Dim partipantTp As TTParticipant
+            Dim newParticipant As TTParticipant
             Dim deviceCount As Integer = 0
             If courseParticipantArr Is Nothing Then Return partList
             For Each participant As MoodleCourseWS.courseParticipantDto In courseParticipantArr
@@ -170,10 +170,10 @@ Namespace LMS.Services.Moodle
                 lname = participant.lastName
                 strdevice = participant.deviceId
                 userid = participant.userId
-                partipantTp = partList.AddParticipant()
-                partipantTp.FirstName = fname
-                partipantTp.LastName = lname
-                partipantTp.Userinfo = userid
+                newParticipant = partList.AddParticipant()
+                newParticipant.FirstName = fname
+                newParticipant.LastName = lname
+                newParticipant.Userinfo = userid
                 'Register
                 deviceArr = Split(strdevice, ",")
                 deviceCount = deviceArr.Count
@@ -181,7 +181,7 @@ Namespace LMS.Services.Moodle
                     deviceCount = 10
                 End If
                 For i = 0 To deviceCount - 1
-                    partipantTp.Register(deviceArr(i))
+                    newParticipant.Register(deviceArr(i))
                 Next
 
             Next
