@@ -254,35 +254,35 @@ Partial Public Class TTParticipantEditor
     End Sub
 
     ''' <summary>
-    ''' Invalid cells are flagged through a DevIDCellState kept in the cell's Tag. The Try leaves ID
+    ''' Invalid cells are flagged through a DevIDCellState kept in the cell's Tag. The Try leaves oDevIDCellState
     ''' as Nothing when the Tag cannot be converted. Tooltips are set here, so they only change when
     ''' the cell repaints.
     ''' </summary>
     Private Sub TtDataGridView1_CellPainting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles TtDataGridView1.CellPainting
-        Dim ID As DevIDCellState = Nothing
+        Dim oDevIDCellState As DevIDCellState = Nothing
         If e.ColumnIndex <> -1 AndAlso e.RowIndex <> -1 Then
             Select Case TtDataGridView1.Columns(e.ColumnIndex).Name.ToUpper
                 Case "COLDEVICE ID(S)"
                     Try
-                        ID = TtDataGridView1(e.ColumnIndex, e.RowIndex).Tag
+                        oDevIDCellState = TtDataGridView1(e.ColumnIndex, e.RowIndex).Tag
                     Catch ex As Exception
 
                     End Try
                     ' A device ID cell with no state paints white. Voting weight and initial
                     ' points cells with no state keep their current style.
-                    If ID Is Nothing Then
+                    If oDevIDCellState Is Nothing Then
                         e.CellStyle.BackColor = Color.White
 
-                    ElseIf ID.DuplicateDeviceID AndAlso ID.TooManyIDs Then
+                    ElseIf oDevIDCellState.DuplicateDeviceID AndAlso oDevIDCellState.TooManyIDs Then
                         FormatInvalidCell(e)
                         TtDataGridView1(e.ColumnIndex, e.RowIndex).ToolTipText = "Duplicate Device ID - Too Many IDs"
-                    ElseIf ID.DuplicateDeviceID Then
+                    ElseIf oDevIDCellState.DuplicateDeviceID Then
                         FormatInvalidCell(e)
                         TtDataGridView1(e.ColumnIndex, e.RowIndex).ToolTipText = "Duplicate Device ID"
-                    ElseIf ID.TooManyIDs Then
+                    ElseIf oDevIDCellState.TooManyIDs Then
                         FormatInvalidCell(e)
                         TtDataGridView1(e.ColumnIndex, e.RowIndex).ToolTipText = "Too Many IDs"
-                    ElseIf ID.BlankDeviceID Then
+                    ElseIf oDevIDCellState.BlankDeviceID Then
                         FormatInvalidCell(e)
                         TtDataGridView1(e.ColumnIndex, e.RowIndex).ToolTipText = "No Device ID"
                     Else
@@ -290,11 +290,11 @@ Partial Public Class TTParticipantEditor
                     End If
                 Case "COLVOTING WEIGHT"
                     Try
-                        ID = TtDataGridView1(e.ColumnIndex, e.RowIndex).Tag
+                        oDevIDCellState = TtDataGridView1(e.ColumnIndex, e.RowIndex).Tag
                     Catch ex As Exception
                     End Try
-                    If ID IsNot Nothing Then
-                        If ID.InvalidVotingWeight Then
+                    If oDevIDCellState IsNot Nothing Then
+                        If oDevIDCellState.InvalidVotingWeight Then
                             FormatInvalidCell(e)
                             TtDataGridView1(e.ColumnIndex, e.RowIndex).ToolTipText = "Invalid Voting Weight"
                         Else
@@ -304,11 +304,11 @@ Partial Public Class TTParticipantEditor
                     End If
                 Case "COLINITIAL POINTS"
                     Try
-                        ID = TtDataGridView1(e.ColumnIndex, e.RowIndex).Tag
+                        oDevIDCellState = TtDataGridView1(e.ColumnIndex, e.RowIndex).Tag
                     Catch ex As Exception
                     End Try
-                    If ID IsNot Nothing Then
-                        If ID.InvalidInitialPoints Then
+                    If oDevIDCellState IsNot Nothing Then
+                        If oDevIDCellState.InvalidInitialPoints Then
                             FormatInvalidCell(e)
                             TtDataGridView1(e.ColumnIndex, e.RowIndex).ToolTipText = "Invalid Initial Points"
                         Else
