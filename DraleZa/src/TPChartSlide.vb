@@ -59,10 +59,8 @@ Public MustInherit Class TPChartSlide
         ' example, with limit 20 a 25-character label becomes 18 characters plus "...", 21 in all.
         ' Chr(11) line breaks become spaces, but only in labels that were cut.
         Dim i As Integer
-        Dim j As Integer
         Dim oRange As Microsoft.Office.Interop.Graph.Range
         Dim sName As String
-        Dim ilen As Integer
         Dim sNewVal As String
         'Culture seems to cause a problem with graph that exceptions are being thrown by PowerPoint, meaning an entry written as perhaps
         '0,01 is actually read as 0.01 and thus does not fit perfectly to Cells.  This does not seem to happen when the
