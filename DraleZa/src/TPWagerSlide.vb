@@ -93,7 +93,6 @@ Public Class TPWagerSlide
         ' now add the question and answer shapes
         ' get parameters
         Dim oQ As TTSessionLibrary.MultiChoiceQuestion
-        Dim oTextRange As Microsoft.Office.Interop.PowerPoint.TextRange
         Dim oShape As Microsoft.Office.Interop.PowerPoint.Shape
         Dim sList As String = Nothing
         Dim iPara As Integer
