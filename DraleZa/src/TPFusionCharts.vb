@@ -158,24 +158,24 @@ Public Class TPThreeDDoughnutFlash
         'Add root node to the document.
         oChartDoc.AppendChild(oChartSet)
 
-        Dim iDivisor As Double = 1
+        Dim dDivisor As Double = 1
         ' Percentages use participants, responses or responders as the base, depending on the
         ' settings. Any other setting falls back to responders.
         Select Case g_oSettings.TPResponseDivisor
             Case TTTPSettings.TTResponseDivisor.Participants
-                iDivisor = oResults.Participants
+                dDivisor = oResults.Participants
             Case TTTPSettings.TTResponseDivisor.Responses
-                iDivisor = oResults.Responses
+                dDivisor = oResults.Responses
             Case Else
-                iDivisor = oResults.Responders
+                dDivisor = oResults.Responders
         End Select
         ' A base of zero becomes 1, so no value is written as NaN or infinity when nobody is
         ' counted.
-        If iDivisor = 0 Then iDivisor = 1
-        ' Turns the divisor into "one percent of the base", so Count / iDivisor is a
-        ' percentage. With 40 responders and 10 votes for an answer, iDivisor is 0.4 and the
+        If dDivisor = 0 Then dDivisor = 1
+        ' Turns the divisor into "one percent of the base", so Count / dDivisor is a
+        ' percentage. With 40 responders and 10 votes for an answer, dDivisor is 0.4 and the
         ' value is 25.
-        iDivisor = iDivisor / 100
+        dDivisor = dDivisor / 100
 
         Dim Colors() As String = GetFusionChartColors(oResults, oChartShape)
 
@@ -198,7 +198,7 @@ Public Class TPThreeDDoughnutFlash
             If NumberFormat <> TTTPSettings.DataValueFormat.AbsCount Then
                 ' Percent and other non-count formats are divided by the chosen base. Only
                 ' AbsCount writes the raw count.
-                oChartData.SetAttribute("value", CStr(m_oResult.Count / iDivisor))
+                oChartData.SetAttribute("value", CStr(m_oResult.Count / dDivisor))
             Else
                 oChartData.SetAttribute("value", CStr(m_oResult.Count))
             End If
@@ -383,20 +383,20 @@ Public Class TPThreeDPieFlash
         'Add root node to the document.
         oChartDoc.AppendChild(oChartSet)
 
-        Dim iDivisor As Double = 1
+        Dim dDivisor As Double = 1
         Select Case g_oSettings.TPResponseDivisor
             Case TTTPSettings.TTResponseDivisor.Participants
-                iDivisor = oResults.Participants
+                dDivisor = oResults.Participants
             Case TTTPSettings.TTResponseDivisor.Responses
-                iDivisor = oResults.Responses
+                dDivisor = oResults.Responses
             Case Else
-                iDivisor = oResults.Responders
+                dDivisor = oResults.Responders
         End Select
         ' A base of zero becomes 1, so no value is NaN or infinity.
-        If iDivisor = 0 Then iDivisor = 1
+        If dDivisor = 0 Then dDivisor = 1
         ' The value becomes a percentage. For example, 50 participants with 20 votes for an
         ' answer gives 40.
-        iDivisor = iDivisor / 100
+        dDivisor = dDivisor / 100
 
         Dim Colors() As String = GetFusionChartColors(oResults, oChartShape)
 
@@ -415,7 +415,7 @@ Public Class TPThreeDPieFlash
             End If
 
             If NumberFormat <> TTTPSettings.DataValueFormat.AbsCount Then
-                oChartData.SetAttribute("value", CStr(m_oResult.Count / iDivisor))
+                oChartData.SetAttribute("value", CStr(m_oResult.Count / dDivisor))
             Else
                 oChartData.SetAttribute("value", CStr(m_oResult.Count))
             End If
@@ -607,20 +607,20 @@ Public Class TPTwoDBarFlash
         'Add root node to the document.
         oChartDoc.AppendChild(oChartSet)
 
-        Dim iDivisor As Double = 1
+        Dim dDivisor As Double = 1
         Select Case g_oSettings.TPResponseDivisor
             Case TTTPSettings.TTResponseDivisor.Participants
-                iDivisor = oResults.Participants
+                dDivisor = oResults.Participants
             Case TTTPSettings.TTResponseDivisor.Responses
-                iDivisor = oResults.Responses
+                dDivisor = oResults.Responses
             Case Else
-                iDivisor = oResults.Responders
+                dDivisor = oResults.Responders
         End Select
         ' A base of zero becomes 1, so no value is NaN or infinity.
-        If iDivisor = 0 Then iDivisor = 1
+        If dDivisor = 0 Then dDivisor = 1
         ' The value becomes a percentage. For example, 8 responses with 2 votes for an answer
         ' gives 25.
-        iDivisor = iDivisor / 100
+        dDivisor = dDivisor / 100
 
         Dim Colors() As String = GetFusionChartColors(oResults, oChartShape)
 
@@ -639,7 +639,7 @@ Public Class TPTwoDBarFlash
             End If
 
             If NumberFormat <> TTTPSettings.DataValueFormat.AbsCount Then
-                oChartData.SetAttribute("value", CStr(m_oResult.Count / iDivisor))
+                oChartData.SetAttribute("value", CStr(m_oResult.Count / dDivisor))
             Else
                 oChartData.SetAttribute("value", CStr(m_oResult.Count))
             End If
