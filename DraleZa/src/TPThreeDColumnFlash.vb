@@ -111,7 +111,7 @@ Public Class TPThreeDColumnFlash
                                      ByVal NumberFormat As TTTPSettings.DataValueFormat)
         ' The base call deletes the old data file before the new one is built.
         MyBase.ShowResults(oResults, oChartShape, NumberFormat)
-        Dim iCount As Double
+        Dim dDivisor As Double
         Dim i As Integer
         Dim cfg As New XmlDocument
 
@@ -184,16 +184,16 @@ Public Class TPThreeDColumnFlash
         'Divisor = 1 or the responders, responses or participants
         Select Case ControlModule.g_oSettings.TPResponseDivisor
             Case TTTPSettings.TTResponseDivisor.Participants
-                iCount = oResults.Participants
+                dDivisor = oResults.Participants
             Case TTTPSettings.TTResponseDivisor.Responses
-                iCount = oResults.Responses
+                dDivisor = oResults.Responses
             Case Else
-                iCount = oResults.Responders
+                dDivisor = oResults.Responders
         End Select
         ' A zero divisor becomes 1 to avoid dividing by zero. It is then scaled so that count /
-        ' iCount is a percentage. For example, 30 responders gives 0.3, and 12 votes give 40.
-        If iCount = 0 Then iCount = 1
-        iCount = iCount / 100
+        ' dDivisor is a percentage. For example, 30 responders gives 0.3, and 12 votes give 40.
+        If dDivisor = 0 Then dDivisor = 1
+        dDivisor = dDivisor / 100
 
 
         sFusionColors = GetFusionChartColors(oResults, oChartShape)
@@ -210,7 +210,7 @@ Public Class TPThreeDColumnFlash
             End If
 
             If NumberFormat <> TTTPSettings.DataValueFormat.AbsCount Then
-                [set].SetAttribute("value", result.Count / iCount)
+                [set].SetAttribute("value", result.Count / dDivisor)
             Else
                 [set].SetAttribute("value", result.Count)
 
