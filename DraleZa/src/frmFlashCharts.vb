@@ -163,34 +163,34 @@ Public Class frmFlashCharts
     End Sub
 
     Private Sub Play()
-        Dim oSharedCharts As String = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
+        Dim sSharedCharts As String = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         Dim oSharedPath As String
 
         Select Case _ChartType
             Case ITPChart.TPChartType.ThreeDColumn
-                oSharedCharts += "\Resources\Column3D.swf"
+                sSharedCharts += "\Resources\Column3D.swf"
             Case ITPChart.TPChartType.TwoDColumn
-                oSharedCharts += "\Resources\Column2D.swf"
+                sSharedCharts += "\Resources\Column2D.swf"
             Case ITPChart.TPChartType.ThreeDPie
-                oSharedCharts += "\Resources\Pie3D.swf"
+                sSharedCharts += "\Resources\Pie3D.swf"
             Case ITPChart.TPChartType.TwoDPie
-                oSharedCharts += "\Resources\Pie2D.swf"
+                sSharedCharts += "\Resources\Pie2D.swf"
             Case ITPChart.TPChartType.ThreeDDoughnut
-                oSharedCharts += "\Resources\Doughnut3D.swf"
+                sSharedCharts += "\Resources\Doughnut3D.swf"
             Case ITPChart.TPChartType.TwoDDoughnut
-                oSharedCharts += "\Resources\Doughnut2D.swf"
+                sSharedCharts += "\Resources\Doughnut2D.swf"
             Case ITPChart.TPChartType.TwoDBar
-                oSharedCharts += "\Resources\Bar2D.swf"
+                sSharedCharts += "\Resources\Bar2D.swf"
         End Select
 
         oSharedPath = ControlModule.m_oRepositoryChartingURL
 
-        oSharedCharts = "file:///" & Replace(oSharedCharts, "\", "/")
+        sSharedCharts = "file:///" & Replace(sSharedCharts, "\", "/")
         oSharedPath = "file:///" & Replace(oSharedPath, "\", "/")
         ' Rewound before the new Movie is set; every caller writes the results first and calls
         ' Play after.
         oFlashChart.Rewind()
-        oFlashChart.Movie = oSharedCharts & "?dataURL=" & oSharedPath
+        oFlashChart.Movie = sSharedCharts & "?dataURL=" & oSharedPath
         oFlashChart.Play()
     End Sub
 
