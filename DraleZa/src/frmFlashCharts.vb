@@ -164,7 +164,7 @@ Public Class frmFlashCharts
 
     Private Sub Play()
         Dim sSharedCharts As String = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
-        Dim oSharedPath As String
+        Dim sSharedPath As String
 
         Select Case _ChartType
             Case ITPChart.TPChartType.ThreeDColumn
@@ -183,14 +183,14 @@ Public Class frmFlashCharts
                 sSharedCharts += "\Resources\Bar2D.swf"
         End Select
 
-        oSharedPath = ControlModule.m_oRepositoryChartingURL
+        sSharedPath = ControlModule.m_oRepositoryChartingURL
 
         sSharedCharts = "file:///" & Replace(sSharedCharts, "\", "/")
-        oSharedPath = "file:///" & Replace(oSharedPath, "\", "/")
+        sSharedPath = "file:///" & Replace(sSharedPath, "\", "/")
         ' Rewound before the new Movie is set; every caller writes the results first and calls
         ' Play after.
         oFlashChart.Rewind()
-        oFlashChart.Movie = sSharedCharts & "?dataURL=" & oSharedPath
+        oFlashChart.Movie = sSharedCharts & "?dataURL=" & sSharedPath
         oFlashChart.Play()
     End Sub
 
