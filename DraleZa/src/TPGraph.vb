@@ -1100,13 +1100,13 @@ Partial Public MustInherit Class TPGraph
     ''' coloured only on non-pie charts.
     ''' </summary>
     Public Sub SetLabelColors(ByRef oChartShape As PowerPoint.Shape, ByRef oChartGraph As Graph.Chart, ByVal ChartType As ITPChart.TPChartType)
-        Dim LC As String
+        Dim strColorType As String
         Dim CX As Integer
         Dim iColorCode As Integer = -1
-        LC = oChartShape.Tags.Item("ColorType")
+        strColorType = oChartShape.Tags.Item("ColorType")
         'Set label colors based on the color format
-        If Not (LC Is Nothing) Then
-            Select Case LC.ToUpper
+        If Not (strColorType Is Nothing) Then
+            Select Case strColorType.ToUpper
                 Case "DEFINED"
                     If oChartShape.Tags.Item("DefinedColors") <> "" Then
                         Dim astrColors() As String = Split(oChartShape.Tags.Item("DefinedColors"), ",")
