@@ -399,7 +399,7 @@ Public Class TPMultichoiceSlide
         Dim i As Integer
         Dim Count As Integer
         Dim j As Integer
-        Dim il() As Integer = Nothing
+        Dim aShapeIds() As Integer = Nothing
         Dim IsValidShape As Boolean
         Dim id As Integer
         Dim il2() As Integer = Nothing
@@ -444,8 +444,8 @@ Public Class TPMultichoiceSlide
             If IsValidShape = True Then
                 ' The array grows by one slot for each shape kept, so its length always equals
                 ' Count.
-                ReDim Preserve il(Count)
-                il(Count) = oSelection.ShapeRange(i).Id
+                ReDim Preserve aShapeIds(Count)
+                aShapeIds(Count) = oSelection.ShapeRange(i).Id
                 Count += 1
             End If
         Next
@@ -454,11 +454,11 @@ Public Class TPMultichoiceSlide
         ' here, and Shapes.Range needs each shape's 1-based position on the slide. The loop below
         ' maps every kept Id back to that position.
         oSelection.Unselect()
-        If (Count > 0) AndAlso (Not il Is Nothing) Then
-            For j = 0 To il.Count - 1
+        If (Count > 0) AndAlso (Not aShapeIds Is Nothing) Then
+            For j = 0 To aShapeIds.Count - 1
                 ReDim Preserve il2(j)
                 For id = 1 To oSlide.Shapes.Count
-                    If oSlide.Shapes(id).Id = il(j) Then
+                    If oSlide.Shapes(id).Id = aShapeIds(j) Then
                         il2(j) = id
                         Exit For
                     End If
