@@ -402,7 +402,7 @@ Public Class TPMultichoiceSlide
         Dim aShapeIds() As Integer = Nothing
         Dim IsValidShape As Boolean
         Dim id As Integer
-        Dim il2() As Integer = Nothing
+        Dim aShapePositions() As Integer = Nothing
         IsValidShape = False
         For i = 1 To oSelection.ShapeRange.Count
             IsValidShape = False
@@ -456,17 +456,17 @@ Public Class TPMultichoiceSlide
         oSelection.Unselect()
         If (Count > 0) AndAlso (Not aShapeIds Is Nothing) Then
             For j = 0 To aShapeIds.Count - 1
-                ReDim Preserve il2(j)
+                ReDim Preserve aShapePositions(j)
                 For id = 1 To oSlide.Shapes.Count
                     If oSlide.Shapes(id).Id = aShapeIds(j) Then
-                        il2(j) = id
+                        aShapePositions(j) = id
                         Exit For
                     End If
                 Next
             Next
 
             Try
-                oSlide.Shapes.Range(il2).Select()
+                oSlide.Shapes.Range(aShapePositions).Select()
             Catch ex As Exception
                 MsgBox(ex.ToString)
             End Try
