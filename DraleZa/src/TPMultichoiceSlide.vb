@@ -401,7 +401,7 @@ Public Class TPMultichoiceSlide
         Dim j As Integer
         Dim aShapeIds() As Integer = Nothing
         Dim IsValidShape As Boolean
-        Dim id As Integer
+        Dim iPosition As Integer
         Dim aShapePositions() As Integer = Nothing
         IsValidShape = False
         For i = 1 To oSelection.ShapeRange.Count
@@ -457,9 +457,9 @@ Public Class TPMultichoiceSlide
         If (Count > 0) AndAlso (Not aShapeIds Is Nothing) Then
             For j = 0 To aShapeIds.Count - 1
                 ReDim Preserve aShapePositions(j)
-                For id = 1 To oSlide.Shapes.Count
-                    If oSlide.Shapes(id).Id = aShapeIds(j) Then
-                        aShapePositions(j) = id
+                For iPosition = 1 To oSlide.Shapes.Count
+                    If oSlide.Shapes(iPosition).Id = aShapeIds(j) Then
+                        aShapePositions(j) = iPosition
                         Exit For
                     End If
                 Next
