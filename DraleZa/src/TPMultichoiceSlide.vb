@@ -477,7 +477,7 @@ Public Class TPMultichoiceSlide
     Private Sub SelectPictureShapes(ByRef oSlide As PowerPoint.Slide)
         Dim i As Integer
         Dim Count As Integer
-        Dim il() As Integer = Nothing
+        Dim aShapePositions() As Integer = Nothing
         Dim IsValidShape As Boolean
         IsValidShape = False
         For i = 1 To oSlide.Shapes.Count
@@ -516,14 +516,14 @@ Public Class TPMultichoiceSlide
                     End With
             End Select
             If IsValidShape = True Then
-                ReDim Preserve il(Count)
-                il(Count) = i
+                ReDim Preserve aShapePositions(Count)
+                aShapePositions(Count) = i
                 Count += 1
             End If
         Next
 
         If (Count > 0) Then
-            oSlide.Shapes.Range(il).Select()
+            oSlide.Shapes.Range(aShapePositions).Select()
         End If
     End Sub
 
