@@ -226,11 +226,11 @@ Partial Public MustInherit Class TPGraph
                 Case TTTPSettings.DataValueFormat.AbsCount
                     strValues = strValues & CType(oResults.Results(iIndex).Count, String)
                 Case TTTPSettings.DataValueFormat.Per0Dec
-                    strValues = strValues & FormatNumber(100 * CType(oResults.Results(iIndex).Count, Double) / dblDivisor, 0, , , ) & "%"
+                    strValues = strValues & FormatNumber(100 * oResults.Results(iIndex).Count / dblDivisor, 0, , , ) & "%"
                 Case TTTPSettings.DataValueFormat.Per1Dec
-                    strValues = strValues & FormatNumber(100 * CType(oResults.Results(iIndex).Count, Double) / dblDivisor, 1, , , ) & "%"
+                    strValues = strValues & FormatNumber(100 * oResults.Results(iIndex).Count / dblDivisor, 1, , , ) & "%"
                 Case TTTPSettings.DataValueFormat.Per2Dec
-                    strValues = strValues & FormatNumber(100 * CType(oResults.Results(iIndex).Count, Double) / dblDivisor, 2, , , ) & "%"
+                    strValues = strValues & FormatNumber(100 * oResults.Results(iIndex).Count / dblDivisor, 2, , , ) & "%"
             End Select
 
             If iIndex < oResults.Results.Count - 1 Then
