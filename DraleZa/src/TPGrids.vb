@@ -39,7 +39,7 @@ Public MustInherit Class TPGrids
         End While
 
         With oSlide
-            Select Case CType(GridType, TPGridType)
+            Select Case GridType
                 Case TPGridType.ResponseGrid
                     ' THE PICTURE IS INSERTED OFF THE SLIDE AT ITS NATIVE SIZE (-1 WIDTH AND
                     ' HEIGHT) AND MOVED ONCE ITS SIZE IS KNOWN.
