@@ -115,7 +115,7 @@ Public Class TPThreeDDoughnutFlash
         ' Nothing has been appended yet, so DocumentElement is Nothing and the declaration is
         ' inserted as the first node. The root is appended later, which keeps it after the
         ' declaration.
-        oChartDoc.InsertBefore(CType(m_sChartDecl, XmlNode), CType(oChartDoc.DocumentElement, XmlNode))
+        oChartDoc.InsertBefore(m_sChartDecl, oChartDoc.DocumentElement)
 
         'set 3ddoughnut root node attributes
         If oResults.Title.Length > 65 Then
@@ -339,7 +339,7 @@ Public Class TPThreeDPieFlash
         oChartSet = oChartDoc.CreateElement("chart")
         ' There is no root yet, so the declaration becomes the first node. The root is
         ' appended after it.
-        oChartDoc.InsertBefore(CType(m_sChartDecl, XmlNode), CType(oChartDoc.DocumentElement, XmlNode))
+        oChartDoc.InsertBefore(m_sChartDecl, oChartDoc.DocumentElement)
 
         'set 3dpie root node attributes
         If oResults.Title.Length > 65 Then
@@ -556,7 +556,7 @@ Public Class TPTwoDBarFlash
         oChartSet = oChartDoc.CreateElement("chart")
         ' The declaration goes in before any root exists. The chart root is appended
         ' afterwards.
-        oChartDoc.InsertBefore(CType(m_sChartDecl, XmlNode), CType(oChartDoc.DocumentElement, XmlNode))
+        oChartDoc.InsertBefore(m_sChartDecl, oChartDoc.DocumentElement)
 
         'set 2dbar root node attributes
         If oResults.Title.Length > 65 Then
