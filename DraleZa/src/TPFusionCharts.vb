@@ -222,7 +222,7 @@ Public Class TPThreeDDoughnutFlash
 
 
         m_oSW = New StringWriter
-        m_oXtw = New XmlTextWriter(CType(m_oSW, TextWriter))
+        m_oXtw = New XmlTextWriter(m_oSW)
         Try
             oChartDoc.WriteTo(m_oXtw)
             ' Save replaces the whole chart file on each call. Errors while writing are caught
@@ -438,7 +438,7 @@ Public Class TPThreeDPieFlash
 
 
         m_oSW = New StringWriter
-        m_oXtw = New XmlTextWriter(CType(m_oSW, TextWriter))
+        m_oXtw = New XmlTextWriter(m_oSW)
         Try
             oChartDoc.WriteTo(m_oXtw)
             ' The chart file is replaced on each call. Write errors are caught and do not
@@ -661,7 +661,7 @@ Public Class TPTwoDBarFlash
 
 
         m_oSW = New StringWriter
-        m_oXtw = New XmlTextWriter(CType(m_oSW, TextWriter))
+        m_oXtw = New XmlTextWriter(m_oSW)
         Try
             oChartDoc.WriteTo(m_oXtw)
             ' The chart file is replaced on each call. Write errors are caught and do not
