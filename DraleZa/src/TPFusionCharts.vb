@@ -100,7 +100,7 @@ Public Class TPThreeDDoughnutFlash
         Dim oChartDoc As Xml.XmlDocument = New XmlDocument
         Dim oChartSet As XmlElement
         Dim oChartData As XmlElement
-        Dim m_sChartDecl As XmlDeclaration
+        Dim m_oChartDecl As XmlDeclaration
         Dim m_oResult As Lorvonia.TTSessionLibrary.TTResult
         Dim m_oSW As StringWriter
         Dim m_oXtw As XmlTextWriter
@@ -108,14 +108,14 @@ Public Class TPThreeDDoughnutFlash
         Dim iLoop As Integer
 
         ' The document's XmlDeclaration.
-        m_sChartDecl = oChartDoc.CreateXmlDeclaration("1.0", "utf-8", Nothing)
+        m_oChartDecl = oChartDoc.CreateXmlDeclaration("1.0", "utf-8", Nothing)
 
         ' Create root node
         oChartSet = oChartDoc.CreateElement("chart")
         ' Nothing has been appended yet, so DocumentElement is Nothing and the declaration is
         ' inserted as the first node. The root is appended later, which keeps it after the
         ' declaration.
-        oChartDoc.InsertBefore(m_sChartDecl, oChartDoc.DocumentElement)
+        oChartDoc.InsertBefore(m_oChartDecl, oChartDoc.DocumentElement)
 
         'set 3ddoughnut root node attributes
         If oResults.Title.Length > 65 Then
@@ -325,7 +325,7 @@ Public Class TPThreeDPieFlash
         Dim oChartDoc As Xml.XmlDocument = New XmlDocument
         Dim oChartSet As XmlElement
         Dim oChartData As XmlElement
-        Dim m_sChartDecl As XmlDeclaration
+        Dim m_oChartDecl As XmlDeclaration
         Dim m_oResult As Lorvonia.TTSessionLibrary.TTResult
         Dim m_oSW As StringWriter
         Dim m_oXtw As XmlTextWriter
@@ -333,13 +333,13 @@ Public Class TPThreeDPieFlash
         Dim iLoop As Integer
 
         ' The document's XmlDeclaration.
-        m_sChartDecl = oChartDoc.CreateXmlDeclaration("1.0", "utf-8", Nothing)
+        m_oChartDecl = oChartDoc.CreateXmlDeclaration("1.0", "utf-8", Nothing)
 
         ' Create root node
         oChartSet = oChartDoc.CreateElement("chart")
         ' There is no root yet, so the declaration becomes the first node. The root is
         ' appended after it.
-        oChartDoc.InsertBefore(m_sChartDecl, oChartDoc.DocumentElement)
+        oChartDoc.InsertBefore(m_oChartDecl, oChartDoc.DocumentElement)
 
         'set 3dpie root node attributes
         If oResults.Title.Length > 65 Then
@@ -542,7 +542,7 @@ Public Class TPTwoDBarFlash
         Dim oChartDoc As Xml.XmlDocument = New XmlDocument
         Dim oChartSet As XmlElement
         Dim oChartData As XmlElement
-        Dim m_sChartDecl As XmlDeclaration
+        Dim m_oChartDecl As XmlDeclaration
         Dim m_oResult As Lorvonia.TTSessionLibrary.TTResult
         Dim m_oSW As StringWriter
         Dim m_oXtw As XmlTextWriter
@@ -550,13 +550,13 @@ Public Class TPTwoDBarFlash
         Dim iLoop As Integer
 
         ' The document's XmlDeclaration.
-        m_sChartDecl = oChartDoc.CreateXmlDeclaration("1.0", "utf-8", Nothing)
+        m_oChartDecl = oChartDoc.CreateXmlDeclaration("1.0", "utf-8", Nothing)
 
         ' Create root node
         oChartSet = oChartDoc.CreateElement("chart")
         ' The declaration goes in before any root exists. The chart root is appended
         ' afterwards.
-        oChartDoc.InsertBefore(m_sChartDecl, oChartDoc.DocumentElement)
+        oChartDoc.InsertBefore(m_oChartDecl, oChartDoc.DocumentElement)
 
         'set 2dbar root node attributes
         If oResults.Title.Length > 65 Then
