@@ -321,7 +321,7 @@ Module TPCommandBar
         btnHorizontal.Caption = "Horizontal"
         btnHorizontal.Style = MsoButtonStyle.msoButtonIcon
         btnPie = CType(oSubPopup.Controls.Add(MsoControlType.msoControlButton), CommandBarButton)
-        ' This button is captioned "3D Pie" but inserts TPChartType.Pie through btn3DPie_Click.
+        ' This button is captioned "3D Pie" but inserts TPChartType.Pie through btnPie_Click.
         ' The animated "3D Pie" is btn3DPie, handled by btn3DPie_Click1.
         btnPie.Caption = "3D Pie"
         btnPie.Style = MsoButtonStyle.msoButtonIcon
@@ -718,7 +718,7 @@ Module TPCommandBar
     ''' <summary>
     ''' Handles btnPie, the static chart captioned "3D Pie", not the animated btn3DPie.
     ''' </summary>
-    Private Sub btn3DPie_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnPie.Click
+    Private Sub btnPie_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnPie.Click
         InsertChart(ITPChart.TPChartType.Pie)
     End Sub
 
