@@ -322,7 +322,7 @@ Module TPCommandBar
         btnHorizontal.Style = MsoButtonStyle.msoButtonIcon
         btnPie = CType(oSubPopup.Controls.Add(MsoControlType.msoControlButton), CommandBarButton)
         ' This button is captioned "3D Pie" but inserts TPChartType.Pie through btnPie_Click.
-        ' The animated "3D Pie" is btn3DPie, handled by btn3DPie_Click1.
+        ' The animated "3D Pie" is btn3DPie, handled by btn3DPie_Click.
         btnPie.Caption = "3D Pie"
         btnPie.Style = MsoButtonStyle.msoButtonIcon
         btnDistributedPie = CType(oSubPopup.Controls.Add(MsoControlType.msoControlButton), CommandBarButton)
@@ -749,7 +749,7 @@ Module TPCommandBar
     ''' <summary>
     ''' Handles the animated-chart btn3DPie.
     ''' </summary>
-    Private Sub btn3DPie_Click1(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btn3DPie.Click
+    Private Sub btn3DPie_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btn3DPie.Click
         InsertChart(ITPChart.TPChartType.ThreeDPie)
     End Sub
 
