@@ -873,7 +873,7 @@ Module TPCommandBar
         ConvertToPictureSlide()
     End Sub
 
-    Private Sub btnDemographicComaprison_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnDemographicComparison.Click
+    Private Sub btnDemographicComparison_Click(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean) Handles btnDemographicComparison.Click
         DisplayDemoComparison()
     End Sub
 
