@@ -198,7 +198,7 @@ Module Common
 
     Private WithEvents m_tmrOpen2003Pres As System.Windows.Forms.Timer
     Private m_oOpen2003Pres As PowerPoint.Presentation
-    Private Sub m_oPPTOpenTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_tmrOpen2003Pres.Tick
+    Private Sub m_tmrOpen2003Pres_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_tmrOpen2003Pres.Tick
         ' Stop first so the tick runs only once. The reference is then cleared so the presentation
         ' is not held.
         m_tmrOpen2003Pres.Stop()
