@@ -268,7 +268,7 @@ Public Class frmFlashCharts
         Play()
     End Sub
 
-    Private Sub tmrKeyDown_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrAcceptUserInput.Tick
+    Private Sub tmrAcceptUserInput_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrAcceptUserInput.Tick
         'turn off the timer
         tmrAcceptUserInput.Stop()
         _AcceptKeyDown = True
