@@ -173,7 +173,7 @@ Public Class frmSettingsPane
         InCreation = False
     End Sub
 
-    Private Sub frmTaskPane_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmSettingsPane_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         tmrPPTWindowState.Change(300, 300)
     End Sub
 
@@ -200,10 +200,10 @@ Public Class frmSettingsPane
         MyBase.WndProc(m)
     End Sub
 
-    Private Sub frmTaskPane_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmSettingsPane_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
     End Sub
 
-    Private Sub frmTaskPane_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmSettingsPane_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
     End Sub
 
     Private Sub ResizeForm(ByVal direction As ResizeDirection)
@@ -423,7 +423,7 @@ Public Class frmSettingsPane
     ''' While the pane is the active window, PowerPoint's state is not checked, so the pane is never
     ''' hidden while the user is working in it.
     ''' </summary>
-    Private Sub frmTaskPane_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub frmSettingsPane_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         'We've been activated, stop monitoring until we are not the active window.
         tmrPPTWindowState.Change(System.Threading.Timeout.Infinite, System.Threading.Timeout.Infinite)
     End Sub
@@ -431,7 +431,7 @@ Public Class frmSettingsPane
     ''' <summary>
     ''' Polling resumes every 300 ms once focus leaves the pane.
     ''' </summary>
-    Private Sub frmTaskPane_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
+    Private Sub frmSettingsPane_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
         'Hide form when PowerPoint loses focus.
         tmrPPTWindowState.Change(300, 300)
     End Sub
