@@ -587,7 +587,7 @@ Public Class TTSlideSettings
 
         SetIncludeTeamsWithLessThanOnePoint(chkIncludeTeamsLessThanOne.Checked)
     End Sub
-    Private Sub chkAcceptCorrectRespondersOnly_CheckedChanged(sender As Object, e As EventArgs) Handles chkDisplayCorrectRespondersOnly.CheckedChanged
+    Private Sub chkDisplayCorrectRespondersOnly_CheckedChanged(sender As Object, e As EventArgs) Handles chkDisplayCorrectRespondersOnly.CheckedChanged
         If bUpdating Then Exit Sub
 
         SetAcceptCorrectRespondersOnly(chkDisplayCorrectRespondersOnly.Checked)
