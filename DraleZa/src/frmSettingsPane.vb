@@ -528,7 +528,7 @@ Public Class frmSettingsPane
         oTPPollingSlide.SaveSlide()
     End Sub
 
-    Private Sub pbxExpandCollapse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbxExpandCollapse1.Click
+    Private Sub pbxExpandCollapse1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbxExpandCollapse1.Click
         Me.SuspendLayout()
 
         pbxExpandCollapse2.Visible = True
