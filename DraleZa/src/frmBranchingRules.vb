@@ -150,7 +150,7 @@ Public Class frmBranchingRules
 
         ' Double-clicking an item confirms it like the Save button; a double-click on empty space
         ' does nothing.
-        AddHandler m_lvAllSlides.MouseDoubleClick, AddressOf m_lvAllSlides_MouseUp
+        AddHandler m_lvAllSlides.MouseDoubleClick, AddressOf m_lvAllSlides_MouseDoubleClick
 
         populateListView(m_lvAllSlides)
 
@@ -236,7 +236,7 @@ Public Class frmBranchingRules
     Private Sub m_bSlideOK_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         m_frmSlides.Close()
     End Sub
-    Private Sub m_lvAllSlides_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub m_lvAllSlides_MouseDoubleClick(ByVal sender As Object, ByVal e As MouseEventArgs)
         Dim item As ListViewItem = m_lvAllSlides.GetItemAt(e.X, e.Y)
 
         If item Is Nothing Then
