@@ -297,7 +297,7 @@ Public Class frmBranchingRules
         m_lvAnswers.HeaderStyle = ColumnHeaderStyle.None
         m_lvAnswers.Columns(0).Width = m_lvAnswers.Width
         m_lvAnswers.MultiSelect = False
-        AddHandler m_lvAnswers.MouseDoubleClick, AddressOf m_lvAnswers_MouseClick
+        AddHandler m_lvAnswers.MouseDoubleClick, AddressOf m_lvAnswers_MouseDoubleClick
 
         populateAnswers()
 
@@ -380,7 +380,7 @@ Public Class frmBranchingRules
     Private Sub m_bAnsOK_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         m_frmAnswers.Close()
     End Sub
-    Private Sub m_lvAnswers_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub m_lvAnswers_MouseDoubleClick(ByVal sender As Object, ByVal e As MouseEventArgs)
         Dim item As ListViewItem = m_lvAnswers.GetItemAt(e.X, e.Y)
 
         If item Is Nothing Then
