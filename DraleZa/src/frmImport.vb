@@ -619,13 +619,13 @@ Public Class frmImport
     End Sub
 
     Private Function GenerateXHTML(ByVal sHTML As String) As XmlDocument
-        Dim str As New Sgml.SgmlReader
-        str.DocType = "HTML"
-        str.WhitespaceHandling = WhitespaceHandling.All
-        str.CaseFolding = CaseFolding.ToLower
+        Dim oSgmlReader As New Sgml.SgmlReader
+        oSgmlReader.DocType = "HTML"
+        oSgmlReader.WhitespaceHandling = WhitespaceHandling.All
+        oSgmlReader.CaseFolding = CaseFolding.ToLower
         ' Wrapping the input in a div gives plain text or a fragment a single root. Lower-case
         ' folding makes tag names match the lower-case cases in ParseXMLNode.
-        str.InputStream = New System.IO.StringReader("<div>" & sHTML & "</div>")
+        oSgmlReader.InputStream = New System.IO.StringReader("<div>" & sHTML & "</div>")
 
         Dim oResolver As XmlResolver = Nothing
 
@@ -633,7 +633,7 @@ Public Class frmImport
         doc.PreserveWhitespace = True
         ' With no resolver, loading does not fetch any external DTD or entity.
         doc.XmlResolver = oResolver
-        doc.Load(str)
+        doc.Load(oSgmlReader)
 
         Return doc
 
