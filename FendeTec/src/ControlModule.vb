@@ -1830,7 +1830,7 @@ Module ControlModule
                     ' With no polled question an empty TTResults is sent, so the reply always
                     ' carries a Results value.
                     If m_oSession.LastQuestion IsNot Nothing Then
-                        oMsg2.Value("Results") = m_oSession.LastQuestion.GetFastestResponders2(CInt(oMsg.Value("Count")), CBool(oMsg.Value("CorrectOnly")), CInt(oMsg.Value("ParticipantDisplay"))).Save()
+                        oMsg2.Value("Results") = m_oSession.LastQuestion.GetFastestResponderResults(CInt(oMsg.Value("Count")), CBool(oMsg.Value("CorrectOnly")), CInt(oMsg.Value("ParticipantDisplay"))).Save()
                     Else
                         oMsg2.Value("Results") = (New TTResults).Save()
                     End If

@@ -1056,7 +1056,7 @@ Public MustInherit Class TTQuestion
     ''' <param name="iParticipantDisplay">1 = First Name, 2 = Last Name, 3 = Display ID only</param>
     ''' <returns>TTResults object populated with details</returns>
     ''' <remarks></remarks>
-    Public Function GetFastestResponders2(ByVal Top As Integer, ByVal bCorrectOnly As Boolean, ByVal iParticipantDisplay As Integer) As TTResults
+    Public Function GetFastestResponderResults(ByVal Top As Integer, ByVal bCorrectOnly As Boolean, ByVal iParticipantDisplay As Integer) As TTResults
         Dim lResults As New List(Of TTResult)
         Dim Counter As Integer = 1
         Dim tResults As New TTResults

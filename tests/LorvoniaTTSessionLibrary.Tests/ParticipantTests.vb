@@ -102,7 +102,7 @@ Public Class ParticipantTests
         Dim q = ScoredSession().Question(0)
         q.MakeAnonymous()
         Assert.Empty(q.GetParticipantLeaderboard(5, eParticipantDisplay.Device).Results)
-        Assert.Empty(q.GetFastestResponders2(5, False, eParticipantDisplay.Device).Results)
+        Assert.Empty(q.GetFastestResponderResults(5, False, eParticipantDisplay.Device).Results)
     End Sub
 
     <Fact>
