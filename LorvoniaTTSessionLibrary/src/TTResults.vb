@@ -91,7 +91,7 @@ Public Class TTResults
         Dim oRes As New TTResults
         Dim oResult As TTResult
         Dim oNewList As New List(Of TTResult)
-        Dim iCount As Double
+        Dim dCount As Double
 
         oRes.Participants = Participants
         oRes.Responders = Responders
@@ -120,13 +120,13 @@ Public Class TTResults
                     oNewList.RemoveAt(MaximumResults)
                 End While
             Else
-                iCount = 0
+                dCount = 0
                 While oNewList.Count > MaximumResults - 1
-                    iCount += oNewList(MaximumResults - 1).Count
+                    dCount += oNewList(MaximumResults - 1).Count
                     oNewList.RemoveAt(MaximumResults - 1)
                 End While
                 oResult = New TTResult("Other")
-                oResult.Count = iCount
+                oResult.Count = dCount
                 oNewList.Add(oResult)
             End If
         End If
