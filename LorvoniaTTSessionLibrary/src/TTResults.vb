@@ -289,10 +289,10 @@ Public Class QuestionTypeCounts
 
     Public ReadOnly Property AllAccepted() As Integer
         Get
-            Dim oValue As Integer
+            Dim iValue As Integer
             Dim iCount As Integer = 0
-            For Each oValue In oAccepted.Values
-                iCount += oValue
+            For Each iValue In oAccepted.Values
+                iCount += iValue
             Next
             Return iCount
         End Get
@@ -300,10 +300,10 @@ Public Class QuestionTypeCounts
 
     Public ReadOnly Property AllSkipped() As Integer
         Get
-            Dim oValue As Integer
+            Dim iValue As Integer
             Dim iCount As Integer = 0
-            For Each oValue In oSkipped.Values
-                iCount += oValue
+            For Each iValue In oSkipped.Values
+                iCount += iValue
             Next
             Return iCount
         End Get
