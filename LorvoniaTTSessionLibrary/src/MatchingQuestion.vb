@@ -404,14 +404,14 @@ Public Class MatchingQuestion
     ''' <remarks></remarks>
     Friend Overrides Function InternalScore(ByVal Response As TTResponse) As Double
 
-        Dim sResp As Char
+        Dim cResp As Char
         Dim dScore As Double = 0
         Dim nAnswerChoice As Integer
         Dim nMatchAnswer As Integer = 0
         Dim nGood As Integer = 0
         Dim eState As eValueType = eValueType.NoValue
 
-        For Each sResp In Response.Response
+        For Each cResp In Response.Response
 
             ' Value of the choice
 
@@ -421,7 +421,7 @@ Public Class MatchingQuestion
 
             ' Also see if the matching answer is right, and if so , add it to the number of good matches, and redirect to
             ' currect answer.
-            nAnswerChoice = Asc(sResp) - 48
+            nAnswerChoice = Asc(cResp) - 48
 
             ' Normalize to the 0 based numbering systems
             If (BulletStyle <> eBulletStyle.Zero) Then
