@@ -1096,12 +1096,12 @@ Public Class MatchingQuestion
         ''' <returns>New html string</returns>
         ''' <remarks></remarks>
         Private Function ConvertImagePathsToFull(ByVal sHTML As String, ByVal WorkingPath As String) As String
-            Dim rep As String = "src=""file:///" & WorkingPath.Replace("\", "/") & "images/"
+            Dim sRepl As String = "src=""file:///" & WorkingPath.Replace("\", "/") & "images/"
             ' Only double-quoted src values that start with images\ or images/ are rewritten;
             ' anything else is left as it is.
             Dim Reg As New Regex("src=""images(\\|/)")
 
-            sHTML = Reg.Replace(sHTML, rep)
+            sHTML = Reg.Replace(sHTML, sRepl)
             Return sHTML
         End Function
 
