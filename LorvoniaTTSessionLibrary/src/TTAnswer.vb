@@ -52,11 +52,11 @@ Public Class TTAnswer
     End Property
 
     Private Function ConvertImagePathsToFull(sHTML As String, WorkingPath As String) As String
-        Dim RelativeImagePath As String = "src=""file:///" & WorkingPath.Replace("\", "/") & "images/"
+        Dim sRepl As String = "src=""file:///" & WorkingPath.Replace("\", "/") & "images/"
         ' This matches only a double-quoted src that starts with images\ or images/,
         ' case-sensitively. Other src values are left as they are.
         Dim rgx As New System.Text.RegularExpressions.Regex("src=""images(\\|/)")
-        sHTML = rgx.Replace(sHTML, RelativeImagePath)
+        sHTML = rgx.Replace(sHTML, sRepl)
         Return sHTML
     End Function
 
