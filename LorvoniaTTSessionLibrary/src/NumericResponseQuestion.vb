@@ -122,19 +122,19 @@ Public Class NumericResponseQuestion
         Asked = True
         ' Device IDs are passed through LTrimZeros before the response is stored.
         DeviceID = LTrimZeros(DeviceID)
-        Dim xReturn As TTResponse
+        Dim oResponse As TTResponse
 
         Try
             ' Round-tripping through Decimal stores the parsed value's text, so "007" is kept
             ' as "7". Parsing follows the current culture. Text that fails to parse goes to
             ' DealWithInvalid unchanged.
             Response = Convert.ToDecimal(Response)
-            xReturn = MyBase.AddResponse(DeviceID, Response, TimeStamp)
+            oResponse = MyBase.AddResponse(DeviceID, Response, TimeStamp)
         Catch ex As Exception
-            xReturn = DealWithInvalid(DeviceID, Response, TimeStamp)
+            oResponse = DealWithInvalid(DeviceID, Response, TimeStamp)
             Response = "0"
         End Try
-        Return xReturn
+        Return oResponse
     End Function
 
     Public Overrides Sub Load(srData As System.Xml.XmlReader)
