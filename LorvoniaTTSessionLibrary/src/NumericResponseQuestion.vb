@@ -323,7 +323,6 @@ Public Class NumericResponseQuestion
         'Purpose of this subroutine is to loop through all of the 
         'results to provide a true results list.
         Dim slResults As New SortedList(Of Double, TTResult)
-        Dim lCurrentResultNumber As Integer = 1
         Dim dTotalResponses As Double = 0
         Dim oParticipant As TTParticipant
         Dim oResponse As TTResponse
@@ -402,7 +401,6 @@ Public Class NumericResponseQuestion
         'Purpose of this subroutine is to loop through all of the 
         'results to provide a true results list.
         Dim slResults As New SortedList(Of Double, TTResult)
-        Dim lCurrentResultNumber As Integer = 1
         Dim dTotalResponses As Double = 0
         Dim oResponse As TTResponse
         Dim oResult As TTResult
