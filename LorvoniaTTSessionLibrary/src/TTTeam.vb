@@ -237,7 +237,7 @@ Public Class TTTeam
     ''' is returned. The team must have at least one member.
     ''' </summary>
     Public Function GetTeamMVP(ByVal oQuestion As TTQuestion) As TTParticipant
-        Dim MVP As TTParticipant
+        Dim oMVP As TTParticipant
         Dim dPoints As Double
         Dim dMVPPoints As Double
         Dim sName As String
@@ -246,7 +246,7 @@ Public Class TTTeam
 
         ' Starting at Double.MinValue lets the first responder win even with negative points.
         dMVPPoints = Double.MinValue
-        MVP = oParticipants.Item(0)
+        oMVP = oParticipants.Item(0)
 
         For Each Participant As TTParticipant In oParticipants
 
@@ -254,22 +254,22 @@ Public Class TTTeam
             If Not oResponse Is Nothing Then
                 dPoints = oResponse.Points
                 If dMVPPoints < dPoints Then
-                    MVP = Participant
+                    oMVP = Participant
                     dMVPPoints = dPoints
                 ElseIf dMVPPoints = dPoints Then
 
                     sName = Participant.DisplayName
-                    sMVPName = MVP.DisplayName
+                    sMVPName = oMVP.DisplayName
 
                     If StrComp(sMVPName, sName) < 0 Then
-                        MVP = Participant
+                        oMVP = Participant
                         dMVPPoints = dPoints
                     End If
                 End If
             End If
         Next
 
-        Return (MVP)
+        Return (oMVP)
     End Function
 
 
