@@ -36,10 +36,10 @@ Public Class EssayQuestion : Inherits TTQuestion
         If oResponses.ContainsKey(DeviceID) Then
             If FirstResponseOnly Then Return Nothing
             AddResponseEntry(DeviceID, Response, TimeStamp)
-            Dim oSuppliedR = oResponses(DeviceID)
-            oSuppliedR.Response = Response
-            oSuppliedR.Time = TimeStamp
-            Return oSuppliedR
+            Dim oResponse = oResponses(DeviceID)
+            oResponse.Response = Response
+            oResponse.Time = TimeStamp
+            Return oResponse
         End If
 
         AddResponseEntry(DeviceID, Response, TimeStamp)
