@@ -135,7 +135,7 @@ Public Class TTDemographic
         Dim sID As String
         Dim sName As String
         Dim c As Char
-        Dim [oR] As TTResponse
+        Dim oGradedResponse As TTResponse
         Dim iCount As Integer
 
         If Not (_Header Is Nothing) Then
@@ -217,11 +217,11 @@ Public Class TTDemographic
                 For j = 0 To _ParentList.Count - 1
                     sID = _ParentList.Item(j).AssignedDeviceID
                     If (Not (sID) Is Nothing) AndAlso sID <> "" Then
-                        [oR] = _Question.Responses(sID)
-                        If Not [oR] Is Nothing Then
-                            If [oR].State = eValueType.Correct Then
+                        oGradedResponse = _Question.Responses(sID)
+                        If Not oGradedResponse Is Nothing Then
+                            If oGradedResponse.State = eValueType.Correct Then
                                 oCorrectList.Add(_ParentList.Item(j))
-                            ElseIf [oR].State = eValueType.Incorrect Then
+                            ElseIf oGradedResponse.State = eValueType.Incorrect Then
                                 oIncorrectList.Add(_ParentList.Item(j))
                             End If
                         End If
