@@ -147,17 +147,17 @@ Module XMLMethods
     ''' </summary>
     Public Function RemoveIllegalXMLCharacters(ByVal Content As String) As String
 
-        Dim cCode As Integer
+        Dim iCode As Integer
         Dim sb As StringBuilder = New StringBuilder
 
         If (Content Is Nothing) OrElse (Content = String.Empty) Then Return String.Empty
 
         For i As Integer = 0 To Content.Length - 1
-            cCode = AscW(Content(i))
-            If (cCode = &H9) OrElse (cCode = &HA) OrElse (cCode = &HD) OrElse _
-               ((cCode >= &H20) AndAlso (cCode <= &HD7FF)) OrElse _
-               ((cCode >= &HE000) AndAlso (cCode <= &HFFFD)) OrElse _
-               ((cCode >= &H10000) AndAlso (cCode <= &H10FFFF)) Then
+            iCode = AscW(Content(i))
+            If (iCode = &H9) OrElse (iCode = &HA) OrElse (iCode = &HD) OrElse _
+               ((iCode >= &H20) AndAlso (iCode <= &HD7FF)) OrElse _
+               ((iCode >= &HE000) AndAlso (iCode <= &HFFFD)) OrElse _
+               ((iCode >= &H10000) AndAlso (iCode <= &H10FFFF)) Then
                 sb.Append(Content(i))
             Else
                 sb.Append("$")
