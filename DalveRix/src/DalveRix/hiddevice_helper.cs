@@ -45,7 +45,7 @@ namespace DalveRix
 
         private IHIDReceiver FindHIDReceiver_ByDevicePath(string Path)
         {
-            return null as IHIDReceiver;
+            return null;
         }
     }
 }
