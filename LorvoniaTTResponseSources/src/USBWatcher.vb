@@ -137,7 +137,7 @@ Friend Class USBWatcher
     ''' Only names containing both "Responsive Innovations" and "Receiver" pass. The change is
     ''' reported through DeviceInserted, with a " MODIFIED" suffix.
     ''' </summary>
-    Private Sub WatcherMod_EventArrived(ByVal sender As Object, ByVal e As System.Management.EventArrivedEventArgs) Handles WatchMod.EventArrived
+    Private Sub WatchMod_EventArrived(ByVal sender As Object, ByVal e As System.Management.EventArrivedEventArgs) Handles WatchMod.EventArrived
         Dim sData As String = ""
 
         Dim oInstance As ManagementBaseObject = CType(e.NewEvent.Properties("TargetInstance").Value(), ManagementBaseObject)
