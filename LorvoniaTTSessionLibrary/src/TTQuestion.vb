@@ -738,7 +738,7 @@ Public MustInherit Class TTQuestion
                 End If
             Next
             If _Group Is Nothing Then
-                Dim tempgroup As TTQuestionGroup = Parent.AddGroup()
+                Dim oNewGroup As TTQuestionGroup = Parent.AddGroup()
 
                 TempStream = New System.IO.MemoryStream
                 TempWriter = System.Xml.XmlWriter.Create(TempStream)
@@ -750,10 +750,10 @@ Public MustInherit Class TTQuestion
                 tempreader = System.Xml.XmlReader.Create(TempStream)
                 tempreader.Read()
                 tempreader.Read()
-                tempgroup.Load(tempreader)
+                oNewGroup.Load(tempreader)
                 tempreader.Close()
                 TempStream.Close()
-                _Group = tempgroup
+                _Group = oNewGroup
             End If
             _Group.oQuestions.Add(Me)
         End If
