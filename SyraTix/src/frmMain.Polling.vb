@@ -476,7 +476,7 @@ Partial Public Class frmMain
 
             Dim i As Integer
             For i = 0 To g_oSettings.DefaultAnswersCount - 1
-                oAnswer = .AddAnswer(DisplayString(DefAnswerText, CType(.GetBullet(i), String)))
+                oAnswer = .AddAnswer(DisplayString(DefAnswerText, .GetBullet(i)))
                 oAnswer.HTML = "<SPAN style='FONT-FAMILY: " & g_oSettings.QuickPollFontFamily & "; FONT-SIZE: " & CType(g_oSettings.QuickPollFontSize, String) & "px;'>" & oAnswer.Text & "</SPAN>"
             Next
         End With
