@@ -419,7 +419,6 @@ Partial Public Class frmResults
                 lbl.AutoEllipsis = True
                 lbl.Dock = DockStyle.Fill
                 lbl.TextAlign = ContentAlignment.MiddleLeft
-                Dim iSortCnt As Double = 1025
                 ' A slot past the end of the sorted list or past
                 ' ParticipantCount_ParticipantScores keeps empty cells, so the grid always holds
                 ' all twenty slots.
