@@ -30,7 +30,7 @@ Partial Public Class frmResults
         Dim mBarWidth As Double
         Dim mAdjustedValue As Double
         Dim iFactor As Double
-        Dim iMaxValue As Double
+        Dim dMaxValue As Double
         Dim mDiagLabelWidth As Double
         Dim mDiagLabelHeight As Double
         Dim dTranslationForLabel As Double
@@ -81,11 +81,11 @@ Partial Public Class frmResults
 
         mGraphics = New GraphicsPath
 
-        ' iMaxValue starts at 0, so with all-zero or negative counts it stays 0 and the scale
+        ' dMaxValue starts at 0, so with all-zero or negative counts it stays 0 and the scale
         ' factor below becomes 0.
         For I As Integer = 0 To m_oElements.Length - 1
-            If m_oElements(I) > iMaxValue Then
-                iMaxValue = m_oElements(I)
+            If m_oElements(I) > dMaxValue Then
+                dMaxValue = m_oElements(I)
             End If
         Next
 
@@ -103,7 +103,7 @@ Partial Public Class frmResults
                     ' Each raw count is left-padded with spaces to the digit count of the largest,
                     ' so the values of one chart share a width. Example: a maximum of 120 turns 7
                     ' into "  7".
-                    Dim iTempMaxValue As Integer = iMaxValue
+                    Dim iTempMaxValue As Integer = dMaxValue
                     Dim MaxStringLength As Integer = iTempMaxValue.ToString.Length
                     Dim iStringLength As Integer
                     For I As Integer = 0 To m_oElements.Length - 1
@@ -512,10 +512,10 @@ Partial Public Class frmResults
         End If
 
 
-        If iMaxValue > 0 Then
+        If dMaxValue > 0 Then
             ' This is pixels per unit of count. Example: 200 pixels of height and a maximum of 40
             ' give 5 pixels per response. With a zero maximum every bar has height 0.
-            iFactor = (dChartContainerHeight / iMaxValue)
+            iFactor = (dChartContainerHeight / dMaxValue)
         Else
             iFactor = 0
         End If
