@@ -29,7 +29,7 @@ Partial Public Class frmResults
         Dim mWidth As Double
         Dim mBarWidth As Double
         Dim mAdjustedValue As Double
-        Dim iFactor As Double
+        Dim dFactor As Double
         Dim dMaxValue As Double
         Dim mDiagLabelWidth As Double
         Dim mDiagLabelHeight As Double
@@ -515,9 +515,9 @@ Partial Public Class frmResults
         If dMaxValue > 0 Then
             ' This is pixels per unit of count. Example: 200 pixels of height and a maximum of 40
             ' give 5 pixels per response. With a zero maximum every bar has height 0.
-            iFactor = (dChartContainerHeight / dMaxValue)
+            dFactor = (dChartContainerHeight / dMaxValue)
         Else
-            iFactor = 0
+            dFactor = 0
         End If
 
         ' This is the back edge of the floor: the depth face plus 4 pixels behind the front edge.
@@ -585,14 +585,14 @@ Partial Public Class frmResults
                     If m_oQuestion.TPQuestionType = eQuestionType.Survey Or m_oQuestion.TPQuestionType = eQuestionType.OpenEnded Then
                         oColorArray(I) = Color.FromArgb(128, 128, 128)
                     End If
-                    oSeriesPaths.Add(DrawBarChart(m_oElements(I) * iFactor, mWidth, oColorArray(I), _
+                    oSeriesPaths.Add(DrawBarChart(m_oElements(I) * dFactor, mWidth, oColorArray(I), _
                     New Point((CInt(oTransform.X + (I * mWidth) + (I * 2 * mBarWidth) + mBarWidth)), oTransform.Y - 1), dAngle, mAdjustedValue, e))
                 End If
             Next
         Else ' In student mode
             For I As Integer = 0 To iDataCount - 1
                 If bFlip Then
-                    oSeriesPaths.Add(DrawBarChart(m_oElements(I) * iFactor, mWidth, oColorArray(I), _
+                    oSeriesPaths.Add(DrawBarChart(m_oElements(I) * dFactor, mWidth, oColorArray(I), _
                     New Point((CInt(oTransform.X + (I * mWidth) + (I * 2 * mBarWidth) + mBarWidth)), oTransform.Y - 1), dAngle, mAdjustedValue, e))
                 End If
             Next
@@ -748,11 +748,11 @@ Partial Public Class frmResults
                         ' width, so the text ends where left-to-right text would start.
                         e.Graphics.DrawString(strValue, DataLabelsFont, Brushes.Black, _
                         (pnlChart.Width - (oTransform.X + (I * mWidth) + (I * 2 * mBarWidth) + mBarWidth + dStringTranslation + 10)) - e.Graphics.MeasureString(strValue, DataLabelsFont).Width, _
-                        (oTransform.Y - (m_oElements(I) * iFactor) + yTranslationForAngle(dAngle, mAdjustedValue)) - 1)
+                        (oTransform.Y - (m_oElements(I) * dFactor) + yTranslationForAngle(dAngle, mAdjustedValue)) - 1)
                     Else
                         e.Graphics.DrawString(strValue, DataLabelsFont, Brushes.Black, _
                         (oTransform.X + (I * mWidth) + (I * 2 * mBarWidth) + mBarWidth + dStringTranslation + 10), _
-                        (oTransform.Y - (m_oElements(I) * iFactor) + yTranslationForAngle(dAngle, mAdjustedValue)) - 1)
+                        (oTransform.Y - (m_oElements(I) * dFactor) + yTranslationForAngle(dAngle, mAdjustedValue)) - 1)
                     End If
                 End If
             Next
@@ -764,11 +764,11 @@ Partial Public Class frmResults
                     If m_bRightToLeft Then
                             e.Graphics.DrawString(mElementCategories(I), DataLabelsFont, Brushes.Black, _
                                 (pnlChart.Width - (oTransform.X + (I * mWidth) + (I * 2 * mBarWidth) + mBarWidth + dStringTranslation + 10)) - e.Graphics.MeasureString(mElementCategories(I), DataLabelsFont).Width, _
-                                (oTransform.Y - (m_oElements(I) * iFactor) + yTranslationForAngle(dAngle, mAdjustedValue)) - 1)
+                                (oTransform.Y - (m_oElements(I) * dFactor) + yTranslationForAngle(dAngle, mAdjustedValue)) - 1)
                     Else
                         e.Graphics.DrawString(mElementCategories(I), DataLabelsFont, Brushes.Black, _
                         (oTransform.X + (I * mWidth) + (I * 2 * mBarWidth) + mBarWidth + dStringTranslation + 10), _
-                        (oTransform.Y - (m_oElements(I) * iFactor) + yTranslationForAngle(dAngle, mAdjustedValue)) - 1)
+                        (oTransform.Y - (m_oElements(I) * dFactor) + yTranslationForAngle(dAngle, mAdjustedValue)) - 1)
                     End If
                 End If
             Next
