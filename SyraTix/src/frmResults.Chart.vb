@@ -103,8 +103,8 @@ Partial Public Class frmResults
                     ' Each raw count is left-padded with spaces to the digit count of the largest,
                     ' so the values of one chart share a width. Example: a maximum of 120 turns 7
                     ' into "  7".
-                    Dim iTempMaxValue As Integer = dMaxValue
-                    Dim MaxStringLength As Integer = iTempMaxValue.ToString.Length
+                    Dim iMaxValue As Integer = dMaxValue
+                    Dim MaxStringLength As Integer = iMaxValue.ToString.Length
                     Dim iStringLength As Integer
                     For I As Integer = 0 To m_oElements.Length - 1
                         mElementCategories(I) = CInt(m_oElements(I))
