@@ -43,7 +43,7 @@ Partial Public Class frmResults
         Dim mGraphics As GraphicsPath
         Dim oTransform As Point
         Dim oMaxPoint As Point
-        Dim oTempSize As SizeF
+        Dim oTextSize As SizeF
         Dim mElementCategories() As String
         Dim oMatrix As Matrix
         Dim oStringFormat As StringFormat
@@ -76,7 +76,7 @@ Partial Public Class frmResults
         Dim bDrawLabels As Boolean = True
         bDrawOutLine = True
 
-        oTempSize = New SizeF
+        oTextSize = New SizeF
         Dim iDataCount = m_oElements.Length
 
         mGraphics = New GraphicsPath
@@ -298,10 +298,10 @@ Partial Public Class frmResults
         For I As Integer = 0 To iDataCount - 1
             ' m_oAxisLabels needs at least as many entries as m_oElements. The widest and tallest
             ' label, measured in the value font, set the label box.
-            oTempSize = e.Graphics.MeasureString(m_oAxisLabels(I), DataLabelsFont)
+            oTextSize = e.Graphics.MeasureString(m_oAxisLabels(I), DataLabelsFont)
 
-            If oTempSize.Width > mDiagLabelWidth Then mDiagLabelWidth = oTempSize.Width
-            If oTempSize.Height > mDiagLabelHeight Then mDiagLabelHeight = oTempSize.Height
+            If oTextSize.Width > mDiagLabelWidth Then mDiagLabelWidth = oTextSize.Width
+            If oTextSize.Height > mDiagLabelHeight Then mDiagLabelHeight = oTextSize.Height
 
 
         Next
@@ -444,16 +444,16 @@ Partial Public Class frmResults
         ' Available height is no longer available for the max label height.
         Select Case m_Settings.AWChartValueFormat
             Case ITTChartSettings.DataValueFormat.AbsCount
-                oTempSize = e.Graphics.MeasureString(strLongestText, DataLabelsFont)
+                oTextSize = e.Graphics.MeasureString(strLongestText, DataLabelsFont)
             Case ITTChartSettings.DataValueFormat.Per0Dec
-                oTempSize = e.Graphics.MeasureString(strLongestText, DataLabelsFont)
+                oTextSize = e.Graphics.MeasureString(strLongestText, DataLabelsFont)
             Case ITTChartSettings.DataValueFormat.Per1Dec
-                oTempSize = e.Graphics.MeasureString(strLongestText, DataLabelsFont)
+                oTextSize = e.Graphics.MeasureString(strLongestText, DataLabelsFont)
             Case ITTChartSettings.DataValueFormat.Per2Dec
-                oTempSize = e.Graphics.MeasureString(strLongestText, DataLabelsFont)
+                oTextSize = e.Graphics.MeasureString(strLongestText, DataLabelsFont)
         End Select
-        dWidth = oTempSize.Width
-        dHeight = oTempSize.Height
+        dWidth = oTextSize.Width
+        dHeight = oTextSize.Height
         ' Twice the value text height is reserved above the tallest bar.
         dChartContainerHeight = dChartContainerHeight - (2 * Math.Abs(dHeight))
 
