@@ -280,8 +280,8 @@ Partial Public Class frmResults
             ' mAdjustedValue is the depth of the 3D face, a third of the bar width. It stays 0 for
             ' flat charts.
             mAdjustedValue = (mWidth * dBarChartSizingRatio)
-            Dim oTempPoint As Point = TranslatePoint(oZeroPoint, dAngle, mAdjustedValue)
-            dChartContainerWidth = dChartContainerWidth - Math.Abs(oTempPoint.X) + 2
+            Dim oDepthPoint As Point = TranslatePoint(oZeroPoint, dAngle, mAdjustedValue)
+            dChartContainerWidth = dChartContainerWidth - Math.Abs(oDepthPoint.X) + 2
         End If
 
         If (iDataCount * mWidth) < dChartContainerWidth Then
