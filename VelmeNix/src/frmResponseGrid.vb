@@ -42,7 +42,7 @@ Public Class frmResponseGrid
 
 
 
-    Private iDisplayType As iTTGridSettings.eCellText = iTTGridSettings.eCellText.Both
+    Private eDisplayType As iTTGridSettings.eCellText = iTTGridSettings.eCellText.Both
     Private iDeviceLength As Integer = 2
     Private bTemplateLengthChanged As Boolean = False
 
@@ -119,7 +119,7 @@ Public Class frmResponseGrid
 
         SetFormText()
 
-        SetDisplayType(iDisplayType)
+        SetDisplayType(eDisplayType)
     End Sub
 
     Public Sub UpdateSettings()
@@ -276,14 +276,14 @@ Public Class frmResponseGrid
             Case Else
                 sTemplateMessage = "Johnathon Longname" & vbCrLf & "GuestID_5000"
         End Select
-        iDisplayType = iType
+        eDisplayType = iType
         Me.SetFontSize(iFontSize)
         Me.Refresh()
     End Sub
 
     Private Function GetDisplay(ByVal partData As ParticipantData) As String
         Dim sDisplay As String
-        Select Case iDisplayType
+        Select Case eDisplayType
             Case iTTGridSettings.eCellText.DeviceID
                 sDisplay = GetDeviceId(partData)
                 If sDisplay.Length > iDeviceLength Then
@@ -434,7 +434,7 @@ Public Class frmResponseGrid
             oLookup.Add(sKey, partData)
             If oPart.AssignedDeviceID.Length > iDeviceLength Then
                 iDeviceLength = oPart.AssignedDeviceID.Length
-                If iDisplayType = iTTGridSettings.eCellText.DeviceID Then
+                If eDisplayType = iTTGridSettings.eCellText.DeviceID Then
                     sTemplateMessage = StrDup(iDeviceLength, "G")
                     bTemplateLengthChanged = True
                 End If
@@ -474,7 +474,7 @@ Public Class frmResponseGrid
         iEnd = iColumns * iRows - 1
         dLastRotate = Now()
 
-        SetDisplayType(iDisplayType)
+        SetDisplayType(eDisplayType)
         Me.Refresh()
 
     End Sub
