@@ -251,8 +251,8 @@ Public Class frmResponseGrid
         Me.Refresh()
     End Sub
 
-    Public Sub SetDisplayType(ByVal iType As iTTGridSettings.eCellText)
-        Select Case iType
+    Public Sub SetDisplayType(ByVal eType As iTTGridSettings.eCellText)
+        Select Case eType
             Case iTTGridSettings.eCellText.DeviceID
                 iDeviceLength = 2
                 For Each part As ParticipantData In oList
@@ -276,7 +276,7 @@ Public Class frmResponseGrid
             Case Else
                 sTemplateMessage = "Johnathon Longname" & vbCrLf & "GuestID_5000"
         End Select
-        eDisplayType = iType
+        eDisplayType = eType
         Me.SetFontSize(iFontSize)
         Me.Refresh()
     End Sub
