@@ -14,7 +14,7 @@ Public Class frmResponseGrid
         TP = 1
     End Enum
 
-    Private oSettingsType As TTSettingsType
+    Private eSettingsType As TTSettingsType
 
     Private oGraphics As Graphics
     Private oFormat As StringFormat
@@ -94,7 +94,7 @@ Public Class frmResponseGrid
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
         Common.oSettings = Settings
-        oSettingsType = settingsType
+        eSettingsType = settingsType
         Me.DoubleBuffered = True
         oGraphics = Me.CreateGraphics()
         oFormat = New StringFormat(StringFormatFlags.NoWrap)
@@ -123,7 +123,7 @@ Public Class frmResponseGrid
     End Sub
 
     Public Sub UpdateSettings()
-        If oSettingsType = TTSettingsType.ZENRODOR Then
+        If eSettingsType = TTSettingsType.ZENRODOR Then
             'Set Cell Colors
             Me.SetCellColor(0, Common.oSettings.ZENRODORCellColor1)
             Me.SetCellColor(1, Common.oSettings.ZENRODORCellColor2)
@@ -321,7 +321,7 @@ Public Class frmResponseGrid
         If iSize < kMINFONTSIZE Then iSize = kMINFONTSIZE
         If iSize > kMAXFONTSIZE Then iSize = kMAXFONTSIZE
         If iFontSize <> iSize Then
-            If oSettingsType = TTSettingsType.ZENRODOR Then
+            If eSettingsType = TTSettingsType.ZENRODOR Then
                 Common.oSettings.ZENRODORFontSize = iSize
             Else
                 Common.oSettings.TPFontSize = iSize
