@@ -400,26 +400,26 @@ Partial Friend Module ResponseDevices
             If Not ControlModule.m_oSession.CurrentQuestion Is Nothing Then
                 If ControlModule.m_oSession.CurrentQuestion.TPQuestionType = eQuestionType.SingleResponse Or _
                                 ControlModule.m_oSession.CurrentQuestion.TPQuestionType = eQuestionType.TrueFalse Then
-                    Dim o As TTSessionLibrary.MultiChoiceQuestion = DirectCast(ControlModule.m_oSession.CurrentQuestion, MultiChoiceQuestion)
-                    If o.Team Or o.GroupAssignment Then Return
+                    Dim oMCQuestion As TTSessionLibrary.MultiChoiceQuestion = DirectCast(ControlModule.m_oSession.CurrentQuestion, MultiChoiceQuestion)
+                    If oMCQuestion.Team Or oMCQuestion.GroupAssignment Then Return
                     If Not ControlModule.oResultsForm.EditMode Then ControlModule.oResultsForm.ToggleEditMode()
 
                     Dim i As Integer
-                    If iCorrectButtonPressCount < o.AnswerCount Then
-                        For i = 0 To o.AnswerCount - 1
+                    If iCorrectButtonPressCount < oMCQuestion.AnswerCount Then
+                        For i = 0 To oMCQuestion.AnswerCount - 1
                             If i = iCorrectButtonPressCount Then
-                                o.Answers(i).ValueType = eValueType.Correct
+                                oMCQuestion.Answers(i).ValueType = eValueType.Correct
                             Else
-                                o.Answers(i).ValueType = eValueType.Incorrect
+                                oMCQuestion.Answers(i).ValueType = eValueType.Incorrect
                             End If
                         Next
                         iCorrectButtonPressCount += 1
                         If ControlModule.oResultsForm.EditMode Then
                             ControlModule.oResultsForm.UpdateData(ControlModule.m_oSession.CurrentQuestion, Nothing, True)
                         End If
-                    ElseIf iCorrectButtonPressCount = o.AnswerCount Then
-                        For i = 0 To o.AnswerCount - 1
-                            o.Answers(i).ValueType = eValueType.NoValue
+                    ElseIf iCorrectButtonPressCount = oMCQuestion.AnswerCount Then
+                        For i = 0 To oMCQuestion.AnswerCount - 1
+                            oMCQuestion.Answers(i).ValueType = eValueType.NoValue
                         Next
                         iCorrectButtonPressCount = 0
                         If ControlModule.oResultsForm.EditMode Then
