@@ -48,7 +48,7 @@ Partial Public Class frmResults
                 If (m_oQuestion.TPQuestionType <> eQuestionType.Essay) Then
                     m_oDivisor = oResults.Denominator(m_Settings.AWResponseDivisor)
                 Else
-                    m_oDivisor = oResults.Denominator(0)
+                    m_oDivisor = oResults.Denominator(ITTChartSettings.TTResponseDivisor.Responders)
                 End If
             End If
 
