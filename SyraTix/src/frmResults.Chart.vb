@@ -573,11 +573,11 @@ Partial Public Class frmResults
                     ' the palette.
                     If m_oQuestion.TPQuestionType = eQuestionType.TrueFalse Or m_oQuestion.TPQuestionType = eQuestionType.YesNo Then
                         Select Case DirectCast(m_oQuestion, ITTMultiChoiceQuestion).Answers(I).ValueType
-                            Case 1
+                            Case eValueType.Correct
                                 oColorArray(I) = Color.FromArgb(0, 128, 0)
-                            Case -1 
+                            Case eValueType.Incorrect 
                                 oColorArray(I) = Color.FromArgb(255, 0, 0)
-                            Case 0
+                            Case eValueType.NoValue
                                 oColorArray(I) = Color.FromArgb(128, 128, 128) 
                         End Select
                     End If
@@ -731,11 +731,11 @@ Partial Public Class frmResults
                     ' open-ended questions.
                     If m_oQuestion.TPQuestionType = eQuestionType.TrueFalse Or m_oQuestion.TPQuestionType = eQuestionType.YesNo Then
                         Select Case DirectCast(m_oQuestion, ITTMultiChoiceQuestion).Answers(I).ValueType
-                        Case 1
+                        Case eValueType.Correct
                             strValue = "✓"
-                        Case -1 'False
+                        Case eValueType.Incorrect 'False
                             strValue = "✗"
-                        Case 0 'No AnswerValue
+                        Case eValueType.NoValue 'No AnswerValue
                                 strValue = "⊘"
                         End Select
                     End If
