@@ -1684,22 +1684,22 @@ Partial Friend Module ResponseDevices
                         strQuestion = strQuestion & vbCrLf & oMCQuestion.Answers(i).Text
                     Next
                 End If
-                Dim OType As String
+                Dim sQuestionType As String
                 Select Case ControlModule.m_oSession.CurrentQuestion.TPQuestionType
                     Case TTSessionLibrary.eQuestionType.Essay
-                        OType = "E"
+                        sQuestionType = "E"
                     Case TTSessionLibrary.eQuestionType.ShortAnswer
-                        OType = "F"
+                        sQuestionType = "F"
                     Case TTSessionLibrary.eQuestionType.PriorityRanking
-                        OType = "M"
+                        sQuestionType = "M"
                     Case TTSessionLibrary.eQuestionType.TrueFalse
-                        OType = "Z"
+                        sQuestionType = "Z"
                     Case TTSessionLibrary.eQuestionType.Numeric
-                        OType = "N"
+                        sQuestionType = "N"
                     Case TTSessionLibrary.eQuestionType.SingleResponse
-                        OType = "Q"
+                        sQuestionType = "Q"
                     Case TTSessionLibrary.eQuestionType.Survey
-                        OType = "Q"
+                        sQuestionType = "Q"
                 End Select
 
                 If oMCQuestion IsNot Nothing AndAlso oMCQuestion.BulletStyle = TTSessionLibrary.eBulletStyle.Normal Then
@@ -1708,11 +1708,11 @@ Partial Friend Module ResponseDevices
                 If CID = -1 Then
                     For i = 1 To m_iRPConnectionsAllocated
                         If m_oRPHost.Connected(i) Then
-                            Send(i, kvLinksQuestionAnswers & kVPadParameterDelimiter & strQuestion & kVPadParameterDelimiter & kvLinksSlideIDDelimiter & kVPadParameterDelimiter & ControlModule.m_oSession.CurrentQuestion.GUID.ToString & kVPadParameterDelimiter & OType & kVPadParameterDelimiter & m_iPollIndex & kVPadParameterDelimiter & bBulletFormat & kVPadCommandDelimiter, False)
+                            Send(i, kvLinksQuestionAnswers & kVPadParameterDelimiter & strQuestion & kVPadParameterDelimiter & kvLinksSlideIDDelimiter & kVPadParameterDelimiter & ControlModule.m_oSession.CurrentQuestion.GUID.ToString & kVPadParameterDelimiter & sQuestionType & kVPadParameterDelimiter & m_iPollIndex & kVPadParameterDelimiter & bBulletFormat & kVPadCommandDelimiter, False)
                         End If
                     Next
                 Else
-                    Send(CID, kvLinksQuestionAnswers & kVPadParameterDelimiter & strQuestion & kVPadParameterDelimiter & kvLinksSlideIDDelimiter & kVPadParameterDelimiter & ControlModule.m_oSession.CurrentQuestion.GUID.ToString & kVPadParameterDelimiter & OType & kVPadParameterDelimiter & m_iPollIndex & kVPadParameterDelimiter & bBulletFormat & kVPadCommandDelimiter, False)
+                    Send(CID, kvLinksQuestionAnswers & kVPadParameterDelimiter & strQuestion & kVPadParameterDelimiter & kvLinksSlideIDDelimiter & kVPadParameterDelimiter & ControlModule.m_oSession.CurrentQuestion.GUID.ToString & kVPadParameterDelimiter & sQuestionType & kVPadParameterDelimiter & m_iPollIndex & kVPadParameterDelimiter & bBulletFormat & kVPadCommandDelimiter, False)
                 End If
             End If
         End If
