@@ -480,7 +480,6 @@ Public Class frmLoginInfo
     Private Sub frmLoginInfo_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
 
         Dim newRect As Rectangle
-        Dim OneLined As Boolean = False
         Dim i As Integer
         Dim stringFormat As New StringFormat
         ' Visibility follows Message, not the composed text, so a strip with an empty Message
