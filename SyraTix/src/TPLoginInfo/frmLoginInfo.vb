@@ -492,7 +492,7 @@ Public Class frmLoginInfo
         stringFormat.Alignment = StringAlignment.Center
         stringFormat.LineAlignment = StringAlignment.Center
 
-        Dim fontSize As SizeF = e.Graphics.MeasureString(sMessage, oFont, New PointF(10, 10), stringFormat)
+        Dim textSize As SizeF = e.Graphics.MeasureString(sMessage, oFont, New PointF(10, 10), stringFormat)
 
         Dim bDrawSimulated As Object = ResponseDevices.Simulated
         Dim bDrawSession As Object = Not String.IsNullOrEmpty(m_SessionID)
@@ -553,10 +553,10 @@ Public Class frmLoginInfo
             End If
         End If
 
-        fontSize = e.Graphics.MeasureString(text, oFont, New PointF(1000, 1000), stringFormat)
+        textSize = e.Graphics.MeasureString(text, oFont, New PointF(1000, 1000), stringFormat)
         ' Grows the font until the text fills at least 80% of the width, but stops once the font
         ' passes 28 px.
-        While fontSize.Width / Me.Width < 0.8
+        While textSize.Width / Me.Width < 0.8
             If oFont.Size > 28 Then
                 Exit While
             Else
@@ -564,17 +564,17 @@ Public Class frmLoginInfo
                 oFont = New Font(oldFont.FontFamily, oldFont.Size + 1, _
                                 oldFont.Style, GraphicsUnit.Pixel)
                 oldFont.Dispose()
-                fontSize = e.Graphics.MeasureString(text, oFont, New SizeF(1000, 1000))
+                textSize = e.Graphics.MeasureString(text, oFont, New SizeF(1000, 1000))
             End If
         End While
         ' Then shrinks the font until the text takes no more than 90% of the width, but stops at
         ' 1 px, so a text too wide even then is drawn at 1 px.
-        While fontSize.Width / Me.Width > 0.9 AndAlso oFont.Size > 1
+        While textSize.Width / Me.Width > 0.9 AndAlso oFont.Size > 1
             Dim oldFont As Font = oFont
             oFont = New Font(oldFont.FontFamily, oldFont.Size - 1, _
                     oldFont.Style, GraphicsUnit.Pixel)
             oldFont.Dispose()
-            fontSize = e.Graphics.MeasureString(text, oFont, New SizeF(1000, 1000))
+            textSize = e.Graphics.MeasureString(text, oFont, New SizeF(1000, 1000))
         End While
 
 
