@@ -350,7 +350,6 @@ Partial Public Class frmMain
         ' from shifting indexes not yet checked.
         For i As Integer = oResults.Results.Count - 1 To 1 Step -1
             If oResults.Result(i).Count = 0 Then
-                Dim oResult As TTResult = oResults.Result(i)
                 oResults.Results.RemoveAt(i)
                 ' The same index is removed from the session's current question so its answers
                 ' stay aligned one-to-one with the results collection.
