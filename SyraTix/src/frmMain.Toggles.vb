@@ -425,7 +425,7 @@ Partial Public Class frmMain
         Me.WindowState = FormWindowState.Minimized
     End Sub
 
-    Private Sub MainForm_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+    Private Sub frmMain_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         ' Dragging starts only with the left button inside the top 26 pixels given by TitleBar.
         FormDrag = ((e.Button = Windows.Forms.MouseButtons.Left) AndAlso TitleBar.IsVisible(e.X, e.Y))
         If FormDrag Then
@@ -445,7 +445,7 @@ Partial Public Class frmMain
         Me.Invalidate()
     End Sub
 
-    Private Sub MainForm_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
+    Private Sub frmMain_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         FormDrag = False
         Me.Invalidate()
     End Sub
