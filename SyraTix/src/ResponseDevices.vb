@@ -2101,7 +2101,7 @@ Partial Friend Module ResponseDevices
 #Region "Presenterware"
     Private bCountdownTimerLastState As Boolean
 
-    Private Sub m_Presenterware_AvailableSlidesRequest() Handles m_oPresenterware.AvailableSlidesRequest
+    Private Sub m_oPresenterware_AvailableSlidesRequest() Handles m_oPresenterware.AvailableSlidesRequest
 
         Dim xmlDoc As XmlDocument = New XmlDocument()
         Dim xmlRoot As XmlElement = xmlDoc.CreateElement("availableslides")
@@ -2194,7 +2194,7 @@ Partial Friend Module ResponseDevices
         xmlRoot = Nothing
     End Sub
 
-    Private Sub m_Presenterware_Connect(ByRef oCommandNode As System.Xml.XmlNode) Handles m_oPresenterware.Connect
+    Private Sub m_oPresenterware_Connect(ByRef oCommandNode As System.Xml.XmlNode) Handles m_oPresenterware.Connect
         Dim xmlDoc As XmlDocument = New XmlDocument()
         Dim xmlAccept As XmlElement
 
@@ -2237,7 +2237,7 @@ Partial Friend Module ResponseDevices
 
     End Sub
 
-    Private Sub m_Presenterware_ConnectionRequest() Handles m_oPresenterware.ConnectionRequest
+    Private Sub m_oPresenterware_ConnectionRequest() Handles m_oPresenterware.ConnectionRequest
 
         Dim i As Integer
         Dim xmlDoc As XmlDocument = New XmlDocument()
@@ -2285,7 +2285,7 @@ Partial Friend Module ResponseDevices
 
     End Sub
 
-    Private Sub m_Presenterware_ResultsRequest() Handles m_oPresenterware.ResultsRequest
+    Private Sub m_oPresenterware_ResultsRequest() Handles m_oPresenterware.ResultsRequest
 
         Dim i As Integer
         Dim xmlDoc As XmlDocument = New XmlDocument()
@@ -2345,7 +2345,7 @@ Partial Friend Module ResponseDevices
 
     End Sub
 
-    Private Sub m_Presenterware_SlideListRequest() Handles m_oPresenterware.SlideListRequest
+    Private Sub m_oPresenterware_SlideListRequest() Handles m_oPresenterware.SlideListRequest
 
         Dim i As Integer
         Dim xmlDoc As XmlDocument = New XmlDocument()
@@ -2456,7 +2456,7 @@ Partial Friend Module ResponseDevices
         End If
     End Sub
 
-    Private Sub m_Presenterware_StateRequest() Handles m_oPresenterware.StateRequest
+    Private Sub m_oPresenterware_StateRequest() Handles m_oPresenterware.StateRequest
 
         Dim xmlDoc As XmlDocument = New XmlDocument()
         Dim xmlData As XmlElement
