@@ -335,7 +335,7 @@ Public Class frmLoginInfo
         UsingIR = ResponseDevices.UsingIR
         UsingSimulated = ResponseDevices.Simulated
     End Sub
-    Private Sub resizeme(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub frmLoginInfo_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.SuspendLayout()
         Const aspectRatio As Double = 0.3
         Dim multiplier As Double
