@@ -351,7 +351,7 @@ Partial Public Class frmMain
         _ShowbarInfoEnabled = Not g_oSettings.ShowBarExpanded
         ToggleShowbarInformation(False)
         mnuCustomQuestion.Enabled = True
-        '.01711 fix for enabling custom questions
+        'fix for enabling custom questions
         btnTimer.Enabled = False
 
         'Change the renderer
