@@ -206,7 +206,7 @@ Partial Public Class frmResults
                 Dim mcq As Lorvonia.TTSessionLibrary.MultiChoiceQuestion
                 mcq = TryCast(m_oQuestion.Base, MultiChoiceQuestion)
 
-                ' GA does not currently support demographics, BTS 8430
+                ' GA does not currently support demographics
                 If (mcq IsNot Nothing AndAlso mcq.GroupAssignment) Then
                     Return False
                 End If
