@@ -43,16 +43,16 @@ Partial Public Class frmResults
                 'Logic specific to results for a session
                 If Not m_oQuestion Is Nothing Then
 
-                    Dim textString As String = m_oQuestion.Text
+                    Dim sQuestionText As String = m_oQuestion.Text
 
                     ' A question with empty text falls back to the base's EmptyQuestionText, so
                     ' the title is never built from an empty string.
-                    If textString = "" Then
-                        textString = m_oQuestion.Base.EmptyQuestionText
+                    If sQuestionText = "" Then
+                        sQuestionText = m_oQuestion.Base.EmptyQuestionText
 
                     End If
 
-                    Me.Text = ControlModule.ReplaceSpecialChars(Common.DisplayString(My.Resources.Main.ResultsFor, textString))
+                    Me.Text = ControlModule.ReplaceSpecialChars(Common.DisplayString(My.Resources.Main.ResultsFor, sQuestionText))
 
                 Else
                     Me.Text = "DraleZa"
