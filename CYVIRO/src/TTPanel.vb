@@ -532,7 +532,7 @@ DefaultValue(False)> _
     ''' SmoothingMode is restored afterwards.
     ''' </summary>
     Public Sub FillRoundedRectangle(ByVal g As Graphics, ByVal r As Rectangle, ByVal d As Integer, ByVal b As Brush)
-        Dim SmoothingMode As SmoothingMode = g.SmoothingMode
+        Dim oldSmoothingMode As SmoothingMode = g.SmoothingMode
         g.SmoothingMode = SmoothingMode.HighSpeed
         g.FillPie(b, r.X, r.Y, d, d, 180, 90)
         g.FillPie(b, r.X + r.Width - d, r.Y, d, d, 270, 90)
@@ -544,7 +544,7 @@ DefaultValue(False)> _
             r.Height - d)
         g.FillRectangle(b, r.X + d \ 2, _
             r.Y + r.Height - d \ 2, r.Width - d, d \ 2)
-        g.SmoothingMode = SmoothingMode
+        g.SmoothingMode = oldSmoothingMode
     End Sub
     ''' <summary>
     ''' The colours dip toward the middle (80% at position 0.4) and end at pure white. LightenColor
