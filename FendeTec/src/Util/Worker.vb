@@ -7,7 +7,7 @@ Imports System.ComponentModel
 Namespace Util
 ''' <summary>
 ''' Base class for background jobs. Subclasses put the job in Work, which runs off the UI thread,
-''' and completion and progress are raised again as WorkCompelted and ProgressChanged.
+''' and completion and progress are raised again as WorkCompleted and ProgressChanged.
 ''' </summary>
 Public MustInherit Class Worker
     Private busy As Boolean = False
@@ -27,7 +27,7 @@ Public MustInherit Class Worker
         If Not worker.IsBusy AndAlso Not worker.CancellationPending Then
             worker.RunWorkerAsync()
             ' busy is cleared only after the completion handlers return, so IsBusy still reads
-            ' True inside a WorkCompelted handler.
+            ' True inside a WorkCompleted handler.
             busy = True
         End If
     End Sub
@@ -50,7 +50,7 @@ Public MustInherit Class Worker
         Work()
     End Sub
 
-    Public Event WorkCompelted As RunWorkerCompletedEventHandler
+    Public Event WorkCompleted As RunWorkerCompletedEventHandler
 
     Private Sub OnRunWorkerCompleted(ByVal sender As Object, _
     ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) _
@@ -60,7 +60,7 @@ Public MustInherit Class Worker
     End Sub
 
     Protected Overridable Sub OnRunWorkerCompleted(ByVal e As RunWorkerCompletedEventArgs)
-        RaiseEvent WorkCompelted(Me, e)
+        RaiseEvent WorkCompleted(Me, e)
     End Sub
 
     Public Event ProgressChanged As ProgressChangedEventHandler
