@@ -1255,19 +1255,19 @@ Public MustInherit Class TTQuestion
 
         lResults.Clear()
         Dim lTeams = Parent.BuildTeams
-        Dim MVP As TTParticipant
+        Dim oMVP As TTParticipant
         Dim newResult As TTResult
         For Each oneTeam In lTeams.Values
-            MVP = oneTeam.GetTeamMVP(Me)
-            If MVP IsNot Nothing Then
+            oMVP = oneTeam.GetTeamMVP(Me)
+            If oMVP IsNot Nothing Then
                 ' In just about all cases, includePointsLessThanOne should be true.  Only if we ever expose this to report filters
                 ' would we want to use the False.  And then we'd need additional logic in TeamScoreForQuestion(true filters by >= 1 and false does not).
-                If includePointsLessThanOne = True OrElse MVP.RunningPoints >= 1 Then
-                    newResult = New TTResult(MVP.GrabDisplayString(iParticipantDisplay))
+                If includePointsLessThanOne = True OrElse oMVP.RunningPoints >= 1 Then
+                    newResult = New TTResult(oMVP.GrabDisplayString(iParticipantDisplay))
                     newResult.SecondaryName = oneTeam.TeamName
                     ' Key is converted with CInt. Keys made in the constructor come from the
                     ' session's numeric counter, so the conversion holds for them.
-                    newResult.Count = MVP.Responses(CInt(Key)).Points
+                    newResult.Count = oMVP.Responses(CInt(Key)).Points
                     lResults.Add(newResult)
                 End If
             End If
