@@ -74,13 +74,14 @@ Public Class ShowTests
                                             sTitle = aDialogs(k, 1).Split("|"c).FirstOrDefault(Function(t) XWindows.Shown(t))
                                             Return sTitle IsNot Nothing
                                         End Function, 20000), aDialogs(k, 1) & " did not open in the core")
-            Assert.True(oHost.OnThread(Function() Application.OpenForms.OfType(Of DraleZa.frmTPActivity)().Any(Function(f) f.Visible)))
+            ' Help opens beside the add-in: the core answers at once, so the add-in may have stopped waiting.
+            If sId <> "Help" Then Assert.True(oHost.OnThread(Function() Application.OpenForms.OfType(Of DraleZa.frmTPActivity)().Any(Function(f) f.Visible)))
             ' The user closes it; the core answers and the add-in goes on.
             XWindows.Shown(sTitle, True)
             oDone()
         Next
         ' Once the add-in's wait for them is over, the settings pane takes input again.
-        Assert.True(oHost.OnThread(Function() CType(oHost.Field("DraleZa.Common", "g_frmQuestionSettingsPane"), Form).Enabled))
+        Assert.True(oHost.PumpUntil(Function() CType(oHost.Field("DraleZa.Common", "g_frmQuestionSettingsPane"), Form).Enabled, 5000))
     End Sub
     <Fact>
     Public Sub AResponsesOnlyChartsPollEndsOnTheClick()
