@@ -584,7 +584,8 @@ Public Class frmImport
     
     ''' <summary>
     ''' This is a second decoding pass over text that is already node text. Entity text left in it,
-    ''' such as "&amp;lt;", comes back as "&lt;". An empty input returns "".
+    ''' such as "&amp;lt;", comes back as "&lt;". An empty input returns "", and text that does not
+    ''' read as XML, such as a plain "&lt;" or "&amp;" that the first pass decoded, comes back as it is.
     ''' </summary>
     Public Function DecodeXML(ByVal s As String) As String
         If Len(s) = 0 Then Return ""
@@ -596,10 +597,14 @@ Public Class frmImport
         Dim settings As New XmlReaderSettings()
         settings.ConformanceLevel = ConformanceLevel.Fragment
         sRead = New StringReader(s)
-        Using reader As XmlReader = XmlReader.Create(sRead, settings)
-            reader.MoveToContent()
-            sModString = reader.ReadString
-        End Using
+        Try
+            Using reader As XmlReader = XmlReader.Create(sRead, settings)
+                reader.MoveToContent()
+                sModString = reader.ReadString
+            End Using
+        Catch ex As XmlException
+            Return s
+        End Try
 
         Return sModString
     End Function

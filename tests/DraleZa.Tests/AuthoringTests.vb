@@ -411,6 +411,16 @@ Public Class AuthoringTests
             oRefused()
         Next
     End Sub
+
+    <Fact>
+    Public Sub ImportedQuestionTextKeepsItsLessThanSignsAndAmpersands()
+        Dim sTpq As String = IO.Path.Combine(oHost.Home, "signs.tpq")
+        IO.File.WriteAllText(sTpq, "<slides><slide type=""Q""><question>Is 3 &lt; 5 &amp; 5 &lt; 9?</question><answers><answer value=""Correct"">Yes</answer></answers></slide></slides>")
+        ' Slides are inserted after the slide shown, so the last one is shown first.
+        oHost.Run(Sub() If oHost.Slides.Count > 0 Then oHost.Slides(oHost.Slides.Count).Select())
+        Dim oSlides As List(Of PowerPoint.Slide) = Import(sTpq, False)
+        oHost.Run(Sub() Assert.Equal("Is 3 < 5 & 5 < 9?", QuestionText(oSlides(0))))
+    End Sub
     ''' <summary>Picks the slide oSlide in a combo box of the add-in's polling slides.</summary>
     Private Shared Sub PickSlide(ByVal f As Form, ByVal sCombo As String, ByVal oSlide As PowerPoint.Slide)
         Dim oCombo As ComboBox = LoadedAddIn.Find(Of ComboBox)(f, sCombo)
