@@ -211,7 +211,11 @@ Public MustInherit Class TPNonPollingSlide : Implements ITPSlide
                     If CYVIRO.DradaVan.ShowForm("DraleZa requires the following corrections to be made to slide " & _Slide.SlideIndex & " for it to remain an interactive slide." & vbNewLine & vbNewLine & _
                                                    "-must contain chart" & vbNewLine & vbNewLine & _
                                                    "Would you like DraleZa to automatically fix this slide?" & vbNewLine & _
-                                                   "(If you choose No, the slide will  be demoted to a non-interactive slide.", MsgBoxStyle.YesNo, "DraleZa", Nothing, "OK") = DialogResult.No Then bDemote = True
+                                                   "(If you choose No, the slide will  be demoted to a non-interactive slide.", MsgBoxStyle.YesNo, "DraleZa", Nothing, "OK") = DialogResult.No Then
+                        bDemote = True
+                    Else
+                        PopulateSlide(_Slide)
+                    End If
 
                 End If
 
