@@ -254,7 +254,7 @@ Public Class TTNumericBox
         End If
         ' A clamp inside ValidateValue sets Text and re-enters this method before this call
         ' raises its own event.
-        If bValidateOnTextChange = True Then ValidateValue()
+        If bValidateOnTextChange = True Then ValidateValue(True)
         MyBase.OnTextChanged(e)
     End Sub
 
@@ -296,7 +296,7 @@ Public Class TTNumericBox
 
     Private bIgnoreChange As Boolean = False
 
-    Protected Sub ValidateValue()
+    Protected Sub ValidateValue(Optional ByVal bAcceptTemporaryValues As Boolean = False)
         Try
             ' Blank text leaves the last valid value unchanged.
             If Trim(Me.Text) = "" Then Exit Sub
@@ -307,6 +307,10 @@ Public Class TTNumericBox
                 ' The caret is put after the clamped number because assigning Text resets it.
                 Me.SelectionStart = Me.TextLength
             ElseIf Val(Me.Text) < dMin Then
+                ' While typing, a positive entry below a positive minimum is left alone and not
+                ' recorded. With a minimum of 10, typing "2" on the way to "25" is not forced to
+                ' 10. Leaving the box clamps it.
+                If bAcceptTemporaryValues AndAlso dMin > 0 AndAlso Val(Me.Text) > 0 Then Exit Sub
                 'got too little
                 Me.Text = dMin
                 Me.SelectionStart = Me.TextLength
@@ -399,11 +403,12 @@ Public Class TTNumericBox
                 strChar = Me.Text.Substring(0, Me.SelectionStart) & strChar & Me.Text.Substring(Me.SelectionStart + Me.SelectionLength)
                 ' A candidate outside the range replaces the whole text with the bound and
                 ' drops the key. With Maximum 100, typing 0 after "50" leaves "100". With
-                ' Minimum 10, typing 1 into an empty box gives "10".
+                ' Minimum 10, typing 0 into an empty box gives "10", while typing 2 is kept,
+                ' as more digits may follow.
                 If Val(strChar) > Maximum Then
                     Me.Text = Maximum
                     Return True
-                ElseIf Val(strChar) < Minimum Then
+                ElseIf Val(strChar) < Minimum AndAlso Not (Minimum > 0 AndAlso Val(strChar) > 0) Then
                     Me.Text = Minimum
                     Return True
                 Else

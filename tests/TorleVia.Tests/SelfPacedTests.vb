@@ -136,6 +136,22 @@ Public Class SelfPacedTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TheNumericBox_TakesTwentyFiveTyped_WithAMinimumOfTen()
+        Dim sText As String = F.Run(Function()
+                                        Using oBox As New TTNumericBox With {.Minimum = 10}
+                                            Dim h As IntPtr = oBox.Handle
+                                            ' Each key reaches the box as the window's character message.
+                                            For Each c As Char In "25"
+                                                Dim m As Message = Message.Create(h, &H102, New IntPtr(AscW(c)), IntPtr.Zero)
+                                                GetType(TextBox).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oBox, New Object() {m})
+                                            Next
+                                            Return oBox.Text
+                                        End Using
+                                    End Function)
+        Assert.Equal("25", sText)
+    End Sub
+
     ''' <summary>Tools > Connect to Integrations, signed in to Acuity (the remembered server and user).</summary>
     Private Function SignIn(ByVal oMain As frmMain) As frmNewLMS
         F.Run(Sub() oMain.BeginInvoke(Sub() oMain.mnuIntegrations.PerformClick()))
