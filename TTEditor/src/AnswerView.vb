@@ -7,7 +7,7 @@ Public Class AnswerView
     ''' <summary>
     ''' oAVItem holds the item added last, and its Height serves as the row height in drag code.
     ''' </summary>
-    Private WithEvents oAVItem As AnswerViewItem
+    Private oAVItem As AnswerViewItem
     Private oCurrent As AnswerViewItem
     Dim _AllowReorder As Boolean = True
 
@@ -188,7 +188,7 @@ Public Class AnswerView
     End Sub
 
     Private Sub oAVItem_AnswerChanged(ByVal oAVItem As AnswerViewItem, _
-            ByVal oAnswer As Lorvonia.TTSessionLibrary.TTAnswer) Handles oAVItem.AnswerChanged
+            ByVal oAnswer As Lorvonia.TTSessionLibrary.TTAnswer)
         ' In a graded question a neutral answer turns every positive answer neutral. A positive
         ' answer turns every neutral one negative. A negative answer changes nothing, but the
         ' change is still reported.
@@ -220,7 +220,7 @@ Public Class AnswerView
         RaiseEvent AnswersChanged(_Question)
     End Sub
 
-    Private Sub oAVItem_ButtonClick(ByVal oAnswer As Lorvonia.TTSessionLibrary.TTAnswer) Handles oAVItem.ButtonClick
+    Private Sub oAVItem_ButtonClick(ByVal oAnswer As Lorvonia.TTSessionLibrary.TTAnswer)
         Dim cQuestion As Lorvonia.TTSessionLibrary.MultiChoiceQuestion = _Question
 
         ' An answer is removed only if one would remain and the count stays at least
@@ -273,7 +273,7 @@ Public Class AnswerView
         End If
     End Sub
 
-    Private Sub oAVItem_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles oAVItem.MouseDown
+    Private Sub oAVItem_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If AllowReorder Then
             SelectItem()
             If oCurrent Is Nothing Then Exit Sub
@@ -290,7 +290,7 @@ Public Class AnswerView
         End If
     End Sub
 
-    Private Sub oAVItem_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles oAVItem.MouseMove
+    Private Sub oAVItem_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         ' bBusy drops any MouseMove that arrives while one is still running. Application.DoEvents
         ' below can dispatch a further move before this call returns.
         Static bBusy As Boolean = False
@@ -385,7 +385,7 @@ Public Class AnswerView
         Next
     End Sub
 
-    Private Sub oAVItem_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles oAVItem.MouseUp
+    Private Sub oAVItem_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If bInMove Then
             bInMove = False
             Me.Cursor = Cursors.Default

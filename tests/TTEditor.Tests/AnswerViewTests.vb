@@ -49,6 +49,20 @@ Public Class AnswerViewTests
     End Sub
 
     <Fact>
+    Public Sub ChangingTheLastAnswer_RaisesAnswersChangedOnce()
+        Dim q = Question(eValueType.NoValue, eValueType.NoValue)
+        Using av As New AnswerView()
+            av.Width = 500
+            Dim count As Integer = 0
+            AddHandler av.AnswersChanged, Sub(x) count += 1
+            av.ShowQuestion(q)
+
+            Combo(Rows(av)(1)).SelectedIndex = 1        ' Incorrect
+            Assert.Equal(1, count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AddAnswerAndDeleteButton_AddAndRemoveAnswers()
         Dim q = Question(eValueType.Correct, eValueType.Incorrect)
         Using av As New AnswerView()
