@@ -40,7 +40,7 @@ Public Class TTSimpleLineChart
     ''' <summary>
     ''' Only the mouse handlers read this; a pixel X maps to period X * dPointWidth + iStart.
     ''' </summary>
-    Private dPointWidth As Single = 100  'seconds between points
+    Private dPointWidth As Single = 100  'periods per pixel, as drawn
     Private iPoints As Int32 = 0
     Private iStart As Int32 = 1
     Private iEnd As Int32 = 1
@@ -249,6 +249,7 @@ Public Class TTSimpleLineChart
         If (iEnd - iStart > iDisplayPeriods) Then
             iEnd = iStart + iDisplayPeriods
         End If
+        dPointWidth = (iEnd - iStart) / Me.Width
         DrawImage(oImageGraphics, oDataSets, oTags, iStart, iEnd)
     End Sub
     'Purpose:Draws all the related image for the chart with all the data, tags, or highlights
@@ -392,7 +393,7 @@ Public Class TTSimpleLineChart
         ElseIf oPoint.X > Me.Right OrElse oPoint.X < 0 Then
             oPoint.X = Me.Width
         End If
-        ' For example, x = 3 with dPointWidth 100 and start 1 gives period 301, rounded to Int32.
+        ' For example, x = 300 with dPointWidth 0.1 and start 1 gives period 31, rounded to Int32.
         iIndex = (oPoint.X * dPointWidth + iStart)
         If iIndex <> iHighLightPeriod Then
             iHighLightPeriod = iIndex

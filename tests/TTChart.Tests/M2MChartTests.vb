@@ -61,4 +61,22 @@ Public Class M2MChartTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub LeftClickOnTheLineChart_TagsThePeriodUnderThePointer()
+        Using f As New Form With {.ClientSize = New Size(640, 300)}
+            Dim line As New TTSimpleLineChart With {.Dock = DockStyle.Fill}
+            f.Controls.Add(line)
+            f.Show()
+            ' 61 points over 640 pixels: the middle of the chart is period 31.
+            line.AddDataSet("Blue", Enumerable.Repeat(3.0, 61).ToList(), Color.Blue, 5, 1)
+            Dim tagged As Integer = -1
+            AddHandler line.TagAdded, Sub(name, period) tagged = period
+            Cursor.Position = line.PointToScreen(New Point(320, 10))
+            Application.DoEvents()
+            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                Invoke(line, {New MouseEventArgs(MouseButtons.Left, 1, 320, 10, 0)})
+            Assert.Equal(31, tagged)
+        End Using
+    End Sub
+
 End Class
