@@ -1,7 +1,7 @@
 Option Explicit On
 
 ''' <summary>
-''' Panel that paints an optional border and then an optional gradient in its own Paint handler.
+''' Panel that paints an optional gradient and then an optional border in its own Paint handler.
 ''' </summary>
 Public Class TTGradientPanel
 
@@ -178,8 +178,8 @@ Public Class TTGradientPanel
 #Region " Overrides "
 
   ''' <summary>
-  ''' Painting runs in the Paint event, after the base background. The gradient is painted after
-  ''' the border, so it wins wherever the two overlap.
+  ''' Painting runs in the Paint event, after the base background. The border is painted after
+  ''' the gradient, so it wins wherever the two overlap.
   ''' </summary>
   Private Sub TTGradientPanel_Paint(ByVal sender As Object, _
    ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
@@ -190,11 +190,11 @@ Public Class TTGradientPanel
     Dim panelPath As System.Drawing.Drawing2D.GraphicsPath = _
      Me.RoundRectangle(Me.ClientRectangle, Me.m_Radius)
 
-    ' Paint the border before the background.  It looks nicer for some reason
-    Me.DrawBorder(e, panelPath)
-
     ' Paint the gradient background
     Me.PaintGradientBackground(e, panelPath)
+
+    ' Paint the border over the background
+    Me.DrawBorder(e, panelPath)
 
     panelPath.Dispose()
 

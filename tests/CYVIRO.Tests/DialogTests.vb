@@ -220,6 +220,25 @@ Public Class DialogTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' The gradient panel of the progress window, reports and registration: its border, square or rounded, shows
+    ''' over the gradient on the left and top edges too.
+    ''' </summary>
+    <Fact>
+    Public Sub TTGradientPanel_WithAGradient_KeepsItsBorder()
+        RunSta(Sub()
+                   For Each radius As Integer In {0, 12}
+                       Using pnl As New TTGradientPanel With {.Size = New Size(60, 40), .Border = True, .BorderColor = Color.Red,
+                                                             .BorderThickness = 2, .Radius = radius, .Color1 = Color.White, .Color2 = Color.White},
+                             bmp As New Bitmap(60, 40)
+                           pnl.DrawToBitmap(bmp, New Rectangle(0, 0, 60, 40))
+                           Assert.Equal(Color.Red.ToArgb(), bmp.GetPixel(0, 20).ToArgb())
+                           Assert.Equal(Color.Red.ToArgb(), bmp.GetPixel(30, 0).ToArgb())
+                       End Using
+                   Next
+               End Sub)
+    End Sub
+
     ''' <summary>The limited colour picker of the slide settings: an index gives its palette colour, and a click opens
     ''' the palette, where the swatch clicked becomes the colour and index.</summary>
     <Fact>
