@@ -63,7 +63,7 @@ Module Common
 
     ''' <summary>
     ''' Returns True when there is nothing to save: a message is shown and no file is written.
-    ''' Exceptions are caught here, and the method then returns True.
+    ''' Exceptions are caught here, and the method then returns False.
     ''' </summary>
     Public Function SaveSession(Optional SaveAs As Boolean = False) As Boolean
         TTLog.LogMessage("TPShowbar.Common.SaveSession", Join(m_oPresentations, vbNewLine))
@@ -100,7 +100,7 @@ Module Common
         Catch oex As Exception
             Application.DoEvents()
         End Try
-        Return True
+        Return False
     End Function
     Public Function SaveSessionPrompt() As Boolean
         If m_oSession Is Nothing Then Return False

@@ -318,6 +318,26 @@ Public Class CoreTests
         F.Post(ClientMessages.LivePolling)
     End Sub
 
+    <Fact>
+    Public Sub ASessionThatCouldNotBeWrittenIsNotReportedAsSaved()
+        ' The presentation list goes to a working folder that is gone.
+        Dim oSession As New TTSession(TTSessionType.DraleZa) With {.WorkingDirectory = Path.Combine(F.Home, "Gone") & Path.DirectorySeparatorChar, .FileName = Path.Combine(F.Home, "gone.tpzx")}
+        oSession.AddQuestion(eQuestionType.SingleResponse)
+        Assert.False(F.OnUI(Function()
+                                Dim oKept As TTSession = ControlModule.m_oSession
+                                ControlModule.m_oSession = oSession
+                                ControlModule.g_oSettings.IncludePPPresentation = True
+                                ControlModule.m_oPresentations = {Path.Combine(F.Home, "talk.pptx")}
+                                Try
+                                    Return Common.SaveSession()
+                                Finally
+                                    ControlModule.m_oSession = oKept
+                                    ControlModule.g_oSettings.IncludePPPresentation = False
+                                    ControlModule.m_oPresentations = Nothing
+                                End Try
+                            End Function))
+    End Sub
+
     <Theory>
     <InlineData(ClientMessages.ShowReports, GetType(frmReports))>
     <InlineData(ClientMessages.ShowSettings, GetType(frmTTSettings))>
