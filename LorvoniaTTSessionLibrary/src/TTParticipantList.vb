@@ -292,6 +292,10 @@ Public Class TTParticipantList
         Me.bAutoList = False
         PublicMethods.SetCultureInfo()
         Do Until srData.Name = sNodeName
+            If srData.EOF Then
+                PublicMethods.RestoreCultureInfo()
+                Return False
+            End If
             srData.Read()
         Loop
         ' An empty participantlist element returns False and changes nothing, not even GUID or

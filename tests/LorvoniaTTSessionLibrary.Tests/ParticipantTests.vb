@@ -56,6 +56,14 @@ Public Class ParticipantTests
         Assert.Null(l.Participants("10"))
     End Sub
 
+    <Fact>
+    Public Sub ParticipantList_LoadFromXmlWithoutAList_ReturnsFalse()
+        Dim l As New TTParticipantList()
+        Dim t = Task.Run(Function() l.Load(XmlReader.Create(New StringReader("<course><name>A</name></course>")), "participantlist"))
+        Assert.True(t.Wait(10000), "Load never returned")
+        Assert.False(t.Result)
+    End Sub
+
     ''' <summary>
     ''' A session with the list applied: Ann and Cy answer right (2.5 points), Bob wrong.
     ''' </summary>
