@@ -291,68 +291,69 @@ Public Class TTParticipantList
         Dim sText As String
         Me.bAutoList = False
         PublicMethods.SetCultureInfo()
-        Do Until srData.Name = sNodeName
-            If srData.EOF Then
-                PublicMethods.RestoreCultureInfo()
+        Try
+            Do Until srData.Name = sNodeName
+                If srData.EOF Then
+                    Return False
+                End If
+                srData.Read()
+            Loop
+            ' An empty participantlist element returns False and changes nothing, not even GUID or
+            ' bAutoList.
+            If srData.IsEmptyElement Then
+                srData.Read()
                 Return False
             End If
+            ' GUID is reset before reading the children, so a file with no guid node loads as
+            ' Guid.Empty rather than keeping the value from the constructor. Save writes no guid for
+            ' auto or anonymous lists or for an empty GUID, so those also load as Guid.Empty.
+            Me.GUID = Guid.Empty
             srData.Read()
-        Loop
-        ' An empty participantlist element returns False and changes nothing, not even GUID or
-        ' bAutoList.
-        If srData.IsEmptyElement Then
+            'Grab Each next node
+            Do While Not (srData.NodeType = XmlNodeType.EndElement And srData.Name = sNodeName)
+
+                Select Case srData.Name
+                    Case "ttxmlversion"
+                        Me.OriginalVersion = ReadXMLString(srData)
+                    Case "auto" 'Auto detect
+                        Me.bAutoList = ReadXMLBoolean(srData)
+                        Me.GUID = Guid.Empty
+                    Case "anonymous" 'Anon to reduce clutter
+                        Me.bAnonymousList = ReadXMLBoolean(srData)
+                        Me.GUID = Guid.Empty
+                    Case "guid"
+                        sText = ReadXMLString(srData)
+                        ' Empty text keeps Guid.Empty. Non-empty text must be in a form the Guid
+                        ' constructor accepts, or it throws FormatException.
+                        If sText <> "" Then Me.GUID = New Guid(sText)
+
+                    Case "name"
+                        Me.Name = ReadXMLString(srData)
+
+                    Case "created"
+                        Me.CreationDate = ReadXMLDate(srData)
+
+                    Case "modified"
+                        Me.ModifiedDate = ReadXMLDate(srData)
+
+                    Case "headers"
+                        LoadHeaders(srData)
+                    Case "lmssource"
+                        Me.LMSSource = ReadXMLString(srData)
+
+                    Case "participants"
+                        LoadParticipants(srData)
+                    Case Else 'Unknown node, skip it.
+                        DestroyUnknownNode(srData)
+                End Select
+                EatWhiteSpace(srData)
+            Loop
+            ' Steps past the closing tag, so the caller's reader sits on the node after the list.
             srData.Read()
+            Return True
+        Finally
             PublicMethods.RestoreCultureInfo()
-            Return False
-        End If
-        ' GUID is reset before reading the children, so a file with no guid node loads as
-        ' Guid.Empty rather than keeping the value from the constructor. Save writes no guid for
-        ' auto or anonymous lists or for an empty GUID, so those also load as Guid.Empty.
-        Me.GUID = Guid.Empty
-        srData.Read()
-        'Grab Each next node
-        Do While Not (srData.NodeType = XmlNodeType.EndElement And srData.Name = sNodeName)
-
-            Select Case srData.Name
-                Case "ttxmlversion"
-                    Me.OriginalVersion = ReadXMLString(srData)
-                Case "auto" 'Auto detect
-                    Me.bAutoList = ReadXMLBoolean(srData)
-                    Me.GUID = Guid.Empty
-                Case "anonymous" 'Anon to reduce clutter
-                    Me.bAnonymousList = ReadXMLBoolean(srData)
-                    Me.GUID = Guid.Empty
-                Case "guid"
-                    sText = ReadXMLString(srData)
-                    ' Empty text keeps Guid.Empty. Non-empty text must be in a form the Guid
-                    ' constructor accepts, or it throws FormatException.
-                    If sText <> "" Then Me.GUID = New Guid(sText)
-
-                Case "name"
-                    Me.Name = ReadXMLString(srData)
-
-                Case "created"
-                    Me.CreationDate = ReadXMLDate(srData)
-
-                Case "modified"
-                    Me.ModifiedDate = ReadXMLDate(srData)
-
-                Case "headers"
-                    LoadHeaders(srData)
-                Case "lmssource"
-                    Me.LMSSource = ReadXMLString(srData)
-
-                Case "participants"
-                    LoadParticipants(srData)
-                Case Else 'Unknown node, skip it.
-                    DestroyUnknownNode(srData)
-            End Select
-            EatWhiteSpace(srData)
-        Loop
-        ' Steps past the closing tag, so the caller's reader sits on the node after the list.
-        srData.Read()
-        PublicMethods.RestoreCultureInfo()
-        Return True
+        End Try
     End Function
 
     Private Sub LoadHeaders(ByVal srData As XmlReader)

@@ -1,4 +1,6 @@
+Imports System.Globalization
 Imports System.IO
+Imports System.Threading
 Imports System.Xml
 Imports Lorvonia.TTSessionLibrary
 Imports Xunit
@@ -62,6 +64,19 @@ Public Class ParticipantTests
         Dim t = Task.Run(Function() l.Load(XmlReader.Create(New StringReader("<course><name>A</name></course>")), "participantlist"))
         Assert.True(t.Wait(10000), "Load never returned")
         Assert.False(t.Result)
+    End Sub
+
+    <Fact>
+    Public Sub ParticipantList_LoadWithAMalformedGuid_KeepsTheUsersCulture()
+        Dim oldCulture = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
+        Try
+            Dim l As New TTParticipantList()
+            Assert.Throws(Of FormatException)(Function() l.Load(XmlReader.Create(New StringReader("<participantlist><guid>not-a-guid</guid></participantlist>"))))
+            Assert.Equal("de-DE", Thread.CurrentThread.CurrentCulture.Name)
+        Finally
+            Thread.CurrentThread.CurrentCulture = oldCulture
+        End Try
     End Sub
 
     ''' <summary>
