@@ -602,102 +602,99 @@ Partial Public Class TTSessionMetaData
     Public Sub SaveFile(ByVal sFile As String)
 
         ' The document is built in memory first and only written to disk once it is complete. Any
-        ' exception is swallowed, so if building fails, no file is written and the caller is not
-        ' told.
+        ' exception reaches the caller, so if building fails, no file is written.
         Dim msStream As New MemoryStream
         Dim xmlsettings As New XmlWriterSettings
         Dim bytes As Byte()
 
-        Try
-            xmlsettings.Indent = True
-            xmlsettings.IndentChars = Space(4)
-            ' Encoding.UTF8 makes the writer emit a byte order mark ahead of the XML declaration.
-            xmlsettings.Encoding = System.Text.Encoding.UTF8
-            Dim xWriter As XmlWriter = XmlWriter.Create(msStream, xmlsettings)
+        xmlsettings.Indent = True
+        xmlsettings.IndentChars = Space(4)
+        ' Encoding.UTF8 makes the writer emit a byte order mark ahead of the XML declaration.
+        xmlsettings.Encoding = System.Text.Encoding.UTF8
+        Dim xWriter As XmlWriter = XmlWriter.Create(msStream, xmlsettings)
 
-            xWriter.WriteStartDocument()
-            Save(xWriter)
-            xWriter.WriteEndDocument()
-            xWriter.Flush()
+        xWriter.WriteStartDocument()
+        Save(xWriter)
+        xWriter.WriteEndDocument()
+        xWriter.Flush()
 
-            'Now save the file
-            ReDim bytes(msStream.Position - 1)
-            msStream.Position = 0
-            msStream.Read(bytes, 0, bytes.Length)
-            File.WriteAllBytes(sFile, bytes)
-        Catch
-        End Try
+        'Now save the file
+        ReDim bytes(msStream.Position - 1)
+        msStream.Position = 0
+        msStream.Read(bytes, 0, bytes.Length)
+        File.WriteAllBytes(sFile, bytes)
     End Sub
 
     Public Sub Save(ByRef xWriter As XmlWriter)
         'Make sure we are saving decimals correctly
         PublicMethods.SetCultureInfo()
+        Try
+            xWriter.WriteStartElement("sessionmetadata")
 
-        xWriter.WriteStartElement("sessionmetadata")
-
-        ' Attributes must be written before any child node of sessionmetadata, or the XmlWriter
-        ' throws.
-        XMLMethods.WriteAttribute(xWriter, "ismanual", _IsManual)
-        XMLMethods.WriteAttribute(xWriter, "guid", PublicMethods.ShowGUID(_RepositoryGUID))
-        XMLMethods.WriteAttribute(xWriter, "questionlistguid", PublicMethods.ShowGUID(_QuestionListGUID))
-        XMLMethods.WriteAttribute(xWriter, "datecreated", Me._DateCreated)
-        ' Absence of this attribute means the session is not excluded.
-        If _IsExcluded Then
-            XMLMethods.WriteAttribute(xWriter, "excluded", _IsExcluded)
-        End If
+            ' Attributes must be written before any child node of sessionmetadata, or the XmlWriter
+            ' throws.
+            XMLMethods.WriteAttribute(xWriter, "ismanual", _IsManual)
+            XMLMethods.WriteAttribute(xWriter, "guid", PublicMethods.ShowGUID(_RepositoryGUID))
+            XMLMethods.WriteAttribute(xWriter, "questionlistguid", PublicMethods.ShowGUID(_QuestionListGUID))
+            XMLMethods.WriteAttribute(xWriter, "datecreated", Me._DateCreated)
+            ' Absence of this attribute means the session is not excluded.
+            If _IsExcluded Then
+                XMLMethods.WriteAttribute(xWriter, "excluded", _IsExcluded)
+            End If
 
 
-        XMLMethods.SimpleNode(xWriter, "name", _Name)
-        XMLMethods.ConditionalNode(xWriter, "description", _Description)
-        XMLMethods.ConditionalNode(xWriter, "readonly", _IsReadOnly)
-        XMLMethods.SimpleNode(xWriter, "sessiontype", _SessionType)
+            XMLMethods.SimpleNode(xWriter, "name", _Name)
+            XMLMethods.ConditionalNode(xWriter, "description", _Description)
+            XMLMethods.ConditionalNode(xWriter, "readonly", _IsReadOnly)
+            XMLMethods.SimpleNode(xWriter, "sessiontype", _SessionType)
 
-        ' Keys become element names, written in the sorted key order.
-        If _QuestionListSource.Count > 0 Then
-            xWriter.WriteStartElement("questionlistsource")
-            Dim sKey As String
-            For Each sKey In _QuestionListSource.Keys
-                XMLMethods.SimpleNode(xWriter, sKey, _QuestionListSource.Item(sKey))
-            Next
+            ' Keys become element names, written in the sorted key order.
+            If _QuestionListSource.Count > 0 Then
+                xWriter.WriteStartElement("questionlistsource")
+                Dim sKey As String
+                For Each sKey In _QuestionListSource.Keys
+                    XMLMethods.SimpleNode(xWriter, sKey, _QuestionListSource.Item(sKey))
+                Next
+                xWriter.WriteEndElement()
+            End If
+
+            XMLMethods.ConditionalNode(xWriter, "lmssource", _LMSSource)
+
+            If oTags.Count > 0 Then
+                xWriter.WriteStartElement("tags")
+                For Each sTag As String In oTags
+                    XMLMethods.ConditionalNode(xWriter, "tags", sTag)
+                Next
+                xWriter.WriteEndElement()
+            End If
+
+
+            xWriter.WriteStartElement("scoring")
+            XMLMethods.SimpleNode(xWriter, "questioncount", _QuestionCount)
+            XMLMethods.SimpleNode(xWriter, "attendancepoints", _AttendancePoints)
+            XMLMethods.SimpleNode(xWriter, "attendancethreshold", _AttendanceThreshold)
+            XMLMethods.SimpleNode(xWriter, "calculatedmaxpoints", _PerformancePoints)
+            ' The override is saved only while active, next to the calculated value, so the calculated
+            ' points stay available after the override is unset.
+            If _IsOverriden Then
+                XMLMethods.SimpleNode(xWriter, "overriddenmaxpoints", dOverridenPoints)
+            End If
             xWriter.WriteEndElement()
-        End If
 
-        XMLMethods.ConditionalNode(xWriter, "lmssource", _LMSSource)
+            If oGradeEntries.Count > 0 Then
 
-        If oTags.Count > 0 Then
-            xWriter.WriteStartElement("tags")
-            For Each sTag As String In oTags
-                XMLMethods.ConditionalNode(xWriter, "tags", sTag)
-            Next
+                xWriter.WriteStartElement("gradeentries")
+                For Each oGE As TTGradeEntry In oGradeEntries
+                    oGE.Save(xWriter)
+                Next
+
+                xWriter.WriteEndElement()
+            End If
             xWriter.WriteEndElement()
-        End If
-
-
-        xWriter.WriteStartElement("scoring")
-        XMLMethods.SimpleNode(xWriter, "questioncount", _QuestionCount)
-        XMLMethods.SimpleNode(xWriter, "attendancepoints", _AttendancePoints)
-        XMLMethods.SimpleNode(xWriter, "attendancethreshold", _AttendanceThreshold)
-        XMLMethods.SimpleNode(xWriter, "calculatedmaxpoints", _PerformancePoints)
-        ' The override is saved only while active, next to the calculated value, so the calculated
-        ' points stay available after the override is unset.
-        If _IsOverriden Then
-            XMLMethods.SimpleNode(xWriter, "overriddenmaxpoints", dOverridenPoints)
-        End If
-        xWriter.WriteEndElement()
-
-        If oGradeEntries.Count > 0 Then
-
-            xWriter.WriteStartElement("gradeentries")
-            For Each oGE As TTGradeEntry In oGradeEntries
-                oGE.Save(xWriter)
-            Next
-
-            xWriter.WriteEndElement()
-        End If
-        xWriter.WriteEndElement()
-
-        'Restore culture info for rest of program
-        PublicMethods.RestoreCultureInfo()
+        Finally
+            'Restore culture info for rest of program
+            PublicMethods.RestoreCultureInfo()
+        End Try
     End Sub
 
     ''' <summary>

@@ -66,6 +66,23 @@ Public Class MetadataRankingTests
     End Sub
 
     <Fact>
+    Public Sub Metadata_SaveFileThatFails_ThrowsAndKeepsTheUsersCulture()
+        Dim m As New TTSessionMetaData()
+        Dim oldCulture = Thread.CurrentThread.CurrentCulture
+        Try
+            Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
+            Assert.ThrowsAny(Of IOException)(Sub() m.SaveFile(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"), "Metadata.xml")))
+            Dim oPart = New TTParticipantList().AddParticipant()
+            oPart.ID = "u" & ChrW(11) & "1"     ' a vertical tab, which XML can't hold
+            m.AddGradeEntry(oPart)
+            Assert.ThrowsAny(Of ArgumentException)(Sub() m.SaveFile(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")))
+            Assert.Equal("fr-FR", Thread.CurrentThread.CurrentCulture.Name)
+        Finally
+            Thread.CurrentThread.CurrentCulture = oldCulture
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Ranking_SaveTextAndLoadTextKeepItemsAndQuestions()
         Dim a As New TTRankingItem("Apples", 1.5, 2, 3)
         Dim b As New TTRankingItem("Pears")
