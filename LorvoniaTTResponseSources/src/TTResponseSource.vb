@@ -2982,9 +2982,9 @@ Public Class TTResponseSource
             ByVal iResultsMode As HIDDevice.ResultsMode, ByVal iUserIDInput As HIDDevice.UserIDInput, ByVal iVersionInput As HIDDevice.VersionInput, ByVal bNameVerify As Boolean, _
             ByVal bTimed As Boolean, ByVal bWipe As Boolean, ByVal iTotalSeconds As Integer, ByVal iTestStartMode As HIDDevice.TestStartMode, ByVal DeviceIndex As Integer)
 
-        ' Each reply goes to both receiver families that exist. A device that does not know
-        ' the ID is expected to ignore it.
-        If oHIDDevices IsNot Nothing Then oHIDDevices.oHID.SendTestStartResponse(DeviceID, bVersionPrompt, bHighStakes, iStudentIDMode, iResultsMode, iUserIDInput, iVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, iTestStartMode, DeviceIndex)
+        ' Each reply goes to both receiver families that exist (the HID one once its library has
+        ' started). A device that does not know the ID is expected to ignore it.
+        If oHIDDevices IsNot Nothing AndAlso oHIDDevices.oHID IsNot Nothing Then oHIDDevices.oHID.SendTestStartResponse(DeviceID, bVersionPrompt, bHighStakes, iStudentIDMode, iResultsMode, iUserIDInput, iVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, iTestStartMode, DeviceIndex)
         If oRIDevice IsNot Nothing Then oRIDevice.SendTestStartResponse(DeviceID, bVersionPrompt, bHighStakes, iStudentIDMode, iResultsMode, iUserIDInput, iVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, iTestStartMode, DeviceIndex)
     End Sub
 
@@ -2995,7 +2995,7 @@ Public Class TTResponseSource
             ByVal iResultsMode As HIDDevice.ResultsMode, ByVal iUserIDInput As HIDDevice.UserIDInput, ByVal iVersionInput As HIDDevice.VersionInput, ByVal bNameVerify As Boolean, _
             ByVal bTimed As Boolean, ByVal bWipe As Boolean, ByVal iTotalSeconds As Integer, ByVal bVersionAccepted As Boolean, ByVal TotalQuestions As Integer)
 
-        If oHIDDevices IsNot Nothing Then oHIDDevices.oHID.SendTestVersionResponse(DeviceID, bVersionPrompt, bHighStakes, iStudentIDMode, iResultsMode, iUserIDInput, iVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, bVersionAccepted, TotalQuestions)
+        If oHIDDevices IsNot Nothing AndAlso oHIDDevices.oHID IsNot Nothing Then oHIDDevices.oHID.SendTestVersionResponse(DeviceID, bVersionPrompt, bHighStakes, iStudentIDMode, iResultsMode, iUserIDInput, iVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, bVersionAccepted, TotalQuestions)
         If oRIDevice IsNot Nothing Then oRIDevice.SendTestVersionResponse(DeviceID, bVersionPrompt, bHighStakes, iStudentIDMode, iResultsMode, iUserIDInput, iVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, bVersionAccepted, TotalQuestions)
     End Sub
 
@@ -3006,7 +3006,7 @@ Public Class TTResponseSource
             ByVal iResultsMode As HIDDevice.ResultsMode, ByVal iUserIDInput As HIDDevice.UserIDInput, ByVal iVersionInput As HIDDevice.VersionInput, ByVal bNameVerify As Boolean, _
             ByVal bTimed As Boolean, ByVal bWipe As Boolean, ByVal iTotalSeconds As Integer, ByVal bUserIDAccepted As Boolean, ByVal TotalQuestions As Integer)
 
-        If oHIDDevices IsNot Nothing Then oHIDDevices.oHID.SendTestUserIDVerifyResponse(DeviceID, bVersionPrompt, bHighStakes, iStudentIDMode, iResultsMode, iUserIDInput, iVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, bUserIDAccepted, TotalQuestions)
+        If oHIDDevices IsNot Nothing AndAlso oHIDDevices.oHID IsNot Nothing Then oHIDDevices.oHID.SendTestUserIDVerifyResponse(DeviceID, bVersionPrompt, bHighStakes, iStudentIDMode, iResultsMode, iUserIDInput, iVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, bUserIDAccepted, TotalQuestions)
         If oRIDevice IsNot Nothing Then oRIDevice.SendTestUserIDVerifyResponse(DeviceID, bVersionPrompt, bHighStakes, iStudentIDMode, iResultsMode, iUserIDInput, iVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, bUserIDAccepted, TotalQuestions)
     End Sub
 
@@ -3016,7 +3016,7 @@ Public Class TTResponseSource
     Public Sub SendTestDescriptionResponse(ByVal DeviceID As String, ByVal bVersionPrompt As Boolean, ByVal bHighStakes As Boolean, ByVal iStudentIDMode As HIDDevice.StudentIDMode, _
             ByVal iResultsMode As HIDDevice.ResultsMode, ByVal iUserIDInput As HIDDevice.UserIDInput, ByVal iVersionInput As HIDDevice.VersionInput, ByVal bNameVerify As Boolean, _
             ByVal bTimed As Boolean, ByVal bWipe As Boolean, ByVal iTestStartMode As HIDDevice.TestStartMode, ByVal Description() As Byte)
-        If oHIDDevices IsNot Nothing Then oHIDDevices.oHID.SendTestDescriptionResponse(DeviceID, bVersionPrompt, bHighStakes, iStudentIDMode, iResultsMode, iUserIDInput, iVersionInput, bNameVerify, bTimed, bWipe, iTestStartMode, Description)
+        If oHIDDevices IsNot Nothing AndAlso oHIDDevices.oHID IsNot Nothing Then oHIDDevices.oHID.SendTestDescriptionResponse(DeviceID, bVersionPrompt, bHighStakes, iStudentIDMode, iResultsMode, iUserIDInput, iVersionInput, bNameVerify, bTimed, bWipe, iTestStartMode, Description)
         If oRIDevice IsNot Nothing Then oRIDevice.SendTestDescriptionResponse(DeviceID, bVersionPrompt, bHighStakes, iStudentIDMode, iResultsMode, iUserIDInput, iVersionInput, bNameVerify, bTimed, bWipe, iTestStartMode, Description)
     End Sub
 
@@ -3026,7 +3026,7 @@ Public Class TTResponseSource
     Public Sub SendTestInfoResponse(ByVal DeviceID As String, ByVal bVersionPrompt As Boolean, ByVal bHighStakes As Boolean, ByVal iStudentIDMode As HIDDevice.StudentIDMode, _
             ByVal iResultsMode As HIDDevice.ResultsMode, ByVal iUserIDInput As HIDDevice.UserIDInput, ByVal iVersionInput As HIDDevice.VersionInput, ByVal bNameVerify As Boolean, _
             ByVal bTimed As Boolean, ByVal bWipe As Boolean, ByVal iTotalSeconds As Integer, ByVal iTestStartMode As HIDDevice.TestStartMode, ByVal TotalQuestions As Integer)
-        If oHIDDevices IsNot Nothing Then oHIDDevices.oHID.SendTestInfoResponse(DeviceID, bVersionPrompt, bHighStakes, iStudentIDMode, iResultsMode, iUserIDInput, iVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, iTestStartMode, TotalQuestions)
+        If oHIDDevices IsNot Nothing AndAlso oHIDDevices.oHID IsNot Nothing Then oHIDDevices.oHID.SendTestInfoResponse(DeviceID, bVersionPrompt, bHighStakes, iStudentIDMode, iResultsMode, iUserIDInput, iVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, iTestStartMode, TotalQuestions)
         If oRIDevice IsNot Nothing Then oRIDevice.SendTestInfoResponse(DeviceID, bVersionPrompt, bHighStakes, iStudentIDMode, iResultsMode, iUserIDInput, iVersionInput, bNameVerify, bTimed, bWipe, iTotalSeconds, iTestStartMode, TotalQuestions)
     End Sub
 
@@ -3036,12 +3036,12 @@ Public Class TTResponseSource
     Public Sub SendTestBlock(ByVal DeviceID As String, ByVal iBlock As Integer, ByVal Data() As Byte)
         ' Data is the whole type-byte array for the device's version, sent as the requested
         ' block.
-        If oHIDDevices IsNot Nothing Then oHIDDevices.oHID.SendTestBlock(DeviceID, iBlock, Data)
+        If oHIDDevices IsNot Nothing AndAlso oHIDDevices.oHID IsNot Nothing Then oHIDDevices.oHID.SendTestBlock(DeviceID, iBlock, Data)
         If oRIDevice IsNot Nothing Then oRIDevice.SendTestBlock(DeviceID, iBlock, Data)
     End Sub
 
     Public Sub SendTestResults(ByVal DeviceID As String, ByVal sLine1() As Byte, ByVal sLine2() As Byte)
-        If oHIDDevices IsNot Nothing Then oHIDDevices.oHID.SendTestResults(DeviceID, sLine1, sLine2)
+        If oHIDDevices IsNot Nothing AndAlso oHIDDevices.oHID IsNot Nothing Then oHIDDevices.oHID.SendTestResults(DeviceID, sLine1, sLine2)
         If oRIDevice IsNot Nothing Then oRIDevice.SendTestResults(DeviceID, sLine1, sLine2)
     End Sub
 #End Region

@@ -2,6 +2,7 @@ Imports System.Collections.Generic
 Imports System.Threading
 Imports System.Windows.Forms
 Imports Lorvonia.TTResponseSources
+Imports Lorvonia.TTSessionLibrary
 Imports Xunit
 
 ' The stand-in receiver and the settings module of 022 are shared: the tests run one at a time.
@@ -172,5 +173,42 @@ Public Class ResponseSourceTests
         Assert.True(oRS.ChannelManager.RFReceivers(0).SetChannel(26))
         F.Rescan()
         Assert.Equal(26, oRS.ChannelManager.RFReceivers(0).Channel)
+    End Sub
+
+    ''' <summary>Starts a test of one question for a list of one participant, Ann (user ID u1), who holds the keypad.</summary>
+    Private Sub StartTest(ByVal sKeypad As String, ByVal qParticipants As Queue(Of TTParticipant))
+        Dim oList As New TTParticipantList()
+        Dim oPart As TTParticipant = oList.AddParticipant()
+        oPart.FirstName = "Ann"
+        oPart.Userinfo = "u1"
+        oPart.Register(sKeypad)
+        oPart.AssignDeviceID(sKeypad)
+        Dim oTest As New TTSession(TTSessionType.TorleVia)
+        oTest.ApplyParticipantList(oList)
+        oTest.AddQuestion(eQuestionType.SingleResponse)
+        oRS.StartTestPolling(qParticipants, oTest, "Quiz", TTResponseSource.TPPollingMode.TestData, 0, 0, 0, False, "", New List(Of String), True)
+    End Sub
+
+    ''' <summary>A test message of the keypad, as its receiver passes it on.</summary>
+    Private Sub TestMessage(ByVal sKeypad As String, ByVal SubCommand As Byte, ByVal Data As Byte())
+        GetType(TTResponseSource).GetMethod("oHIDDevices_TestMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oRS, {New NXTTestResponseEventArgs("R1", sKeypad, Data, SubCommand, 0)})
+    End Sub
+
+    ''' <summary>The login of a keypad to a test: version 1.0.0, language ENG.</summary>
+    Private ReadOnly aLogin As Byte() = {0, 0, 0, 0, 0, 0, 0, 0, 1, 0, 0, AscW("E"c), AscW("N"c), AscW("G"c)}
+
+    ''' <summary>
+    ''' The receiver library for USB HID receivers has not started (it refuses the key, as here): a keypad's
+    ''' login to a test is still answered, through the other receivers.
+    ''' </summary>
+    <Fact>
+    Public Sub AKeypadLogsInToATestWithoutTheHIDLibrary()
+        StartTest("123456", New Queue(Of TTParticipant))
+        Try
+            TestMessage("123456", &HF1, aLogin)
+        Finally
+            oRS.EndPolling()
+            oRS.ClearTestInfo()
+        End Try
     End Sub
 End Class
