@@ -2142,7 +2142,7 @@ Public Class TTResponseSource
         ' other devices.
         Dim eUserIDInput As DalveRix.HIDDevice.UserIDInput = Me.eUserIDInput
 
-        Dim oDevicePart As TTParticipant = oTest.Participants(DeviceId)
+        Dim oDevicePart As TTParticipant = oTest.ParticipantList.Participants(DeviceId)
         If oDevicePart IsNot Nothing Then
             ' A numeric Userinfo makes this device prompt for a student number. Anything else
             ' prompts for a user ID.

@@ -211,4 +211,20 @@ Public Class ResponseSourceTests
             oRS.ClearTestInfo()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AKeypadWithLettersInItsIDLogsInToATest()
+        Dim sLoggingIn As String = Nothing
+        Dim oHandler As TTResponseSource.LoggingInEventHandler = Sub(sDeviceID) sLoggingIn = sDeviceID
+        AddHandler oRS.LoggingIn, oHandler
+        StartTest("1A2B3C", New Queue(Of TTParticipant))
+        Try
+            TestMessage("1A2B3C", &HF1, aLogin)
+            Assert.True(ResponseSourceFixture.WaitFor(Function() sLoggingIn = "1A2B3C", 5000))
+        Finally
+            RemoveHandler oRS.LoggingIn, oHandler
+            oRS.EndPolling()
+            oRS.ClearTestInfo()
+        End Try
+    End Sub
 End Class
