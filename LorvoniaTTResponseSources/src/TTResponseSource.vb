@@ -2444,7 +2444,9 @@ Public Class TTResponseSource
 
 
                 ' The buffered responder is replaced by one carrying the user ID, keeping the
-                ' test index and version.
+                ' test index and version. The participant holding this device gives it its name
+                ' and is queued for recording.
+                oPart = oDevicePart
                 If oIndexBuffer.ContainsKey(DeviceId) Then
                     oResponder = New TTResponder(oTest)
                     oResponder.DeviceID = DeviceId

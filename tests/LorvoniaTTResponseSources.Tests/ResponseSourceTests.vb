@@ -227,4 +227,19 @@ Public Class ResponseSourceTests
             oRS.ClearTestInfo()
         End Try
     End Sub
+
+    ''' <summary>During a test a keypad logs in and sends its user ID: the participant holding the keypad is queued for recording.</summary>
+    <Fact>
+    Public Sub AKeypadSendingItsUserIDDuringATestQueuesItsParticipant()
+        Dim qParticipants As New Queue(Of TTParticipant)
+        StartTest("1A2B3C", qParticipants)
+        Try
+            TestMessage("1A2B3C", &HF1, aLogin)
+            TestMessage("1A2B3C", &HF3, Text.Encoding.ASCII.GetBytes("u1"))
+            Assert.Equal("1A2B3C", Assert.Single(qParticipants).AssignedDeviceID)
+        Finally
+            oRS.EndPolling()
+            oRS.ClearTestInfo()
+        End Try
+    End Sub
 End Class
