@@ -89,12 +89,14 @@ Public Class RemotePoll
     Default Public Property Connected(ByVal connectionId As Integer) As Boolean
         Get
 
-            For I As Integer = 0 To ClientSockets.Count - 1
-                Dim oHandler As ClientHandler
-                oHandler = ClientSockets(I)
-                If oHandler.iConnID = connectionId Then Return oHandler.ClientSocket.Connected
+            SyncLock ClientSockets.SyncRoot
+                For I As Integer = 0 To ClientSockets.Count - 1
+                    Dim oHandler As ClientHandler
+                    oHandler = ClientSockets(I)
+                    If oHandler.iConnID = connectionId Then Return oHandler.ClientSocket.Connected
 
-            Next
+                Next
+            End SyncLock
 
             Return False
 
@@ -104,16 +106,18 @@ Public Class RemotePoll
 
             If Value = False Then
 
-                For I As Integer = 0 To ClientSockets.Count - 1
-                    Dim oHandler As ClientHandler
-                    oHandler = ClientSockets(I)
-                    If oHandler.iConnID = connectionId Then
-                        Send(oHandler.ClientSocket, "<disconnect />")
-                        oHandler.ClientSocket.Disconnect(False)
-                        Return
-                    End If
+                SyncLock ClientSockets.SyncRoot
+                    For I As Integer = 0 To ClientSockets.Count - 1
+                        Dim oHandler As ClientHandler
+                        oHandler = ClientSockets(I)
+                        If oHandler.iConnID = connectionId Then
+                            Send(oHandler.ClientSocket, "<disconnect />")
+                            oHandler.ClientSocket.Disconnect(False)
+                            Return
+                        End If
 
-                Next
+                    Next
+                End SyncLock
 
 
             End If
@@ -124,14 +128,16 @@ Public Class RemotePoll
 
     Public Sub SetAsvLinksConnection(ByVal ConnnectionID As Integer)
         'added to support ASV Links style XML protocol
-        For I As Integer = 0 To ClientSockets.Count - 1
-            Dim oHandler As ClientHandler
-            oHandler = ClientSockets(I)
-            If oHandler.iConnID = ConnnectionID Then
-                oHandler.vLinksConnection = True
-                Exit For
-            End If
-        Next
+        SyncLock ClientSockets.SyncRoot
+            For I As Integer = 0 To ClientSockets.Count - 1
+                Dim oHandler As ClientHandler
+                oHandler = ClientSockets(I)
+                If oHandler.iConnID = ConnnectionID Then
+                    oHandler.vLinksConnection = True
+                    Exit For
+                End If
+            Next
+        End SyncLock
 
     End Sub
 
@@ -205,11 +211,13 @@ Public Class RemotePoll
         Set(ByVal Value As Boolean)
             bLinger = Value
 
-            For I As Integer = 0 To ClientSockets.Count - 1
-                Dim oHandler As ClientHandler
-                oHandler = ClientSockets(I)
-                oHandler.ClientSocket.LingerState = New LingerOption(Value, 10)
-            Next
+            SyncLock ClientSockets.SyncRoot
+                For I As Integer = 0 To ClientSockets.Count - 1
+                    Dim oHandler As ClientHandler
+                    oHandler = ClientSockets(I)
+                    oHandler.ClientSocket.LingerState = New LingerOption(Value, 10)
+                Next
+            End SyncLock
 
         End Set
 
@@ -553,14 +561,16 @@ Public Class RemotePoll
     Public Sub Send(ByVal connectionId As Integer, ByVal data As Byte())
 
         '/// Get reference to the relevent client handler
-        For I As Integer = 0 To ClientSockets.Count - 1
-            Dim oHandler As ClientHandler
-            oHandler = ClientSockets(I)
-            If oHandler.iConnID = connectionId Then
-                RemotePoll.Send(oHandler.ClientSocket, System.Text.Encoding.UTF8.GetString(data))
-                Exit Sub
-            End If
-        Next
+        SyncLock ClientSockets.SyncRoot
+            For I As Integer = 0 To ClientSockets.Count - 1
+                Dim oHandler As ClientHandler
+                oHandler = ClientSockets(I)
+                If oHandler.iConnID = connectionId Then
+                    RemotePoll.Send(oHandler.ClientSocket, System.Text.Encoding.UTF8.GetString(data))
+                    Exit Sub
+                End If
+            Next
+        End SyncLock
 
 
     End Sub
@@ -568,14 +578,16 @@ Public Class RemotePoll
 
         '/// Begin sending the data to the remote device
 
-        For I As Integer = 0 To ClientSockets.Count - 1
-            Dim oHandler As ClientHandler
-            oHandler = ClientSockets(I)
-            If oHandler.iConnID = connectionId Then
-                RemotePoll.Send(oHandler.ClientSocket, data)
-                Exit Sub
-            End If
-        Next
+        SyncLock ClientSockets.SyncRoot
+            For I As Integer = 0 To ClientSockets.Count - 1
+                Dim oHandler As ClientHandler
+                oHandler = ClientSockets(I)
+                If oHandler.iConnID = connectionId Then
+                    RemotePoll.Send(oHandler.ClientSocket, data)
+                    Exit Sub
+                End If
+            Next
+        End SyncLock
 
     End Sub
 
@@ -604,23 +616,25 @@ Public Class RemotePoll
     Public Sub Disconnect(ByVal ConnectionId As Integer)
 
         'disconnect existing sockets
-        For I As Integer = 0 To ClientSockets.Count - 1
-            Dim oHandler As ClientHandler
-            oHandler = ClientSockets(I)
-            If oHandler.iConnID = ConnectionId Then
-                oHandler.disCon = True
-                Send(oHandler.ClientSocket, "<disconnect />")
-                oHandler.ClientSocket.Disconnect(False)
-                oHandler.ClientSocket.Close()
-                Dim oDiscEventArgs As New DisconnectedEventArgs
-                oDiscEventArgs.connectionId = ConnectionId
-                oDiscEventArgs.description = "OK"
-                oDiscEventArgs.statusCode = 0
-                RaiseEvent OnDisconnected(oDiscEventArgs)
-                oFreedConnIds.Add(ConnectionId)
-                Exit For
-            End If
-        Next
+        SyncLock ClientSockets.SyncRoot
+            For I As Integer = 0 To ClientSockets.Count - 1
+                Dim oHandler As ClientHandler
+                oHandler = ClientSockets(I)
+                If oHandler.iConnID = ConnectionId Then
+                    oHandler.disCon = True
+                    Send(oHandler.ClientSocket, "<disconnect />")
+                    oHandler.ClientSocket.Disconnect(False)
+                    oHandler.ClientSocket.Close()
+                    Dim oDiscEventArgs As New DisconnectedEventArgs
+                    oDiscEventArgs.connectionId = ConnectionId
+                    oDiscEventArgs.description = "OK"
+                    oDiscEventArgs.statusCode = 0
+                    RaiseEvent OnDisconnected(oDiscEventArgs)
+                    oFreedConnIds.Add(ConnectionId)
+                    Exit For
+                End If
+            Next
+        End SyncLock
 
     End Sub
 
@@ -660,9 +674,9 @@ Public Class RemotePoll
 
     ''' <summary>
     ''' Runs every 200 ms while listening. It walks the list backwards because entries are removed
-    ''' during the walk. A handler whose thread has ended is dropped. OnDisconnected is raised and
-    ''' the id freed only when disCon is False. Paths that set disCon add the id to oFreedConnIds
-    ''' themselves.
+    ''' during the walk; a removal waits while the host walks the list under its SyncRoot. A handler
+    ''' whose thread has ended is dropped. OnDisconnected is raised and the id freed only when disCon
+    ''' is False. Paths that set disCon add the id to oFreedConnIds themselves.
     ''' </summary>
     Private Sub Reclaim()
 
