@@ -335,6 +335,8 @@ Public Class TTSimpleLineChart
         ' Value units per pixel over the height below the 5 pixel margin. Max 100, Min 0 and
         ' height 259 give 100 / 254, about 0.39.
         dHeight = (oData.Max - oData.Min) / (oGraphics.ClipBounds.Height - 5)
+        ' A flat set (Max = Min) has no range to scale by; any scale draws it along the bottom edge.
+        If dHeight = 0 Then dHeight = 1
         dOffsetHeight = -oData.Min / dHeight
         Dim oPen As New Pen(oData.ChartColor, 3)
         ' Stored so GetData can map a period back to a data index.

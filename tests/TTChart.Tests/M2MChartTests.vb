@@ -79,4 +79,15 @@ Public Class M2MChartTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ALineChartOfZeros_DrawsItsLineAlongTheBottom()
+        Using f As New Form With {.ClientSize = New Size(640, 300)}
+            Dim line As New TTSimpleLineChart With {.Dock = DockStyle.Fill}
+            f.Controls.Add(line)
+            f.Show()
+            line.AddDataSet("Blue", Enumerable.Repeat(0.0, 10).ToList(), Color.Blue)
+            Assert.True(PixelsNearRow(line, Color.Blue, line.Height - 1) > 0.9 * line.Width)
+        End Using
+    End Sub
+
 End Class
