@@ -38,11 +38,12 @@ Public Class TTSimpleLineChart
     Private oTags As New List(Of DataTag)
     Private bFrozen As Boolean = False
     ''' <summary>
-    ''' Only the mouse handlers read this; a pixel X maps to period X * dPointWidth + iStart.
+    ''' Only the mouse handlers read this; a pixel X maps to period X * dPointWidth + iDrawnStart.
     ''' </summary>
     Private dPointWidth As Single = 100  'periods per pixel, as drawn
     Private iPoints As Int32 = 0
     Private iStart As Int32 = 1
+    Private iDrawnStart As Int32 = 1  'the window start DrawImage slides to
     Private iEnd As Int32 = 1
     Private TagCount As Int32 = 1
     Private iHighLightPeriod As Integer = -1
@@ -250,6 +251,7 @@ Public Class TTSimpleLineChart
             iEnd = iStart + iDisplayPeriods
         End If
         dPointWidth = (iEnd - iStart) / Me.Width
+        iDrawnStart = If(oDataSets.Count > 0, oDataSets.Values(0).DataPoints.Count - (iEnd - iStart), iStart)
         DrawImage(oImageGraphics, oDataSets, oTags, iStart, iEnd)
     End Sub
     'Purpose:Draws all the related image for the chart with all the data, tags, or highlights
@@ -396,7 +398,7 @@ Public Class TTSimpleLineChart
             oPoint.X = Me.Width
         End If
         ' For example, x = 300 with dPointWidth 0.1 and start 1 gives period 31, rounded to Int32.
-        iIndex = (oPoint.X * dPointWidth + iStart)
+        iIndex = (oPoint.X * dPointWidth + iDrawnStart)
         If iIndex <> iHighLightPeriod Then
             iHighLightPeriod = iIndex
         End If
@@ -409,7 +411,7 @@ Public Class TTSimpleLineChart
         Dim iPeriod As Int32 = 0
         If oPoint.Y > Me.Bottom OrElse oPoint.Y < 0 Then Exit Sub
         If oPoint.X > Me.Right OrElse oPoint.X < 0 Then Exit Sub
-        iPeriod = (oPoint.X * dPointWidth + iStart)
+        iPeriod = (oPoint.X * dPointWidth + iDrawnStart)
         If e.Button = Windows.Forms.MouseButtons.Left Then
             'Check If Tag Is Already Present
             For i As Int32 = 0 To oTags.Count - 1
