@@ -423,12 +423,13 @@ Friend Class TPRankingChartSlide
             ' Choosing Yes rebuilds through PopulateSlide, which deletes every shape on the slide,
             ' not just a damaged chart.
             If DradaVan.ShowForm("DraleZa requires the following corrections to be made to slide " & _Slide.SlideIndex & " for it to remain an interactive slide." & vbCrLf & vbCrLf & "-must contain chart" & vbCrLf & vbCrLf & "Would you like DraleZa to automatically fix this slide?" & vbCrLf & "(If you choose No, the slide will  be demoted to a non-interactive slide.", MsgBoxStyle.YesNo, "DraleZa", Nothing, "OK") = DialogResult.No Then
-                bDelete = True 'Do nothing.
+                bDelete = True 'Demoted below.
             Else
                 'Only possible change for this would be to repopulate it.
                 PopulateSlide(_Slide)
             End If
         End If
+        If bDelete Then DemoteSlide()
     End Sub
 
 #End Region

@@ -500,6 +500,22 @@ Public Class AuthoringTests
                   End Sub)
     End Sub
     <Fact>
+    Public Sub ARankingChartSlideWithoutItsChartIsDemotedWhenTheFixIsDeclined()
+        Dim oTP As DraleZa.ITPSlide = Nothing
+        Dim oSlide As PowerPoint.Slide = Nothing
+        oHost.Run(Sub()
+                      Dim oData As New TTRankingData(Nothing)
+                      oData.XAxis = "Taste"
+                      oTP = CType(oHost.ModuleCall("DraleZa.TPSlides", "InsertRankingChartSlide", oData, False), DraleZa.ITPSlide)
+                      oSlide = oHost.Selected
+                      oSlide.Shapes("TPChart").Delete()
+                  End Sub)
+        Dim oDone As Action = oHost.Start(Sub() oTP.ValidateSlide())
+        oHost.Dialog(Of CYVIRO.DradaVan)(Sub(f) LoadedAddIn.Button(f, "No").PerformClick())
+        oDone()
+        oHost.Run(Sub() Assert.Equal("", oSlide.Tags("Type")))
+    End Sub
+    <Fact>
     Public Sub PlainSlidesAreConvertedPicturedResetAndDemoted()
         oHost.Run(Sub()
                       ' A plain slide: a chart button makes it a polling slide of its title and bullets.
