@@ -464,7 +464,10 @@ Public Class TTQuestionList : Inherits UserControl
                 CopyQuestions()
             End If
         ElseIf e.KeyCode = Keys.V AndAlso e.Control Then
-            PasteQuestions()
+            ' Same rule as the menu: Paste is hidden for a list with responses.
+            If mnuPaste.Available Then
+                PasteQuestions()
+            End If
         ElseIf e.KeyCode = Keys.A AndAlso e.Control Then
             Dim oItem As ListViewItem
             ' Suppresses one selection report per item; the single call after the loop reports

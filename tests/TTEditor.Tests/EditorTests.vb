@@ -70,4 +70,24 @@ Public Class EditorTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub QuestionList_CtrlVPastesNothingIntoAListWithResponses()
+        Dim s As New TTSession(TTSessionType.DraleZa)
+        Dim q As MultiChoiceQuestion = CType(s.AddQuestion(eQuestionType.SingleResponse), MultiChoiceQuestion)
+        q.AddAnswer("Red") : q.AddAnswer("Green")
+        q.AddResponse("1", "2", Now)
+
+        Using f As New Form()
+            Dim ql As New TTQuestionList With {.AllowCutPaste = True}
+            f.Controls.Add(ql)
+            f.Show()
+            ql.Populate(s)
+            Dim lv = Find(Of ListView)(ql, "lstViewQuestions")
+            Dim onKeyDown = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            onKeyDown.Invoke(lv, {New KeyEventArgs(Keys.Control Or Keys.C)})
+            onKeyDown.Invoke(lv, {New KeyEventArgs(Keys.Control Or Keys.V)})
+            Assert.Equal(1, s.QuestionCount)   ' the menu hides Paste for a list with responses
+        End Using
+    End Sub
+
 End Class
