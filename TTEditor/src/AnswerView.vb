@@ -248,8 +248,8 @@ Public Class AnswerView
             If pntAbsolute.Y > pntBase.Y AndAlso _
                     pntAbsolute.Y < pntBase.Y + Me.Height Then
                 ' Every row is taken to be as tall as the first. With a height of 30, a pointer 75
-                ' px below the top is in slot 2.
-                iSlot = Math.Floor((pntAbsolute.Y - pntBase.Y) / oAnswerViewItems.Item(0).Height)
+                ' px below the top of the content (the scrolled-off part included) is in slot 2.
+                iSlot = Math.Floor((pntAbsolute.Y - pntBase.Y - Me.AutoScrollPosition.Y) / oAnswerViewItems.Item(0).Height)
                 Dim index As Integer
                 For index = 0 To oAnswerViewItems.Count - 1
                     If index = iSlot Then
@@ -309,7 +309,7 @@ Public Class AnswerView
                 If Not sender Is oCurrent Then Exit Sub
                 Dim list As New List(Of AnswerViewItem)
                 Dim pntAbsolute As System.Drawing.Point = Control.MousePosition()
-                iSlot = Math.Floor((pntAbsolute.Y - pntBase.Y) / oAnswerViewItems.Item(0).Height)
+                iSlot = Math.Floor((pntAbsolute.Y - pntBase.Y - Me.AutoScrollPosition.Y) / oAnswerViewItems.Item(0).Height)
                 ' Pointer positions above or below the list map to the first or last slot.
                 If iSlot < 0 Then
                     iSlot = 0

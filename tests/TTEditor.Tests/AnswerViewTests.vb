@@ -82,4 +82,25 @@ Public Class AnswerViewTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PressingOnAnAnswerAfterScrolling_PicksTheAnswerUnderThePointer()
+        Dim q = Question(eValueType.NoValue, eValueType.NoValue, eValueType.NoValue, eValueType.NoValue, eValueType.NoValue, eValueType.NoValue, eValueType.NoValue, eValueType.NoValue)
+        Using f As New Form With {.ClientSize = New Drawing.Size(500, 100)}
+            Dim av As New AnswerView With {.Dock = DockStyle.Fill, .AutoScroll = True}
+            f.Controls.Add(av)
+            f.Show()
+            av.ShowQuestion(q)
+            Dim h = Rows(av)(0).Height
+            av.AutoScrollPosition = New Drawing.Point(0, 2 * h)
+            Application.DoEvents()
+            ' The first visible row is now the third answer.
+            Cursor.Position = av.PointToScreen(New Drawing.Point(50, h \ 2))
+            Application.DoEvents()
+            Dim onMouse = Function(name As String) GetType(Control).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+            onMouse("OnMouseDown").Invoke(Rows(av)(2), {New MouseEventArgs(MouseButtons.Left, 1, 50, h \ 2, 0)})
+            Assert.Same(q.Answers(2), av.Controls.OfType(Of AnswerViewItem)().Single(Function(r) r.Selected).Answer)
+            onMouse("OnMouseUp").Invoke(Rows(av)(2), {New MouseEventArgs(MouseButtons.Left, 1, 50, h \ 2, 0)})
+        End Using
+    End Sub
+
 End Class
