@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 Imports System.Windows.Forms
 
 Public Class TTKeystrokes
-    Public KeyboardHandle As Integer
+    Public KeyboardHandle As IntPtr
   <MarshalAs(UnmanagedType.FunctionPtr)> Private callback As KeyboardHookDelegate 'Keep this reference so it's not garbage collected
     Private Const HC_ACTION As Integer = 0
     Private Const LLKHF_EXTENDED As Integer = &H1
@@ -81,11 +81,11 @@ Public Class TTKeystrokes
         Public dwExtraInfo As Int32
     End Structure
 
-    Public Declare Function UnhookWindowsHookEx Lib "user32" (ByVal hHook As Integer) As Integer
-    Public Declare Function SetWindowsHookEx Lib "user32" Alias "SetWindowsHookExA" (ByVal idHook As Integer, ByVal lpfn As KeyboardHookDelegate, ByVal hmod As Integer, ByVal dwThreadId As Integer) As Integer
+    Public Declare Function UnhookWindowsHookEx Lib "user32" (ByVal hHook As IntPtr) As Integer
+    Public Declare Function SetWindowsHookEx Lib "user32" Alias "SetWindowsHookExA" (ByVal idHook As Integer, ByVal lpfn As KeyboardHookDelegate, ByVal hmod As IntPtr, ByVal dwThreadId As Integer) As IntPtr
     Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Integer) As Integer
 
-    Private Declare Function CallNextHookEx Lib "user32" (ByVal hHook As Integer, ByVal nCode As Integer, ByVal wParam As Integer, ByRef lParam As KBDLLHOOKSTRUCT) As Integer
+    Private Declare Function CallNextHookEx Lib "user32" (ByVal hHook As IntPtr, ByVal nCode As Integer, ByVal wParam As Integer, ByRef lParam As KBDLLHOOKSTRUCT) As Integer
 
     Public Event KeyDown As KeyDownEventHandler
 
@@ -398,7 +398,7 @@ Public Class TTKeystrokes
         callback = AddressOf KeyboardCallback
         ' Low-level hooks with thread id 0 see keyboard input for the whole desktop. Windows calls
         ' the hook on this thread, so this thread must keep pumping messages.
-        KeyboardHandle = SetWindowsHookEx(WH_KEYBOARD_LL, callback, Marshal.GetHINSTANCE(System.Reflection.Assembly.GetExecutingAssembly.GetModules()(0)).ToInt32, 0)
+        KeyboardHandle = SetWindowsHookEx(WH_KEYBOARD_LL, callback, Marshal.GetHINSTANCE(System.Reflection.Assembly.GetExecutingAssembly.GetModules()(0)), 0)
         CheckHooked()
     End Sub
 
@@ -415,7 +415,7 @@ Public Class TTKeystrokes
 
     Private Function Hooked() As Boolean
 
-        Return (KeyboardHandle <> 0)
+        Return (KeyboardHandle <> IntPtr.Zero)
 
     End Function
 

@@ -66,10 +66,10 @@ Public Class TTKeystrokes
         Dim dwExtraInfo As Integer  ' extra information associated with this message.
     End Structure
 
-    Public Declare Function UnhookWindowsHookEx Lib "user32" (ByVal hHook As Integer) As Integer
-    Public Declare Function SetWindowsHookEx Lib "user32" Alias "SetWindowsHookExA" (ByVal idHook As Integer, ByVal lpfn As KeyboardHookDelegate, ByVal hmod As Integer, ByVal dwThreadId As Integer) As Integer
+    Public Declare Function UnhookWindowsHookEx Lib "user32" (ByVal hHook As IntPtr) As Integer
+    Public Declare Function SetWindowsHookEx Lib "user32" Alias "SetWindowsHookExA" (ByVal idHook As Integer, ByVal lpfn As KeyboardHookDelegate, ByVal hmod As IntPtr, ByVal dwThreadId As Integer) As IntPtr
     Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Integer) As Integer
-    Private Declare Function CallNextHookEx Lib "user32" (ByVal hHook As Integer, ByVal nCode As Integer, ByVal wParam As Integer, ByRef lParam As KBDLLHOOKSTRUCT) As Integer
+    Private Declare Function CallNextHookEx Lib "user32" (ByVal hHook As IntPtr, ByVal nCode As Integer, ByVal wParam As Integer, ByRef lParam As KBDLLHOOKSTRUCT) As Integer
 
 
     '  http://www.codeproject.com/Articles/4771/Manage-Your-Keyboard-Layout-Keyboard-State-Global
@@ -139,7 +139,7 @@ Public Class TTKeystrokes
 
     Private Const WH_KEYBOARD_LL As Integer = 13
 
-    Public KeyboardHandle As Integer
+    Public KeyboardHandle As IntPtr
     ''' <summary>
     ''' The delegate is kept in a field so the garbage collector cannot reclaim it while the native
     ''' hook still holds its pointer. A collected delegate would fail on the next key event.
@@ -554,7 +554,7 @@ Public Class TTKeystrokes
         ' WH_KEYBOARD_LL (13) needs a module handle and a thread id of 0, which makes the hook
         ' global. Zero is returned on failure.
         Try
-            KeyboardHandle = SetWindowsHookEx(WH_KEYBOARD_LL, callback, Marshal.GetHINSTANCE(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)).ToInt32(), 0)
+            KeyboardHandle = SetWindowsHookEx(WH_KEYBOARD_LL, callback, Marshal.GetHINSTANCE(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)), 0)
         Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
             ' No user32 here (Mono): no global hook, shortcuts still arrive through HandleKeyDown and ProcessKey.
             Return
@@ -573,7 +573,7 @@ Public Class TTKeystrokes
 
     Private Function Hooked() As Boolean
 
-        Return KeyboardHandle <> 0
+        Return KeyboardHandle <> IntPtr.Zero
 
     End Function
 
