@@ -471,8 +471,8 @@ Friend Class TPComparativeLinkSlide
         If Not oShape Is Nothing Then
             bContinue = True
         End If
-        ' Answering No leaves the slide unchanged. Any other answer repopulates it, which deletes
-        ' every shape on the slide.
+        ' Answering No demotes the slide. Any other answer repopulates it, which deletes every
+        ' shape on the slide.
         If bContinue = False Then
             If CYVIRO.DradaVan.ShowForm("DraleZa requires the following corrections to be made to slide " & _
             CStr(_Slide.SlideIndex) & " for it to remain an interactive slide." & vbCrLf & vbCrLf & _
@@ -480,6 +480,7 @@ Friend Class TPComparativeLinkSlide
             "Would you like DraleZa to automatically fix this slide?" & vbCrLf & _
             "(If you choose No, the slide will  be demoted to a non-interactive slide.", _
             MsgBoxStyle.YesNo, "DraleZa", Nothing, "OK") = System.Windows.Forms.DialogResult.No Then
+                DemoteSlide()
                 Exit Sub
             End If
             PopulateSlide(_Slide)

@@ -499,6 +499,7 @@ Friend Class TPDemographicSlide
                 PopulateSlide(_Slide)
             End If
         End If
+        If quit Then DemoteSlide()
     End Sub
 
     Public Overrides Sub HandleSlideShowNextSlide()

@@ -473,6 +473,17 @@ Public Class AuthoringTests
                       Assert.Equal(Source(oLikert), oNew.Tags("SecondaryGUID"))
                       oHost.LastSlide.Select()
                   End Sub)
+        ' Without their charts, both slides are demoted when the fix is declined.
+        Dim oCharted As PowerPoint.Slide() = oHost.Run(Function() Enumerable.Range(1, oHost.Slides.Count).Select(Function(i) oHost.Slides(i)).Where(Function(s) s.Tags("Type") = "DemographicComparisonSlide" OrElse s.Tags("Type") = "ComparativeLinkSlide").ToArray())
+        Assert.Equal(2, oCharted.Length)
+        For Each oSlide As PowerPoint.Slide In oCharted
+            Dim oTP As DraleZa.ITPSlide = oHost.Run(Function() CType(oHost.ModuleCall("DraleZa.TPSlides", "LoadSlide", oSlide, True), DraleZa.ITPSlide))
+            oHost.Run(Sub() oSlide.Shapes("TPChart").Delete())
+            oDone = oHost.Start(Sub() oTP.ValidateSlide())
+            oHost.Dialog(Of CYVIRO.DradaVan)(Sub(f) LoadedAddIn.Button(f, "No").PerformClick())
+            oDone()
+            oHost.Run(Sub() Assert.Equal("", oSlide.Tags("Type")))
+        Next
 
         ' Three items compared in pairs on one criterion: three polling slides and the ranking chart.
         Dim iBefore As Integer = oHost.Run(Function() oHost.Slides.Count)
