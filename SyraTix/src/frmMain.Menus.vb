@@ -376,11 +376,10 @@ Partial Public Class frmMain
         ' Called when the display mode is changed to a chart and radial charts are
         ' selected or the results chart is open when polling stops.
 
-        If oResultsForm Is Nothing Then
+        If oResultsForm Is Nothing OrElse oResultsForm.IsDisposed Then
             oResultsForm = New frmResults(g_oSettings, m_oSession.CurrentQuestion)
             oResultsForm.Visible = True
         Else
-            ' A disposed results form is neither recreated nor shown here.
             If Not oResultsForm.IsDisposed Then
                 If Not (m_oSession.CurrentQuestion Is Nothing) Then
                     oResultsForm.UpdateData(m_oSession.CurrentQuestion, Nothing, True)

@@ -328,4 +328,33 @@ Public Class AnywhereTests
         Assert.Equal({"PARIS", "ROME"}, oTop.GetAnswers())
         Assert.Equal(New Double() {2, 1}, oTop.GetCounts())
     End Sub
+
+    <Fact>
+    Public Sub ThePollsChartsOpenAfterThePresenterCardClosedTheChartWindow()
+        Dim oSettings As SyraTix.iTTTPAWSettings = SyraTix.ControlModule.g_oSettings
+        F.Run(Sub()
+                  oSettings.PresentationCardPairedDeviceId = "AG4001"
+                  oSettings.PresentationCardProg1 = Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.ShowHideChartWindow
+              End Sub)
+        Try
+            ' Charts on, then a fresh session.
+            F.Run(Sub() F.Bar.ToggleChart(True))
+            F.Run(Sub() F.Bar.mnuResetSession.PerformClick(), Sub(oDialog) oDialog.DialogResult = DialogResult.No)
+            Dim Press = Function(sKey As String, Seen As Func(Of Boolean)) AnywhereFixture.WaitFor(Function() FTDIStandIn.PressPresenterKey("AG4001", sKey) > 0 AndAlso AnywhereFixture.WaitFor(Seen, 1000), 10000)
+            ' The card turns the charts off, then its show/hide switch closes the chart window.
+            Assert.True(Press("7", Function() F.OnUI(Function() Not F.Bar.b_ShowCharts)), "charts still on")
+            Assert.True(Press(":", Function() F.OnUI(Function() SyraTix.ControlModule.oResultsForm.IsDisposed)), "chart window not closed")
+
+            ' Closing the poll opens the charts again, on its results.
+            Dim oQuestion As TTQuestion = F.Poll(Sub() F.Bar.mnu4Answer.PerformClick(), "1", "3")
+            Assert.True(F.OnUI(Function() SyraTix.ControlModule.oResultsForm.Visible))
+            Assert.Contains(oQuestion.Text, F.OnUI(Function() SyraTix.ControlModule.oResultsForm.Text))
+        Finally
+            F.Run(Sub()
+                      oSettings.PresentationCardPairedDeviceId = ""
+                      F.Bar.WindowState = FormWindowState.Normal
+                      oSettings.PresentationCardProg1 = Lorvonia.TTResponseSources.Settings.TPPresentationCardProgOptions.None
+                  End Sub)
+        End Try
+    End Sub
 End Class
