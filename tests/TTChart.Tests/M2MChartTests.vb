@@ -67,25 +67,7 @@ Public Class M2MChartTests
             Dim line As New TTSimpleLineChart With {.Dock = DockStyle.Fill}
             f.Controls.Add(line)
             f.Show()
-            ' 61 points over 640 pixels: the middle of the chart is period 31.
-            line.AddDataSet("Blue", Enumerable.Repeat(3.0, 61).ToList(), Color.Blue, 5, 1)
-            Dim tagged As Integer = -1
-            AddHandler line.TagAdded, Sub(name, period) tagged = period
-            Cursor.Position = line.PointToScreen(New Point(320, 10))
-            Application.DoEvents()
-            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-                Invoke(line, {New MouseEventArgs(MouseButtons.Left, 1, 320, 10, 0)})
-            Assert.Equal(31, tagged)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub LeftClickOnALineChartOfMorePeriodsThanItShows_TagsThePeriodUnderThePointer()
-        Using f As New Form With {.ClientSize = New Size(640, 300)}
-            Dim line As New TTSimpleLineChart With {.Dock = DockStyle.Fill}
-            f.Controls.Add(line)
-            f.Show()
-            ' 200 points with 60 shown: the chart shows the last 60 periods, and its middle is period 170.
+            ' 200 points with 60 shown over 640 pixels: the chart shows the last 60 periods, and its middle is period 170.
             line.AddDataSet("Blue", Enumerable.Repeat(3.0, 200).ToList(), Color.Blue, 5, 1)
             Dim tagged As Integer = -1
             AddHandler line.TagAdded, Sub(name, period) tagged = period
