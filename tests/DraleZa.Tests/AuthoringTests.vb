@@ -473,18 +473,6 @@ Public Class AuthoringTests
                       Assert.Equal(Source(oLikert), oNew.Tags("SecondaryGUID"))
                       oHost.LastSlide.Select()
                   End Sub)
-        ' Without their charts, both slides are demoted when the fix is declined.
-        Dim oCharted As PowerPoint.Slide() = oHost.Run(Function() Enumerable.Range(1, oHost.Slides.Count).Select(Function(i) oHost.Slides(i)).Where(Function(s) s.Tags("Type") = "DemographicComparisonSlide" OrElse s.Tags("Type") = "ComparativeLinkSlide").ToArray())
-        Assert.Equal(2, oCharted.Length)
-        For Each oSlide As PowerPoint.Slide In oCharted
-            Dim oTP As DraleZa.ITPSlide = oHost.Run(Function() CType(oHost.ModuleCall("DraleZa.TPSlides", "LoadSlide", oSlide, True), DraleZa.ITPSlide))
-            oHost.Run(Sub() oSlide.Shapes("TPChart").Delete())
-            oDone = oHost.Start(Sub() oTP.ValidateSlide())
-            oHost.Dialog(Of CYVIRO.DradaVan)(Sub(f) LoadedAddIn.Button(f, "No").PerformClick())
-            oDone()
-            oHost.Run(Sub() Assert.Equal("", oSlide.Tags("Type")))
-        Next
-
         ' Three items compared in pairs on one criterion: three polling slides and the ranking chart.
         Dim iBefore As Integer = oHost.Run(Function() oHost.Slides.Count)
         oDone = oHost.Start(Sub() oHost.Press("RankingWizard"))
@@ -509,22 +497,17 @@ Public Class AuthoringTests
                       Assert.Equal(3, oData.Questions.Count)
                       Assert.Equal("Taste", oData.XAxis)
                   End Sub)
-    End Sub
-    <Fact>
-    Public Sub ARankingChartSlideWithoutItsChartIsDemotedWhenTheFixIsDeclined()
-        Dim oTP As DraleZa.ITPSlide = Nothing
-        Dim oSlide As PowerPoint.Slide = Nothing
-        oHost.Run(Sub()
-                      Dim oData As New TTRankingData(Nothing)
-                      oData.XAxis = "Taste"
-                      oTP = CType(oHost.ModuleCall("DraleZa.TPSlides", "InsertRankingChartSlide", oData, False), DraleZa.ITPSlide)
-                      oSlide = oHost.Selected
-                      oSlide.Shapes("TPChart").Delete()
-                  End Sub)
-        Dim oDone As Action = oHost.Start(Sub() oTP.ValidateSlide())
-        oHost.Dialog(Of CYVIRO.DradaVan)(Sub(f) LoadedAddIn.Button(f, "No").PerformClick())
-        oDone()
-        oHost.Run(Sub() Assert.Equal("", oSlide.Tags("Type")))
+        ' Without their charts, the three chart slides are demoted when the fix is declined.
+        Dim oCharted As PowerPoint.Slide() = oHost.Run(Function() Enumerable.Range(1, oHost.Slides.Count).Select(Function(i) oHost.Slides(i)).Where(Function(s) {"DemographicComparisonSlide", "ComparativeLinkSlide", "RankingChartSlide"}.Contains(s.Tags("Type"))).ToArray())
+        Assert.Equal(3, oCharted.Length)
+        For Each oSlide As PowerPoint.Slide In oCharted
+            Dim oTP As DraleZa.ITPSlide = oHost.Run(Function() CType(oHost.ModuleCall("DraleZa.TPSlides", "LoadSlide", oSlide, True), DraleZa.ITPSlide))
+            oHost.Run(Sub() oSlide.Shapes("TPChart").Delete())
+            oDone = oHost.Start(Sub() oTP.ValidateSlide())
+            oHost.Dialog(Of CYVIRO.DradaVan)(Sub(f) LoadedAddIn.Button(f, "No").PerformClick())
+            oDone()
+            oHost.Run(Sub() Assert.Equal("", oSlide.Tags("Type")))
+        Next
     End Sub
     <Fact>
     Public Sub PlainSlidesAreConvertedPicturedResetAndDemoted()
