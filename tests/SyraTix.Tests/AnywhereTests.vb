@@ -42,7 +42,7 @@ Public Class AnywhereFixture
         oThread.SetApartmentState(ApartmentState.STA)
         oThread.IsBackground = True
         oThread.Start()
-        Assert.True(WaitFor(Function() SyraTix.ControlModule.m_ofrmMain IsNot Nothing AndAlso SyraTix.ControlModule.m_ofrmMain.Visible, 30000), "no polling bar")
+        Assert.True(WaitFor(Function() SyraTix.ControlModule.m_ofrmMain IsNot Nothing AndAlso SyraTix.ControlModule.m_ofrmMain.Visible AndAlso SyraTix.ControlModule.m_ofrmMain.IsHandleCreated, 30000), "no polling bar")
         Assert.True(WaitFor(Function() OnUI(Function() SyraTix.ResponseDevices.m_oResponseSource IsNot Nothing AndAlso SyraTix.ResponseDevices.PollingAvailable AndAlso SyraTix.ResponseDevices.Capacity > 0), 20000), "no receiver")
     End Sub
 
