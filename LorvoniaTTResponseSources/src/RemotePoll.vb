@@ -460,7 +460,8 @@ Public Class RemotePoll
                 Dim sockClient As Socket = sockListener.EndAccept(ar)
 
                 ' bManaged records whether the id came from iCounter, so that the counter is only
-                ' advanced for fresh ids.
+                ' advanced for fresh ids. The counter is read and advanced under the lock, as the
+                ' next client's accept may be set up alongside this one.
                 SyncLock oFreedConnIds.SyncRoot
                 If oFreedConnIds.Count > 0 Then
                     bManaged = False
@@ -468,6 +469,10 @@ Public Class RemotePoll
                     oFreedConnIds.RemoveAt(0)
                 Else
                     bManaged = True
+                    connectionId = iCounter
+                End If
+                If bManaged Then
+                    iCounter += 1
                 End If
                 End SyncLock
 
@@ -483,9 +488,6 @@ Public Class RemotePoll
                 objConnEventArgs.connectionId = connectionId
                 objConnEventArgs.description = "0K"
                 objConnEventArgs.statusCode = 0
-                If bManaged Then
-                    iCounter += 1
-                End If
                 RaiseEvent OnConnected(objConnEventArgs)
 
             End If

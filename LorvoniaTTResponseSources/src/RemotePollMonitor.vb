@@ -445,8 +445,8 @@ Public Class RemotePollMonitor
                ' connection is still being set up.
                allDone.Set()
                If m_bIsListening Then
-                   ' This is a provisional id from the counter, replaced below if a freed id is
-                   ' waiting.
+                   ' This is a provisional id from the counter, replaced below under the lock by a
+                   ' freed id or by the counter's value then.
                    iConnId = iCounter
                    Dim bNewId As Boolean = False
                    ' Get the socket that handles the client request
@@ -459,7 +459,8 @@ Public Class RemotePollMonitor
                    ' Freed ids are reused oldest first, and the counter only advances when a new
                    ' id is issued. For example, with ids 1, 2 and 3 live and iCounter at 4, id 2
                    ' drops and is queued. The next client gets 2 and iCounter stays 4; the one
-                   ' after gets 4 and iCounter becomes 5.
+                   ' after gets 4 and iCounter becomes 5. The counter is read and advanced under
+                   ' the lock, as the next client's accept may be set up alongside this one.
                    SyncLock oFreedConnIds.SyncRoot
                    If (oFreedConnIds.Count > 0) Then
                        bNewId = False
@@ -467,6 +468,10 @@ Public Class RemotePollMonitor
                        oFreedConnIds.RemoveAt(0)
                    Else
                        bNewId = True
+                       iConnId = iCounter
+                   End If
+                   if bNewId Then
+                       iCounter = iCounter + 1
                    End If
                    End SyncLock
 
@@ -481,9 +486,6 @@ Public Class RemotePollMonitor
                    cea.connectionId = iConnId
                    cea.description = "0K"
                    cea.statusCode = 0
-                   if bNewId Then
-                       iCounter = iCounter + 1
-                   End If
                    RaiseEvent OnConnected(cea)
 
                End If

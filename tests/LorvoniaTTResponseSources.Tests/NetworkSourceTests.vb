@@ -207,6 +207,46 @@ Public Class RemoteConnectionTests
     End Sub
 
     <Fact>
+    Public Sub RemotePollGivesTwoClientsThatConnectTogetherTheirOwnIds()
+        F.Settings.RemotePollPort = FreePort()
+        Dim oHost As New RemotePoll
+        Dim oIds As New List(Of Integer)
+        Dim oHeld As New ManualResetEvent(False)
+        Dim oRelease As New ManualResetEvent(False)
+        AddHandler oHost.OnConnected, Sub(e)
+                                          SyncLock oIds
+                                              oIds.Add(e.connectionId)
+                                          End SyncLock
+                                      End Sub
+        ' Disconnect raises OnDisconnected while it holds the client list, so the next two accepts
+        ' wait to add their handlers and are set up side by side.
+        AddHandler oHost.OnDisconnected, Sub(e)
+                                             oHeld.Set()
+                                             oRelease.WaitOne(10000)
+                                         End Sub
+        oHost.LocalPort = F.Settings.RemotePollPort
+        oHost.Listening = True
+        Try
+            Using oFirst As New TcpClient("127.0.0.1", F.Settings.RemotePollPort)
+                Assert.True(ResponseSourceFixture.WaitFor(Function() oIds.Count = 1, 2000))
+                Dim oDisconnect As New Thread(Sub() oHost.Disconnect(1))
+                oDisconnect.Start()
+                Assert.True(oHeld.WaitOne(5000))
+                Using oSecond As New TcpClient("127.0.0.1", F.Settings.RemotePollPort), oThird As New TcpClient("127.0.0.1", F.Settings.RemotePollPort)
+                    Thread.Sleep(1000)
+                    oRelease.Set()
+                    oDisconnect.Join()
+                    Assert.True(ResponseSourceFixture.WaitFor(Function() oIds.Count = 3, 2000))
+                    Assert.Equal({1, 2, 3}, oIds.OrderBy(Function(i) i))
+                End Using
+            End Using
+        Finally
+            oRelease.Set()
+            oHost.Shutdown(True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PresenterWareRaisesConnectForARemote()
         Dim oPresenterWare As TTPresenterWare = F.RS.PresenterWare
         Dim sName As String = Nothing
