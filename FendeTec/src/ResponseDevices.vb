@@ -2228,7 +2228,7 @@ Friend Module ResponseDevices
         oDoc.LoadXml(oResponse.Value("XML"))
 
         'Send it in XML format
-        bData = System.Text.Encoding.ASCII.GetBytes(oDoc.InnerXml)
+        bData = System.Text.Encoding.UTF8.GetBytes(oDoc.InnerXml)
 
         m_oPresenterware.Send(bData)
 
@@ -2263,7 +2263,7 @@ Friend Module ResponseDevices
         End If
 
         'Send it in XML format
-        bData = System.Text.Encoding.ASCII.GetBytes(oDoc.InnerXml)
+        bData = System.Text.Encoding.UTF8.GetBytes(oDoc.InnerXml)
 
         m_oPresenterware.Send(bData)
 

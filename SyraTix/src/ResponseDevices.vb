@@ -2374,7 +2374,7 @@ Partial Friend Module ResponseDevices
 
         End Try
 
-        Dim Bytes() As Byte = System.Text.Encoding.ASCII.GetBytes(xmlDoc.InnerXml)
+        Dim Bytes() As Byte = System.Text.Encoding.UTF8.GetBytes(xmlDoc.InnerXml)
         m_oPresenterware.Send(Bytes)
 
         xmlDoc = Nothing

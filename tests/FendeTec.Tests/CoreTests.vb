@@ -384,7 +384,7 @@ Public Class CoreTests
                           oStream.Write(b, 0, b.Length)
                           Dim oBuffer(4095) As Byte
                           oStream.ReadTimeout = 10000
-                          Return Text.Encoding.ASCII.GetString(oBuffer, 0, oStream.Read(oBuffer, 0, oBuffer.Length))
+                          Return Text.Encoding.UTF8.GetString(oBuffer, 0, oStream.Read(oBuffer, 0, oBuffer.Length))
                       End Function
             Assert.StartsWith("<accept type=""1""", Say("<connect version=""1"" />"))
             ' A new iPad is paired: its challenge code entered under PresenterWare in the settings.
@@ -402,6 +402,12 @@ Public Class CoreTests
             iSince = F.SentCount
             Assert.Equal("<acknowledge />", Say("<moveforward />"))
             Assert.Equal("FORWARD", F.NextSent(ServerMessages.PresenterCommand, iSince).Value("Command"))
+            ' The slide titles and notes the add-in gives reach the iPad as they are written.
+            F.Reply = {"XML", "<slidelist><slide><title>Café – Ωmega</title></slide></slidelist>"}
+            Assert.Equal("<slidelist><slide><title>Café – Ωmega</title></slide></slidelist>", Say("<slidelistrequest />"))
+            F.Reply = {"XML", "<slide><notes>Größe</notes></slide>"}
+            Assert.Equal("<slide><notes>Größe</notes></slide>", Say("<sliderequest index=""0"" />"))
+            F.Reply = {}
 
             ' Anonymous from the iPad while a question is polled.
             F.ShowSlide(NewSlide)
