@@ -933,7 +933,8 @@ Public Class TTParticipantList
             For i As Integer = 0 To oHeaders.Count - 1
                 If oHeaders(i).Group Then Return True
             Next
-            ' Reached only when no header is a group, and then oSession must be set.
+            ' Reached only when no header is a group. A list with no session has no questions to ask.
+            If oSession Is Nothing Then Return False
             For i As Integer = 0 To oSession.QuestionCount - 1
                 If oSession.Question(i).GroupAssignment Then Return True
             Next

@@ -79,6 +79,12 @@ Public Class ParticipantTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ParticipantList_WithoutASession_HasDemographicsFromItsGroupHeaders()
+        Dim l As New TTParticipantList()
+        Assert.False(l.HasDemographics)
+    End Sub
+
     ''' <summary>
     ''' A session with the list applied: Ann and Cy answer right (2.5 points), Bob wrong.
     ''' </summary>
