@@ -905,7 +905,7 @@ Public Class TTParticipantList
             oPart.AssignDeviceID(DeviceID)
             oPart.ID = PublicMethods.ShowGUID(System.Guid.NewGuid)
             oParticipants.Add(oPart)
-            oExistingDeviceIDCounts.Add(DeviceID, 1)
+            oExistingDeviceIDCounts(DeviceID) = 1
             ' AddedParticipant is raised before ParticipantInfoChanged.
             RaiseEventParticipantAdded(oPart)
             Me.oSession.RaiseParticipantInfoChanged(oPart)

@@ -85,6 +85,19 @@ Public Class ParticipantTests
         Assert.False(l.HasDemographics)
     End Sub
 
+    <Fact>
+    Public Sub SessionList_AddsParticipantsForDevicesItKnowsOrKnewBefore()
+        Dim s As New TTSession(TTSessionType.DraleZa)
+        Dim l = s.ParticipantList
+        Dim oPart = l.CheckAddParticipant("05")
+        Assert.Same(oPart, l.CheckAddParticipant("5"))
+        l.Clear()
+        Dim oAgain = l.CheckAddParticipant("5")
+        Assert.NotSame(oPart, oAgain)
+        Assert.Same(oAgain, l.Participants("5"))
+        Assert.Equal(1, l.Count)
+    End Sub
+
     ''' <summary>
     ''' A session with the list applied: Ann and Cy answer right (2.5 points), Bob wrong.
     ''' </summary>
