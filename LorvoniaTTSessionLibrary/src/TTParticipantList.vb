@@ -839,10 +839,11 @@ Public Class TTParticipantList
         oNewPart.ID = ""
 
         oParticipants.Add(oNewPart)
-        ' With IgnoreMatching set, the device ID may already be in the single lookup, and
-        ' Dictionary.Add then throws ArgumentException. Without it, every path that reaches here
-        ' has already found the key absent.
-        oParticipantDeviceLookup.Add(oResponder.DeviceID, oNewPart)
+        ' With IgnoreMatching set, the device ID may already be in the single lookup. Its
+        ' participant then gives up the responder, and the new participant takes the device.
+        ' Without it, every path that reaches here has already found the key absent.
+        If oParticipantDeviceLookup.ContainsKey(oResponder.DeviceID) Then oParticipantDeviceLookup(oResponder.DeviceID).SetResponder(Nothing)
+        oParticipantDeviceLookup(oResponder.DeviceID) = oNewPart
         ' The participant is put into the list and the lookup before SetResponder and
         ' UpdateParticipantInfo run. AddedParticipant is raised last, so handlers see a filled-in
         ' participant.

@@ -96,6 +96,14 @@ Public Class ParticipantTests
         Assert.NotSame(oPart, oAgain)
         Assert.Same(oAgain, l.Participants("5"))
         Assert.Equal(1, l.Count)
+
+        Dim r = s.AddResponder("7", "Ann", "Lee", "u1")
+        Dim oMatched = l.Participants("7")
+        Dim oForced = l.AddParticipant(r, True)
+        Assert.NotSame(oMatched, oForced)
+        Assert.Same(oForced, r.Participant)
+        Assert.Null(oMatched.Responder)
+        Assert.Equal(3, l.Count)
     End Sub
 
     ''' <summary>
