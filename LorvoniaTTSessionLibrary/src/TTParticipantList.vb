@@ -405,8 +405,11 @@ Public Class TTParticipantList
                             Case "name"
                                 ' Options attach to the header created by the name node, so name
                                 ' must come before any option. AddGroupHeader returns Nothing when
-                                ' a header with that name already exists.
-                                oGroupHead = AddGroupHeader(ReadXMLString(srData))
+                                ' a header with that name already exists, and the options then go
+                                ' to that header.
+                                Dim sGroupName As String = ReadXMLString(srData)
+                                oGroupHead = AddGroupHeader(sGroupName)
+                                If oGroupHead Is Nothing Then oGroupHead = Me.Header(sGroupName)
                             Case "options"
                                 srData.Read()
                             Case "option"
@@ -429,7 +432,9 @@ Public Class TTParticipantList
 
                         Select Case srData.Name
                             Case "name"
-                                oTeamHead = AddGroupHeader(ReadXMLString(srData), True)
+                                Dim sTeamName As String = ReadXMLString(srData)
+                                oTeamHead = AddGroupHeader(sTeamName, True)
+                                If oTeamHead Is Nothing Then oTeamHead = Me.Header(sTeamName)
                             Case "options"
                                 srData.Read()
                             Case "option"

@@ -83,6 +83,18 @@ Public Class ParticipantTests
     Public Sub ParticipantList_WithoutASession_HasDemographicsFromItsGroupHeaders()
         Dim l As New TTParticipantList()
         Assert.False(l.HasDemographics)
+
+        ' A file that names a group and a team twice loads each as one header with all its options.
+        Assert.True(l.Load(XmlReader.Create(New StringReader("<participantlist><headers>" &
+            "<group><name>Year</name><options><option>1</option></options></group>" &
+            "<group><name>Year</name><options><option>2</option></options></group>" &
+            "<team><name>Team</name><options><option>Red</option></options></team>" &
+            "<team><name>Team</name><options><option>Blue</option></options></team>" &
+            "</headers></participantlist>"))))
+        Assert.Equal(3, l.HeaderCount)
+        Assert.Equal({"1", "2"}, {l.Header("Year")(0), l.Header("Year")(1)})
+        Assert.Equal({"Red", "Blue"}, {l.Header("Team")(0), l.Header("Team")(1)})
+        Assert.True(l.HasDemographics)
     End Sub
 
     <Fact>
