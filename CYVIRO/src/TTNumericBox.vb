@@ -257,7 +257,10 @@ Public Class TTNumericBox
 
         ValidateValue()
 
-        If Trim(MyBase.Text) = "" AndAlso bAllowNoValue Then
+        ' OnFocusValue puts back the text the box held when it took focus (a hint shown then counts
+        ' as blank); LeaveBlank keeps the box empty.
+        If Trim(MyBase.Text) = "" AndAlso eRevertAction = RevertType.OnFocusValue AndAlso Not bOriginalPlaceholder Then MyBase.Text = sOriginal
+        If Trim(MyBase.Text) = "" AndAlso (bAllowNoValue OrElse eRevertAction = RevertType.LeaveBlank) Then
             MyBase.Text = ""
         ElseIf MyBase.Text = "*" Then
         ElseIf MyBase.Text = "" Then
@@ -348,6 +351,7 @@ Public Class TTNumericBox
     Private Function NumbersOnly(pstrChar As Char) As Boolean
         'Early check for ENTER keypress - getting TextBox to trigger OkButton.Click
         If Asc(pstrChar) = Keys.Enter Then
+            If bValidateOnEnter Then ValidateValue()
             Return False
         End If
         Static strDecSeparator As String = ""

@@ -239,6 +239,36 @@ Public Class DialogTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Number boxes the user empties and leaves: the polling bar's countdown (RevertToPrevious) goes back to what it
+    ''' held, the poll menu's hours (NoAction) stays empty; with ValidateOnEnter, Enter brings a short entry up to the
+    ''' minimum.
+    ''' </summary>
+    <Fact>
+    Public Sub TTNumericBox_EmptiedOrEntered_FollowsItsSettings()
+        RunSta(Sub()
+                   Dim raise = Sub(box As TTNumericBox, method As String, e As EventArgs) GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {e})
+                   Using countdown As New TTNumericBox With {.BlankAction = TTNumericBox.RevertType.RevertToPrevious, .Maximum = 999, .Minimum = 1, .UsePlaceHolder = False},
+                         hours As New TTNumericBox With {.BlankAction = TTNumericBox.RevertType.NoAction, .Maximum = 23, .Minimum = 0},
+                         seconds As New TTNumericBox With {.Minimum = 10, .ValidateOnEnter = True}
+                       For Each box As TTNumericBox In {countdown, hours}
+                           box.Text = "3"
+                           raise(box, "OnGotFocus", EventArgs.Empty)
+                           box.SelectAll()
+                           box.SelectedText = ""
+                           raise(box, "OnLostFocus", EventArgs.Empty)
+                       Next
+                       Assert.Equal("3", countdown.Text)
+                       Assert.Equal("", hours.Text)
+
+                       raise(seconds, "OnGotFocus", EventArgs.Empty)
+                       seconds.SelectedText = "5"
+                       raise(seconds, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+                       Assert.Equal("10", seconds.Text)
+                   End Using
+               End Sub)
+    End Sub
+
     ''' <summary>The limited colour picker of the slide settings: an index gives its palette colour, and a click opens
     ''' the palette, where the swatch clicked becomes the colour and index.</summary>
     <Fact>
