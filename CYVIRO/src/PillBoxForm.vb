@@ -835,8 +835,8 @@ Public Class PillBoxForm
       Dim p As Point = Me.PointToClient(Control.MousePosition)
 
       If Resizable AndAlso IsInResizeRegion(p.X, p.Y) Then
-         ' Right-to-left forms get the mirrored diagonal cursor.
-         If Not RightToLeft = RightToLeft.No Then
+         ' Right-to-left forms mirrored by RightToLeftLayout get the mirrored diagonal cursor.
+         If Not RightToLeft = RightToLeft.No AndAlso RightToLeftLayout Then
             Me.Cursor = Cursors.SizeNESW
          Else
             Me.Cursor = Cursors.SizeNWSE
@@ -857,10 +857,15 @@ Public Class PillBoxForm
       ' edge. With Location.X 100 and the pointer at 500, the width becomes 400. Height never
       ' changes.
       Dim newWidth As Integer = Control.MousePosition.X - Location.X
+      Dim iRight As Integer = Right
 
-      If Not RightToLeft = RightToLeft.No Then newWidth = Location.X - Control.MousePosition.X
+      ' RightToLeftLayout mirrors the grip to the bottom left: the width is then the pointer's
+      ' distance from the right edge, which stays put while the left edge follows.
+      Dim bMirrored As Boolean = Not RightToLeft = RightToLeft.No AndAlso RightToLeftLayout
+      If bMirrored Then newWidth = iRight - Control.MousePosition.X
 
       Me.Width = newWidth
+      If bMirrored Then Left = iRight - Width
    End Sub
 
    Private Sub PillBoxForm_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp

@@ -269,6 +269,28 @@ Public Class DialogTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' The login strip of the polling bar, on a right-to-left form that RightToLeftLayout does not mirror: the grip
+    ''' stays at the bottom right, shows the matching cursor, and dragged 50 pixels to the right widens the form by 50.
+    ''' </summary>
+    <Fact>
+    Public Sub PillBoxForm_RightToLeftGripDrag_WidensTheForm()
+        RunSta(Sub()
+                   Dim raise = Sub(f As Form, method As String, e As EventArgs) GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {e})
+                   Using f As New PillBoxForm With {.Resizable = True, .RightToLeft = RightToLeft.Yes, .FormBorderStyle = FormBorderStyle.None,
+                                                    .StartPosition = FormStartPosition.Manual, .Location = New Point(100, 100), .Size = New Size(300, 80)}
+                       f.Show()
+                       Cursor.Position = f.PointToScreen(New Point(290, 70))
+                       raise(f, "OnMouseEnter", EventArgs.Empty)
+                       Assert.Same(Cursors.SizeNWSE, f.Cursor)
+                       raise(f, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 290, 70, 0))
+                       Cursor.Position = f.PointToScreen(New Point(340, 70))
+                       raise(f, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 340, 70, 0))
+                       Assert.Equal(340, f.Width)
+                   End Using
+               End Sub)
+    End Sub
+
     ''' <summary>The limited colour picker of the slide settings: an index gives its palette colour, and a click opens
     ''' the palette, where the swatch clicked becomes the colour and index.</summary>
     <Fact>
