@@ -239,6 +239,11 @@ Public Class DialogTests
                End Sub)
     End Sub
 
+    ''' <summary>Calls a control's protected On... method, as Windows does when the event comes.</summary>
+    Private Shared Sub Raise(control As Control, method As String, e As EventArgs)
+        GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {e})
+    End Sub
+
     ''' <summary>
     ''' Number boxes the user empties and leaves: the polling bar's countdown (RevertToPrevious) goes back to what it
     ''' held, the poll menu's hours (NoAction) stays empty; with ValidateOnEnter, Enter brings a short entry up to the
@@ -247,23 +252,22 @@ Public Class DialogTests
     <Fact>
     Public Sub TTNumericBox_EmptiedOrEntered_FollowsItsSettings()
         RunSta(Sub()
-                   Dim raise = Sub(box As TTNumericBox, method As String, e As EventArgs) GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {e})
                    Using countdown As New TTNumericBox With {.BlankAction = TTNumericBox.RevertType.RevertToPrevious, .Maximum = 999, .Minimum = 1, .UsePlaceHolder = False},
                          hours As New TTNumericBox With {.BlankAction = TTNumericBox.RevertType.NoAction, .Maximum = 23, .Minimum = 0},
                          seconds As New TTNumericBox With {.Minimum = 10, .ValidateOnEnter = True}
                        For Each box As TTNumericBox In {countdown, hours}
                            box.Text = "3"
-                           raise(box, "OnGotFocus", EventArgs.Empty)
+                           Raise(box, "OnGotFocus", EventArgs.Empty)
                            box.SelectAll()
                            box.SelectedText = ""
-                           raise(box, "OnLostFocus", EventArgs.Empty)
+                           Raise(box, "OnLostFocus", EventArgs.Empty)
                        Next
                        Assert.Equal("3", countdown.Text)
                        Assert.Equal("", hours.Text)
 
-                       raise(seconds, "OnGotFocus", EventArgs.Empty)
+                       Raise(seconds, "OnGotFocus", EventArgs.Empty)
                        seconds.SelectedText = "5"
-                       raise(seconds, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+                       Raise(seconds, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
                        Assert.Equal("10", seconds.Text)
                    End Using
                End Sub)
@@ -276,16 +280,15 @@ Public Class DialogTests
     <Fact>
     Public Sub PillBoxForm_RightToLeftGripDrag_WidensTheForm()
         RunSta(Sub()
-                   Dim raise = Sub(f As Form, method As String, e As EventArgs) GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {e})
                    Using f As New PillBoxForm With {.Resizable = True, .RightToLeft = RightToLeft.Yes, .FormBorderStyle = FormBorderStyle.None,
                                                     .StartPosition = FormStartPosition.Manual, .Location = New Point(100, 100), .Size = New Size(300, 80)}
                        f.Show()
                        Cursor.Position = f.PointToScreen(New Point(290, 70))
-                       raise(f, "OnMouseEnter", EventArgs.Empty)
+                       Raise(f, "OnMouseEnter", EventArgs.Empty)
                        Assert.Same(Cursors.SizeNWSE, f.Cursor)
-                       raise(f, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 290, 70, 0))
+                       Raise(f, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 290, 70, 0))
                        Cursor.Position = f.PointToScreen(New Point(340, 70))
-                       raise(f, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 340, 70, 0))
+                       Raise(f, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 340, 70, 0))
                        Assert.Equal(340, f.Width)
                    End Using
                End Sub)
